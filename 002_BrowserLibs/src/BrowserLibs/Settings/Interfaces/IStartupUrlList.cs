@@ -1,0 +1,11 @@
+namespace BrowserLibs.Settings.Interfaces
+{
+    /// <summary>
+    /// Reports and deletes a browser's list of startup URLs.
+    /// </summary>
+    public interface IStartupUrlList
+    {
+        bool IsUrlStartupListExisting();
+        void DeleteUrlStartupList();
+    }
+}

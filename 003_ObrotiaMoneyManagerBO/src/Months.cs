@@ -1,0 +1,23 @@
+using Obrotia.Configuration;
+
+namespace Obrotia.MoneyManager.BO
+{
+	/// <summary>
+	/// Numbered 1 to 12 so values match DateTime.Month.
+	/// </summary>
+	public enum Months
+	{
+		January = 1,
+		February = 2,
+		March = 3,
+		April = 4,
+		May = 5,
+		June = 6,
+		July = 7,
+		August = 8,
+		September = 9,
+		October = 10,
+		November = 11,
+		December = 12
+	}
+}

@@ -1,0 +1,10 @@
+using System.Windows.Forms;
+using AbPluginsCommons;
+using AlteRex.GUIlogic;
+using AlteRex.GUIlogic.FLEX;
+using DevExpress.XtraBars;
+using Commons.DataManager;
+
+namespace AlteRex
+{
+}

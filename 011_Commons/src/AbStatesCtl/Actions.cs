@@ -1,0 +1,8 @@
+	
+	namespace AbStatesCtl
+	{
+	internal enum Actions
+	{
+		DELETE,
+	}
+	}

@@ -1,0 +1,9 @@
+	
+	namespace AbStatesCtl
+	{
+	internal enum Concatinations
+	{
+		AND,
+		OR,
+	}
+	}

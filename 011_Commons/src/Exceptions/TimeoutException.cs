@@ -1,0 +1,11 @@
+using System;
+
+namespace Commons.Exceptions
+{
+   internal class TimeoutException : Exception
+   {
+      public TimeoutException()
+      {
+      }
+   }
+}

@@ -1,0 +1,18 @@
+using Commons.Helper;
+
+namespace Commons.SettingsClasses
+{
+    /// <summary>
+    /// Defines feature and the OS that have set for.
+    /// </summary>
+    public static class FeatureOnOffHelper
+    {
+        public static bool IsGoogleAnalyticsFeatureEnabled
+        {
+            get
+            {
+                return !WindowsVersionInfo.Version.Equals(WindowsVersion.WIN8);
+            }
+        }
+    }
+}

@@ -1,0 +1,100 @@
+using System;
+using AbFlexTrans;
+using AbSettingsKeeper;
+using Commons.Helper;
+
+namespace Commons.DataManager
+{
+    public class StaticLanguageManager
+    {
+        public static event LanguageChangedDelegate LanguageChanged;
+        private static LanguageInfo languageInfo;
+        private static LanguageInfo languageInfoSave;
+
+        public static LanguageInfo language
+        {
+            get
+            {
+                if (languageInfo == null)
+                {
+                    InitLanguage();
+                }
+                return languageInfo;
+            }
+        }
+
+        public static void RelocalizeAllComponents()
+        {
+            if (LanguageChanged != null)
+            {
+                LanguageChanged();
+            }
+
+        }
+
+        /// <summary>
+        /// Initialize LanguageManager and set language
+        /// </summary>
+        public static bool InitLanguage()
+        {
+            try
+            {
+                AbFlexTrans.AbFlexTrans tmp = new AbFlexTrans.AbFlexTrans();
+                languageInfoSave = languageInfo;
+                languageInfo = null;
+                SettingEntry setting = StaticSettingsKeeper.Settings.sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "Language"); // language attribute eg. "de" , "it" or "en" 
+                SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "LanguageSubCultur");  // e.g. "AT"
+
+                if (setting != null)
+                {
+                    string subCult = null;
+                    if (settingSubCultur != null)
+                    {
+                        subCult = settingSubCultur.Value;
+                    }
+                    languageInfo = tmp.GetLanguage(setting.Value, subCult, true);
+                    if (languageInfo == null)
+                    {
+                        languageInfo = tmp.GetBestLanguageAutoGuess();
+                    }
+                }
+                else
+                {
+                    languageInfo = tmp.GetBestLanguageAutoGuess();
+                    // no setting there
+                }
+                tmp.CurrentLanguageInfo = languageInfo;
+
+                if (languageInfoSave == null)
+                {
+                    return false;
+                }
+                if (languageInfoSave.LanguageCultureName.Equals(languageInfo.LanguageCultureName)
+                    && languageInfoSave.LanguageSubcultureName.Equals(languageInfo.LanguageSubcultureName))
+                {
+                    return true;
+                }
+                return false;
+            }
+            catch (Exception ex)
+            {
+                Logger.HandleFatalException (ex);
+                return false;
+            }
+        }
+
+        public static System.Collections.Generic.List<LanguageInfo> GetAllLanguages()
+        {
+            try
+            {
+                AbFlexTrans.AbFlexTrans tmp = new AbFlexTrans.AbFlexTrans();
+                return tmp.AllLanguages;
+            }
+            catch (Exception ex)
+            {
+                Logger.HandleFatalException (ex);
+                return null;
+            }
+        }
+    }
+}

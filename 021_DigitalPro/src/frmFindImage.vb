@@ -1,0 +1,345 @@
+Partial Friend Class frmFindImage
+    Inherits DevExpress.XtraEditors.XtraForm
+    Friend keywords As DevExpress.Xpo.XPCollection
+    Friend categories As DevExpress.Xpo.XPCollection
+    Dim cImages As DevExpress.Xpo.XPCollection
+    Dim criteriaSearch As DevExpress.Data.Filtering.CriteriaOperator
+
+#Region "Windows Form Designer generated code "
+    Friend WithEvents treeCategories As DevExpress.XtraTreeList.TreeList
+    Friend WithEvents gridImagesControl As DevExpress.XtraGrid.GridControl
+    Friend WithEvents lblStatus As DevExpress.XtraBars.BarStaticItem
+#End Region
+
+#Region " Filters "
+
+    Private Default_Report_Path As String
+    Private mvar_ReportPath As String
+    Private Property ReportPath() As String
+        Get
+            If mvar_ReportPath Is Nothing Then Return Default_Report_Path
+            Return mvar_ReportPath
+        End Get
+        Set(ByVal value As String)
+            mvar_ReportPath = value
+        End Set
+    End Property
+    Private Function CreateReport() As frmReport
+        Try
+            Dim RP As frmReport
+            ' VB string equality treats Nothing as "", so a report path that was never set, with
+            ' no default path, also takes this branch and builds the report without loading a
+            ' layout.
+            If ReportPath = "" Then
+                RP = New frmReport
+            Else
+                RP = New frmReport
+                RP.LoadLayout(ReportPath)
+            End If
+            Dim RName As String = "Image Report for: " & DP.SPLicense.UserName
+
+            If Not cImages Is Nothing AndAlso cImages.Count > 0 Then
+                RP.init(cImages, RName)
+            Else
+                RP.init(cImages, RName)
+            End If
+            Return RP
+        Catch ex As Exception
+            DP.dpEx(ex, "Failure creating report", True)
+            Return Nothing
+        End Try
+    End Function
+
+
+#End Region
+
+
+    Private WithEvents repCheckEdit As DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+
+    'form content initialization
+    Friend Sub init()
+        Dim ss As Form = Me
+        FormState.LoadWindowPosition(ss, False)
+
+        ctlDateTo.DateTime = Now
+        ' The default range covers the last 24 hours, for example from 9:00 yesterday to 9:00 now.
+        ctlDateFrom.DateTime = Now.AddDays(-1)
+        If DP.SPLicense.IsDP6(True) Then
+            btnViewSQL.Visible = True
+            btnSaveQuery.Visible = True
+        Else
+            btnViewSQL.Visible = False
+            btnSaveQuery.Visible = False
+        End If
+        ' The folder tree has its own Try so a folder that can't be selected is only logged, and
+        ' keyword and category setup still runs.
+        Try
+            SearchFolder.SetSpecialFolderAsRoot(LogicNP.FolderViewControl.SpecialFolders.Desktop)
+            SearchFolder.SelectNode(dpUtil.FC.Location, True)
+        Catch ex As Exception
+            DP.dpEx(ex, "Unable to initialize search folder.", False)
+        End Try
+
+        Try
+            If DP.dpIsDJC Then
+                layoutSize.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
+            Else
+                layoutSize.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
+            End If
+            Dim so As New DevExpress.Xpo.SortProperty("KeywordName", DevExpress.Xpo.DB.SortingDirection.Ascending)
+            keywords = New DevExpress.Xpo.XPCollection(GetType(imageDB.Keyword), Nothing, New DevExpress.Xpo.SortProperty() {so})
+            Dim so2 As New DevExpress.Xpo.SortProperty("CategoryName", DevExpress.Xpo.DB.SortingDirection.Ascending)
+            categories = New DevExpress.Xpo.XPCollection(GetType(imageDB.Category), Nothing, New DevExpress.Xpo.SortProperty() {so2})
+            'Set up the Grid Column Structure
+            gridImages.OptionsView.ShowAutoFilterRow = True
+            Try
+                With gridImages.Appearance
+                    Dim evenStyle As DevExpress.Utils.AppearanceObject = .EvenRow
+                    If Not evenStyle Is Nothing Then
+                        ' UseBackColor must be set as well, or the grid ignores BackColor and even
+                        ' and odd rows look the same.
+                        evenStyle.BackColor = Color.Blue
+                        evenStyle.Options.UseBackColor = True
+                    End If
+
+                    Dim oddStyle As DevExpress.Utils.AppearanceObject = .OddRow
+                    If Not oddStyle Is Nothing Then
+                        oddStyle.BackColor = Color.LightBlue
+                        oddStyle.Options.UseBackColor = True
+                    End If
+                End With
+
+            Catch ex As Exception
+                DP.dpEx(ex, "Error setting new grid styles", False)
+            End Try
+
+            Try
+                ' Each row also shows its caption as a preview line. AutoCalcPreviewLineCount
+                ' sizes that line to the caption's length.
+                gridImages.PreviewFieldName = "IPTC.Caption"
+                gridImages.OptionsView.AutoCalcPreviewLineCount = True
+                ' Start from an empty column set so the columns added below are the only ones
+                ' shown in the bands.
+                gridImages.Columns.Clear()
+                ' The upper bound 16 gives 17 slots (0 to 16), but only 0 to 15 are filled. The
+                ' loop below skips empty slots.
+                Dim columns(16) As DevExpress.XtraGrid.Columns.GridColumn
+                bandGPS.Visible = False
+
+                columns(0) = gridImages.Columns.AddField("FileTitle")
+                columns(0).Caption = "Name"
+                ' AddField on an AdvBandedGridView returns a BandedGridColumn, which the band
+                ' needs. The cast fails if the view type changes.
+                bandImage.Columns.Add(CType(columns(0), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+                columns(1) = gridImages.Columns.AddField("CaptureDate")
+                columns(1).Caption = "Captured"
+                bandEXIF.Columns.Add(CType(columns(1), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+                columns(2) = gridImages.Columns.AddField("EXIF.Model")
+                columns(2).Caption = "Model"
+                bandEXIF.Columns.Add(CType(columns(2), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(3) = gridImages.Columns.AddField("EXIF.Tone")
+                columns(3).Caption = "Tone"
+                bandEXIF.Columns.Add(CType(columns(3), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(4) = gridImages.Columns.AddField("EXIF.WB")
+                columns(4).Caption = "W.Bal."
+                bandEXIF.Columns.Add(CType(columns(4), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(5) = gridImages.Columns.AddField("EXIF.ISO")
+                columns(5).Caption = "ISO"
+                bandEXIF.Columns.Add(CType(columns(5), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(6) = gridImages.Columns.AddField("EXIF.ShutterSpeed")
+                columns(6).Caption = "Shutter"
+                bandEXIF.Columns.Add(CType(columns(6), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(7) = gridImages.Columns.AddField("EXIF.FocalLengthInteger")
+                columns(7).Caption = "Focal"
+                bandEXIF.Columns.Add(CType(columns(7), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(8) = gridImages.Columns.AddField("Priority")
+                columns(8).Caption = "Priority"
+                bandIPTC.Columns.Add(CType(columns(8), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(9) = gridImages.Columns.AddField("IPTC.Caption")
+                columns(9).Caption = "Caption"
+                bandIPTC.Columns.Add(CType(columns(9), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(10) = gridImages.Columns.AddField("IPTC.City")
+                columns(10).Caption = "City"
+                bandIPTC.Columns.Add(CType(columns(10), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(11) = gridImages.Columns.AddField("IPTC.State")
+                columns(11).Caption = "State"
+                bandIPTC.Columns.Add(CType(columns(11), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(12) = gridImages.Columns.AddField("IPTC.Country_0")
+                columns(12).Caption = "Country"
+                bandIPTC.Columns.Add(CType(columns(12), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(13) = gridImages.Columns.AddField("XMP.Location")
+                columns(13).Caption = "Location"
+                bandIPTC.Columns.Add(CType(columns(13), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(14) = gridImages.Columns.AddField("FullPath")
+                columns(14).Caption = "Full File Path"
+                columns(14).Width = 100
+                bandAdditional.Columns.Add(CType(columns(14), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                columns(15) = gridImages.Columns.AddField("IPTC.Keywords")
+                columns(15).Caption = "Keywords"
+                columns(15).Width = 100
+                bandAdditional.Columns.Add(CType(columns(15), DevExpress.XtraGrid.Views.BandedGrid.BandedGridColumn))
+
+                For i As Integer = columns.GetLowerBound(0) To columns.GetUpperBound(0)
+                    If Not columns(i) Is Nothing Then
+                        ' The array index becomes the display order, so moving a column means
+                        ' changing its index, not just its place in this code.
+                        columns(i).VisibleIndex = i
+                        columns(i).OptionsColumn.AllowSize = True
+                        columns(i).OptionsColumn.AllowGroup = DevExpress.Utils.DefaultBoolean.True
+                        columns(i).OptionsColumn.FixedWidth = False
+                    End If
+                Next
+            Catch ex As Exception
+                DP.dpEx(ex, "Error initializing columns", False)
+            End Try
+            ' This one check editor is shared by both trees. With AllowGrayed off each box has
+            ' only two states, checked and unchecked.
+            repCheckEdit.AllowGrayed = False
+            ' The tree builds its hierarchy from KeywordName and ParentKeyword, so both must stay
+            ' in this list. Keyword names act as node keys and have to be unique.
+            keywords.DisplayableProperties = "Selected;KeywordName;ParentKeyword"
+            lstKeywords.KeyFieldName = "KeywordName"
+            lstKeywords.ParentFieldName = "ParentKeyword"
+            lstKeywords.OptionsBehavior.Editable = True
+            lstKeywords.OptionsView.ShowColumns = False
+            lstKeywords.OptionsView.ShowIndicator = False
+            lstKeywords.OptionsView.ShowButtons = True
+            lstKeywords.OptionsView.ShowHorzLines = True
+            lstKeywords.OptionsView.ShowVertLines = True
+            'Add SELECTED
+            Dim col0 As DevExpress.XtraTreeList.Columns.TreeListColumn
+            col0 = lstKeywords.Columns.AddField("Selected")
+            repCheckEdit.Caption = ""
+            col0.ColumnEdit = repCheckEdit
+            CType(col0.ColumnEdit, DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit).AllowGrayed = False
+            col0.Width = 40
+            col0.MinWidth = 40
+            col0.VisibleIndex = 0
+            'Add KeywordName
+            Dim col As DevExpress.XtraTreeList.Columns.TreeListColumn
+            col = lstKeywords.Columns.AddField("KeywordName")
+            col.Caption = "Keyword"
+            ' The tree is editable only so the Selected box can be ticked. The name columns stay
+            ' read-only.
+            col.OptionsColumn.ReadOnly = True 'Disallow changing the text of the keyword here.
+            col.OptionsColumn.AllowSort = True
+            col.OptionsColumn.AllowSize = True
+            col.Width = 200
+            col.SortOrder = SortOrder.Ascending
+            col.VisibleIndex = 1
+
+            lstKeywords.DataSource = keywords
+            lstKeywords.MoveFirst()
+            lstKeywords.BestFitVisibleOnly = True
+            lstKeywords.BestFitColumns()
+
+            ' Categories are keyed by FullPath instead of CategoryName, so the same name can
+            ' appear under different parents.
+            categories.DisplayableProperties = "Selected;CategoryName;FullPath;ParentCategory"
+            treeCategories.KeyFieldName = "FullPath"
+            treeCategories.ParentFieldName = "ParentCategory"
+            treeCategories.OptionsBehavior.Editable = True
+            treeCategories.OptionsBehavior.AutoNodeHeight = True
+            treeCategories.OptionsView.ShowColumns = False
+            treeCategories.OptionsView.ShowIndicator = False
+            treeCategories.OptionsView.ShowButtons = True
+            treeCategories.OptionsView.ShowHorzLines = True
+            treeCategories.OptionsView.ShowVertLines = True
+            'Add SELECTED
+            Dim col1 As DevExpress.XtraTreeList.Columns.TreeListColumn
+            col1 = treeCategories.Columns.AddField("Selected")
+            col1.ColumnEdit = repCheckEdit
+            CType(col1.ColumnEdit, DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit).AllowGrayed = False
+            col1.Width = 40
+            col1.MinWidth = 40
+            col1.VisibleIndex = 0
+            'Add CategoryName
+            Dim col2 As DevExpress.XtraTreeList.Columns.TreeListColumn
+            col2 = treeCategories.Columns.AddField("CategoryName")
+            col2.Caption = "Category Name"
+            col2.OptionsColumn.ReadOnly = True 'Disallow changing the text of the category here.
+            col2.OptionsColumn.AllowSort = True
+            col2.OptionsColumn.AllowSize = True
+            col2.Width = 200
+            col2.SortOrder = SortOrder.Ascending
+            col2.VisibleIndex = 1
+
+            treeCategories.DataSource = categories
+            treeCategories.MoveFirst()
+            treeCategories.BestFitVisibleOnly = True
+            treeCategories.BestFitColumns()
+        Catch ex As Exception
+            DP.dpEx(ex, "Failure initializing Image Finder", True)
+        End Try
+
+    End Sub
+
+    ' This routine reads the form and builds a query to
+    'feed the database query for images
+    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim queryParameters() As DevExpress.Data.Filtering.CriteriaOperator = Nothing
+        Dim qCount As Integer = 0
+        ' Clear the results before the new query runs so an earlier result set is never shown
+        ' beside a failed search.
+        ClearSearchResults()
+        Dim MaxImages As Integer
+        Try
+            Cursor.Current = Cursors.WaitCursor
+            qCount = BuildQuery(criteriaSearch)
+            'Issue search to server
+
+            'Apply query to the result set
+            Try
+                ' If no filters are set, all images are queried. The stored criteria is also
+                ' cleared so it can't carry over from a previous search.
+                If qCount = 0 Then
+                    cImages = New DevExpress.Xpo.XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData))
+                    criteriaSearch = Nothing
+                Else
+                    cImages = New DevExpress.Xpo.XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), criteriaSearch)
+                End If
+                ' Val returns 0 for text that isn't numeric. With no stored setting, the limit is
+                ' 3000.
+                MaxImages = CInt(Val(DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "Settings", "MaxFindResults", "3000")))
+                ' The limit and the displayable properties are set before the collection is
+                ' counted or bound below.
+                cImages.TopReturnedObjects = MaxImages
+                cImages.DisplayableProperties = "FileTitle;CaptureDate;FullPath;Priority;EXIF.Make;EXIF.Model;EXIF.Tone;EXIF.WB;IPTC.Caption;IPTC.City;IPTC.State"
+            Catch ex As Exception
+                DP.dpEx(ex, "Error issuing query", True)
+            End Try
+
+            If Not cImages Is Nothing Then
+                lblStatus.Caption = "Found: " & cImages.Count.ToString & " images."
+                ' A count equal to the limit is taken to mean the results were cut off. Exactly
+                ' 3000 real matches with the default limit also shows this message.
+                If cImages.Count = MaxImages Then
+                    lblStatus.Caption = lblStatus.Caption & " Maximum Images Returned. To see more increase the maximum in Options."
+                End If
+                gridImagesControl.DataSource = cImages
+            Else
+                lblStatus.Caption = "No Images Found."
+            End If
+        Catch ex As Exception
+            DP.dpEx(ex, "Error executing Image find", True)
+        Finally
+            ' The wait cursor is reset in Finally so it doesn't stay on after an error.
+            Cursor.Current = Cursors.Default
+        End Try
+    End Sub
+
+
+End Class

@@ -1,0 +1,7 @@
+namespace CalneVex
+{
+    public interface IObjectPublisher
+    {
+        void Publish();
+    }
+}

@@ -1,0 +1,7 @@
+namespace CalneVex.Service
+{
+    internal interface IService
+    {
+        void Operation(string message);
+    }
+}
