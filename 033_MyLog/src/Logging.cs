@@ -5,7 +5,7 @@ namespace MyLog
 {
 	public class Logging
 	{
-		private static string path = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + "\\Obrotia\\MiveNor\\Logs\\Log.txt";
+		private static string path = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Obrotia", "MiveNor", "Logs", "Log.txt");
 
 		public static void Log(Exception exception)
 		{
