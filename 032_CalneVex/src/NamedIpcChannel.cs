@@ -54,7 +54,7 @@ namespace CalneVex
         }
 
         // server channel
-        // create an explicit server channel to secure it and set the TypeFilterLevel
+        // create an explicit server channel and set the TypeFilterLevel
         // to Full to permit returning an ObjRef from a server call
         public IpcServerChannel GetIpcServerChannel(string applicationName)
         {
@@ -124,10 +124,11 @@ namespace CalneVex
                 var properties = new Hashtable();
                 properties["portName"] = applicationName;
 
+                // Mono's IpcServerChannel has no constructor taking the security descriptor,
+                // so the DACL above is not applied to the channel.
                 _channel = new IpcServerChannel(
                     properties,
-                    binaryServerFormatterSinkProvider,
-                    securityDescriptor);
+                    binaryServerFormatterSinkProvider);
 
                 _channels.Add(applicationName, _channel);
             }
