@@ -89,12 +89,13 @@ namespace Obrotia.MoneyManager.BO
 
 		/// <summary>
 		/// Derived from the profile folder and DataLocation, so it is not stored; an absolute
-		/// DataLocation replaces the folder under Path.Combine.
+		/// DataLocation replaces the folder under Path.Combine. A DataLocation written on Windows
+		/// ("Home\Home.profile") resolves on other systems too.
 		/// </summary>
 		[XmlIgnore]
 		public string DataLocationPath
 		{
-			get { return Path.Combine(Config.ProfileFolder, dataLocation); }
+			get { return Path.Combine(Config.ProfileFolder, dataLocation.Replace('\\', Path.DirectorySeparatorChar)); }
 		}
 
 		public string DataLocation

@@ -1198,7 +1198,7 @@ namespace Obrotia.MoneyManager.DAL
 
             foreach (Transaction t in transactions)
             {
-                if (t.TransactionType == TransactionType.Nonpayment)
+                if (t.TransactionType == TransactionType.Deposit)
                 {
                     allTransactions.Add(t);
                 }

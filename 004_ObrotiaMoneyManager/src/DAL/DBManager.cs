@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data.SQLite;
+using System.Globalization;
 using System.IO;
 using Obrotia.MoneyManager.BO;
 using MyLog;
@@ -264,14 +265,14 @@ namespace Obrotia.MoneyManager.DAL
                         double r = 0;
                         try
                         {
-                            r = Convert.ToDouble(rat);
+                            r = double.Parse(rat, NumberStyles.Float, CultureInfo.InvariantCulture);
                         }
                         catch (Exception)
                         {
                             rat = changeCommaDot(rat);
                             try
                             {
-                                r = Convert.ToDouble(rat);
+                                r = double.Parse(rat, NumberStyles.Float, CultureInfo.InvariantCulture);
                             }
                             catch (Exception)
                             {
@@ -697,11 +698,11 @@ namespace Obrotia.MoneyManager.DAL
                 String profName = pro.Name;
                 // Trailing dots are stripped before the entry path is built. The folder name that
                 // export recorded can lack them, since Windows drops trailing dots from directory
-                // names. Example: a profile named "Home.." is looked up under "Profiles\Home\".
+                // names. Example: a profile named "Home.." is looked up under "Profiles/Home/".
                 while (profName.EndsWith("."))
                     profName = profName.Substring(0, profName.Length - 1);
 
-                String myPath = "Profiles\\" + profName + "\\" + Path.GetFileName(pro.DataLocationPath);
+                String myPath = "Profiles/" + profName + "/" + Path.GetFileName(pro.DataLocationPath);
 
                 using (ZipInputStream zip = new ZipInputStream(File.OpenRead(pathToBackup)))
                 {
@@ -714,7 +715,7 @@ namespace Obrotia.MoneyManager.DAL
                         if (curEntry == null)
                             return false;
                     }
-                    while (curEntry.Name != myPath);
+                    while (curEntry.Name.Replace('\\', '/') != myPath);
                     //profile
                     String dic = Path.Combine(Config.ProfileFolder, pro.NewName);
                     if (!Directory.Exists(dic))
@@ -725,7 +726,7 @@ namespace Obrotia.MoneyManager.DAL
                         StreamUtils.Copy(zip, streamWriter, buffer);
                     }
                     //Bank
-                    var proFolder = "Profiles\\" + profName + "\\" + Config.BankFolderName;
+                    var proFolder = "Profiles/" + profName + "/" + Config.BankFolderName;
                     var dest = Path.Combine(dic, Config.BankFolderName);
                     if (!Directory.Exists(dest))
                         Directory.CreateDirectory(dest);
@@ -733,9 +734,9 @@ namespace Obrotia.MoneyManager.DAL
                     // Bank entries are consumed only while they stay contiguous under the bank
                     // folder. The first entry that does not match stays in curEntry for the views
                     // loop below.
-                    while ((curEntry = zip.GetNextEntry()) != null && curEntry.Name.Contains(proFolder))
+                    while ((curEntry = zip.GetNextEntry()) != null && curEntry.Name.Replace('\\', '/').Contains(proFolder))
                     {
-                        String newBankFilePath = Path.Combine(dest, Path.GetFileName(curEntry.Name));
+                        String newBankFilePath = Path.Combine(dest, Path.GetFileName(curEntry.Name.Replace('\\', '/')));
 
                         using (System.IO.FileStream streamWriter = System.IO.File.Create(newBankFilePath))
                         {
@@ -743,7 +744,7 @@ namespace Obrotia.MoneyManager.DAL
                         }
                     }
                     //Views
-                    var viewFolder = "Profiles\\" + profName + "\\" + Config.SummaryViewsFolderName;
+                    var viewFolder = "Profiles/" + profName + "/" + Config.SummaryViewsFolderName;
                     var viewDest = Path.Combine(dic, Config.SummaryViewsFolderName);
                     if (!Directory.Exists(viewDest))
                         Directory.CreateDirectory(viewDest);
@@ -751,10 +752,10 @@ namespace Obrotia.MoneyManager.DAL
                     // that entry would be skipped. isFirst makes the first pass reuse curEntry
                     // instead of reading the next entry.
                     Boolean isFirst = true;
-                    while ((isFirst ? curEntry != null : (curEntry = zip.GetNextEntry()) != null) && curEntry.Name.Contains(viewFolder))
+                    while ((isFirst ? curEntry != null : (curEntry = zip.GetNextEntry()) != null) && curEntry.Name.Replace('\\', '/').Contains(viewFolder))
                     {
                         isFirst = false;
-                        String newViewFilePath = Path.Combine(viewDest, Path.GetFileName(curEntry.Name));
+                        String newViewFilePath = Path.Combine(viewDest, Path.GetFileName(curEntry.Name.Replace('\\', '/')));
                         using (System.IO.FileStream streamWriter = System.IO.File.Create(newViewFilePath))
                         {
                             StreamUtils.Copy(zip, streamWriter, buffer);

@@ -1,0 +1,199 @@
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.IO.Compression;
+using System.Linq;
+using System.Threading;
+using System.Xml.Serialization;
+using Obrotia.Configuration;
+using Obrotia.MoneyManager.BO;
+using Obrotia.MoneyManager.DAL;
+using Xunit;
+
+namespace MoneyManager.Tests
+{
+    /// <summary>
+    /// The data layer over SQLite, as the money manager uses it. Its state is static (one loaded
+    /// profile), so all cases live in this one class and run one after another.
+    /// </summary>
+    public class DataLayerTests
+    {
+        static DataLayerTests()
+        {
+            // The program's data and settings folders follow the user's; point them at a new folder.
+            string home = Path.Combine(Path.GetTempPath(), "MoneyManager.Tests");
+            if (Directory.Exists(home))
+            {
+                Directory.Delete(home, true);
+            }
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(home, "data"));
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, "config"));
+        }
+
+        private static DBManager Db
+        {
+            get { return DBManager.Instance; }
+        }
+
+        private static Profile Load(string name)
+        {
+            Profile profile = new Profile { Name = name, DataLocation = Path.Combine(name, name + ".profile") };
+            Db.Profiles.Add(profile);
+            Db.LoadProfile(profile, null);
+            return profile;
+        }
+
+        private static void Reload(Profile profile)
+        {
+            Db.UnloadProfile();
+            Db.LoadProfile(profile, null);
+        }
+
+        private static Account NewAccount(string name)
+        {
+            Account account = new Account { Name = name, AccountType = "Bank", CurrencyCode = "USD" };
+            DALManager.AddEditAccount(account);
+            return account;
+        }
+
+        [Fact]
+        public void NewProfileCreatesItsDatabaseWithTheTablesAndDefaultCategories()
+        {
+            Profile profile = Load("Fresh");
+
+            Assert.True(File.Exists(Path.Combine(Config.ProfileFolder, "Fresh", "Fresh.profile")));
+            Assert.Equal("en", profile.CategoryLanguage);
+            Assert.Empty(DALManager.GetAllOnlineTemplates());
+            Category account = DALManager.GetAllCategories().Single(c => c.Name == CategoryTranslation.getAccountTranslation());
+            Assert.Equal(ExpenseType.Income, account.ExpenseType);
+            Assert.Equal(new[] { "Chargeback", "New year", "Opening", "Transfer" },
+                DALManager.GetAllSubCategories().Where(s => s.CategoryID == account.ID).Select(s => s.Name));
+        }
+
+        [Fact]
+        public void AccountPayeeAndTransactionAreReadBackAfterReloadingTheProfile()
+        {
+            Profile profile = Load("Reload");
+            Account account = NewAccount("Giro");
+            Payee payee = new Payee { Name = "Grocer" };
+            DALManager.AddEditPayee(payee);
+            DateTime date = new DateTime(2024, 3, 1, 10, 30, 0);
+            DALManager.AddEditTransaction(new Transaction { AccountID = account.ID, PayeeID = payee.ID, Amount = -12.5, Date = date, Memo = "bread" });
+
+            Reload(profile);
+
+            Assert.Equal("Giro", Assert.Single(DALManager.GetAllAccounts()).Name);
+            Assert.Equal("Grocer", Assert.Single(DALManager.GetAllPayees()).Name);
+            Transaction t = Assert.Single(DALManager.GetAllTransactions());
+            Assert.Equal(new object[] { "Giro", "Grocer", -12.5, date, "bread", TransactionType.Payment },
+                new object[] { t.AccountName, t.PayeeName, t.Amount, t.Date, t.Memo, t.TransactionType });
+        }
+
+        [Fact]
+        public void TransferGetsItsMirrorAndDeletingItRemovesBoth()
+        {
+            Profile profile = Load("Transfer");
+            Account from = NewAccount("Giro");
+            Account to = NewAccount("Savings");
+            Transaction transfer = new Transaction { AccountID = from.ID, PayeeID = to.ID, Amount = -100, Amount2 = 100, TransactionType = TransactionType.Transfer };
+            DALManager.AddEditTransaction(transfer);
+
+            Reload(profile);
+            Transaction mirror = DALManager.GetAllTransactions().Single(t => t.AccountID == to.ID);
+            Assert.Equal(new object[] { transfer.ID, from.ID, 100.0, "Giro" }, new object[] { mirror.ID, mirror.PayeeID, mirror.Amount, mirror.PayeeName });
+            Assert.Equal(2, DALManager.GetAllTransactions().Count);
+
+            DALManager.DeleteTransaction(mirror.ID);
+            Assert.Empty(DALManager.GetAllTransactions());
+            Reload(profile);
+            Assert.Empty(DALManager.GetAllTransactions());
+        }
+
+        [Fact]
+        public void RepeatingTransactionKeepsItsRecurrenceXml()
+        {
+            Profile profile = Load("Repeat");
+            Booking booking = new Booking { Name = "Rent", AccountID = NewAccount("Giro").ID, Amount = -700 };
+            DALManager.AddEditBooking(booking);
+            const string xml = "<RecurrenceInfo Start=\"01/01/2024 00:00:00\" WeekDays=\"0\" DayNumber=\"1\" Periodicity=\"1\" Type=\"2\" Version=\"1\" />";
+            RepeatingTransaction repeating = new RepeatingTransaction { BookingID = booking.ID, RecurrenceType = RecurrenceType.Monthly, RecurrenceInfo = xml, StartDate = new DateTime(2024, 1, 1) };
+            DALManager.AddEditRepeatingTransaction(repeating);
+            DALManager.AddRecurredInfo(repeating.ID, new DateTime(2024, 2, 1));
+
+            Reload(profile);
+
+            RepeatingTransaction read = Assert.Single(DALManager.GetAllRepeatingTransactions());
+            Assert.Equal(new object[] { xml, RecurrenceType.Monthly, "Rent", new DateTime(2024, 2, 1) },
+                new object[] { read.RecurrenceInfo, read.RecurrenceType, read.BookingName, Assert.Single(read.RecurredDates) });
+        }
+
+        [Fact]
+        public void ExchangeRatesAreReadBackUnderAnotherCulture()
+        {
+            Load("Rates");
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            try
+            {
+                Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+                Db.SaveRates(new Dictionary<string, double> { { "EUR", 0.9 }, { "CHF", 1.25 } });
+                Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+                Dictionary<string, double> rates = Db.GetRates();
+                Assert.Equal(new[] { 0.9, 1.25, 1.0 }, new[] { rates["EUR"], rates["CHF"], rates["USD"] });
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+                File.Delete(Config.RatingsFile);
+            }
+        }
+
+        [Fact]
+        public void ProfileExportedToZipAndImportedUnderANewNameLoadsWithItsData()
+        {
+            Load("Export");
+            NewAccount("Giro");
+            Directory.CreateDirectory(Config.getBankFolder("Export"));
+            File.WriteAllText(Path.Combine(Config.getBankFolder("Export"), "bank.xml"), "<FinContact />");
+            string zip = Path.Combine(Config.SettingFolderPath, "export.zip");
+            Assert.True(Db.exportProfile("Export", zip));
+
+            List<Profile> found = Db.importProfile(zip);
+            found[0].NewName = "Imported";
+            Assert.True(Db.import(found, zip));
+
+            Profile imported = Db.Profiles.Single(p => p.Name == "Imported");
+            Reload(imported);
+            Assert.Equal("Giro", Assert.Single(DALManager.GetAllAccounts()).Name);
+            Assert.True(File.Exists(Path.Combine(Config.getBankFolder("Imported"), "bank.xml")));
+        }
+
+        [Fact]
+        public void ProfileArchiveMadeOnWindowsIsImported()
+        {
+            Profile home = Load("WinHome");
+            NewAccount("Cash");
+            Db.UnloadProfile();
+            string zip = Path.Combine(Config.SettingFolderPath, "windows.zip");
+            using (ZipArchive archive = new ZipArchive(File.Create(zip), ZipArchiveMode.Create))
+            {
+                using (Stream s = archive.CreateEntry("Profiles.xml").Open())
+                {
+                    new XmlSerializer(typeof(Profile)).Serialize(s, new Profile { Name = "WinHome", DataLocation = "WinHome\\WinHome.profile" });
+                }
+                using (Stream s = archive.CreateEntry("Profiles\\WinHome\\WinHome.profile").Open())
+                {
+                    byte[] db = File.ReadAllBytes(home.DataLocationPath);
+                    s.Write(db, 0, db.Length);
+                }
+            }
+
+            List<Profile> found = Db.importProfile(zip);
+            found[0].NewName = "FromWindows";
+            Assert.True(Db.import(found, zip));
+
+            Reload(Db.Profiles.Single(p => p.Name == "FromWindows"));
+            Assert.Equal("Cash", Assert.Single(DALManager.GetAllAccounts()).Name);
+        }
+    }
+}
