@@ -292,7 +292,15 @@ public enum FinSecureKeyState
 	Null    = 0,
 	New     = 1,
 	Passive = 2,
-	Active  = 3
+	Active  = 3,
+	/// <summary>
+	/// A bank ciphering key from a tentatively verified bank signature.
+	/// </summary>
+	Tentative = 4,
+	/// <summary>
+	/// A key the card reports as not usable.
+	/// </summary>
+	Disabled = -1
 }
 
 public enum FinSecureKeyType

@@ -86,7 +86,7 @@ namespace Galvira.FinTS {
             // keep their fixed positions.
             int nDEG = 3;
 
-            if (nStmtFormat != FinAcctStmtFormat.NoValue)
+            if (nStmtFormat != FinAcctStmtFormat.Null)
                 aHKEKA.SetIntegerElement(nDEG, 1, (int)nStmtFormat);
             nDEG++;
             if (nStmtNo != 0)

@@ -147,7 +147,7 @@ namespace Galvira.FinTS
             if (aReqBuf == null) throw new ArgumentNullException();
             if (nTimeout < 0) throw new ArgumentOutOfRangeException();
 
-            if (m_nState == FinCommServiceState.NotConnected)
+            if (m_nState == FinCommServiceState.Disconnected)
                 throw new InvalidOperationException("There is no established connection.");
 
 

@@ -603,9 +603,9 @@ namespace Galvira.FinTS
 			FinAuthenticateResult nResult = FinAuthenticateResult.Success;
 
 			IFinSecurityMedia aSecurityMedia = this.SecurityMedia;
-			// Select is called only from NotSelected or Error; a media that is already selected or
+			// Select is called only from Null or Error; a media that is already selected or
 			// authenticated is left as it is, and the method reports Success.
-			if (aSecurityMedia.State == FinSecurityMediaState.NotSelected ||
+			if (aSecurityMedia.State == FinSecurityMediaState.Null ||
 				aSecurityMedia.State == FinSecurityMediaState.Error)
 				{
 				nResult = aSecurityMedia.Select(sSecurityMediaID);
@@ -639,7 +639,7 @@ namespace Galvira.FinTS
 			if (m_nSecurityMediaType != FinSecurityMediaType.None)
 				{
 				IFinSecurityMedia aSecurityMedia = this.SecurityMedia;
-				if (aSecurityMedia.State == FinSecurityMediaState.NotSelected)
+				if (aSecurityMedia.State == FinSecurityMediaState.Null)
 					{
 					string[] vsDevices = aSecurityMedia.Detect();
 					if (vsDevices != null && vsDevices.Length == 1)
@@ -701,7 +701,7 @@ namespace Galvira.FinTS
 				}
 
 			// An Error state is retried by selecting again rather than failing immediately.
-			if (aSecurityMedia.State == FinSecurityMediaState.NotSelected ||
+			if (aSecurityMedia.State == FinSecurityMediaState.Null ||
 				aSecurityMedia.State == FinSecurityMediaState.Error)
 				{
 				nResult = aSecurityMedia.Select (m_sSecurityMediaID);
@@ -816,7 +816,7 @@ namespace Galvira.FinTS
 				return FinAuthenticateResult.NoSecurityMedia;
 				}
 
-			if (aSecurityMedia.State == FinSecurityMediaState.NotSelected ||
+			if (aSecurityMedia.State == FinSecurityMediaState.Null ||
 				aSecurityMedia.State == FinSecurityMediaState.Error)
 				{
 				nResult = aSecurityMedia.Select (m_sSecurityMediaID);
@@ -896,7 +896,7 @@ namespace Galvira.FinTS
 
 				// Security procedure versions above 2 get the newer RDH-10 file format; versions 1
 				// and 2 get RDH-2.
-				aSecurityMediaRDH2 = new FinSecurityMediaRDH2 ((this.SecurityProcVersion > 2) ? FinSecurityMediaKeyFileFormat.Rdh10 : FinSecurityMediaKeyFileFormat.Rdh2);
+				aSecurityMediaRDH2 = new FinSecurityMediaRDH2 ((this.SecurityProcVersion > 2) ? FinSecurityMediaKeyFileFormat.RDH10 : FinSecurityMediaKeyFileFormat.RDH2);
 				aSecurityMediaRDH2.Create (sFilename, null, sPassword);
 				// The contact is written first, in slot 0, and the keys after it; each key that
 				// the source media cannot provide is silently left out of the file.

@@ -124,7 +124,7 @@ namespace Galvira.FinTS
 
 			FinIntRemittCostBearer nCostBearer = aIntRemitt.CostBearer;
 			// When no cost bearer is given, SHA is sent.
-			if (nCostBearer == FinIntRemittCostBearer.None) {
+			if (nCostBearer == FinIntRemittCostBearer.Null) {
 				nCostBearer = FinIntRemittCostBearer.SHA;
 			}
 			aHKAOM.SetIntegerElement(9, 1, (int) nCostBearer);

@@ -1044,7 +1044,7 @@ namespace Galvira.FinTS
                                 );
                         }
 
-                        m_nBankSignature = (fIsKeyFromHIISA) ? FinMessageBankSignature.SignedWithHIISA : FinMessageBankSignature.Signed;
+                        m_nBankSignature = (fIsKeyFromHIISA) ? FinMessageBankSignature.TentativelyVerified : FinMessageBankSignature.Verified;
                     }
                 }
 

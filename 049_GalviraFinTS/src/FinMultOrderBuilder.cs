@@ -1,5 +1,6 @@
 using System;
 using System.Text;
+using Galvira.Swift;
 
 namespace Galvira.FinTS
 	{

@@ -552,7 +552,7 @@ namespace Galvira.FinTS
       if (m_nState != FinSecurityMediaState.Authenticated)
         throw new InvalidOperationException();
 
-      if (nNewKeyState < FinSecureKeyState.Elevated || nNewKeyState < aKey.KeyState)
+      if (nNewKeyState < FinSecureKeyState.Passive || nNewKeyState < aKey.KeyState)
         throw new InvalidOperationException();
 
       if (aKey.KeyState == nNewKeyState)

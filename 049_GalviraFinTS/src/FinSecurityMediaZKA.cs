@@ -232,7 +232,7 @@ namespace Galvira.FinTS
 			// have the length caps checked here.
 			if( aContact.CountryCode == null || aContact.CountryCode.Length != 3
 				|| aContact.BankCode == null || aContact.BankCode.Length == 0 || aContact.BankCode.Length > 30
-				|| aContact.CommService == FinCommService.None
+				|| aContact.CommService == FinCommService.Null
 				|| aContact.CommAddress == null || aContact.CommAddress.Length == 0 || aContact.CommAddress.Length > 50
 				|| aContact.UserID == null || aContact.UserID.Length == 0 || aContact.UserID.Length > 30
 				)

@@ -2,19 +2,6 @@ using System;
 
 namespace Galvira.FinTS {
    /// <summary>
-   /// Values are distinct bits although each state is used on its own.
-   /// </summary>
-   public enum FinSegmentScannerState {
-      StartElement = 0x0001,
-      Vanilla = 0x0002,
-      Quote = 0x0004,
-      BinLength = 0x0008,
-      AfterBinLength = 0x0010,
-      EndOfSegment = 0x0020,
-      ParseError = 0x0040
-   };
-
-   /// <summary>
    /// Byte-at-a-time state machine for segment syntax. Positions are 1-based; '+' starts a new data
    /// element group and ':' a new group element within it.
    /// </summary>

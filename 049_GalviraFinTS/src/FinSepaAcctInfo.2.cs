@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 
 using Galvira.Swift;
+using Galvira.Sepa;
 
 
 //-------------------------------------------------------

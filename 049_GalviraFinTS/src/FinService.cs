@@ -307,7 +307,7 @@ namespace Galvira.FinTS
 			bool fSuccess = false;
 			try {
 				// Resetting the customer system ID makes the loop in _BeginDialog start with a
-				// PeekSystemID pass.
+				// SyncCustSysID pass.
 				m_aContact.ResetCustSysID();
 				fSuccess = _BeginDialog(sPIN, null);
 				_TermDialog();
@@ -743,10 +743,10 @@ namespace Galvira.FinTS
 			FinDialogType nDialogType = FinDialogType.None;
 			int n = 5;
 			while (n-- > 0) {
-				nDialogType = m_aContact.NeedCustSysID ? FinDialogType.PeekSystemID : FinDialogType.Standard;
+				nDialogType = m_aContact.NeedCustSysID ? FinDialogType.SyncCustSysID : FinDialogType.Standard;
 				FinMessageResult nDialogResult = _InitDialog(nDialogType |
 					FinDialogType.RefreshBPD | FinDialogType.RefreshUPD, sCustID, sPin);
-				// Only a Standard dialog that succeeds counts as online; a successful PeekSystemID
+				// Only a Standard dialog that succeeds counts as online; a successful SyncCustSysID
 				// pass only fetches the customer system ID and is then ended.
 				if (nDialogType == FinDialogType.Standard && nDialogResult == FinMessageResult.Success) {
 					fOnline = true;
@@ -754,7 +754,7 @@ namespace Galvira.FinTS
 				}
 				_TermDialog();
 				switch (nDialogResult) {
-				// After a successful PeekSystemID the contact should no longer need a system ID,
+				// After a successful SyncCustSysID the contact should no longer need a system ID,
 				// so the next pass runs as Standard; if it still needs one, retrying would not
 				// help.
 				case FinMessageResult.Success:

@@ -1,7 +1,6 @@
 using System;
 using System.Text;
 using System.Diagnostics;
-using Galvira.FinTS.PIN;
 
 namespace Galvira.FinTS.Admin
 {

@@ -1,10 +1,7 @@
 using System;
 using System.Data.SqlClient;
-using Galvira.Swift.Interbank;
-using Galvira.FinTS.Banking;
 using Galvira.FinTS.Banks;
 using Galvira.FinTS.Forms;
-using Galvira.FinTS.PIN;
 
 namespace Galvira.FinTS.Admin
 {

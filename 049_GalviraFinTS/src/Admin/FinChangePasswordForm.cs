@@ -3,11 +3,8 @@ using System.Data;
 using System.Drawing;
 using System.Windows.Forms;
 using System.ComponentModel;
-using Galvira.Swift.Interbank;
 using Galvira.FinTS.Forms;
-using Galvira.FinTS.Banking;
 using Galvira.FinTS.Banks;
-using Galvira.FinTS.PIN;
 
 namespace Galvira.FinTS.Admin
 {

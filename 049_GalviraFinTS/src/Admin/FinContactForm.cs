@@ -834,11 +834,11 @@ namespace Galvira.FinTS.Admin
 				return (false);
 			}
 
-			// FinCommService.Void means the address was rejected. No message is shown here; focus
+			// FinCommService.Null means the address was rejected. No message is shown here; focus
 			// just returns to the address box.
 			FinCommService eCommService =
 				FinAdmin.ValidateCommAddress(sURL, m_aContact.IsPinTan);
-			if (eCommService == FinCommService.Void)
+			if (eCommService == FinCommService.Null)
 			{
 				m_aInternetTextBox.SelectAll();
 				m_aInternetTextBox.Select();

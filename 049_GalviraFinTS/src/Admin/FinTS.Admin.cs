@@ -230,7 +230,7 @@ namespace Galvira.FinTS.Admin
 				
 				FinAuthenticateResult     result = aContact.Authenticate (sPassphrase);
 
-				if (result != FinAuthenticateResult.OK)
+				if (result != FinAuthenticateResult.Success)
 				{
 					MessageBox.Show (Online.FinOnlineBanking.GetAuthenticateResultMessage (result, aContact.SecurityMediaType), 
 					                 g_sCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -300,7 +300,7 @@ namespace Galvira.FinTS.Admin
 			{
 				throw new ArgumentNullException ();
 			}
-			if (aContact.SecurityMediaType == FinSecurityMediaType.PinTan)
+			if (aContact.SecurityMediaType == FinSecurityMediaType.None)
 			{
 				throw new InvalidOperationException ();
 			}
@@ -328,7 +328,7 @@ namespace Galvira.FinTS.Admin
 			{
 				FinAuthenticateResult  result = aSecMedia.Select (aContact.SecurityMediaID);
 
-				if (result != FinAuthenticateResult.OK)
+				if (result != FinAuthenticateResult.Success)
 				{
 					MessageBox.Show (Online.FinOnlineBanking.GetAuthenticateResultMessage (result, aContact.SecurityMediaType), 
 					                 g_sCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -425,7 +425,7 @@ namespace Galvira.FinTS.Admin
 				}
 
 				
-				if (result != FinAuthenticateResult.OK)
+				if (result != FinAuthenticateResult.Success)
 				{
 					MessageBox.Show (Online.FinOnlineBanking.GetAuthenticateResultMessage (result, aContact.SecurityMediaType), 
 					                 g_sCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -449,7 +449,7 @@ namespace Galvira.FinTS.Admin
 			{
 				throw new ArgumentNullException ();
 			}
-			if (aContact.SecurityMediaType != FinSecurityMediaType.PinTan)
+			if (aContact.SecurityMediaType != FinSecurityMediaType.None)
 			{
 				throw new InvalidOperationException ();
 			}
@@ -464,7 +464,7 @@ namespace Galvira.FinTS.Admin
 			{
 				throw new ArgumentNullException ();
 			}
-			if (aContact.SecurityMediaType != FinSecurityMediaType.PinTan)
+			if (aContact.SecurityMediaType != FinSecurityMediaType.None)
 			{
 				throw new InvalidOperationException ();
 			}
@@ -480,7 +480,7 @@ namespace Galvira.FinTS.Admin
 			{
 				throw new ArgumentNullException ();
 			}
-			if (aContact.SecurityMediaType != FinSecurityMediaType.PinTan)
+			if (aContact.SecurityMediaType != FinSecurityMediaType.None)
 			{
 				throw new InvalidOperationException ();
 			}
@@ -496,7 +496,7 @@ namespace Galvira.FinTS.Admin
 			{
 				throw new ArgumentNullException ();
 			}
-			if (aContact.SecurityMediaType != FinSecurityMediaType.PinTan)
+			if (aContact.SecurityMediaType != FinSecurityMediaType.None)
 			{
 				throw new InvalidOperationException ();
 			}
@@ -608,7 +608,7 @@ namespace Galvira.FinTS.Admin
 				return;
 			}
 
-			if (result != FinAuthenticateResult.OK)
+			if (result != FinAuthenticateResult.Success)
 			{
 				MessageBox.Show (Online.FinOnlineBanking.GetAuthenticateResultMessage (result, aContact.SecurityMediaType), 
 				                 g_sCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -787,7 +787,7 @@ namespace Galvira.FinTS.Admin
 					{
 						return;
 					}
-					if (result != FinAuthenticateResult.OK)
+					if (result != FinAuthenticateResult.Success)
 					{
 						MessageBox.Show (Online.FinOnlineBanking.GetAuthenticateResultMessage (result, aContact.SecurityMediaType), 
 						                 g_sCaption, MessageBoxButtons.OK, MessageBoxIcon.Warning);

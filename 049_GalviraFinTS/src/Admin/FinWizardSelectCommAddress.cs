@@ -80,7 +80,7 @@ public class FinWizardSelectCommAddress : FinWizardPanel
 	// ValidateCommAddress reports None for an unusable address; the page then stays open and the
 	// address is selected for correction.
 	FinCommService nCommService = FinAdmin.ValidateCommAddress(sCommAddress, aWiz.Contact.IsPinTan);
-	if (nCommService == FinCommService.None)
+	if (nCommService == FinCommService.Null)
 	{
 	    m_aCommAddressTextBox.SelectAll();
 	    m_aCommAddressTextBox.Select();

@@ -237,7 +237,7 @@ namespace Galvira.FinTS.Admin
 
 				// The change is done entirely at the reader, so no PIN from the text box is used.
 				FinAuthenticateResult	nRes = aMedia.ChangePassphraseSecure();
-				if (nRes == FinAuthenticateResult.OK) {
+				if (nRes == FinAuthenticateResult.Success) {
 					MessageBox.Show("Die Transport-PIN wurde erfolgreich geändert!",
 						            this.WizardForm.Text, MessageBoxButtons.OK,
 						            MessageBoxIcon.Information);
@@ -351,7 +351,7 @@ namespace Galvira.FinTS.Admin
 				}
 
 				FinAuthenticateResult	nRes = aMedia.Select(sReaderName);
-				if (nRes != FinAuthenticateResult.OK) {
+				if (nRes != FinAuthenticateResult.Success) {
 					aMedia.Release();
 					aMedia = null;
 
@@ -413,7 +413,7 @@ namespace Galvira.FinTS.Admin
 				nRes = aCard.Authenticate(null, sPin);
 			}
 
-			if (nRes == FinAuthenticateResult.OK) {
+			if (nRes == FinAuthenticateResult.Success) {
 				return true;
 			}
 			else if (nRes == FinAuthenticateResult.NoPassphrase) {
@@ -443,7 +443,7 @@ namespace Galvira.FinTS.Admin
 				return false;
 			}
 
-			if (nRes != FinAuthenticateResult.OK) {
+			if (nRes != FinAuthenticateResult.Success) {
 				MessageBox.Show(FinOnlineBanking.GetAuthenticateResultMessage(nRes, FinSecurityMediaType.SmartCard),
 					            this.WizardForm.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 

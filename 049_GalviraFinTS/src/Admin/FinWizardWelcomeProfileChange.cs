@@ -105,7 +105,7 @@ namespace Galvira.FinTS.Admin
 			FinAuthenticateResult nAuthResult = aChangeWiz.OldContact.Authenticate (sPassphrase);
 
 			// None means success; any other result keeps the user on this panel.
-			if (nAuthResult != FinAuthenticateResult.None)
+			if (nAuthResult != FinAuthenticateResult.Success)
 			{
 				MessageBox.Show (Galvira.FinTS.Online.FinOnlineBanking.GetAuthenticateResultMessage (nAuthResult, aChangeWiz.OldContact.SecurityMediaType),
 					  aWiz.Text, MessageBoxButtons.OK, MessageBoxIcon.Hand);

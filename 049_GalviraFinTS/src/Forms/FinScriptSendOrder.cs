@@ -56,7 +56,7 @@ namespace Galvira.FinTS.Forms
 		{
 			// If the dialog cannot be opened, nothing is sent; the base class still calls
 			// TermDialog afterwards.
-			if (aBanking.BeginDialog(aContact, m_sCustID, false) != FinResultState.Success)
+			if (aBanking.BeginDialog(aContact, m_sCustID, false) != FinOnlineBankingResult.Success)
 				return;
 
 			foreach (FinOrder aOrder in m_vOrders)
@@ -68,7 +68,7 @@ namespace Galvira.FinTS.Forms
 
 				// The first order that does not succeed stops the rest, so later orders are never
 				// sent after a failure.
-				if (aBanking.SendOrder(aOrder, fTanRequired) != FinResultState.Success)
+				if (aBanking.SendOrder(aOrder, fTanRequired) != FinOnlineBankingResult.Success)
 					break;
 			}
 

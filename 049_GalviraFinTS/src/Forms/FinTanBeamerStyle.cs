@@ -22,12 +22,4 @@ public enum FinDocketState
 	Visible   = Running|Cancelled|Finished
 }
 
-public enum FinTanBeamerStyle
-{
-	Horizontal = 0,
-	VerticalLeftHanded = 1,
-	VerticalRightHanded= 2,
-	Tangram = 3
-}
-
 }// namespace Galvira.FinTS.Forms

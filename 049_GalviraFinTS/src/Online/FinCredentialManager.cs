@@ -479,7 +479,7 @@ namespace Galvira.FinTS.Online
 
 				nResult = aContact.SelectSecurityMedia (sKeyFile);
 
-				if (nResult != FinAuthenticateResult.None)
+				if (nResult != FinAuthenticateResult.Success)
 				{
 					return nResult;
 				}
@@ -496,7 +496,7 @@ namespace Galvira.FinTS.Online
 					{
 						nResult = aContact.SelectSecurityMedia();
 
-						if (nResult == FinAuthenticateResult.None)
+						if (nResult == FinAuthenticateResult.Success)
 						{
 							break;
 						}
@@ -575,7 +575,7 @@ namespace Galvira.FinTS.Online
 				{
 					nResult = aContact.Authenticate (sPin);
 					
-					if (nResult == FinAuthenticateResult.None)
+					if (nResult == FinAuthenticateResult.Success)
 					{
 						// A PIN that works restarts the cache timeout.
 						m_nPinAge = System.Environment.TickCount;

@@ -30,7 +30,7 @@ namespace Galvira.FinTS.Online
         FinTanMedia[] m_vTanMedias;
 
         public static string BankInfoURL =
-            "https://bankinfo.example/query.php";
+            System.Configuration.ConfigurationManager.AppSettings["BankInfoURL"] ?? "https://bankinfo.example/query.php";
 
         //----------------------------------------------------------------------
         // constructors
@@ -2800,7 +2800,7 @@ namespace Galvira.FinTS.Online
                 if ((sTanMediaClass == null) ||
                     (aTanMedia.TanMediaClass == sTanMediaClass))
                 {
-                    if ((nStatus == FinTanMediaStatus.None) ||
+                    if ((nStatus == FinTanMediaStatus.Undefined) ||
                         (aTanMedia.TanMediaStatus == nStatus))
                     {
                         return aTanMedia;

@@ -1,0 +1,159 @@
+// Stands in for the banded, layout (card gallery) and card views of DevExpress.XtraGrid: they show their columns as
+// the grid view does, in one row per record; bands and layout fields keep the settings the designers give them.
+using System;
+using System.Collections;
+using System.Drawing;
+using DevExpress.Utils;
+using DevExpress.XtraLayout;
+using DevExpress.XtraGrid.Columns;
+using DevExpress.XtraGrid.Views.Base;
+using DevExpress.XtraGrid.Views.Grid;
+
+namespace DevExpress.XtraGrid.Views.BandedGrid
+{
+    public class BandedGridColumn : GridColumn
+    {
+        public GridBand OwnerBand { get; set; }
+        public int RowIndex { get; set; }
+        public int ColVIndex { get; set; }
+        public bool AutoFillDown { get; set; }
+    }
+
+    public class GridBand
+    {
+        public GridBand() { Columns = new BandedGridColumnCollection(this); }
+        public string Name { get; set; }
+        public string Caption { get; set; }
+        public bool Visible { get; set; } = true;
+        public int VisibleIndex { get; set; }
+        public int Width { get; set; } = 75;
+        public int MinWidth { get; set; }
+        public object Tag { get; set; }
+        public BandedGridColumnCollection Columns { get; private set; }
+        public GridBandCollection Children { get; } = new GridBandCollection();
+        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
+        public OptionsBand OptionsBand { get; } = new OptionsBand();
+    }
+    public class OptionsBand
+    {
+        public bool AllowMove { get; set; } = true;
+        public bool AllowSize { get; set; } = true;
+        public bool ShowCaption { get; set; } = true;
+        public bool AllowPress { get; set; } = true;
+    }
+
+    public class BandedGridColumnCollection : CollectionBase
+    {
+        readonly GridBand band;
+        internal BandedGridColumnCollection(GridBand band) { this.band = band; }
+        public BandedGridColumn this[int index] { get { return (BandedGridColumn)List[index]; } }
+        public int Add(BandedGridColumn c) { c.OwnerBand = band; return List.Add(c); }
+        public void AddRange(BandedGridColumn[] columns) { foreach (var c in columns) Add(c); }
+    }
+    public class GridBandCollection : CollectionBase
+    {
+        public GridBand this[int index] { get { return (GridBand)List[index]; } }
+        public int Add(GridBand b) { return List.Add(b); }
+        public GridBand AddBand(string caption) { var b = new GridBand { Caption = caption }; Add(b); return b; }
+        public void AddRange(GridBand[] bands) { foreach (var b in bands) Add(b); }
+    }
+
+    public class BandedGridView : GridView
+    {
+        public BandedGridView() { }
+        public BandedGridView(GridControl grid) : base(grid) { }
+        public GridBandCollection Bands { get; } = new GridBandCollection();
+        public BandedGridOptionsView OptionsBandView { get; } = new BandedGridOptionsView();
+        internal protected override GridColumn CreateColumn() { return new BandedGridColumn(); }
+    }
+    public class AdvBandedGridView : BandedGridView
+    {
+        public AdvBandedGridView() { }
+        public AdvBandedGridView(GridControl grid) : base(grid) { }
+    }
+    public class BandedGridOptionsView
+    {
+        public bool ShowBands { get; set; } = true;
+        public bool ShowColumnHeaders { get; set; } = true;
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Layout
+{
+    public enum LayoutViewMode { SingleRecord, Row, Column, MultiRow, MultiColumn, Carousel }
+    public enum ScrollBarOrientation { Default, Horizontal, Vertical }
+
+    public class LayoutViewField : LayoutControlItem
+    {
+        public int EditorPreferredWidth { get; set; }
+        public Columns.LayoutViewColumn Column { get; set; }
+    }
+
+    public class LayoutViewCard : LayoutControlGroup { }
+
+    public class LayoutViewOptionsView
+    {
+        public LayoutViewMode ViewMode { get; set; }
+        public bool ShowCardCaption { get; set; } = true;
+        public bool ShowHeaderPanel { get; set; } = true;
+        public bool ShowCardExpandButton { get; set; } = true;
+    }
+    public class LayoutViewOptionsMultiRecordMode
+    {
+        public ScrollBarOrientation MultiRowScrollBarOrientation { get; set; }
+        public int MaxCardColumns { get; set; }
+        public int MaxCardRows { get; set; }
+    }
+    public class LayoutViewAppearances : GridViewAppearances
+    {
+        public AppearanceObject CardCaption { get; } = new AppearanceObject();
+        public AppearanceObject FocusedCardCaption { get; } = new AppearanceObject();
+        public AppearanceObject SelectedCardCaption { get; } = new AppearanceObject();
+        public AppearanceObject HideSelectionCardCaption { get; } = new AppearanceObject();
+        public AppearanceObject SeparatorLine { get; } = new AppearanceObject();
+        public AppearanceObject FieldValue { get; } = new AppearanceObject();
+        public AppearanceObject FieldCaption { get; } = new AppearanceObject();
+        public AppearanceObject FieldEditingValue { get; } = new AppearanceObject();
+        public AppearanceObject EmptySpace { get; } = new AppearanceObject();
+        public AppearanceObject Card { get; } = new AppearanceObject();
+    }
+
+    public class LayoutView : ColumnView
+    {
+        public LayoutView() { }
+        public LayoutView(GridControl grid) { GridControl = grid; }
+        public LayoutViewOptionsView OptionsView { get; } = new LayoutViewOptionsView();
+        public LayoutViewOptionsMultiRecordMode OptionsMultiRecordMode { get; } = new LayoutViewOptionsMultiRecordMode();
+        public LayoutViewAppearances Appearance { get; } = new LayoutViewAppearances();
+        public LayoutViewCard TemplateCard { get; set; } = new LayoutViewCard();
+        public Size CardMinSize { get; set; }
+        public int FocusedCardTopFieldIndex { get; set; }
+        public ScrollVisibility VertScrollVisibility { get; set; }
+        public LayoutGroupItemCollection HiddenItems { get; } = new LayoutControlGroup().Items;
+        internal protected override GridColumn CreateColumn() { return new Columns.LayoutViewColumn(); }
+    }
+}
+
+namespace DevExpress.XtraGrid.Columns
+{
+    public class LayoutViewColumn : GridColumn
+    {
+        public DevExpress.XtraGrid.Views.Layout.LayoutViewField LayoutViewField { get; set; }
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Card
+{
+    public class CardView : ColumnView
+    {
+        public CardView() { }
+        public CardView(GridControl grid) { GridControl = grid; }
+        public Layout.LayoutViewAppearances Appearance { get; } = new Layout.LayoutViewAppearances();
+        public int CardWidth { get; set; } = 200;
+        public int FocusedCardTopFieldIndex { get; set; }
+        public int DetailHeight { get; set; } = 350;
+        public string CardCaptionFormat { get; set; }
+        public int MaximumCardColumns { get; set; } = -1;
+        public ScrollVisibility VertScrollVisibility { get; set; }
+    }
+}

@@ -1,0 +1,788 @@
+// Stands in for the DevExpress.XtraGrid views (BaseView, ColumnView, GridView): a view lays its columns onto the
+// grid control's DataGridView, reads and writes row values through the bound list (a row handle is the row's index
+// in it), and raises the view events from the DataGridView's.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraGrid.Columns;
+using DevExpress.XtraGrid.Views.Grid;
+using DevExpress.XtraPrinting;
+
+namespace DevExpress.XtraGrid.Views.Base
+{
+    public enum ScrollVisibility { Never, Always, Auto }
+
+    public class RowEventArgs : EventArgs
+    {
+        public RowEventArgs(int rowHandle) { RowHandle = rowHandle; }
+        public int RowHandle { get; private set; }
+    }
+    public delegate void RowEventHandler(object sender, RowEventArgs e);
+
+    public class CellValueChangedEventArgs : EventArgs
+    {
+        public CellValueChangedEventArgs(int rowHandle, GridColumn column, object value) { RowHandle = rowHandle; Column = column; Value = value; }
+        public int RowHandle { get; private set; }
+        public GridColumn Column { get; private set; }
+        public object Value { get; private set; }
+    }
+    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
+
+    public class FocusedRowChangedEventArgs : EventArgs
+    {
+        public FocusedRowChangedEventArgs(int prev, int focused) { PrevFocusedRowHandle = prev; FocusedRowHandle = focused; }
+        public int PrevFocusedRowHandle { get; private set; }
+        public int FocusedRowHandle { get; private set; }
+    }
+    public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
+
+    public class CustomColumnDisplayTextEventArgs : EventArgs
+    {
+        public CustomColumnDisplayTextEventArgs(int listSourceRowIndex, GridColumn column, object value, string text)
+        { ListSourceRowIndex = listSourceRowIndex; Column = column; Value = value; DisplayText = text; }
+        public int ListSourceRowIndex { get; private set; }
+        public int RowHandle { get { return ListSourceRowIndex; } }
+        public GridColumn Column { get; private set; }
+        public object Value { get; private set; }
+        public string DisplayText { get; set; }
+        public bool IsForGroupRow { get { return false; } }
+    }
+    public delegate void CustomColumnDisplayTextEventHandler(object sender, CustomColumnDisplayTextEventArgs e);
+
+    public class CustomColumnDataEventArgs : EventArgs
+    {
+        internal CustomColumnDataEventArgs(GridColumn column, int listSourceRowIndex, object row, object value, bool isGet)
+        { Column = column; ListSourceRowIndex = listSourceRowIndex; Row = row; Value = value; IsGetData = isGet; }
+        public GridColumn Column { get; private set; }
+        public int ListSourceRowIndex { get; private set; }
+        public object Row { get; private set; }
+        public object Value { get; set; }
+        public bool IsGetData { get; private set; }
+        public bool IsSetData { get { return !IsGetData; } }
+    }
+    public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
+
+    public class CustomColumnSortEventArgs : EventArgs
+    {
+        internal CustomColumnSortEventArgs(GridColumn column, object v1, object v2, int i1, int i2)
+        { Column = column; Value1 = v1; Value2 = v2; ListSourceRowIndex1 = i1; ListSourceRowIndex2 = i2; }
+        public GridColumn Column { get; private set; }
+        public object Value1 { get; private set; }
+        public object Value2 { get; private set; }
+        public int ListSourceRowIndex1 { get; private set; }
+        public int ListSourceRowIndex2 { get; private set; }
+        public int Result { get; set; }
+        public bool Handled { get; set; }
+    }
+    public delegate void CustomColumnSortEventHandler(object sender, CustomColumnSortEventArgs e);
+
+    public class CustomDrawEventArgs : EventArgs
+    {
+        public CustomDrawEventArgs(Graphics g, Rectangle bounds, AppearanceObject appearance) { Graphics = g; Bounds = bounds; Appearance = appearance; }
+        public Graphics Graphics { get; private set; }
+        public Rectangle Bounds { get; private set; }
+        public AppearanceObject Appearance { get; private set; }
+        public bool Handled { get; set; }
+    }
+    public class RowCellCustomDrawEventArgs : CustomDrawEventArgs
+    {
+        public RowCellCustomDrawEventArgs(Graphics g, Rectangle bounds, AppearanceObject appearance, int rowHandle, GridColumn column, object value, string text)
+            : base(g, bounds, appearance) { RowHandle = rowHandle; Column = column; CellValue = value; DisplayText = text; }
+        public int RowHandle { get; private set; }
+        public GridColumn Column { get; private set; }
+        public object CellValue { get; private set; }
+        public string DisplayText { get; set; }
+    }
+    public delegate void RowCellCustomDrawEventHandler(object sender, RowCellCustomDrawEventArgs e);
+    public class RowObjectCustomDrawEventArgs : CustomDrawEventArgs
+    {
+        public RowObjectCustomDrawEventArgs(Graphics g, Rectangle bounds, AppearanceObject appearance, int rowHandle) : base(g, bounds, appearance) { RowHandle = rowHandle; }
+        public int RowHandle { get; private set; }
+        public object Info { get; set; }
+        public ObjectPainter Painter { get; } = new ObjectPainter();
+    }
+    public class ObjectPainter
+    {
+        public AppearanceObject DefaultAppearance { get; } = new AppearanceObject();
+    }
+    public delegate void RowObjectCustomDrawEventHandler(object sender, RowObjectCustomDrawEventArgs e);
+
+    public class BaseView : Component, ISupportInitialize
+    {
+        GridControl grid;
+        public string Name { get; set; }
+        public object Tag { get; set; }
+        public virtual GridControl GridControl { get { return grid; } set { if (grid == value) return; grid = value; OnGridChanged(); } }
+        public string ActiveFilterString { get; set; } = "";
+        public bool IsLoading { get; private set; }
+        public DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions OptionsPrint { get; } = new DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions();
+        public OptionsLayoutGrid OptionsLayout { get; } = new OptionsLayoutGrid();
+        public string ViewCaption { get; set; }
+
+        public event EventHandler Click;
+        public event EventHandler DoubleClick;
+        public event MouseEventHandler MouseDown;
+        public event MouseEventHandler MouseUp;
+        public event MouseEventHandler MouseMove;
+        public event KeyEventHandler KeyDown;
+        public event KeyEventHandler KeyUp;
+        public event KeyPressEventHandler KeyPress;
+        public event EventHandler GotFocus;
+        public event EventHandler LostFocus;
+
+        public virtual void BeginInit() { IsLoading = true; }
+        public virtual void EndInit() { IsLoading = false; grid?.Bind(); }
+        public void BeginUpdate() { }
+        public void EndUpdate() { grid?.Bind(); }
+        public void BeginDataUpdate() { }
+        public void EndDataUpdate() { grid?.RefreshDataSource(); }
+        public void LayoutChanged() { grid?.Bind(); }
+        public void Invalidate() { grid?.Grid.Invalidate(); }
+        public virtual void RefreshData() { grid?.RefreshDataSource(); }
+        public void Focus() { grid?.Grid.Focus(); }
+        public bool IsFocusedView { get { return grid != null && grid.Grid.Focused; } }
+
+        protected DataGridView Dgv { get { return grid?.Grid; } }
+
+        protected virtual void OnGridChanged()
+        {
+            var g = Dgv;
+            if (g == null) return;
+            g.Click += (s, e) => { if (grid.MainView == this) Click?.Invoke(this, e); };
+            g.DoubleClick += (s, e) => { if (grid.MainView == this) DoubleClick?.Invoke(this, e); };
+            g.MouseDown += (s, e) => { if (grid.MainView == this) MouseDown?.Invoke(this, e); };
+            g.MouseUp += (s, e) => { if (grid.MainView == this) MouseUp?.Invoke(this, e); };
+            g.MouseMove += (s, e) => { if (grid.MainView == this) MouseMove?.Invoke(this, e); };
+            g.KeyDown += (s, e) => { if (grid.MainView == this) KeyDown?.Invoke(this, e); };
+            g.KeyUp += (s, e) => { if (grid.MainView == this) KeyUp?.Invoke(this, e); };
+            g.KeyPress += (s, e) => { if (grid.MainView == this) KeyPress?.Invoke(this, e); };
+            g.GotFocus += (s, e) => { if (grid.MainView == this) GotFocus?.Invoke(this, e); };
+            g.LostFocus += (s, e) => { if (grid.MainView == this) LostFocus?.Invoke(this, e); };
+        }
+
+        // The layout is the columns' order, visibility, width and sort, kept as XML.
+        public virtual void SaveLayoutToXml(string path) { using (var s = File.Create(path)) SaveLayoutToStream(s); }
+        public virtual void RestoreLayoutFromXml(string path) { if (File.Exists(path)) using (var s = File.OpenRead(path)) RestoreLayoutFromStream(s); }
+        public virtual void SaveLayoutToStream(Stream stream) { }
+        public virtual void RestoreLayoutFromStream(Stream stream) { }
+        public void SaveLayoutToRegistry(string path) { }
+        public void RestoreLayoutFromRegistry(string path) { }
+
+        PrintingSystem Printing() { var ps = new PrintingSystem(); (this as ColumnView)?.AddTo(ps.Doc); return ps; }
+        public void ShowPrintPreview() { Printing().ShowPreviewDialog(); }
+        public void Print() { Printing().Print(); }
+        public void ExportToPdf(string path) { Printing().ExportToPdf(path); }
+        public void ExportToHtml(string path) { Printing().ExportToHtml(path); }
+        public void ExportToXls(string path) { Printing().ExportToXls(path); }
+        public void ExportToRtf(string path) { Printing().ExportToRtf(path); }
+        public void ExportToText(string path) { Printing().ExportToText(path); }
+    }
+
+    public class ColumnView : BaseView
+    {
+        int focused = GridControl.InvalidRowHandle;
+        bool populating;
+
+        public ColumnView() { Columns = new GridColumnCollection(this); }
+        public GridColumnCollection Columns { get; private set; }
+        public GridColumnSortInfoCollection SortInfo { get; } = new GridColumnSortInfoCollection();
+        public StyleFormatConditionCollection FormatConditions { get; } = new StyleFormatConditionCollection();
+        public ColumnViewOptionsBehavior OptionsBehavior { get; } = new ColumnViewOptionsBehavior();
+        public ColumnViewOptionsSelection OptionsSelection { get; } = new ColumnViewOptionsSelection();
+        public ColumnViewOptionsFilter OptionsFilter { get; } = new ColumnViewOptionsFilter();
+        public string GroupFormat { get; set; }
+
+        public event CellValueChangedEventHandler CellValueChanged;
+        public event CellValueChangedEventHandler CellValueChanging;
+        public event FocusedRowChangedEventHandler FocusedRowChanged;
+        public event EventHandler ColumnFilterChanged;
+        public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
+        public event CustomColumnDataEventHandler CustomUnboundColumnData;
+        public event CustomColumnSortEventHandler CustomColumnSort;
+        public event RowCellCustomDrawEventHandler CustomDrawCell;
+
+        public IList DataSource { get { return GridControl?.List; } }
+        public virtual int RowCount { get { return DataSource?.Count ?? 0; } }
+        public int DataRowCount { get { return RowCount; } }
+        public bool IsValidRowHandle(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount; }
+        public bool IsDataRow(int rowHandle) { return IsValidRowHandle(rowHandle); }
+        public bool IsGroupRow(int rowHandle) { return false; }
+        public bool IsNewItemRow(int rowHandle) { return rowHandle == GridControl.NewItemRowHandle; }
+
+        public int FocusedRowHandle
+        {
+            get
+            {
+                var cell = Dgv?.CurrentCell;
+                if (cell != null) return cell.RowIndex;
+                return focused >= RowCount ? GridControl.InvalidRowHandle : focused < 0 && RowCount > 0 && focused == GridControl.InvalidRowHandle ? 0 : focused;
+            }
+            set
+            {
+                int prev = FocusedRowHandle;
+                focused = value;
+                var g = Dgv;
+                if (g != null && value >= 0 && value < g.Rows.Count)
+                {
+                    var col = g.Columns.Cast<DataGridViewColumn>().FirstOrDefault(c => c.Visible);
+                    if (col != null) g.CurrentCell = g.Rows[value].Cells[col.Index];
+                    g.ClearSelection();
+                    g.Rows[value].Selected = true;
+                }
+                else if (prev != value) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, value));
+            }
+        }
+        public GridColumn FocusedColumn
+        {
+            get { var c = Dgv?.CurrentCell; return c == null ? null : Dgv.Columns[c.ColumnIndex].Tag as GridColumn; }
+            set { }
+        }
+        public object FocusedValue { get { return GetRowCellValue(FocusedRowHandle, FocusedColumn); } }
+        public string FocusedRowHandleText { get { return FocusedRowHandle.ToString(); } }
+
+        public object GetRow(int rowHandle) { var l = DataSource; return l != null && rowHandle >= 0 && rowHandle < l.Count ? l[rowHandle] : null; }
+        public object GetFocusedRow() { return GetRow(FocusedRowHandle); }
+        public System.Data.DataRow GetDataRow(int rowHandle) { return (GetRow(rowHandle) as System.Data.DataRowView)?.Row; }
+        public System.Data.DataRow GetFocusedDataRow() { return GetDataRow(FocusedRowHandle); }
+        public int GetDataSourceRowIndex(int rowHandle) { return rowHandle; }
+        public int GetRowHandle(int dataSourceIndex) { return dataSourceIndex; }
+        public int GetVisibleIndex(int rowHandle) { return rowHandle; }
+        public int GetVisibleRowHandle(int visibleIndex) { return visibleIndex; }
+
+        internal object ValueOf(object row, int index, GridColumn column)
+        {
+            if (row == null || column == null) return null;
+            var p = string.IsNullOrEmpty(column.FieldName) ? null : TypeDescriptor.GetProperties(row).Find(column.FieldName, true);
+            if (p != null) return p.GetValue(row);
+            if (CustomUnboundColumnData == null) return null;
+            var e = new CustomColumnDataEventArgs(column, index, row, null, true);
+            CustomUnboundColumnData(this, e);
+            return e.Value;
+        }
+
+        public object GetRowCellValue(int rowHandle, GridColumn column) { return ValueOf(GetRow(rowHandle), rowHandle, column); }
+        public object GetRowCellValue(int rowHandle, string fieldName) { return GetRowCellValue(rowHandle, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }); }
+        public object GetFocusedRowCellValue(GridColumn column) { return GetRowCellValue(FocusedRowHandle, column); }
+        public object GetFocusedRowCellValue(string fieldName) { return GetRowCellValue(FocusedRowHandle, fieldName); }
+        public object GetListSourceRowCellValue(int listSourceRowIndex, GridColumn column) { return GetRowCellValue(listSourceRowIndex, column); }
+        public object GetListSourceRowCellValue(int listSourceRowIndex, string fieldName) { return GetRowCellValue(listSourceRowIndex, fieldName); }
+
+        public string GetRowCellDisplayText(int rowHandle, GridColumn column) { return DisplayText(rowHandle, column, GetRowCellValue(rowHandle, column)); }
+        public string GetRowCellDisplayText(int rowHandle, string fieldName) { return GetRowCellDisplayText(rowHandle, Columns[fieldName]); }
+        public string GetFocusedRowCellDisplayText(GridColumn column) { return GetRowCellDisplayText(FocusedRowHandle, column); }
+
+        internal string DisplayText(int rowHandle, GridColumn column, object value)
+        {
+            if (column == null) return "";
+            string text = column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(value) : column.DisplayFormat.GetDisplayText(value);
+            if (CustomColumnDisplayText != null)
+            {
+                var e = new CustomColumnDisplayTextEventArgs(rowHandle, column, value, text);
+                CustomColumnDisplayText(this, e);
+                text = e.DisplayText;
+            }
+            return text ?? "";
+        }
+
+        public void SetRowCellValue(int rowHandle, GridColumn column, object value)
+        {
+            var row = GetRow(rowHandle);
+            if (row == null || column == null) return;
+            var p = TypeDescriptor.GetProperties(row).Find(column.FieldName ?? "", true);
+            if (p != null && !p.IsReadOnly)
+            {
+                if (value != null && value != DBNull.Value && !p.PropertyType.IsInstanceOfType(value))
+                    value = Convert.ChangeType(value, Nullable.GetUnderlyingType(p.PropertyType) ?? p.PropertyType);
+                p.SetValue(row, value);
+            }
+            else if (CustomUnboundColumnData != null) CustomUnboundColumnData(this, new CustomColumnDataEventArgs(column, rowHandle, row, value, false));
+            Dgv?.InvalidateRow(rowHandle < (Dgv?.Rows.Count ?? 0) ? rowHandle : 0);
+            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
+        }
+        public void SetRowCellValue(int rowHandle, string fieldName, object value) { SetRowCellValue(rowHandle, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }, value); }
+        public void SetFocusedRowCellValue(GridColumn column, object value) { SetRowCellValue(FocusedRowHandle, column, value); }
+        public void SetFocusedRowCellValue(string fieldName, object value) { SetRowCellValue(FocusedRowHandle, fieldName, value); }
+
+        public int[] GetSelectedRows()
+        {
+            var g = Dgv;
+            if (g != null && g.SelectedRows.Count > 0) return g.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index).OrderBy(i => i).ToArray();
+            if (g != null && g.SelectedCells.Count > 0) return g.SelectedCells.Cast<DataGridViewCell>().Select(c => c.RowIndex).Distinct().OrderBy(i => i).ToArray();
+            int f = FocusedRowHandle;
+            return IsValidRowHandle(f) ? new[] { f } : new int[0];
+        }
+        public int SelectedRowsCount { get { return GetSelectedRows().Length; } }
+        public void SelectRow(int rowHandle) { if (Dgv != null && rowHandle >= 0 && rowHandle < Dgv.Rows.Count) Dgv.Rows[rowHandle].Selected = true; }
+        public void UnselectRow(int rowHandle) { if (Dgv != null && rowHandle >= 0 && rowHandle < Dgv.Rows.Count) Dgv.Rows[rowHandle].Selected = false; }
+        public void SelectAll() { Dgv?.SelectAll(); }
+        public void ClearSelection() { Dgv?.ClearSelection(); }
+        public bool IsRowSelected(int rowHandle) { return GetSelectedRows().Contains(rowHandle); }
+
+        public void MoveFirst() { FocusedRowHandle = 0; }
+        public void MoveLast() { FocusedRowHandle = RowCount - 1; }
+        public void MoveNext() { if (FocusedRowHandle < RowCount - 1) FocusedRowHandle++; }
+        public void MovePrev() { if (FocusedRowHandle > 0) FocusedRowHandle--; }
+        public void MoveBy(int delta) { FocusedRowHandle = Math.Max(0, Math.Min(RowCount - 1, FocusedRowHandle + delta)); }
+
+        public void DeleteRow(int rowHandle) { var l = DataSource; if (l != null && rowHandle >= 0 && rowHandle < l.Count && !l.IsFixedSize) { l.RemoveAt(rowHandle); RefreshData(); } }
+        public void DeleteSelectedRows() { foreach (var r in GetSelectedRows().Reverse()) DeleteRow(r); }
+        public void AddNewRow() { (DataSource as IBindingList)?.AddNew(); }
+        public void RefreshRow(int rowHandle) { Dgv?.InvalidateRow(rowHandle); }
+        public void PostEditor() { Dgv?.EndEdit(); }
+        public bool UpdateCurrentRow() { return Dgv?.EndEdit() ?? true; }
+        public void CloseEditor() { Dgv?.EndEdit(); }
+        public void ShowEditor() { Dgv?.BeginEdit(true); }
+        public void HideEditor() { Dgv?.CancelEdit(); }
+        public void ClearSorting() { SortInfo.Clear(); foreach (GridColumn c in Columns) c.SortOrder = DevExpress.Data.ColumnSortOrder.None; }
+        public void ClearColumnsFilter() { ActiveFilterString = ""; }
+        public void PopulateColumns() { Columns.Clear(); AddAutoColumns(); GridControl?.Bind(); }
+        public void ShowCustomization() { }
+        internal protected virtual GridColumn CreateColumn() { return new GridColumn(); }
+        public void HideCustomization() { }
+
+        public override void RefreshData() { base.RefreshData(); }
+
+        void AddAutoColumns()
+        {
+            if (GridControl?.DataSource == null) return;
+            int i = 0;
+            foreach (PropertyDescriptor p in GridControl.ItemProperties())
+                if (p.IsBrowsable && (p.PropertyType.IsValueType || p.PropertyType == typeof(string) || typeof(Image).IsAssignableFrom(p.PropertyType)))
+                    Columns.Add(new GridColumn { FieldName = p.Name, Caption = p.DisplayName, Visible = true, VisibleIndex = i++ });
+        }
+
+        internal IEnumerable<GridColumn> VisibleColumns
+        {
+            get { return Columns.Cast<GridColumn>().Where(c => c.Visible && c.VisibleIndex >= 0).OrderBy(c => c.VisibleIndex); }
+        }
+
+        // Lays the visible columns onto the DataGridView: bound ones read their field, the others are filled from
+        // the unbound-data and display-text events.
+        internal virtual void Populate()
+        {
+            var g = Dgv;
+            if (g == null || populating) return;
+            populating = true;
+            try
+            {
+                if (Columns.Count == 0) AddAutoColumns();
+                var props = GridControl.DataSource == null ? null : GridControl.ItemProperties();
+                g.Columns.Clear();
+                foreach (var c in VisibleColumns)
+                {
+                    var p = props?.Find(c.FieldName ?? "", true);
+                    var type = p?.PropertyType ?? c.UnboundType.ToType();
+                    DataGridViewColumn dc;
+                    if (c.ColumnEdit is RepositoryItemCheckEdit || type == typeof(bool) || type == typeof(bool?)) dc = new DataGridViewCheckBoxColumn();
+                    else if (c.ColumnEdit is RepositoryItemPictureEdit || typeof(Image).IsAssignableFrom(type)) dc = new DataGridViewImageColumn { ImageLayout = DataGridViewImageCellLayout.Zoom };
+                    else dc = new DataGridViewTextBoxColumn();
+                    dc.Name = c.Name ?? c.FieldName;
+                    dc.HeaderText = c.GetTextCaption();
+                    dc.DataPropertyName = p != null ? p.Name : "";
+                    dc.Tag = c;
+                    if (c.Width > 0) dc.Width = c.Width;
+                    dc.ReadOnly = !OptionsBehavior.Editable || !c.OptionsColumn.AllowEdit || c.OptionsColumn.ReadOnly || (p?.IsReadOnly ?? false);
+                    dc.SortMode = DataGridViewColumnSortMode.Automatic;
+                    g.Columns.Add(dc);
+                }
+                g.MultiSelect = OptionsSelection.MultiSelect;
+                g.ReadOnly = !OptionsBehavior.Editable;
+                OnPopulated(g);
+            }
+            finally { populating = false; }
+        }
+
+        protected virtual void OnPopulated(DataGridView g) { }
+
+        protected override void OnGridChanged()
+        {
+            base.OnGridChanged();
+            var g = Dgv;
+            if (g == null) return;
+            int prev = GridControl.InvalidRowHandle;
+            g.CellFormatting += (s, e) =>
+            {
+                if (GridControl.MainView != this || e.RowIndex < 0) return;
+                var c = g.Columns[e.ColumnIndex].Tag as GridColumn;
+                if (c == null) return;
+                object v = g.Columns[e.ColumnIndex].DataPropertyName == "" ? GetRowCellValue(e.RowIndex, c) : e.Value;
+                if (g.Columns[e.ColumnIndex] is DataGridViewTextBoxColumn) { e.Value = DisplayText(e.RowIndex, c, v); e.FormattingApplied = true; }
+                else if (g.Columns[e.ColumnIndex].DataPropertyName == "") e.Value = v;
+            };
+            g.CellPainting += (s, e) =>
+            {
+                if (GridControl.MainView != this || CustomDrawCell == null || e.RowIndex < 0 || e.ColumnIndex < 0) return;
+                var c = g.Columns[e.ColumnIndex].Tag as GridColumn;
+                var a = new AppearanceObject();
+                var args = new RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, a, e.RowIndex, c, GetRowCellValue(e.RowIndex, c), Convert.ToString(e.FormattedValue));
+                CustomDrawCell(this, args);
+                if (a.Options.UseBackColor) e.CellStyle.BackColor = a.BackColor;
+                if (a.Options.UseForeColor) e.CellStyle.ForeColor = a.ForeColor;
+                if (a.Options.UseFont) e.CellStyle.Font = a.Font;
+                e.Handled = args.Handled;
+            };
+            g.CellValueChanged += (s, e) =>
+            {
+                if (GridControl.MainView == this && e.RowIndex >= 0 && e.ColumnIndex >= 0)
+                    CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, g.Columns[e.ColumnIndex].Tag as GridColumn, g.Rows[e.RowIndex].Cells[e.ColumnIndex].Value));
+            };
+            g.CurrentCellDirtyStateChanged += (s, e) => { if (g.CurrentCell is DataGridViewCheckBoxCell) g.CommitEdit(DataGridViewDataErrorContexts.Commit); };
+            g.CurrentCellChanged += (s, e) =>
+            {
+                if (GridControl.MainView != this) return;
+                int now = g.CurrentCell?.RowIndex ?? GridControl.InvalidRowHandle;
+                if (now == prev) return;
+                var args = new FocusedRowChangedEventArgs(prev, now);
+                prev = now;
+                focused = now;
+                FocusedRowChanged?.Invoke(this, args);
+            };
+            g.ColumnHeaderMouseClick += (s, e) =>
+            {
+                var c = g.Columns[e.ColumnIndex].Tag as GridColumn;
+                if (GridControl.MainView != this || c == null || CustomColumnSort == null || c.SortMode != ColumnSortMode.Custom) return;
+                SortByCustom(c);
+            };
+        }
+
+        // A column with a custom sort mode orders the list through the CustomColumnSort event.
+        void SortByCustom(GridColumn c)
+        {
+            var l = DataSource;
+            if (l == null || l.IsReadOnly || l.IsFixedSize) return;
+            var rows = l.Cast<object>().Select((r, i) => new { r, i, v = ValueOf(r, i, c) }).ToList();
+            rows.Sort((a, b) => { var e = new CustomColumnSortEventArgs(c, a.v, b.v, a.i, b.i); CustomColumnSort(this, e); return e.Handled ? e.Result : Comparer.Default.Compare(a.v, b.v); });
+            if (c.SortOrder == DevExpress.Data.ColumnSortOrder.Ascending) rows.Reverse();
+            c.SortOrder = c.SortOrder == DevExpress.Data.ColumnSortOrder.Ascending ? DevExpress.Data.ColumnSortOrder.Descending : DevExpress.Data.ColumnSortOrder.Ascending;
+            for (int i = 0; i < rows.Count; i++) l[i] = rows[i].r;
+            RefreshData();
+        }
+
+        internal void AddTo(PrintDoc doc)
+        {
+            var cols = VisibleColumns.ToList();
+            var t = new PrintTable { Title = ViewCaption, Headers = cols.Select(c => c.GetTextCaption()).ToArray() };
+            for (int r = 0; r < RowCount; r++) t.Rows.Add(cols.Select(c => GetRowCellDisplayText(r, c)).ToArray());
+            doc.AddTable(t);
+        }
+
+        public override void SaveLayoutToStream(Stream stream)
+        {
+            var x = new XElement("Layout", Columns.Cast<GridColumn>().Select(c => new XElement("Column",
+                new XAttribute("Name", c.Name ?? c.FieldName ?? ""), new XAttribute("Visible", c.Visible), new XAttribute("VisibleIndex", c.VisibleIndex),
+                new XAttribute("Width", c.Width), new XAttribute("SortOrder", c.SortOrder))));
+            x.Save(stream);
+        }
+
+        public override void RestoreLayoutFromStream(Stream stream)
+        {
+            var x = XElement.Load(stream);
+            foreach (var e in x.Elements("Column"))
+            {
+                var c = Columns.Cast<GridColumn>().FirstOrDefault(k => (k.Name ?? k.FieldName ?? "") == (string)e.Attribute("Name"));
+                if (c == null) continue;
+                c.Visible = (bool)e.Attribute("Visible");
+                c.VisibleIndex = (int)e.Attribute("VisibleIndex");
+                c.Width = (int)e.Attribute("Width");
+                c.SortOrder = (DevExpress.Data.ColumnSortOrder)Enum.Parse(typeof(DevExpress.Data.ColumnSortOrder), (string)e.Attribute("SortOrder"));
+            }
+            GridControl?.Bind();
+        }
+    }
+
+    public class ColumnViewOptionsBehavior
+    {
+        public bool Editable { get; set; } = true;
+        public bool ReadOnly { get; set; }
+        public bool KeepSelectedOnClick { get; set; }
+        public bool AutoExpandAllGroups { get; set; }
+        public bool AllowIncrementalSearch { get; set; }
+        public bool AutoSelectAllInEditor { get; set; }
+        public ScrollVisibility ScrollVisibility { get; set; }
+        public bool FieldAutoHeight { get; set; }
+    }
+    public class ColumnViewOptionsSelection
+    {
+        public bool MultiSelect { get; set; }
+        public bool EnableAppearanceFocusedCell { get; set; } = true;
+        public bool EnableAppearanceFocusedRow { get; set; } = true;
+        public bool EnableAppearanceHideSelection { get; set; } = true;
+        public bool UseIndicatorForSelection { get; set; }
+        public bool InvertSelection { get; set; }
+    }
+    public class ColumnViewOptionsFilter
+    {
+        public bool AllowFilterEditor { get; set; } = true;
+        public bool AllowColumnMRUFilterList { get; set; } = true;
+        public bool AllowMRUFilterList { get; set; } = true;
+        public bool AllowFilter { get; set; } = true;
+        public bool AllowAutoFilter { get; set; }
+        public bool ImmediateUpdateAutoFilter { get; set; }
+    }
+    public class OptionsLayoutGrid
+    {
+        public bool StoreAppearance { get; set; }
+        public bool StoreAllOptions { get; set; }
+        public string LayoutVersion { get; set; }
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Grid
+{
+    using DevExpress.XtraGrid.Views.Base;
+
+    public enum DrawFocusRectStyle { None, CellFocus, RowFocus, RowFullFocus }
+    public enum GridGroupPanelStyle { Default }
+
+    public class RowClickEventArgs : MouseEventArgs
+    {
+        public RowClickEventArgs(MouseEventArgs e, int rowHandle) : base(e.Button, e.Clicks, e.X, e.Y, e.Delta) { RowHandle = rowHandle; }
+        public int RowHandle { get; private set; }
+        public bool Handled { get; set; }
+    }
+    public delegate void RowClickEventHandler(object sender, RowClickEventArgs e);
+
+    public class GridView : ColumnView
+    {
+        public GridView() { }
+        public GridView(GridControl grid) { GridControl = grid; }
+        public GridViewOptionsView OptionsView { get; } = new GridViewOptionsView();
+        public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
+        public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
+        public GridOptionsDetail OptionsDetail { get; } = new GridOptionsDetail();
+        public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
+        public GridViewAppearances Appearance { get; } = new GridViewAppearances();
+        public GridViewAppearances AppearancePrint { get; } = new GridViewAppearances();
+        public string GroupPanelText { get; set; }
+        public DrawFocusRectStyle FocusRectStyle { get; set; }
+        public int RowHeight { get; set; } = -1;
+        public int GroupCount { get; set; }
+        public object Images { get; set; }
+        public BorderStyles BorderStyle { get; set; }
+        public int DetailHeight { get; set; } = 350;
+        public int TopRowIndex { get { return Dgv?.FirstDisplayedScrollingRowIndex ?? 0; } set { if (Dgv != null && value >= 0 && value < Dgv.Rows.Count) Dgv.FirstDisplayedScrollingRowIndex = value; } }
+        public Rectangle CustomizationFormBounds { get; set; }
+        public string PreviewFieldName { get; set; }
+        public int HorzScrollStep { get; set; }
+        public ScrollVisibility HorzScrollVisibility { get; set; }
+        public ScrollVisibility VertScrollVisibility { get; set; }
+
+        public event RowClickEventHandler RowClick;
+        public event RowCellStyleEventHandler RowCellStyle;
+        public event RowStyleEventHandler RowStyle;
+        public event RowObjectCustomDrawEventHandler CustomDrawGroupRow;
+        public event RowEventHandler GroupRowExpanded;
+        public event EventHandler ShowingEditor;
+        public event EventHandler EndGrouping;
+
+        public void ExpandAllGroups() { }
+        public void CollapseAllGroups() { }
+        public bool GetRowExpanded(int rowHandle) { return true; }
+        public string GetGroupRowDisplayText(int rowHandle) { return ""; }
+        public void BestFitColumns() { Dgv?.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
+        public void ShowCustomizationForm() { }
+        public void HideCustomizationForm() { }
+        public void DestroyCustomization() { }
+        public void ShowFilterEditor(GridColumn column) { }
+        public void MakeRowVisible(int rowHandle) { TopRowIndex = rowHandle; }
+
+        public ViewInfo.GridHitInfo CalcHitInfo(Point pt)
+        {
+            var info = new ViewInfo.GridHitInfo { HitPoint = pt };
+            var g = Dgv;
+            if (g == null) return info;
+            var h = g.HitTest(pt.X, pt.Y);
+            info.RowHandle = h.RowIndex >= 0 ? h.RowIndex : GridControl.InvalidRowHandle;
+            if (h.ColumnIndex >= 0) info.Column = g.Columns[h.ColumnIndex].Tag as GridColumn;
+            info.HitTest = h.Type == DataGridViewHitTestType.Cell ? ViewInfo.GridHitTest.RowCell
+                : h.Type == DataGridViewHitTestType.ColumnHeader ? ViewInfo.GridHitTest.Column : ViewInfo.GridHitTest.EmptyRow;
+            return info;
+        }
+        public ViewInfo.GridHitInfo CalcHitInfo(int x, int y) { return CalcHitInfo(new Point(x, y)); }
+
+        protected override void OnPopulated(DataGridView g)
+        {
+            g.ColumnHeadersVisible = OptionsView.ShowColumns;
+            g.RowHeadersVisible = OptionsView.ShowIndicator;
+            g.CellBorderStyle = OptionsView.ShowHorzLines && OptionsView.ShowVertLines ? DataGridViewCellBorderStyle.Single
+                : OptionsView.ShowHorzLines ? DataGridViewCellBorderStyle.SingleHorizontal
+                : OptionsView.ShowVertLines ? DataGridViewCellBorderStyle.SingleVertical : DataGridViewCellBorderStyle.None;
+            if (RowHeight > 0) g.RowTemplate.Height = RowHeight;
+            if (OptionsView.EnableAppearanceEvenRow && Appearance.EvenRow.Options.UseBackColor) g.AlternatingRowsDefaultCellStyle.BackColor = Appearance.EvenRow.BackColor;
+            if (OptionsView.RowAutoHeight) g.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells;
+            if (OptionsView.ColumnAutoWidth) g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+        }
+
+        protected override void OnGridChanged()
+        {
+            base.OnGridChanged();
+            var g = Dgv;
+            if (g == null) return;
+            g.CellMouseClick += (s, e) => { if (GridControl.MainView == this && e.RowIndex >= 0) RowClick?.Invoke(this, new RowClickEventArgs(e, e.RowIndex)); };
+            g.CellBeginEdit += (s, e) => { if (GridControl.MainView == this) ShowingEditor?.Invoke(this, e); };
+            g.CellFormatting += (s, e) =>
+            {
+                if (GridControl.MainView != this || e.RowIndex < 0) return;
+                if (RowStyle != null)
+                {
+                    var a = new RowStyleEventArgs(e.RowIndex, new AppearanceObject());
+                    RowStyle(this, a);
+                    Apply(a.Appearance, e.CellStyle);
+                }
+                if (RowCellStyle != null)
+                {
+                    var a = new RowCellStyleEventArgs(e.RowIndex, g.Columns[e.ColumnIndex].Tag as GridColumn, new AppearanceObject());
+                    RowCellStyle(this, a);
+                    Apply(a.Appearance, e.CellStyle);
+                }
+            };
+        }
+
+        static void Apply(AppearanceObject a, DataGridViewCellStyle s)
+        {
+            if (a.Options.UseBackColor) s.BackColor = a.BackColor;
+            if (a.Options.UseForeColor) s.ForeColor = a.ForeColor;
+            if (a.Options.UseFont) s.Font = a.Font;
+        }
+    }
+
+    public class RowStyleEventArgs : EventArgs
+    {
+        public RowStyleEventArgs(int rowHandle, AppearanceObject appearance) { RowHandle = rowHandle; Appearance = appearance; }
+        public int RowHandle { get; private set; }
+        public AppearanceObject Appearance { get; private set; }
+    }
+    public delegate void RowStyleEventHandler(object sender, RowStyleEventArgs e);
+    public class RowCellStyleEventArgs : RowStyleEventArgs
+    {
+        public RowCellStyleEventArgs(int rowHandle, GridColumn column, AppearanceObject appearance) : base(rowHandle, appearance) { Column = column; }
+        public GridColumn Column { get; private set; }
+    }
+    public delegate void RowCellStyleEventHandler(object sender, RowCellStyleEventArgs e);
+
+    public class GridViewOptionsView
+    {
+        public bool ShowGroupPanel { get; set; } = true;
+        public bool ShowIndicator { get; set; } = true;
+        public bool ShowColumns { get; set; } = true;
+        public bool ShowHorzLines { get; set; } = true;
+        public bool ShowVertLines { get; set; } = true;
+        public bool ShowFocusedFrame { get; set; } = true;
+        public bool ShowDetailButtons { get; set; } = true;
+        public bool ShowAutoFilterRow { get; set; }
+        public bool ShowFooter { get; set; }
+        public bool ShowPreview { get; set; }
+        public bool RowAutoHeight { get; set; }
+        public bool ColumnAutoWidth { get; set; } = true;
+        public bool EnableAppearanceEvenRow { get; set; }
+        public bool EnableAppearanceOddRow { get; set; }
+        public bool AutoCalcPreviewLineCount { get; set; }
+        public bool AutoScaleBands { get; set; }
+        public bool ShowBands { get; set; } = true;
+        public bool ShowButtons { get; set; } = true;
+        public DefaultBoolean ShowGroupedColumns { get; set; }
+    }
+    public class GridOptionsCustomization
+    {
+        public bool AllowGroup { get; set; } = true;
+        public bool AllowSort { get; set; } = true;
+        public bool AllowFilter { get; set; } = true;
+        public bool AllowColumnMoving { get; set; } = true;
+        public bool AllowColumnResizing { get; set; } = true;
+        public bool AllowRowSizing { get; set; }
+        public bool AllowQuickHideColumns { get; set; } = true;
+        public bool AllowBandMoving { get; set; } = true;
+        public bool AllowChangeColumnParent { get; set; }
+    }
+    public class GridOptionsMenu
+    {
+        public bool EnableColumnMenu { get; set; } = true;
+        public bool EnableFooterMenu { get; set; } = true;
+        public bool EnableGroupPanelMenu { get; set; } = true;
+    }
+    public class GridOptionsDetail
+    {
+        public bool EnableMasterViewMode { get; set; } = true;
+        public bool ShowDetailTabs { get; set; } = true;
+    }
+    public class GridOptionsNavigation
+    {
+        public bool AutoFocusNewRow { get; set; }
+        public bool EnterMoveNextColumn { get; set; }
+    }
+    public class GridViewPrintOptions
+    {
+        public bool PrintDetails { get; set; }
+        public bool PrintHeader { get; set; } = true;
+        public bool AutoWidth { get; set; } = true;
+    }
+    public class GridViewAppearances
+    {
+        public AppearanceObject HeaderPanel { get; } = new AppearanceObject();
+        public AppearanceObject Row { get; } = new AppearanceObject();
+        public AppearanceObject OddRow { get; } = new AppearanceObject();
+        public AppearanceObject EvenRow { get; } = new AppearanceObject();
+        public AppearanceObject FocusedRow { get; } = new AppearanceObject();
+        public AppearanceObject FocusedCell { get; } = new AppearanceObject();
+        public AppearanceObject SelectedRow { get; } = new AppearanceObject();
+        public AppearanceObject HideSelectionRow { get; } = new AppearanceObject();
+        public AppearanceObject GroupRow { get; } = new AppearanceObject();
+        public AppearanceObject GroupPanel { get; } = new AppearanceObject();
+        public AppearanceObject GroupFooter { get; } = new AppearanceObject();
+        public AppearanceObject GroupButton { get; } = new AppearanceObject();
+        public AppearanceObject FooterPanel { get; } = new AppearanceObject();
+        public AppearanceObject Preview { get; } = new AppearanceObject();
+        public AppearanceObject Empty { get; } = new AppearanceObject();
+        public AppearanceObject HorzLine { get; } = new AppearanceObject();
+        public AppearanceObject VertLine { get; } = new AppearanceObject();
+        public AppearanceObject ColumnFilterButton { get; } = new AppearanceObject();
+        public AppearanceObject ColumnFilterButtonActive { get; } = new AppearanceObject();
+        public AppearanceObject CustomizationFormHint { get; } = new AppearanceObject();
+        public AppearanceObject DetailTip { get; } = new AppearanceObject();
+        public AppearanceObject FilterCloseButton { get; } = new AppearanceObject();
+        public AppearanceObject FilterPanel { get; } = new AppearanceObject();
+        public AppearanceObject FixedLine { get; } = new AppearanceObject();
+        public AppearanceObject RowSeparator { get; } = new AppearanceObject();
+        public AppearanceObject TopNewRow { get; } = new AppearanceObject();
+        public AppearanceObject BandPanel { get; } = new AppearanceObject();
+        public AppearanceObject BandPanelBackground { get; } = new AppearanceObject();
+        public AppearanceObject HeaderPanelBackground { get; } = new AppearanceObject();
+        public AppearanceObject ViewCaption { get; } = new AppearanceObject();
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
+{
+    public enum GridHitTest { None, EmptyRow, Row, RowCell, Column, ColumnEdge, RowIndicator, GroupPanel, Footer }
+
+    public class GridGroupRowInfo
+    {
+        public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
+        public Rectangle Bounds { get; set; }
+        public Rectangle ButtonBounds { get; set; }
+        public object EditValue { get; set; }
+        public string GroupText { get; set; }
+    }
+
+    public class GridHitInfo
+    {
+        public Point HitPoint { get; set; }
+        public int RowHandle { get; set; } = GridControl.InvalidRowHandle;
+        public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
+        public GridHitTest HitTest { get; set; }
+        public bool InRow { get { return HitTest == GridHitTest.Row || HitTest == GridHitTest.RowCell; } }
+        public bool InRowCell { get { return HitTest == GridHitTest.RowCell; } }
+        public bool InColumn { get { return HitTest == GridHitTest.Column; } }
+        public bool InGroupRow { get { return false; } }
+        public bool IsValid { get { return true; } }
+    }
+}

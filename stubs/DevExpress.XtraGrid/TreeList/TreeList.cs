@@ -1,0 +1,576 @@
+// Stands in for DevExpress.XtraTreeList: a TreeList over a Windows Forms TreeView. Nodes carry one value per column
+// (AppendNode) or the record they were made from (DataSource with KeyFieldName/ParentFieldName); a node shows the
+// text of the first visible column. Prints and exports its nodes as a table.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraPrinting;
+using DevExpress.XtraTreeList.Columns;
+using DevExpress.XtraTreeList.Nodes;
+
+namespace DevExpress.XtraTreeList
+{
+    public enum HitInfoType { None, Empty, Cell, Column, Button, StateImage, SelectImage, RowIndicator, Row, Check }
+    public enum ScrollVisibility { Never, Always, Auto }
+    public enum ShowButtonModeEnum { Default, ShowAlways, ShowForFocusedRow, ShowForFocusedCell, ShowOnlyInEditor }
+
+    public class FocusedNodeChangedEventArgs : EventArgs
+    {
+        public FocusedNodeChangedEventArgs(TreeListNode oldNode, TreeListNode node) { OldNode = oldNode; Node = node; }
+        public TreeListNode OldNode { get; private set; }
+        public TreeListNode Node { get; private set; }
+    }
+    public delegate void FocusedNodeChangedEventHandler(object sender, FocusedNodeChangedEventArgs e);
+
+    public class NodeEventArgs : EventArgs
+    {
+        public NodeEventArgs(TreeListNode node) { Node = node; }
+        public TreeListNode Node { get; private set; }
+    }
+    public delegate void NodeEventHandler(object sender, NodeEventArgs e);
+    public class BeforeExpandEventArgs : NodeEventArgs
+    {
+        public BeforeExpandEventArgs(TreeListNode node) : base(node) { }
+        public bool CanExpand { get; set; } = true;
+    }
+    public delegate void BeforeExpandEventHandler(object sender, BeforeExpandEventArgs e);
+    public class CellValueChangedEventArgs : NodeEventArgs
+    {
+        public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; }
+        public TreeListColumn Column { get; private set; }
+        public object Value { get; private set; }
+    }
+    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
+
+    public class TreeListHitInfo
+    {
+        public HitInfoType HitInfoType { get; internal set; }
+        public TreeListNode Node { get; internal set; }
+        public TreeListColumn Column { get; internal set; }
+        public Point MousePoint { get; internal set; }
+    }
+
+    public class TreeListMultiSelection : IEnumerable
+    {
+        readonly TreeList tree;
+        internal TreeListMultiSelection(TreeList tree) { this.tree = tree; }
+        List<TreeListNode> Items { get { var n = tree.FocusedNode; return n == null ? new List<TreeListNode>() : new List<TreeListNode> { n }; } }
+        public int Count { get { return Items.Count; } }
+        public TreeListNode this[int index] { get { return Items[index]; } }
+        public void Clear() { tree.FocusedNode = null; }
+        public void Add(TreeListNode node) { tree.FocusedNode = node; }
+        public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
+    }
+
+    public class TreeList : PrintableControl, ISupportInitialize
+    {
+        internal readonly TreeView View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = BorderStyle.None };
+        object dataSource;
+        TreeListNode lastFocused;
+        int nextId;
+        bool loading;
+
+        public TreeList()
+        {
+            Controls.Add(View);
+            Columns = new TreeListColumnCollection(this);
+            Nodes = new TreeListNodes(this, null);
+            Selection = new TreeListMultiSelection(this);
+            View.AfterSelect += (s, e) => OnFocusChanged();
+            View.AfterCheck += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null && !loading) AfterCheckNode?.Invoke(this, new NodeEventArgs(n)); };
+            View.BeforeExpand += (s, e) =>
+            {
+                var n = e.Node.Tag as TreeListNode;
+                if (n == null || BeforeExpand == null) return;
+                var a = new BeforeExpandEventArgs(n);
+                BeforeExpand(this, a);
+                e.Cancel = !a.CanExpand;
+            };
+            View.AfterExpand += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null) AfterExpand?.Invoke(this, new NodeEventArgs(n)); };
+            View.AfterCollapse += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); };
+            View.MouseDown += (s, e) => { var t = View.GetNodeAt(e.Location); if (t != null && e.Button == MouseButtons.Right) View.SelectedNode = t; OnMouseDown(e); };
+            View.MouseUp += (s, e) => OnMouseUp(e);
+            View.MouseClick += (s, e) => OnMouseClick(e);
+            View.MouseDoubleClick += (s, e) => OnMouseDoubleClick(e);
+            View.MouseMove += (s, e) => OnMouseMove(e);
+            View.Click += (s, e) => OnClick(e);
+            View.DoubleClick += (s, e) => OnDoubleClick(e);
+            View.KeyDown += (s, e) => OnKeyDown(e);
+            View.KeyUp += (s, e) => OnKeyUp(e);
+            View.KeyPress += (s, e) => OnKeyPress(e);
+            View.GotFocus += (s, e) => OnGotFocus(e);
+            View.LostFocus += (s, e) => OnLostFocus(e);
+            View.ItemDrag += (s, e) => { if (OptionsBehavior.DragNodes) View.DoDragDrop(e.Item, DragDropEffects.Move); };
+        }
+
+        public TreeListColumnCollection Columns { get; private set; }
+        public TreeListNodes Nodes { get; private set; }
+        public TreeListMultiSelection Selection { get; private set; }
+        public TreeListOptionsView OptionsView { get; } = new TreeListOptionsView();
+        public TreeListOptionsBehavior OptionsBehavior { get; } = new TreeListOptionsBehavior();
+        public TreeListOptionsSelection OptionsSelection { get; } = new TreeListOptionsSelection();
+        public TreeListOptionsMenu OptionsMenu { get; } = new TreeListOptionsMenu();
+        public TreeListOptionsLayout OptionsLayout { get; } = new TreeListOptionsLayout();
+        public TreeListOptionsPrint OptionsPrint { get; } = new TreeListOptionsPrint();
+        public TreeListAppearanceCollection Appearance { get; } = new TreeListAppearanceCollection();
+        public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
+        public DevExpress.Utils.ToolTipController ToolTipController { get; set; }
+        public string KeyFieldName { get; set; } = "ID";
+        public string ParentFieldName { get; set; } = "ParentID";
+        public string PreviewFieldName { get; set; }
+        public string DataMember { get; set; }
+        public object RootValue { get; set; } = 0;
+        public int TreeLevelWidth { get { return View.Indent; } set { View.Indent = Math.Max(0, value); } }
+        public bool BestFitVisibleOnly { get; set; }
+        public ScrollVisibility HorzScrollVisibility { get; set; }
+        public ScrollVisibility VertScrollVisibility { get; set; }
+        public object SelectImageList { get { return View.ImageList; } set { View.ImageList = Images(value); } }
+        public object StateImageList { get { return View.StateImageList; } set { View.StateImageList = Images(value); } }
+        public int FixedLineWidth { get; set; }
+        public int RowHeight { get; set; } = -1;
+        public int AllNodesCount { get { return AllNodes().Count(); } }
+
+        static ImageList Images(object value)
+        {
+            var list = value as ImageList;
+            if (list != null || value == null) return list;
+            var col = value as ImageCollection;
+            if (col == null) return null;
+            list = new ImageList { ImageSize = col.ImageSize };
+            foreach (Image i in col.Images) list.Images.Add(i);
+            return list;
+        }
+
+        public event FocusedNodeChangedEventHandler FocusedNodeChanged;
+        public event NodeEventHandler AfterCheckNode;
+        public event BeforeExpandEventHandler BeforeExpand;
+        public event NodeEventHandler AfterExpand;
+        public event NodeEventHandler AfterCollapse;
+        public event CellValueChangedEventHandler CellValueChanged;
+
+        public void BeginInit() { }
+        public void EndInit() { ApplyOptions(); }
+        public void BeginUnboundLoad() { View.BeginUpdate(); }
+        public void EndUnboundLoad() { View.EndUpdate(); }
+        public void BeginUpdate() { View.BeginUpdate(); }
+        public void EndUpdate() { View.EndUpdate(); }
+
+        internal void ApplyOptions()
+        {
+            View.CheckBoxes = OptionsView.ShowCheckBoxes;
+            View.ShowPlusMinus = OptionsView.ShowButtons;
+            View.ShowRootLines = OptionsView.ShowRoot;
+            View.LabelEdit = false;
+        }
+
+        internal int NewId() { return nextId++; }
+
+        public TreeListNode FocusedNode
+        {
+            get { return View.SelectedNode?.Tag as TreeListNode; }
+            set { View.SelectedNode = value?.TreeNode; OnFocusChanged(); }
+        }
+        public void SetFocusedNode(TreeListNode node) { FocusedNode = node; node?.TreeNode.EnsureVisible(); }
+        public TreeListColumn FocusedColumn { get { return VisibleColumns.FirstOrDefault(); } set { } }
+
+        void OnFocusChanged()
+        {
+            var now = FocusedNode;
+            if (now == lastFocused) return;
+            var old = lastFocused;
+            lastFocused = now;
+            FocusedNodeChanged?.Invoke(this, new FocusedNodeChangedEventArgs(old, now));
+        }
+
+        public TreeListNode AppendNode(object nodeData, TreeListNode parentNode) { return AppendNode(nodeData, parentNode, null); }
+        public TreeListNode AppendNode(object nodeData, int parentNodeId) { return AppendNode(nodeData, FindNodeByID(parentNodeId)); }
+        public TreeListNode AppendNode(object nodeData, TreeListNode parentNode, object tag)
+        {
+            var node = new TreeListNode(NewId(), this) { Tag = tag };
+            if (nodeData is object[] values) node.Values = (object[])values.Clone();
+            else if (nodeData is System.Data.DataRow row) node.Values = row.ItemArray;
+            else if (nodeData != null) node.Values = new[] { nodeData };
+            (parentNode?.Nodes ?? Nodes).Add(node);
+            return node;
+        }
+
+        public void ClearNodes() { Nodes.Clear(); }
+        public void DeleteNode(TreeListNode node) { (node.ParentNode?.Nodes ?? Nodes).Remove(node); }
+        public void ExpandAll() { View.ExpandAll(); }
+        public void CollapseAll() { View.CollapseAll(); }
+        public void BestFitColumns() { }
+        public void MoveFirst() { FocusedNode = Nodes.FirstNode; }
+        public TreeListNode GetFirstNode() { return Nodes.FirstNode; }
+        public TreeListNode GetNextNode(TreeListNode node) { return node?.NextNode; }
+        public TreeListNode GetNodeByVisibleIndex(int index) { return AllNodes().ElementAtOrDefault(index); }
+        public int GetVisibleIndexByNode(TreeListNode node) { return AllNodes().ToList().IndexOf(node); }
+        public TreeListNode FindNodeByID(int id) { return AllNodes().FirstOrDefault(n => n.Id == id); }
+        public TreeListNode FindNodeByKeyID(object key) { return AllNodes().FirstOrDefault(n => Equals(Field(n.Record, KeyFieldName), key)); }
+        public TreeListNode FindNodeByFieldValue(string fieldName, object value)
+        {
+            var c = Columns[fieldName];
+            return AllNodes().FirstOrDefault(n => Equals(c != null ? n.GetValue(c) : Field(n.Record, fieldName), value));
+        }
+        public object GetDataRecordByNode(TreeListNode node) { return node?.Record; }
+        public void RefreshNode(TreeListNode node) { node?.UpdateText(); }
+        public void SetNodeIndex(TreeListNode node, int index) { node?.Owner.Move(node, index); }
+        public int GetNodeIndex(TreeListNode node) { return node?.Owner.IndexOf(node) ?? -1; }
+        public void MoveNode(TreeListNode node, TreeListNode destination) { if (node == null) return; node.Owner.Remove(node); (destination?.Nodes ?? Nodes).Add(node); }
+
+        internal IEnumerable<TreeListNode> AllNodes() { return Walk(Nodes); }
+        static IEnumerable<TreeListNode> Walk(TreeListNodes nodes)
+        {
+            foreach (TreeListNode n in nodes)
+            {
+                yield return n;
+                foreach (var c in Walk(n.Nodes)) yield return c;
+            }
+        }
+
+        internal IEnumerable<TreeListColumn> VisibleColumns
+        {
+            get { return Columns.Cast<TreeListColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex); }
+        }
+
+        internal void ColumnsChanged() { foreach (var n in AllNodes()) n.UpdateText(); }
+        internal void RaiseCellValueChanged(TreeListNode node, TreeListColumn column, object value) { CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(node, column, value)); }
+
+        internal static object Field(object record, string field)
+        {
+            if (record == null || string.IsNullOrEmpty(field)) return null;
+            var p = TypeDescriptor.GetProperties(record).Find(field, true);
+            return p?.GetValue(record);
+        }
+
+        // A bound tree makes a node per record and hangs each under the record whose key is its parent field.
+        public object DataSource { get { return dataSource; } set { dataSource = value; RefreshDataSource(); } }
+        public void RefreshDataSource()
+        {
+            var list = dataSource == null ? null : ListBindingHelper.GetList(dataSource, DataMember) as IList;
+            Nodes.Clear();
+            if (list == null) return;
+            View.BeginUpdate();
+            try
+            {
+                var byKey = new Dictionary<object, TreeListNode>();
+                var made = new List<TreeListNode>();
+                foreach (var record in list)
+                {
+                    var node = new TreeListNode(NewId(), this) { Record = record };
+                    made.Add(node);
+                    var key = Field(record, KeyFieldName);
+                    if (key != null && !byKey.ContainsKey(key)) byKey[key] = node;
+                }
+                foreach (var node in made)
+                {
+                    var parentKey = Field(node.Record, ParentFieldName);
+                    if (parentKey is DBNull) parentKey = null;
+                    TreeListNode parent = null;
+                    if (parentKey != null && !(parentKey is string s && s.Length == 0)) byKey.TryGetValue(Key(parentKey), out parent);
+                    (parent != null && parent != node ? parent.Nodes : Nodes).Add(node);
+                }
+            }
+            finally { View.EndUpdate(); }
+        }
+
+        // A parent field may hold the parent record itself instead of its key.
+        object Key(object parentValue)
+        {
+            var k = Field(parentValue, KeyFieldName);
+            return k ?? parentValue;
+        }
+
+        public TreeListHitInfo CalcHitInfo(Point pt)
+        {
+            var h = View.HitTest(pt);
+            var info = new TreeListHitInfo { MousePoint = pt, Node = h.Node?.Tag as TreeListNode };
+            switch (h.Location)
+            {
+                case TreeViewHitTestLocations.Label: case TreeViewHitTestLocations.RightOfLabel: info.HitInfoType = HitInfoType.Cell; break;
+                case TreeViewHitTestLocations.PlusMinus: info.HitInfoType = HitInfoType.Button; break;
+                case TreeViewHitTestLocations.StateImage: info.HitInfoType = HitInfoType.Check; break;
+                case TreeViewHitTestLocations.Image: info.HitInfoType = HitInfoType.SelectImage; break;
+                default: info.HitInfoType = info.Node != null ? HitInfoType.Row : HitInfoType.Empty; break;
+            }
+            if (info.Node != null)
+            {
+                // Columns sit side by side in the node's text, the first one from the node's left edge.
+                var cols = VisibleColumns.ToList();
+                int x = h.Node.Bounds.Left;
+                info.Column = cols.FirstOrDefault();
+                foreach (var c in cols) { if (pt.X >= x) info.Column = c; x += c.Width; }
+            }
+            return info;
+        }
+
+        internal override void AddTo(PrintDoc doc)
+        {
+            var cols = VisibleColumns.ToList();
+            var t = new PrintTable { Headers = cols.Select(c => c.GetCaption()).ToArray() };
+            foreach (var n in AllNodes())
+                t.Rows.Add(cols.Select((c, i) => (i == 0 ? new string(' ', 4 * n.Level) : "") + n.GetDisplayText(c)).ToArray());
+            doc.AddTable(t);
+        }
+    }
+
+    public class TreeListOptionsView
+    {
+        public bool ShowIndicator { get; set; } = true;
+        public bool ShowColumns { get; set; } = true;
+        public bool ShowHorzLines { get; set; } = true;
+        public bool ShowVertLines { get; set; } = true;
+        public bool ShowButtons { get; set; } = true;
+        public bool ShowRoot { get; set; } = true;
+        public bool ShowCheckBoxes { get; set; }
+        public bool ShowFocusedFrame { get; set; } = true;
+        public bool ShowSummaryFooter { get; set; }
+        public bool ShowPreview { get; set; }
+        public bool AutoWidth { get; set; } = true;
+        public bool EnableAppearanceEvenRow { get; set; }
+        public bool EnableAppearanceOddRow { get; set; }
+    }
+    public class TreeListOptionsBehavior
+    {
+        public bool Editable { get; set; } = true;
+        public bool DragNodes { get; set; }
+        public bool AutoNodeHeight { get; set; } = true;
+        public bool AutoMoveRowFocus { get; set; }
+        public bool AutoFocusNewNode { get; set; }
+        public bool KeepSelectedOnClick { get; set; } = true;
+        public bool EnableFiltering { get; set; }
+        public bool PopulateServiceColumns { get; set; }
+        public bool AllowIndeterminateCheckState { get; set; }
+        public bool ResizeNodes { get; set; } = true;
+        public bool ImmediateEditor { get; set; } = true;
+    }
+    public class TreeListOptionsSelection
+    {
+        public bool EnableAppearanceFocusedCell { get; set; } = true;
+        public bool EnableAppearanceFocusedRow { get; set; } = true;
+        public bool MultiSelect { get; set; }
+        public bool InvertSelection { get; set; }
+    }
+    public class TreeListOptionsMenu
+    {
+        public bool EnableFooterMenu { get; set; } = true;
+        public bool EnableColumnMenu { get; set; } = true;
+    }
+    public class TreeListOptionsLayout
+    {
+        public bool StoreAppearance { get; set; }
+        public string LayoutVersion { get; set; }
+    }
+    public class TreeListOptionsPrint
+    {
+        public bool PrintTree { get; set; } = true;
+        public bool PrintHorzLines { get; set; }
+        public bool PrintVertLines { get; set; }
+    }
+    public class TreeListAppearanceCollection : DevExpress.XtraGrid.Views.Grid.GridViewAppearances
+    {
+        public AppearanceObject TreeLine { get; } = new AppearanceObject();
+    }
+}
+
+namespace DevExpress.XtraTreeList.Nodes
+{
+    public class TreeListNodes : IEnumerable
+    {
+        readonly List<TreeListNode> items = new List<TreeListNode>();
+        readonly TreeList tree;
+        internal TreeListNodes(TreeList tree, TreeListNode parent) { this.tree = tree; ParentNode = parent; }
+        public TreeListNode ParentNode { get; private set; }
+        public TreeList TreeList { get { return tree; } }
+        TreeNodeCollection Target { get { return ParentNode?.TreeNode.Nodes ?? tree.View.Nodes; } }
+        public int Count { get { return items.Count; } }
+        public TreeListNode this[int index] { get { return items[index]; } }
+        public TreeListNode FirstNode { get { return items.FirstOrDefault(); } }
+        public TreeListNode LastNode { get { return items.LastOrDefault(); } }
+        public IEnumerator GetEnumerator() { return items.ToList().GetEnumerator(); }
+        public int IndexOf(TreeListNode node) { return items.IndexOf(node); }
+        public bool Contains(TreeListNode node) { return items.Contains(node); }
+
+        internal void Add(TreeListNode node)
+        {
+            node.Owner = this;
+            items.Add(node);
+            Target.Add(node.TreeNode);
+            node.UpdateText();
+        }
+        public void Remove(TreeListNode node) { if (items.Remove(node)) node.TreeNode.Remove(); }
+        public void Clear() { items.Clear(); Target.Clear(); }
+        internal void Move(TreeListNode node, int index)
+        {
+            items.Remove(node); node.TreeNode.Remove();
+            index = Math.Max(0, Math.Min(index, items.Count));
+            items.Insert(index, node); Target.Insert(index, node.TreeNode);
+        }
+    }
+
+    public class TreeListNode
+    {
+        internal readonly TreeNode TreeNode = new TreeNode();
+        internal object[] Values = new object[0];
+        internal object Record;
+        internal TreeListNodes Owner;
+
+        internal TreeListNode(int id, TreeList tree)
+        {
+            Id = id;
+            TreeList = tree;
+            TreeNode.Tag = this;
+            Nodes = new TreeListNodes(tree, this);
+        }
+
+        public int Id { get; private set; }
+        public TreeList TreeList { get; private set; }
+        public TreeListNodes Nodes { get; private set; }
+        public object Tag { get; set; }
+        public TreeListNode ParentNode { get { return Owner?.ParentNode; } }
+        public TreeListNode RootNode { get { var n = this; while (n.ParentNode != null) n = n.ParentNode; return n; } }
+        public bool HasChildren { get { return Nodes.Count > 0; } }
+        public int Level { get { return ParentNode == null ? 0 : ParentNode.Level + 1; } }
+        public bool Expanded { get { return TreeNode.IsExpanded; } set { if (value) TreeNode.Expand(); else TreeNode.Collapse(); } }
+        public bool Checked { get { return TreeNode.Checked; } set { TreeNode.Checked = value; } }
+        public CheckState CheckState { get { return Checked ? CheckState.Checked : CheckState.Unchecked; } set { Checked = value != CheckState.Unchecked; } }
+        public bool Selected { get { return TreeList.FocusedNode == this; } set { if (value) TreeList.FocusedNode = this; } }
+        public bool Focused { get { return Selected; } }
+        public bool Visible { get; set; } = true;
+        public int ImageIndex { get { return TreeNode.ImageIndex; } set { TreeNode.ImageIndex = value; } }
+        public int SelectImageIndex { get { return TreeNode.SelectedImageIndex; } set { TreeNode.SelectedImageIndex = value; } }
+        public int StateImageIndex { get { return TreeNode.StateImageIndex; } set { TreeNode.StateImageIndex = value; } }
+        public TreeListNode FirstNode { get { return Nodes.FirstNode; } }
+        public TreeListNode LastNode { get { return Nodes.LastNode; } }
+        public TreeListNode NextNode { get { int i = Owner?.IndexOf(this) ?? -1; return i >= 0 && i + 1 < Owner.Count ? Owner[i + 1] : null; } }
+        public TreeListNode PrevNode { get { int i = Owner?.IndexOf(this) ?? -1; return i > 0 ? Owner[i - 1] : null; } }
+
+        public object this[object columnId] { get { return GetValue(columnId); } set { SetValue(columnId, value); } }
+
+        TreeListColumn Column(object columnId)
+        {
+            if (columnId is TreeListColumn c) return c;
+            if (columnId is int i) return i >= 0 && i < TreeList.Columns.Count ? TreeList.Columns[i] : null;
+            return TreeList.Columns[Convert.ToString(columnId)];
+        }
+
+        public object GetValue(object columnId)
+        {
+            var c = Column(columnId);
+            if (Record != null) return TreeList.Field(Record, c?.FieldName ?? Convert.ToString(columnId));
+            int i = c?.AbsoluteIndex ?? (columnId is int k ? k : -1);
+            return i >= 0 && i < Values.Length ? Values[i] : null;
+        }
+
+        public void SetValue(object columnId, object value)
+        {
+            var c = Column(columnId);
+            if (Record != null)
+            {
+                var p = TypeDescriptor.GetProperties(Record).Find(c?.FieldName ?? Convert.ToString(columnId), true);
+                if (p != null && !p.IsReadOnly) p.SetValue(Record, value);
+            }
+            else
+            {
+                int i = c?.AbsoluteIndex ?? (columnId is int k ? k : -1);
+                if (i < 0) return;
+                if (i >= Values.Length) Array.Resize(ref Values, i + 1);
+                Values[i] = value;
+            }
+            UpdateText();
+            TreeList.RaiseCellValueChanged(this, c, value);
+        }
+
+        public string GetDisplayText(object columnId)
+        {
+            var c = Column(columnId);
+            var v = GetValue(columnId);
+            if (c?.ColumnEdit != null) return c.ColumnEdit.GetDisplayText(v);
+            return c != null ? c.Format.GetDisplayText(v) : Convert.ToString(v);
+        }
+
+        public void ExpandAll() { TreeNode.ExpandAll(); }
+        public void Collapse() { TreeNode.Collapse(); }
+        public void Expand() { TreeNode.Expand(); }
+        public bool HasAsParent(TreeListNode node) { for (var p = ParentNode; p != null; p = p.ParentNode) if (p == node) return true; return false; }
+
+        internal void UpdateText()
+        {
+            var c = TreeList.VisibleColumns.FirstOrDefault() ?? (TreeList.Columns.Count > 0 ? TreeList.Columns[0] : null);
+            TreeNode.Text = c != null ? GetDisplayText(c) : Record != null ? Record.ToString() : Convert.ToString(Values.FirstOrDefault());
+            foreach (TreeListNode n in Nodes) n.UpdateText();
+        }
+    }
+}
+
+namespace DevExpress.XtraTreeList.Columns
+{
+    public class TreeListColumn : Component
+    {
+        string caption, fieldName = "";
+        int visibleIndex = -1;
+        internal TreeList Tree;
+
+        public string Name { get; set; }
+        public string FieldName { get { return fieldName; } set { fieldName = value ?? ""; Tree?.ColumnsChanged(); } }
+        public string Caption { get { return caption; } set { caption = value; } }
+        public bool Visible { get { return visibleIndex >= 0; } set { if (value != Visible) VisibleIndex = value ? (Tree?.VisibleColumns.Count() ?? 0) : -1; } }
+        public int VisibleIndex { get { return visibleIndex; } set { visibleIndex = value; Tree?.ColumnsChanged(); } }
+        public int AbsoluteIndex { get { return Tree?.Columns.IndexOf(this) ?? -1; } }
+        public int Width { get; set; } = 75;
+        public int MinWidth { get; set; } = 20;
+        public object Tag { get; set; }
+        public RepositoryItem ColumnEdit { get; set; }
+        public FormatInfo Format { get; } = new FormatInfo();
+        public SortOrder SortOrder { get; set; }
+        public TreeListOptionsColumn OptionsColumn { get; } = new TreeListOptionsColumn();
+        public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
+        public TreeList TreeList { get { return Tree; } }
+        public string GetCaption() { return string.IsNullOrEmpty(caption) ? fieldName : caption; }
+        public void BestFit() { }
+    }
+
+    public class TreeListOptionsColumn
+    {
+        public bool AllowEdit { get; set; } = true;
+        public bool AllowFocus { get; set; } = true;
+        public bool AllowSort { get; set; } = true;
+        public bool AllowSize { get; set; } = true;
+        public bool AllowMove { get; set; } = true;
+        public bool ReadOnly { get; set; }
+        public bool FixedWidth { get; set; }
+        public bool ShowInCustomizationForm { get; set; } = true;
+    }
+
+    public class TreeListColumnCollection : CollectionBase
+    {
+        readonly TreeList tree;
+        internal TreeListColumnCollection(TreeList tree) { this.tree = tree; }
+        public TreeListColumn this[int index] { get { return (TreeListColumn)List[index]; } }
+        public TreeListColumn this[string fieldName]
+        {
+            get
+            {
+                foreach (TreeListColumn c in List) if (string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase)) return c;
+                foreach (TreeListColumn c in List) if (c.Name == fieldName) return c;
+                return null;
+            }
+        }
+        public TreeListColumn ColumnByFieldName(string fieldName) { return this[fieldName]; }
+        public int Add(TreeListColumn column) { column.Tree = tree; int i = List.Add(column); tree.ColumnsChanged(); return i; }
+        public TreeListColumn Add() { var c = new TreeListColumn(); Add(c); return c; }
+        public void AddRange(TreeListColumn[] columns) { foreach (var c in columns) { c.Tree = tree; List.Add(c); } tree.ColumnsChanged(); }
+        public TreeListColumn AddField(string fieldName) { var c = new TreeListColumn { FieldName = fieldName, Name = "col" + fieldName }; Add(c); return c; }
+        public TreeListColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; return c; }
+        public void Remove(TreeListColumn column) { List.Remove(column); tree.ColumnsChanged(); }
+        public int IndexOf(TreeListColumn column) { return List.IndexOf(column); }
+        protected override void OnClearComplete() { tree.ColumnsChanged(); }
+    }
+}

@@ -1,0 +1,187 @@
+// Stands in for DevExpress.XtraEditors.BaseControl/BaseEdit: a Control that hosts one Windows Forms control, keeps
+// the EditValue, raises EditValueChanging/EditValueChanged and passes the hosted control's input events on.
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    public class BaseControl : Control
+    {
+        ToolTipController toolTipController;
+        string toolTip;
+        SuperToolTip superTip;
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
+        public ToolTipController ToolTipController { get { return toolTipController; } set { toolTipController = value; ApplyToolTip(); } }
+        public string ToolTip { get { return toolTip; } set { toolTip = value; ApplyToolTip(); } }
+        public string ToolTipTitle { get; set; }
+        public ToolTipIconType ToolTipIconType { get; set; }
+        public SuperToolTip SuperTip { get { return superTip; } set { superTip = value; ApplyToolTip(); } }
+        public object StyleController { get; set; }
+
+        void ApplyToolTip()
+        {
+            string text = !string.IsNullOrEmpty(toolTip) ? toolTip : superTip?.ToString();
+            if (string.IsNullOrEmpty(text)) return;
+            var c = toolTipController ?? ToolTipController.DefaultController;
+            c.SetToolTip(this, text);
+            foreach (Control child in Controls) c.SetToolTip(child, text);
+        }
+    }
+
+    [DefaultEvent("EditValueChanged")]
+    public class BaseEdit : BaseControl, ISupportInitialize
+    {
+        RepositoryItem properties;
+        object editValue;
+        protected bool Syncing;
+        protected Control Inner;
+
+        public BaseEdit()
+        {
+            SetStyle(ControlStyles.Selectable, true);
+            Size = DefaultEditSize;
+        }
+
+        protected virtual Size DefaultEditSize => new Size(100, 20);
+        protected virtual RepositoryItem CreateRepositoryItem() { return new RepositoryItem(); }
+        public virtual string EditorTypeName => Properties.EditorTypeName;
+
+        public RepositoryItem Properties
+        {
+            get
+            {
+                if (properties == null)
+                {
+                    properties = CreateRepositoryItem();
+                    properties.OwnerEdit = this;
+                    properties.PropertiesChanged += (s, e) => OnPropertiesChanged();
+                    properties.Appearance.Changed += (s, e) => ApplyAppearance();
+                }
+                return properties;
+            }
+        }
+
+        public event EventHandler EditValueChanged { add { Properties.EditValueChanged += value; } remove { Properties.EditValueChanged -= value; } }
+        public event ChangingEventHandler EditValueChanging { add { Properties.EditValueChanging += value; } remove { Properties.EditValueChanging -= value; } }
+
+        [Bindable(true)]
+        public virtual object EditValue { get { return editValue; } set { SetEditValue(value, true); } }
+        public object OldEditValue { get; private set; }
+        public bool IsModified { get; set; }
+        public bool ReadOnly { get { return Properties.ReadOnly; } set { Properties.ReadOnly = value; } }
+        public BorderStyles BorderStyle { get { return Properties.BorderStyle; } set { Properties.BorderStyle = value; } }
+        public string ErrorText { get; set; }
+        public ErrorIconAlignment ErrorIconAlignment { get; set; }
+        public bool IsEditorActive => ContainsFocus;
+        public bool EditorContainsFocus => ContainsFocus;
+        public object MenuManager { get; set; }
+        public bool EnterMoveNextControl { get; set; }
+        public AppearanceObject BackgroundAppearance => Properties.Appearance;
+
+        public override string Text
+        {
+            get { return Inner != null ? Inner.Text : Properties.GetDisplayText(editValue); }
+            set { if (Inner != null) Inner.Text = value; else EditValue = value; }
+        }
+
+        public override Color BackColor { get { return base.BackColor; } set { base.BackColor = value; if (Inner != null) Inner.BackColor = value; } }
+        public override Color ForeColor { get { return base.ForeColor; } set { base.ForeColor = value; if (Inner != null) Inner.ForeColor = value; } }
+
+        // Sets the value; a handler of EditValueChanging may cancel it or give another one.
+        protected void SetEditValue(object value, bool updateDisplay)
+        {
+            if (Equals(value, editValue)) { if (updateDisplay) SyncDisplay(); return; }
+            var e = new ChangingEventArgs(editValue, value);
+            Properties.RaiseEditValueChanging(this, e);
+            if (e.Cancel) { SyncDisplay(); return; }
+            OldEditValue = editValue;
+            editValue = e.NewValue;
+            IsModified = true;
+            if (updateDisplay || !Equals(e.NewValue, value)) SyncDisplay();
+            OnEditValueChanged();
+        }
+
+        protected virtual void OnEditValueChanged()
+        {
+            Properties.RaiseEditValueChanged(this, EventArgs.Empty);
+        }
+
+        void SyncDisplay()
+        {
+            if (Inner == null) { Invalidate(); return; }
+            Syncing = true;
+            try { UpdateDisplay(); } finally { Syncing = false; }
+        }
+
+        // Puts EditValue into the hosted control.
+        protected virtual void UpdateDisplay() { }
+        // Takes the Properties' settings into the hosted control.
+        protected virtual void ApplyProperties() { }
+
+        protected virtual void OnPropertiesChanged()
+        {
+            if (Inner == null) return;
+            Syncing = true;
+            try { ApplyProperties(); UpdateDisplay(); } finally { Syncing = false; }
+        }
+
+        void ApplyAppearance()
+        {
+            Properties.Appearance.ApplyTo(this);
+            if (Inner != null) Properties.Appearance.ApplyTo(Inner);
+        }
+
+        // Hosts a Windows Forms control as the editor's face; the outer control raises its input events.
+        protected void Host(Control inner)
+        {
+            Inner = inner;
+            inner.Dock = DockStyle.Fill;
+            inner.KeyDown += (s, e) => OnKeyDown(e);
+            inner.KeyUp += (s, e) => OnKeyUp(e);
+            inner.KeyPress += (s, e) => OnKeyPress(e);
+            inner.Click += (s, e) => OnClick(e);
+            inner.DoubleClick += (s, e) => OnDoubleClick(e);
+            inner.MouseDown += (s, e) => OnMouseDown(e);
+            inner.MouseUp += (s, e) => OnMouseUp(e);
+            inner.MouseMove += (s, e) => OnMouseMove(e);
+            inner.MouseEnter += (s, e) => OnMouseEnter(e);
+            inner.MouseLeave += (s, e) => OnMouseLeave(e);
+            inner.MouseWheel += (s, e) => OnMouseWheel(e);
+            inner.TextChanged += (s, e) => OnTextChanged(e);
+            Controls.Add(inner);
+            OnPropertiesChanged();
+            ApplyAppearance();
+        }
+
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Inner?.Focus(); }
+        protected override void OnKeyDown(KeyEventArgs e)
+        {
+            base.OnKeyDown(e); Properties.RaiseKeyDown(this, e);
+            if (EnterMoveNextControl && e.KeyCode == Keys.Enter && !e.Handled) Parent?.SelectNextControl(this, true, true, true, true);
+        }
+        protected override void OnKeyUp(KeyEventArgs e) { base.OnKeyUp(e); Properties.RaiseKeyUp(this, e); }
+        protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); Properties.RaiseKeyPress(this, e); }
+        protected override void OnClick(EventArgs e) { base.OnClick(e); Properties.RaiseClick(this, e); }
+        protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); Properties.RaiseDoubleClick(this, e); }
+        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); Properties.RaiseMouseDown(this, e); }
+        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); Properties.RaiseMouseUp(this, e); }
+        protected override void OnEnter(EventArgs e) { base.OnEnter(e); Properties.RaiseEnter(this, e); }
+        protected override void OnLeave(EventArgs e) { base.OnLeave(e); Properties.RaiseLeave(this, e); }
+        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); Properties.RaiseValidating(this, e); }
+        protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (Inner != null) Inner.Enabled = Enabled; }
+
+        public virtual void SelectAll() { }
+        public void Reset() { EditValue = null; }
+        public bool DoValidate() { var e = new CancelEventArgs(); OnValidating(e); if (!e.Cancel) OnValidated(EventArgs.Empty); return !e.Cancel; }
+        public void SendKey(Keys key) { }
+        public void RefreshEditValue() { SyncDisplay(); }
+        public virtual void BeginInit() { Properties.BeginInit(); }
+        public virtual void EndInit() { Properties.EndInit(); }
+        public void CreateControl(bool force) { CreateControl(); }
+    }
+}

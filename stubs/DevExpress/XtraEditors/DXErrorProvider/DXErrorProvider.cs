@@ -1,0 +1,42 @@
+// Stands in for DevExpress.XtraEditors.DXErrorProvider over the Windows Forms ErrorProvider.
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+namespace DevExpress.XtraEditors.DXErrorProvider
+{
+    public enum ErrorType { None, Default, Information, Warning, Critical, User1, User2, User3, User4, User5, User6, User7, User8, User9 }
+
+    public class GetErrorIconEventArgs : EventArgs
+    {
+        public GetErrorIconEventArgs(string errorText, ErrorType errorType, object editValue) { ErrorText = errorText; ErrorType = errorType; EditValue = editValue; }
+        public string ErrorText { get; }
+        public ErrorType ErrorType { get; }
+        public object EditValue { get; }
+        public System.Drawing.Image ErrorIcon { get; set; }
+    }
+    public delegate void GetErrorIconEventHandler(GetErrorIconEventArgs e);
+
+    public class DXErrorProvider : ErrorProvider
+    {
+        readonly System.Collections.Generic.HashSet<Control> withErrors = new System.Collections.Generic.HashSet<Control>();
+        public static event GetErrorIconEventHandler GetErrorIcon;
+        public bool HasErrors => withErrors.Count > 0;
+        public DXErrorProvider() { }
+        public DXErrorProvider(IContainer container) : base(container) { }
+        public void SetError(Control control, string errorText, ErrorType errorType)
+        {
+            SetError(control, errorText);
+            if (string.IsNullOrEmpty(errorText) || GetErrorIcon == null) return;
+            var e = new GetErrorIconEventArgs(errorText, errorType, (control as BaseEdit)?.EditValue);
+            GetErrorIcon(e);
+        }
+        public new void SetError(Control control, string value)
+        {
+            base.SetError(control, value);
+            if (string.IsNullOrEmpty(value)) withErrors.Remove(control); else withErrors.Add(control);
+            if (control is BaseEdit b) b.ErrorText = value;
+        }
+        public void ClearErrors() { Clear(); withErrors.Clear(); }
+    }
+}

@@ -1,0 +1,137 @@
+// Stands in for DevExpress.XtraEditors.Repository.RepositoryItem and PersistentRepository: an editor's settings and
+// events, kept apart from the editor so that a grid cell or a bar item can share them.
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+
+namespace DevExpress.XtraEditors.Repository
+{
+    public class RepositoryItem : Component, ISupportInitialize
+    {
+        bool readOnly, autoHeight = true;
+        string nullText = "";
+        public event EventHandler PropertiesChanged;
+        public event EventHandler EditValueChanged;
+        public event ChangingEventHandler EditValueChanging;
+        public event EventHandler Click;
+        public event EventHandler DoubleClick;
+        public event EventHandler Enter;
+        public event EventHandler Leave;
+        public event KeyEventHandler KeyDown;
+        public event KeyEventHandler KeyUp;
+        public event KeyPressEventHandler KeyPress;
+        public event MouseEventHandler MouseDown;
+        public event MouseEventHandler MouseUp;
+        public event CancelEventHandler Validating;
+
+        public string Name { get; set; }
+        public object Tag { get; set; }
+        public virtual string EditorTypeName => "BaseEdit";
+        public BaseEdit OwnerEdit { get; internal set; }
+        public bool ReadOnly { get { return readOnly; } set { readOnly = value; OnPropertiesChanged(); } }
+        public bool AutoHeight { get { return autoHeight; } set { autoHeight = value; } }
+        public bool AllowFocused { get; set; } = true;
+        public bool AllowMouseWheel { get; set; } = true;
+        public string NullText { get { return nullText; } set { nullText = value ?? ""; OnPropertiesChanged(); } }
+        public BorderStyles BorderStyle { get; set; }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
+        public FormatInfo DisplayFormat { get; } = new FormatInfo();
+        public FormatInfo EditFormat { get; } = new FormatInfo();
+        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
+        public DefaultBoolean AllowHtmlDraw { get; set; } = DefaultBoolean.Default;
+        public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
+        public int EditValueChangedDelay { get; set; }
+        public bool IsLoading { get; private set; }
+
+        protected virtual BaseEdit CreateEditorCore() { return new TextEdit(); }
+        public virtual BaseEdit CreateEditor()
+        {
+            var edit = CreateEditorCore();
+            edit.Properties.Assign(this);
+            return edit;
+        }
+
+        public virtual string GetDisplayText(object editValue)
+        {
+            string text = DisplayFormat.GetDisplayText(editValue);
+            return editValue == null || editValue is DBNull ? NullText : text;
+        }
+        public string GetDisplayText(FormatInfo format, object editValue) { return GetDisplayText(editValue); }
+
+        public virtual void Assign(RepositoryItem item)
+        {
+            readOnly = item.readOnly; autoHeight = item.autoHeight; nullText = item.nullText; Name = item.Name; Tag = item.Tag;
+            BorderStyle = item.BorderStyle; AllowFocused = item.AllowFocused;
+            Appearance.Assign(item.Appearance);
+            DisplayFormat.Assign(item.DisplayFormat); EditFormat.Assign(item.EditFormat);
+            EditValueChanged = item.EditValueChanged; EditValueChanging = item.EditValueChanging; Click = item.Click;
+            DoubleClick = item.DoubleClick; Enter = item.Enter; Leave = item.Leave; KeyDown = item.KeyDown; KeyUp = item.KeyUp;
+            KeyPress = item.KeyPress; MouseDown = item.MouseDown; MouseUp = item.MouseUp; Validating = item.Validating;
+        }
+
+        public RepositoryItem Clone()
+        {
+            var copy = (RepositoryItem)Activator.CreateInstance(GetType());
+            copy.Assign(this);
+            return copy;
+        }
+
+        public virtual void BeginInit() { IsLoading = true; }
+        public virtual void EndInit() { IsLoading = false; OnPropertiesChanged(); }
+        public void BeginUpdate() { }
+        public void EndUpdate() { OnPropertiesChanged(); }
+        public void CancelUpdate() { }
+
+        protected internal void OnPropertiesChanged() { if (!IsLoading) PropertiesChanged?.Invoke(this, EventArgs.Empty); }
+
+        // The editor raises its item's events with itself as sender.
+        protected internal virtual void RaiseEditValueChanged(object sender, EventArgs e) { EditValueChanged?.Invoke(sender, e); }
+        protected internal virtual void RaiseEditValueChanging(object sender, ChangingEventArgs e) { EditValueChanging?.Invoke(sender, e); }
+        protected internal void RaiseClick(object sender, EventArgs e) { Click?.Invoke(sender, e); }
+        protected internal void RaiseDoubleClick(object sender, EventArgs e) { DoubleClick?.Invoke(sender, e); }
+        protected internal void RaiseEnter(object sender, EventArgs e) { Enter?.Invoke(sender, e); }
+        protected internal void RaiseLeave(object sender, EventArgs e) { Leave?.Invoke(sender, e); }
+        protected internal void RaiseKeyDown(object sender, KeyEventArgs e) { KeyDown?.Invoke(sender, e); }
+        protected internal void RaiseKeyUp(object sender, KeyEventArgs e) { KeyUp?.Invoke(sender, e); }
+        protected internal void RaiseKeyPress(object sender, KeyPressEventArgs e) { KeyPress?.Invoke(sender, e); }
+        protected internal void RaiseMouseDown(object sender, MouseEventArgs e) { MouseDown?.Invoke(sender, e); }
+        protected internal void RaiseMouseUp(object sender, MouseEventArgs e) { MouseUp?.Invoke(sender, e); }
+        protected internal void RaiseValidating(object sender, CancelEventArgs e) { Validating?.Invoke(sender, e); }
+    }
+
+    public class RepositoryItemCollection : CollectionBase
+    {
+        public RepositoryItem this[int index] => (RepositoryItem)List[index];
+        public RepositoryItem this[string name]
+        { get { foreach (RepositoryItem i in List) if (i.Name == name) return i; return null; } }
+        public int Add(RepositoryItem item) { return List.Contains(item) ? List.IndexOf(item) : List.Add(item); }
+        public RepositoryItem Add(string editorTypeName)
+        {
+            var t = Type.GetType("DevExpress.XtraEditors.Repository.RepositoryItem" + editorTypeName);
+            var item = t == null ? new RepositoryItemTextEdit() : (RepositoryItem)Activator.CreateInstance(t);
+            Add(item);
+            return item;
+        }
+        public void AddRange(RepositoryItem[] items) { foreach (var i in items) Add(i); }
+        public void Remove(RepositoryItem item) { List.Remove(item); }
+        public bool Contains(RepositoryItem item) { return List.Contains(item); }
+        public int IndexOf(RepositoryItem item) { return List.IndexOf(item); }
+    }
+
+    public class EditorsRepositoryBase : Component
+    {
+        public RepositoryItemCollection Items { get; } = new RepositoryItemCollection();
+    }
+
+    public class PersistentRepository : EditorsRepositoryBase
+    {
+        public PersistentRepository() { }
+        public PersistentRepository(IContainer container) : this() { container?.Add(this); }
+    }
+}

@@ -1,0 +1,107 @@
+using System;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using FinTSBank;
+using Galvira.FinTS;
+using Galvira.FinTS.Online;
+using Galvira.Swift;
+using Xunit;
+
+namespace GalviraFinTS.Tests
+{
+    /// <summary>
+    /// Online banking against the stand-in bank (stubs/FinTSBank) on a free port of 127.0.0.1,
+    /// with the bank's data in bank.xml: user "testuser", PIN "12345", account 1234567890.
+    /// </summary>
+    public class FinTSBankTests : IDisposable
+    {
+        private readonly BankServer m_aBank;
+        private readonly FinContact m_aContact;
+
+        public FinTSBankTests()
+        {
+            TcpListener aPort = new TcpListener(IPAddress.Loopback, 0);
+            aPort.Start();
+            int nPort = ((IPEndPoint)aPort.LocalEndpoint).Port;
+            aPort.Stop();
+            m_aBank = new BankServer(BankData.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "bank.xml")), nPort);
+            FinOnlineBanking.BankInfoURL = m_aBank.Url;
+            m_aContact = new FinContact(m_aBank.Url, 300, null, "12345678", "testuser") { ContactName = "Stand-in Bank" };
+        }
+
+        public void Dispose()
+        {
+            m_aBank.Dispose();
+        }
+
+        private bool _Synchronize(string sPin)
+        {
+            using (FinService aService = new FinService(m_aContact, null, null, null))
+                return aService.Synchronize(sPin);
+        }
+
+        [Fact]
+        public void SynchronisedContactGetsItsAccountsAndASystemID()
+        {
+            Assert.True(_Synchronize("12345"));
+
+            Assert.True(m_aContact.IsSynchronised);
+            Assert.NotNull(m_aContact.CustSysID);
+            FinAcctInfo aAcctInfo = m_aContact.UPD.FindAccount("1234567890");
+            Assert.Equal("DE89123456781234567890", aAcctInfo.Acct.IBAN);
+            Assert.Equal("testuser", aAcctInfo.CustID);
+        }
+
+        [Fact]
+        public void WrongPinIsRefusedWithTheBanksMessage()
+        {
+            using (FinService aService = new FinService(m_aContact, null, null, null))
+            {
+                Assert.False(aService.Synchronize("11111"));
+                Assert.Contains("PIN falsch", aService.Docket);
+            }
+            Assert.False(m_aContact.IsSynchronised);
+        }
+
+        [Fact]
+        public void StatementOfAPeriodHoldsTheBookingsOfThatPeriod()
+        {
+            Assert.True(_Synchronize("12345"));
+            using (FinService aService = new FinService(m_aContact, "12345678", "1234567890", "EUR"))
+            {
+                Assert.True(aService.LogOn("12345"));
+                FinAcctMvmtsSpecifiedPeriod aOrder = new FinAcctMvmtsSpecifiedPeriodBuilder(m_aContact).Build(aService.GetAcct(), false,
+                    new SwiftDate(2026, 1, 1), new SwiftDate(2026, 1, 31), 0, null);
+                Assert.Equal(FinServiceResult.Success, aService.SendOrder(aOrder));
+                aService.LogOff();
+
+                SwiftStatement aStmt = SwiftStatement.ReadMT940(aOrder.BookedTrans, true);
+                Assert.Equal(2, aStmt.StatementLines.Length);
+                SwiftStatementLine aRent = aStmt.StatementLines[0];
+                Assert.Equal(-450.00m, aRent.DecValue);
+                Assert.Equal(new DateTime(2026, 1, 5), aRent.EntryDate.ToDateTime());
+                Assert.Equal("Hausverwaltung Schmidt", aRent.PayeePayerName);
+                Assert.Equal(new[] { "Miete Januar" }, aRent.PaymtPurpose);
+                Assert.Equal(1000.00m, aStmt.OpeningBalance.Amount);
+                Assert.Equal(3050.00m, aStmt.ClosingBalance.Amount);
+            }
+        }
+
+        [Fact]
+        public void ContactSavedAsXmlLoadsBack()
+        {
+            Assert.True(_Synchronize("12345"));
+            string sFolder = Path.Combine(Path.GetTempPath(), "GalviraFinTS.Tests", Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(sFolder);
+            new FinContactFolder(sFolder, ".xml").Add(m_aContact);
+
+            FinContact aLoaded = new FinContactFolder(sFolder, ".xml").FindContact("Stand-in Bank");
+            Assert.Equal("12345678", aLoaded.BankCode);
+            Assert.Equal(m_aContact.CustSysID, aLoaded.CustSysID);
+            Assert.Equal(m_aBank.Url, aLoaded.CommAddress);
+            Assert.NotNull(aLoaded.UPD.FindAccount("1234567890"));
+            Directory.Delete(sFolder, true);
+        }
+    }
+}
