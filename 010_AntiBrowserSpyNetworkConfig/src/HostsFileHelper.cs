@@ -111,7 +111,7 @@ namespace AntiBrowserSpy_NetworkConfig
             return content;
         }
 
-        public static readonly string HostsFileBackupDestinationFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Obrotia\\HostsFileBackup");
+        public static readonly string HostsFileBackupDestinationFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), Path.Combine("Obrotia", "HostsFileBackup"));
         public static readonly string HostsFileBackupFilePath = Path.Combine(HostsFileBackupDestinationFolder, "hostsfilebackup.bak");
 
         /// <summary>

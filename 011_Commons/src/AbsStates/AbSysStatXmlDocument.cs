@@ -49,7 +49,7 @@ namespace Commons.AbsStates
          }
       }
 
-      private static void ConvertToSnf(string filename, string outputFilename)
+      internal static void ConvertToSnf(string filename, string outputFilename)
       {
          if (!filename.ToLower().EndsWith(".xml"))
          {

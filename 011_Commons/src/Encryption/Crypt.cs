@@ -71,7 +71,7 @@ namespace Commons.Encryption
 
             tdes.IV = new byte[8];
             PasswordDeriveBytes pdb = new PasswordDeriveBytes(password, new byte[0]);
-            tdes.Key = pdb.CryptDeriveKey("TripleDES", "MD5", 128, new byte[8]);
+            tdes.Key = DeriveKey(pdb, password);
 
             MemoryStream ms = new MemoryStream(plainMessage.Length * 2);
             CryptoStream encStream = new CryptoStream(ms, tdes.CreateEncryptor(), CryptoStreamMode.Write);
@@ -97,7 +97,7 @@ namespace Commons.Encryption
             TripleDESCryptoServiceProvider tdes = new TripleDESCryptoServiceProvider();
             tdes.IV = new byte[8];
             PasswordDeriveBytes pdb = new PasswordDeriveBytes(password, new byte[0]);
-            tdes.Key = pdb.CryptDeriveKey("TripleDES", "MD5", 128, new byte[8]);
+            tdes.Key = DeriveKey(pdb, password);
 
 
             byte[] encryptedMessage = Convert.FromBase64String(encryptedBase64);
@@ -188,9 +188,33 @@ namespace Commons.Encryption
             return type;
         }
 
+        /// <summary>
+        /// true when the program runs on a Mac
+        /// </summary>
+        public static bool IsMacInstallation()
+        {
+            return Environment.OSVersion.Platform == PlatformID.MacOSX || Directory.Exists("/System/Library/CoreServices");
+        }
+
         #endregion Public Methods
 
         #region Private methods
+        /// <summary>
+        /// The key CryptoAPI derives from the password's MD5 hash; Mono has no CryptoAPI, so
+        /// there the same key is taken from the hash itself.
+        /// </summary>
+        private static byte[] DeriveKey(PasswordDeriveBytes pdb, string password)
+        {
+            try
+            {
+                return pdb.CryptDeriveKey("TripleDES", "MD5", 128, new byte[8]);
+            }
+            catch (NotSupportedException)
+            {
+                return new MD5CryptoServiceProvider().ComputeHash(Encoding.UTF8.GetBytes(password));
+            }
+        }
+
         private static string CreateChecksum()
         {
             string startUpPath = Application.StartupPath;

@@ -52,7 +52,7 @@ namespace Commons.GUI
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(AutoUpdateForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(AutoUpdateForm));
             this._buttonNo = new DevExpress.XtraEditors.SimpleButton();
             this._buttonYes = new DevExpress.XtraEditors.SimpleButton();
             this.pictureEdit1 = new DevExpress.XtraEditors.PictureEdit();

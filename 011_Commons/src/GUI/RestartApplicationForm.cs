@@ -59,7 +59,7 @@ namespace Commons.GUI
         }
 
         private void InitializeComponent() {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(RestartApplicationForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(RestartApplicationForm));
             this.restartApplicationtTitleLabel = new DevExpress.XtraEditors.LabelControl();
             this.explanationLabel = new DevExpress.XtraEditors.LabelControl();
             this.okButton = new DevExpress.XtraEditors.SimpleButton();

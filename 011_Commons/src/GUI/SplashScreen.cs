@@ -150,7 +150,7 @@ namespace Commons.GUI {
     private void InitializeComponent()
     {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(SplashScreen));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(SplashScreen));
             this.pictureBoxStandardCleaner = new System.Windows.Forms.PictureBox();
             this.timerForm = new System.Windows.Forms.Timer(this.components);
             this.fLogoLabel = new DevExpress.XtraEditors.LabelControl();

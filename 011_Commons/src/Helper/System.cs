@@ -14,7 +14,8 @@ namespace Commons.Helper
         WIN_SERVER2003,
         WIN_XP,
         WIN7,
-        WIN_VISTA
+        WIN_VISTA,
+        WIN8
     }
 
     public enum WindowsVersionBitness

@@ -11,7 +11,7 @@ namespace Commons.SettingsClasses
         {
             get
             {
-                return !WindowsVersionInfo.Version.Equals(WindowsVersion.WIN8);
+                return !WindowsVersionInfo.Version.Equals(Helper.WindowsVersion.WIN8);
             }
         }
     }

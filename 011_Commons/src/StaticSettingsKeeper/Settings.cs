@@ -47,7 +47,7 @@ namespace Commons.StaticSettingsKeeper
             get
             {
                 if (_skIndexDatFileDeleter == null)
-                    _skIndexDatFileDeleter = new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.Reg, "index.dat Deleter");
+                    _skIndexDatFileDeleter = new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.Registry, "index.dat Deleter");
                 return _skIndexDatFileDeleter;
             }
         }
@@ -65,7 +65,7 @@ namespace Commons.StaticSettingsKeeper
                     if (StaticDataManager.EnableOnlyAntiGooleSpy)
                         ApplicationName = "Google Spy";
 
-                    settingsKeeper = new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.Reg, ApplicationName);
+                    settingsKeeper = new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.Registry, ApplicationName);
                 }
 
                 return settingsKeeper;

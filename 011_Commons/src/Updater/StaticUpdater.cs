@@ -16,13 +16,20 @@ namespace Commons.Updater
 
         #region Public methods
 
+        /// <summary>
+        /// true while the update dialog is open
+        /// </summary>
+        public static bool Updating { get; private set; }
+
         public static void RunUpdateComponent()
         {
             LanguageInfo nLanguageInfo = DataManager.StaticLanguageManager.language;
             var updater = getCurrentUpdater(nLanguageInfo);
             var updForm = new GuiBasedUpdateCheck(updater, nLanguageInfo);
             updForm.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
+            Updating = true;
             updForm.ShowDialog();
+            Updating = false;
         }
 
         /// <summary>

@@ -42,8 +42,8 @@ namespace Commons.DataManager
                 AbFlexTrans.AbFlexTrans tmp = new AbFlexTrans.AbFlexTrans();
                 languageInfoSave = languageInfo;
                 languageInfo = null;
-                SettingEntry setting = StaticSettingsKeeper.Settings.sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "Language"); // language attribute eg. "de" , "it" or "en" 
-                SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "LanguageSubCultur");  // e.g. "AT"
+                SettingEntry setting = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "Language"); // language attribute eg. "de" , "it" or "en" 
+                SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "LanguageSubCultur");  // e.g. "AT"
 
                 if (setting != null)
                 {
@@ -80,6 +80,24 @@ namespace Commons.DataManager
             {
                 Logger.HandleFatalException (ex);
                 return false;
+            }
+        }
+
+        /// <summary>
+        /// Stores the language of that name as the program's language and loads it
+        /// </summary>
+        public static void SelectLanguageByLanguageName(string languageName, string applicationName)
+        {
+            foreach (LanguageInfo info in GetAllLanguages())
+            {
+                if (info.LanguageName.Equals(languageName))
+                {
+                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + "Language", info.LanguageCultureName);
+                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + "LanguageSubCultur", info.LanguageSubcultureName);
+                    InitLanguage();
+                    RelocalizeAllComponents();
+                    return;
+                }
             }
         }
 

@@ -7,7 +7,6 @@ namespace DevExpress.Data
     public enum UnboundColumnType { Bound, Integer, Decimal, DateTime, String, Boolean, Object }
     public enum SummaryItemType { Sum, Min, Max, Count, Average, Custom, None }
     public enum ColumnGroupInterval { Default, Value, Date, DateMonth, DateYear, DateRange, Alphabetical, DisplayText }
-    public enum ColumnSortMode { Default, Value, DisplayText, Custom }
     public static class CurrencyDataController
     {
         public static bool DisableThreadingProblemsDetection { get; set; }

@@ -24,11 +24,8 @@ namespace DevExpress.LookAndFeel
 
         public void SetSkinStyle(string skinName) { Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; SkinName = skinName; }
         public void SetFlatStyle() { SetStyle(LookAndFeelStyle.Flat, false); }
-        public void SetUltraFlatStyle() { SetStyle(LookAndFeelStyle.UltraFlat, false); }
-        public void SetStyle3D() { SetStyle(LookAndFeelStyle.Style3D, false); }
         public void SetOffice2003Style() { SetStyle(LookAndFeelStyle.Office2003, false); }
         public void SetWindowsXPStyle() { SetStyle(LookAndFeelStyle.Style3D, true); }
-        public void SetDefaultStyle() { UseDefaultLookAndFeel = true; }
         public void SetStyle(LookAndFeelStyle style, bool useWindowsXPTheme, bool useDefaultLookAndFeel = false)
         { Style = style; UseWindowsXPTheme = useWindowsXPTheme; UseDefaultLookAndFeel = useDefaultLookAndFeel; }
         public void Assign(UserLookAndFeel source)

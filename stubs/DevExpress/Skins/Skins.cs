@@ -20,10 +20,7 @@ namespace DevExpress.Skins
         }
         public List<SkinContainer> Skins { get; } = new List<SkinContainer>();
         public void RegisterSkin(string name) { if (!Skins.Exists(s => s.SkinName == name)) Skins.Add(new SkinContainer(name)); }
-        public static void EnableFormSkins() { formSkins = true; }
         public static void EnableFormSkinsIfNotVista() { formSkins = true; }
-        public static void DisableFormSkins() { formSkins = false; }
         public static bool AllowFormSkins => formSkins;
-        public static void EnableMdiFormSkins() { }
     }
 }

@@ -15,7 +15,6 @@ namespace DevExpress.Utils
 
         public List<Image> Images { get; } = new List<Image>();
         public Size ImageSize { get; set; } = new Size(16, 16);
-        public Color TransparentColor { get; set; }
         public object ImageStream { get; set; }
         public int Count => Images.Count;
         public Image this[int index] => index >= 0 && index < Images.Count ? Images[index] : null;

@@ -15,7 +15,6 @@ namespace DevExpress.Utils
     public class SuperToolTip
     {
         public List<ToolTipItemBase> Items { get; } = new List<ToolTipItemBase>();
-        public int MaxWidth { get; set; }
         public override string ToString()
         {
             var parts = new List<string>();
@@ -54,22 +53,15 @@ namespace DevExpress.Utils
 
         public static ToolTipController DefaultController { get; } = new ToolTipController();
         public event ToolTipControllerGetActiveObjectInfoEventHandler GetActiveObjectInfo;
-        public ToolTipIconType IconType { get; set; }
-        public bool Rounded { get; set; }
-        public bool ShowBeak { get; set; }
         public bool AllowHtmlText { get; set; }
         public int InitialDelay { get { return tip.InitialDelay; } set { tip.InitialDelay = value; } }
         public int AutoPopDelay { get { return tip.AutoPopDelay; } set { tip.AutoPopDelay = value; } }
         public int ReshowDelay { get { return tip.ReshowDelay; } set { tip.ReshowDelay = value; } }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceTitle { get; } = new AppearanceObject();
 
         public void SetToolTip(Control control, string text) { tip.SetToolTip(control, text); }
         public string GetToolTip(Control control) { return tip.GetToolTip(control); }
         public void SetTitle(Control control, string title) { tip.ToolTipTitle = title; }
-        public void SetSuperTip(Control control, SuperToolTip superTip) { tip.SetToolTip(control, superTip?.ToString()); }
-        public void ShowHint(string text, System.Drawing.Point screenPoint) { }
-        public void HideHint() { }
 
         // Asks the handler what the pointed-at object's tip is; a control that hosts items calls this.
         public ToolTipControlInfo RaiseGetActiveObjectInfo(Control control, object selected, System.Drawing.Point p)

@@ -177,9 +177,6 @@ namespace DevExpress.XtraEditors
 
         public virtual void SelectAll() { }
         public void Reset() { EditValue = null; }
-        public bool DoValidate() { var e = new CancelEventArgs(); OnValidating(e); if (!e.Cancel) OnValidated(EventArgs.Empty); return !e.Cancel; }
-        public void SendKey(Keys key) { }
-        public void RefreshEditValue() { SyncDisplay(); }
         public virtual void BeginInit() { Properties.BeginInit(); }
         public virtual void EndInit() { Properties.EndInit(); }
         public void CreateControl(bool force) { CreateControl(); }

@@ -14,16 +14,12 @@ namespace DevExpress.XtraEditors
     public enum LabelAutoSizeMode { Default, None, Horizontal, Vertical }
     public enum ImageLocation { Default, TopCenter, TopLeft, TopRight, MiddleCenter, MiddleLeft, MiddleRight, BottomCenter, BottomLeft, BottomRight }
     public enum SplitPanelVisibility { Both, Panel1, Panel2 }
-    public enum SplitFixedPanel { None, Panel1, Panel2 }
 
     public class XtraForm : Form
     {
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public bool AllowFormSkin { get; set; } = true;
-        public bool AllowMdiBar { get; set; }
-        public DefaultBoolean FormBorderEffect { get; set; }
-        public bool ShowMdiChildCaptionInParentTitle { get; set; }
         public XtraForm() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
     }
 
@@ -45,13 +41,9 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public BorderStyles BorderStyle { get; set; }
-        public HorzAlignment ImageAlignToText { get; set; }
-        public bool AllowHtmlString { get; set; }
-        public bool ShowLineShadow { get; set; }
         public bool LineVisible { get; set; }
         public Color LineColor { get; set; }
         public object StyleController { get; set; }
-        public Locations LineLocation { get; set; }
         public string ToolTip { get; set; }
         public ToolTipController ToolTipController { get; set; }
         public SuperToolTip SuperTip { get; set; }
@@ -87,7 +79,6 @@ namespace DevExpress.XtraEditors
         public SimpleButton() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
         public new AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public BorderStyles ButtonStyle { get; set; }
         public object StyleController { get; set; }
         public bool AllowFocus { get { return GetStyle(ControlStyles.Selectable); } set { SetStyle(ControlStyles.Selectable, value); } }
         public bool AllowHtmlDraw { get; set; }
@@ -110,7 +101,6 @@ namespace DevExpress.XtraEditors
     public class DropDownButton : SimpleButton
     {
         public object DropDownControl { get; set; }
-        public bool ActAsDropDown { get; set; }
         public bool ShowArrowButton { get; set; } = true;
         protected override void OnClick(EventArgs e)
         {
@@ -131,7 +121,6 @@ namespace DevExpress.XtraEditors
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public string ContentImage { get; set; }
         public new BorderStyles BorderStyle
         {
             get { return borderStyle; }
@@ -148,9 +137,7 @@ namespace DevExpress.XtraEditors
         public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public bool ShowCaption { get; set; } = true;
-        public Locations CaptionLocation { get; set; }
         public BorderStyles BorderStyle { get; set; }
-        public Image CaptionImage { get; set; }
         public override string Text { get { return base.Text; } set { base.Text = value; } }
     }
 
@@ -161,7 +148,6 @@ namespace DevExpress.XtraEditors
         public XtraScrollableControl() { AutoScroll = true; Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool FireScrollEventOnMouseWheel { get; set; }
         public int ScrollBarSmallChange { get { return base.VerticalScroll.SmallChange; } set { base.VerticalScroll.SmallChange = value; base.HorizontalScroll.SmallChange = value; } }
     }
 
@@ -175,11 +161,6 @@ namespace DevExpress.XtraEditors
         public BorderStyles BorderStyle { get; set; }
         public bool Horizontal { get { return Orientation == Orientation.Vertical; } set { Orientation = value ? Orientation.Vertical : Orientation.Horizontal; } }
         public bool ShowCaption { get; set; }
-        public new SplitFixedPanel FixedPanel
-        {
-            get { return (SplitFixedPanel)(int)base.FixedPanel; }
-            set { base.FixedPanel = (System.Windows.Forms.FixedPanel)(int)value; }
-        }
         public int SplitterPosition
         {
             get { return splitterPosition < 0 ? SplitterDistance : splitterPosition; }
@@ -194,17 +175,16 @@ namespace DevExpress.XtraEditors
         {
             int size = Orientation == Orientation.Vertical ? Width : Height;
             if (splitterPosition < 0 || size <= 0) return;
-            int d = FixedPanel == SplitFixedPanel.Panel2 ? size - splitterPosition - SplitterWidth : splitterPosition;
+            int d = FixedPanel == FixedPanel.Panel2 ? size - splitterPosition - SplitterWidth : splitterPosition;
             d = Math.Max(Panel1MinSize, Math.Min(size - Panel2MinSize - SplitterWidth, d));
             if (d > 0 && d != SplitterDistance) try { SplitterDistance = d; } catch (InvalidOperationException) { } catch (ArgumentException) { }
         }
-        protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); if (FixedPanel != SplitFixedPanel.None) ApplyPosition(); }
+        protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); if (FixedPanel != FixedPanel.None) ApplyPosition(); }
         protected override void OnCreateControl() { base.OnCreateControl(); ApplyPosition(); }
         void KeepPosition()
         {
             int size = Orientation == Orientation.Vertical ? Width : Height;
-            if (splitterPosition >= 0) splitterPosition = FixedPanel == SplitFixedPanel.Panel2 ? size - SplitterDistance - SplitterWidth : SplitterDistance;
+            if (splitterPosition >= 0) splitterPosition = FixedPanel == FixedPanel.Panel2 ? size - SplitterDistance - SplitterWidth : SplitterDistance;
         }
-        public event EventHandler SplitterPositionChanged { add { SplitterMoved += (s, e) => value(s, e); } remove { } }
     }
 }

@@ -23,8 +23,6 @@ namespace DevExpress.XtraEditors
         public new ImageList ImageList { get; set; }
         public object GetItem(int index) { return index >= 0 && index < Items.Count ? Items[index] : null; }
         public string GetItemText(int index) { return index >= 0 && index < Items.Count ? GetItemText(Items[index]) : ""; }
-        public object GetItemValue(int index) { var i = GetItem(index); return i is ListBoxItem l ? l.Value : i; }
-        public void UnSelectAll() { ClearSelected(); }
         public void SelectAll() { for (int i = 0; i < Items.Count; i++) SetSelected(i, true); }
         public int IndexFromPoint(Point p) { return base.IndexFromPoint(p); }
     }
@@ -87,9 +85,6 @@ namespace DevExpress.XtraEditors
             if (i >= 0 && GetItemCheckState(i) != item.CheckState) SetItemCheckState(i, item.CheckState);
         }
 
-        public void CheckAll() { for (int i = 0; i < Items.Count; i++) Items[i].CheckState = CheckState.Checked; }
-        public void UnCheckAll() { for (int i = 0; i < Items.Count; i++) Items[i].CheckState = CheckState.Unchecked; }
-        public object GetItemValue(int index) { return index >= 0 && index < Items.Count ? Items[index].Value : null; }
     }
 
     public class CheckedListBoxItemCollection : System.Collections.IEnumerable

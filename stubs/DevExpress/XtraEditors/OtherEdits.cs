@@ -47,7 +47,6 @@ namespace DevExpress.XtraEditors
             box.AutoCheck = !Properties.ReadOnly;
         }
         protected override void UpdateDisplay() { box.CheckState = CheckState; }
-        public void Toggle() { Checked = !Checked; }
     }
 
     public class RadioGroup : BaseEdit
@@ -127,7 +126,6 @@ namespace DevExpress.XtraEditors
             else if (img != null) ApplyProperties();
             box.Image = img;
         }
-        public void LoadImage() { using (var d = new OpenFileDialog()) if (d.ShowDialog() == DialogResult.OK) Image = Image.FromFile(d.FileName); }
     }
 
     public class ProgressBarControl : BaseEdit
@@ -141,9 +139,7 @@ namespace DevExpress.XtraEditors
             get { try { return Convert.ToInt32(EditValue ?? 0); } catch (Exception) { return 0; } }
             set { EditValue = Math.Max(Properties.Minimum, Math.Min(Properties.Maximum, value)); }
         }
-        public void PerformStep() { Position += Properties.Step; }
         public void Increment(int value) { Position += value; }
-        public void ResetProgress() { Position = Properties.Minimum; }
         protected override void ApplyProperties()
         {
             bar.Minimum = Math.Min(Properties.Minimum, Properties.Maximum);

@@ -42,7 +42,6 @@ namespace DevExpress.XtraEditors
             dropDown.Show(this, new Point(0, Height));
         }
 
-        public virtual void ClosePopup() { dropDown?.Close(); }
 
         // For a hosted control that drops down by itself.
         protected void OnNativePopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
@@ -51,7 +50,6 @@ namespace DevExpress.XtraEditors
             IsPopupOpen = false;
             Properties.RaiseClosed(this, new ClosedEventArgs(PopupCloseMode.Normal));
         }
-        public void CancelPopup() { ClosePopup(); }
         public void ShowPopup(bool force) { ShowPopup(); }
 
         protected void FinishPopup(Control content, bool accept)
@@ -128,7 +126,6 @@ namespace DevExpress.XtraEditors
             set { EditValue = ItemValue(value); }
         }
         public override void ShowPopup() { Combo.DroppedDown = true; }
-        public override void ClosePopup() { Combo.DroppedDown = false; }
         public override void SelectAll() { Combo.SelectAll(); }
     }
 
@@ -163,14 +160,33 @@ namespace DevExpress.XtraEditors
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, IntegralHeight = false };
             c.SelectedIndexChanged += (s, e) => { if (!Syncing) SetEditValue(c.SelectedItem is Row r ? Properties.GetKeyValue(r.Data) : null, false); };
+            c.Validating += (s, e) => AcceptTypedText();
+            c.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) AcceptTypedText(); };
             c.DropDown += (s, e) => OnNativePopup();
             c.DropDownClosed += (s, e) => OnNativeCloseUp();
             return c;
         }
 
+        // Text typed that no row shows goes to ProcessNewValue; a handler that adds the row sets Handled.
+        void AcceptTypedText()
+        {
+            string text = Combo.Text;
+            if (Combo.DropDownStyle != ComboBoxStyle.DropDown || text.Length == 0 || Combo.SelectedItem != null && Combo.SelectedItem.ToString() == text) return;
+            var key = Properties.GetKeyValueByDisplayText(text);
+            if (key == null && Properties.RaiseProcessNewValue(this, new ProcessNewValueEventArgs(text)))
+            {
+                Syncing = true;
+                try { ApplyProperties(); } finally { Syncing = false; }
+                key = Properties.GetKeyValueByDisplayText(text);
+            }
+            EditValue = key;
+            if (key == null) { Syncing = true; Combo.Text = ""; Syncing = false; }
+        }
+
         protected override void ApplyProperties()
         {
             var c = Combo;
+            c.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
             c.Enabled = Enabled && !Properties.ReadOnly;
             c.MaxDropDownItems = Math.Max(1, Properties.DropDownRows);
             c.BeginUpdate();
@@ -194,7 +210,6 @@ namespace DevExpress.XtraEditors
         public object GetSelectedDataRow() { return Properties.GetDataSourceRowByKeyValue(EditValue); }
         public object GetColumnValue(string fieldName) { var r = GetSelectedDataRow(); return r == null ? null : ListSource.GetValue(r, fieldName); }
         public override void ShowPopup() { Combo.DroppedDown = true; }
-        public override void ClosePopup() { Combo.DroppedDown = false; }
     }
 
     public class DateEdit : PopupBaseEdit
@@ -246,7 +261,6 @@ namespace DevExpress.XtraEditors
         }
         public override string Text { get { return EditValue is DateTime ? Picker.Text : ""; } set { EditValue = value; } }
         public override void ShowPopup() { }
-        public override void ClosePopup() { }
     }
 
     public class ColorEdit : PopupBaseEdit

@@ -7,7 +7,6 @@ namespace DevExpress.XtraEditors
 {
     public static class XtraMessageBox
     {
-        public static bool AllowCustomLookAndFeel { get; set; }
         public static DefaultBoolean AllowHtmlText { get; set; }
 
         public static DialogResult Show(string text) { return MessageBox.Show(text); }

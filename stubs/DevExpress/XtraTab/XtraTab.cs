@@ -9,14 +9,9 @@ using DevExpress.XtraEditors.Controls;
 
 namespace DevExpress.XtraTab
 {
-    public enum TabHeaderLocation { Top, Left, Right, Bottom }
 
     public class PageAppearance
     {
-        public AppearanceObject Header { get; } = new AppearanceObject();
-        public AppearanceObject HeaderActive { get; } = new AppearanceObject();
-        public AppearanceObject HeaderDisabled { get; } = new AppearanceObject();
-        public AppearanceObject HeaderHotTracked { get; } = new AppearanceObject();
         public AppearanceObject PageClient { get; } = new AppearanceObject();
     }
 
@@ -38,9 +33,6 @@ namespace DevExpress.XtraTab
         public PageAppearance Appearance { get; } = new PageAppearance();
         public Image Image { get; set; }
         public bool PageEnabled { get { return Enabled; } set { Enabled = value; } }
-        public string Tooltip { get; set; }
-        public int TabPageWidth { get; set; }
-        public bool ShowCloseButton { get; set; }
         public bool PageVisible
         {
             get { return pageVisible; }
@@ -71,11 +63,6 @@ namespace DevExpress.XtraTab
         public DefaultBoolean ShowHeaderFocus { get; set; }
         public DefaultBoolean ShowToolTips { get; set; }
         public object Images { get; set; }
-        public TabHeaderLocation HeaderLocation
-        {
-            get { return (TabHeaderLocation)(int)Alignment; }
-            set { Alignment = (TabAlignment)(int)value; }
-        }
         public DefaultBoolean ShowTabHeader
         {
             get { return showTabHeader; }

@@ -91,11 +91,7 @@ namespace DevExpress.XtraWizard
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public WizardStyle WizardStyle { get; set; }
         public Image Image { get; set; }
-        public Image HeaderImage { get; set; }
-        public int ImageWidth { get; set; }
-        public bool ShowHeaderImage { get; set; }
         public bool UseCancelButton { get { return cancel.Visible; } set { cancel.Visible = value; } }
-        public bool UseAcceptButton { get; set; } = true;
         public string NextText { get { return nextText; } set { nextText = value; UpdateButtons(); } }
         public string PreviousText { get { return back.Text; } set { back.Text = value; } }
         public string CancelText { get { return cancel.Text; } set { cancel.Text = value; } }

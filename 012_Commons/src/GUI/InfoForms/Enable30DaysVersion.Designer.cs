@@ -22,7 +22,7 @@ namespace Commons.GUI.InfoForms{
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Enable30DaysVersion));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(Enable30DaysVersion));
             this.XlblTitle = new DevExpress.XtraEditors.LabelControl();
             this.XpicLogo = new DevExpress.XtraEditors.PictureEdit();
             this.defaultLookAndFeel1 = new DevExpress.LookAndFeel.DefaultLookAndFeel(this.components);

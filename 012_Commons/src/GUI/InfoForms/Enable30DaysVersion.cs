@@ -61,7 +61,7 @@ namespace Commons.GUI.InfoForms{
         /// </summary>
         public static bool Show30DaysDialogNeeded()
         {
-            AbLiteRegistration.LiteRegistrationManager liteRegistrationManager = new AbLiteRegistration.LiteRegistrationManager(StaticLanguageManager.language, StaticSettingsKeeper.Settings.sk, VersionInfo.VersionInfo.Affiliate);
+            AbLiteRegistration.LiteRegistrationManager liteRegistrationManager = new AbLiteRegistration.LiteRegistrationManager(StaticLanguageManager.language, StaticSettingsKeeper.Settings.Sk, VersionInfo.VersionInfo.Affiliate);
             return(!liteRegistrationManager.IsRegistered());
         }
         #endregion
@@ -105,8 +105,8 @@ namespace Commons.GUI.InfoForms{
 
         private void XcommandYesHaveCode_Click(object sender, EventArgs e)
         {
-            AbLiteRegistration.LiteRegistrationManager liteRegistrationManager = new AbLiteRegistration.LiteRegistrationManager(StaticLanguageManager.language, StaticSettingsKeeper.Settings.sk, VersionInfo.VersionInfo.Affiliate);
-            AbLiteRegistration.LiteRegistrationDefaultGUI registrationDialog = new AbLiteRegistration.LiteRegistrationDefaultGUI(liteRegistrationManager, StaticLanguageManager.language, StaticSettingsKeeper.Settings.sk);
+            AbLiteRegistration.LiteRegistrationManager liteRegistrationManager = new AbLiteRegistration.LiteRegistrationManager(StaticLanguageManager.language, StaticSettingsKeeper.Settings.Sk, VersionInfo.VersionInfo.Affiliate);
+            AbLiteRegistration.LiteRegistrationDefaultGUI registrationDialog = new AbLiteRegistration.LiteRegistrationDefaultGUI(liteRegistrationManager, StaticLanguageManager.language, StaticSettingsKeeper.Settings.Sk);
             registrationDialog.ShowDialog();
             // Copied before Close, because the Closed handler reads it to decide whether to exit.
             ClosedForOnetimeProgramUsage = registrationDialog.ClosedForOnetimeProgramUsage;

@@ -12,7 +12,7 @@ namespace Commons.GUI.InfoForms{
 
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FeatureOnlyInFullVersionForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(FeatureOnlyInFullVersionForm));
             this.XcommandUpgrade = new PSTaskDialog.CommandButton();
             this.XcommandLite = new PSTaskDialog.CommandButton();
             this.XlblCaption = new DevExpress.XtraEditors.LabelControl();

@@ -119,7 +119,7 @@ namespace Commons.GUI.InfoForms
 				string settingToStringNameByType;
 				string strItem2;
 				// These three entries only feed as arguments into the two composite texts below.
-				if (VelroRix.t())
+				if (Crypt.IsForZalneTia)
 				{
 					strItem = StaticLanguageManager.language.GetEntry("T0711");
 					settingToStringNameByType = StaticLanguageManager.language.GetEntry("T0744");
@@ -185,7 +185,7 @@ namespace Commons.GUI.InfoForms
 		private void InitializeComponent()
 		{
 			this.___designerComponentContainer = new System.ComponentModel.Container();
-			System.ComponentModel.ComponentResourceManager componentResourceManager = new System.ComponentModel.ComponentResourceManager(typeof(Commons.GUI.InfoForms.GetFullFromLiteForm));
+			System.ComponentModel.ComponentResourceManager componentResourceManager = new global::Commons.Properties.BlankResources(typeof(Commons.GUI.InfoForms.GetFullFromLiteForm));
 			this.___MainBackgroundPanel = new DevExpress.XtraEditors.GroupControl();
 			this.___lblForTitleText = new DevExpress.XtraEditors.LabelControl();
 			this.___pbxLover = new DevExpress.XtraEditors.PictureEdit();
@@ -216,7 +216,7 @@ namespace Commons.GUI.InfoForms
 			this.___PbxBrowserFirefox = new DevExpress.XtraEditors.PictureEdit();
 			this.___PbxBrowserIE = new DevExpress.XtraEditors.PictureEdit();
 			this.___PbxLogo = new System.Windows.Forms.PictureBox();
-			this.___HeadlineCtrl = new Commons.GUI.InfoForms.HeadlineControl();
+			this.___HeadlineCtrl = new Commons.GUI.HeadlineControl();
 			((System.ComponentModel.ISupportInitialize)(this.___MainBackgroundPanel)).BeginInit();
 			this.___MainBackgroundPanel.SuspendLayout();
 			((System.ComponentModel.ISupportInitialize)(this.___pbxLover.Properties)).BeginInit();

@@ -47,7 +47,7 @@ namespace Commons.GUI.InfoForms
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(GetFullFromTestForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::Commons.Properties.BlankResources(typeof(GetFullFromTestForm));
             this.btnSeparator = new DevExpress.XtraEditors.SimpleButton();
             this.lblLine1 = new DevExpress.XtraEditors.LabelControl();
             this.lblSince = new DevExpress.XtraEditors.LabelControl();

@@ -10,7 +10,6 @@ namespace DevExpress.XtraEditors.Controls
     public enum ProgressViewStyle { Solid, Broken }
     public enum EditValueChangedFiringMode { Default, Buffered }
     public enum SearchMode { OnlyInPopup, AutoComplete, AutoFilter, AutoSearch }
-    public enum CharacterCasing { Normal, Upper, Lower }
 }
 
 namespace DevExpress.XtraEditors.Controls

@@ -34,19 +34,16 @@ namespace DevExpress.XtraEditors.Repository
         public bool ReadOnly { get { return readOnly; } set { readOnly = value; OnPropertiesChanged(); } }
         public bool AutoHeight { get { return autoHeight; } set { autoHeight = value; } }
         public bool AllowFocused { get; set; } = true;
-        public bool AllowMouseWheel { get; set; } = true;
         public string NullText { get { return nullText; } set { nullText = value ?? ""; OnPropertiesChanged(); } }
         public BorderStyles BorderStyle { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public DefaultBoolean AllowHtmlDraw { get; set; } = DefaultBoolean.Default;
         public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
-        public int EditValueChangedDelay { get; set; }
         public bool IsLoading { get; private set; }
 
         protected virtual BaseEdit CreateEditorCore() { return new TextEdit(); }
@@ -86,7 +83,6 @@ namespace DevExpress.XtraEditors.Repository
         public virtual void EndInit() { IsLoading = false; OnPropertiesChanged(); }
         public void BeginUpdate() { }
         public void EndUpdate() { OnPropertiesChanged(); }
-        public void CancelUpdate() { }
 
         protected internal void OnPropertiesChanged() { if (!IsLoading) PropertiesChanged?.Invoke(this, EventArgs.Empty); }
 
@@ -124,13 +120,9 @@ namespace DevExpress.XtraEditors.Repository
         public int IndexOf(RepositoryItem item) { return List.IndexOf(item); }
     }
 
-    public class EditorsRepositoryBase : Component
+    public class PersistentRepository : Component
     {
         public RepositoryItemCollection Items { get; } = new RepositoryItemCollection();
-    }
-
-    public class PersistentRepository : EditorsRepositoryBase
-    {
         public PersistentRepository() { }
         public PersistentRepository(IContainer container) : this() { container?.Add(this); }
     }

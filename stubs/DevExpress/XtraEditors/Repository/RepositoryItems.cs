@@ -22,9 +22,6 @@ namespace DevExpress.XtraEditors.Repository
         public char PasswordChar { get { return passwordChar; } set { passwordChar = value; OnPropertiesChanged(); } }
         public bool UseSystemPasswordChar { get; set; }
         public System.Windows.Forms.CharacterCasing CharacterCasing { get; set; }
-        public bool ValidateOnEnterKey { get; set; }
-        public bool HideSelection { get; set; } = true;
-        public DefaultBoolean UseParentBackground { get; set; }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -64,13 +61,8 @@ namespace DevExpress.XtraEditors.Repository
         public event ClosedEventHandler Closed;
         public event EventHandler Popup;
         public bool PopupSizeable { get; set; } = true;
-        public Size PopupFormSize { get; set; }
-        public Size PopupFormMinSize { get; set; }
         public ShowDropDown ShowDropDown { get; set; } = ShowDropDown.SingleClick;
         public bool ShowPopupShadow { get; set; }
-        public bool CloseOnOuterMouseClick { get; set; } = true;
-        public bool CloseOnLostFocus { get; set; } = true;
-        public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
                 public void RaisePopup(object sender) { Popup?.Invoke(sender, EventArgs.Empty); }
         public void RaiseClosed(object sender, ClosedEventArgs e) { Closed?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
@@ -88,13 +80,10 @@ namespace DevExpress.XtraEditors.Repository
         public event EventHandler SelectedIndexChanged;
         public virtual ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
         public int DropDownRows { get; set; } = 7;
-        public int DropDownItemHeight { get; set; }
         public bool ImmediatePopup { get; set; }
         public bool AutoComplete { get; set; } = true;
         public bool CaseSensitiveSearch { get; set; }
-        public bool CycleOnDblClick { get; set; } = true;
         public bool Sorted { get; set; }
-        public bool UseCtrlScroll { get; set; }
         public bool HighlightedItemStyle { get; set; }
         protected internal void RaiseSelectedIndexChanged(object sender, EventArgs e) { SelectedIndexChanged?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
@@ -135,8 +124,6 @@ namespace DevExpress.XtraEditors.Repository
         public int PopupWidth { get; set; }
         public bool ShowHeader { get; set; } = true;
         public bool ShowFooter { get; set; } = true;
-        public bool ShowLines { get; set; } = true;
-        public bool ThrowExceptionOnInvalidLookUpEditValueType { get; set; }
         public SearchMode SearchMode { get; set; }
         public TextEditStyles TextEditStyleDefault => TextEditStyle;
         public bool ImmediatePopup { get; set; }
@@ -174,7 +161,7 @@ namespace DevExpress.XtraEditors.Repository
             var d = GetDisplayValueByKeyValue(editValue);
             return d == null ? base.GetDisplayText(editValue) : base.GetDisplayText(d);
         }
-        public bool RaiseProcessNewValue(object sender, ProcessNewValueEventArgs e) { ProcessNewValue?.Invoke(sender, e); return e.Handled; }
+        protected internal bool RaiseProcessNewValue(object sender, ProcessNewValueEventArgs e) { ProcessNewValue?.Invoke(sender, e); return e.Handled; }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -187,7 +174,6 @@ namespace DevExpress.XtraEditors.Repository
         public override string EditorTypeName => "LookUpEdit";
         protected override BaseEdit CreateEditorCore() { return new LookUpEdit(); }
         public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
-        public int AutoSearchColumnIndex { get; set; }
         public int ActionButtonIndex { get; set; }
         public object GetDataSourceRowByDisplayValue(object displayValue)
         {
@@ -195,7 +181,6 @@ namespace DevExpress.XtraEditors.Repository
             return null;
         }
         public void BestFit() { }
-        public bool HeaderClickMode { get; set; }
         public void PopulateColumns()
         {
             Columns.Clear();
@@ -224,12 +209,7 @@ namespace DevExpress.XtraEditors.Repository
         public object ValueGrayed { get; set; }
         public bool AllowGrayed { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
-        public HorzAlignment GlyphVAlignment { get; set; }
-        public Image PictureChecked { get; set; }
-        public Image PictureUnchecked { get; set; }
-        public Image PictureGrayed { get; set; }
         public int RadioGroupIndex { get; set; } = -1;
-        public bool FullFocusRect { get; set; }
         public CheckState GetStateByValue(object value)
         {
             if (ListSource.ValuesEqual(value, ValueChecked)) return CheckState.Checked;
@@ -263,7 +243,6 @@ namespace DevExpress.XtraEditors.Repository
         public decimal MaxValue { get { return maxValue; } set { maxValue = value; OnPropertiesChanged(); } }
         public decimal Increment { get { return increment; } set { increment = value; OnPropertiesChanged(); } }
         public bool IsFloatValue { get; set; } = true;
-        public bool AllowNullInput { get; set; }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -275,7 +254,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public override string EditorTypeName => "CalcEdit";
         protected override BaseEdit CreateEditorCore() { return new CalcEdit(); }
-        public int Precision { get; set; } = 6;
     }
 
     public class RepositoryItemDateEdit : RepositoryItemPopupBase
@@ -285,11 +263,6 @@ namespace DevExpress.XtraEditors.Repository
         public DateTime MinValue { get; set; } = DateTime.MinValue;
         public DateTime MaxValue { get; set; } = DateTime.MaxValue;
         public DateTime NullDate { get; set; } = DateTime.MinValue;
-        public DefaultBoolean VistaDisplayMode { get; set; }
-        public DefaultBoolean VistaEditTime { get; set; }
-        public bool ShowClear { get; set; } = true;
-        public bool ShowToday { get; set; } = true;
-        public bool ShowWeekNumbers { get; set; }
         public RepositoryItemButtonEdit VistaTimeProperties { get; } = new RepositoryItemButtonEdit();
     }
 
@@ -321,8 +294,6 @@ namespace DevExpress.XtraEditors.Repository
         public PictureSizeMode SizeMode { get { return sizeMode; } set { sizeMode = value; OnPropertiesChanged(); } }
         public ContentAlignment PictureAlignment { get; set; } = ContentAlignment.MiddleCenter;
         public bool ShowMenu { get; set; } = true;
-        public bool ShowZoomSubMenu { get; set; }
-        public int ZoomPercent { get; set; } = 100;
         public ImageLayout ImageLayout => sizeMode == PictureSizeMode.Clip ? ImageLayout.None
             : sizeMode == PictureSizeMode.Stretch ? ImageLayout.Stretch : ImageLayout.Zoom;
         public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemPictureEdit p) { sizeMode = p.sizeMode; ShowMenu = p.ShowMenu; } }
@@ -344,11 +315,8 @@ namespace DevExpress.XtraEditors.Repository
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
         public int Step { get { return step; } set { step = value; OnPropertiesChanged(); } }
-        public bool PercentView { get; set; } = true;
         public bool ShowTitle { get; set; }
         public ProgressViewStyle ProgressViewStyle { get; set; }
-        public Color StartColor { get; set; }
-        public Color EndColor { get; set; }
         public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemProgressBar p) { minimum = p.minimum; maximum = p.maximum; step = p.step; } }
     }
 
@@ -356,10 +324,7 @@ namespace DevExpress.XtraEditors.Repository
     {
         public override string EditorTypeName => "ColorEdit";
         protected override BaseEdit CreateEditorCore() { return new ColorEdit(); }
-        public HorzAlignment ColorAlignment { get; set; }
         public bool StoreColorAsInteger { get; set; }
-        public bool ShowSystemColors { get; set; } = true;
-        public bool ShowWebColors { get; set; } = true;
         public bool ShowCustomColors { get; set; } = true;
         public bool ShowColorDialog { get; set; } = true;
         public override string GetDisplayText(object editValue)
@@ -378,8 +343,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool SingleClick { get; set; }
         public Color LinkColor { get; set; } = Color.Blue;
         public Image Image { get; set; }
-        public string StartKey { get; set; }
-        public string Browser { get; set; }
         protected internal bool RaiseOpenLink(object sender, OpenLinkEventArgs e) { OpenLink?.Invoke(sender, e); return e.Handled; }
         public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemHyperLinkEdit h) { OpenLink = h.OpenLink; Caption = h.Caption; SingleClick = h.SingleClick; } }
     }
@@ -397,8 +360,6 @@ namespace DevExpress.XtraEditors.Repository
         public int TickFrequency { get; set; } = 1;
         public TickStyle TickStyle { get; set; } = TickStyle.BottomRight;
         public Orientation Orientation { get; set; }
-        public bool ShowValueToolTip { get; set; }
-        public bool HighlightSelectedRange { get; set; }
         protected internal void RaiseValueChanged(object sender, EventArgs e) { ValueChanged?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
         {
@@ -411,7 +372,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public override string EditorTypeName => "ZoomTrackBarControl";
         protected override BaseEdit CreateEditorCore() { return new ZoomTrackBarControl(); }
-        public int Middle { get; set; }
         public ScrollThumbStyle ScrollThumbStyle { get; set; }
     }
 
@@ -425,7 +385,6 @@ namespace DevExpress.XtraEditors.Repository
         public event EventHandler SelectedIndexChanged;
         public RadioGroupItemCollection Items { get; } = new RadioGroupItemCollection();
         public int Columns { get; set; }
-        public bool EnableFocusRect { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
         protected internal void RaiseSelectedIndexChanged(object sender, EventArgs e) { SelectedIndexChanged?.Invoke(sender, e); }
         public override string GetDisplayText(object editValue)
