@@ -43,6 +43,8 @@ namespace DevExpress.XtraEditors
         }
 
 
+        public virtual void ClosePopup() { dropDown?.Close(); }
+
         // For a hosted control that drops down by itself.
         protected void OnNativePopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
         protected void OnNativeCloseUp()
@@ -126,6 +128,7 @@ namespace DevExpress.XtraEditors
             set { EditValue = ItemValue(value); }
         }
         public override void ShowPopup() { Combo.DroppedDown = true; }
+        public override void ClosePopup() { Combo.DroppedDown = false; }
         public override void SelectAll() { Combo.SelectAll(); }
     }
 
@@ -210,6 +213,7 @@ namespace DevExpress.XtraEditors
         public object GetSelectedDataRow() { return Properties.GetDataSourceRowByKeyValue(EditValue); }
         public object GetColumnValue(string fieldName) { var r = GetSelectedDataRow(); return r == null ? null : ListSource.GetValue(r, fieldName); }
         public override void ShowPopup() { Combo.DroppedDown = true; }
+        public override void ClosePopup() { Combo.DroppedDown = false; }
     }
 
     public class DateEdit : PopupBaseEdit
