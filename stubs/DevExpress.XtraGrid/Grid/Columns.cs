@@ -74,7 +74,7 @@ namespace DevExpress.XtraGrid.Columns
         public bool AllowSize { get; set; } = true;
         public bool AllowSort { get; set; } = true;
         public bool AllowMove { get; set; } = true;
-        public bool AllowGroup { get; set; } = true;
+        public DefaultBoolean AllowGroup { get; set; }
         public bool ReadOnly { get; set; }
         public bool ShowCaption { get; set; } = true;
         public bool FixedWidth { get; set; }

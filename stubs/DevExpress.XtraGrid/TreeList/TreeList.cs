@@ -70,7 +70,8 @@ namespace DevExpress.XtraTreeList
 
     public class TreeList : PrintableControl, ISupportInitialize
     {
-        internal readonly TreeView View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = BorderStyle.None };
+        internal readonly TreeView View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = System.Windows.Forms.BorderStyle.None };
+        public new DevExpress.XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
         object dataSource;
         TreeListNode lastFocused;
         int nextId;
