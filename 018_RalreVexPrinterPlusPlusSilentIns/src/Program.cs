@@ -1,8 +1,6 @@
-using AbCommons.Delegates;
 using AbCommons.Helper;
 using AbCommons.Models;
 using AbLog;
-using AbLog.Enumerations;
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,7 +1,7 @@
 using System;
 using Obrotia.CryptBox.Storage;
 using Obrotia.CryptBox.Framework.Storage;
-using Obrotia.Logging;
+using RalreVex.Environment.Helper;
 using System.Reflection;
 using System.IO;
 using log4net.Config;

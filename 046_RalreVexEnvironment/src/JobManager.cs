@@ -175,7 +175,7 @@ namespace RalreVex.Environment
 
                         if (job.index == -1)
                         {
-                            job.index = JobCount; //We are adding to the end of the list
+                            job.index = JobCount + count; //We are adding to the end of the list
                         }
                         job.FileName = cpsFileName;
                         job.JobPageMovedProperty += new JobInfo.JobPageMoved(jobInfo_jobPageMoved);

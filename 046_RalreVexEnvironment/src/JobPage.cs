@@ -41,10 +41,8 @@ namespace RalreVex.Environment
                         
                         emfImage = EMFManager.FromFile(this.FileName);
                         
-                        previewImage = emfImage.GetThumbnailImage(96
-                            , 96
-                            , myCallback
-                            , IntPtr.Zero);
+                        // Drawn into a bitmap: Mono's GDI+ makes no thumbnail of a metafile.
+                        previewImage = new Bitmap(emfImage, 96, 96);
                         
                         return previewImage;
                     }

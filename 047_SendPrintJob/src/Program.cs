@@ -117,7 +117,7 @@ namespace SendPrintJob
 
 				if (createdNew)
 				{
-					string path = EnvironmentHelper.ExecutablePath + "\\RalreVex.exe";
+					string path = Path.Combine(EnvironmentHelper.ExecutablePath, "RalreVex.exe");
 					System.Diagnostics.Process.Start(path, "SendPrintJob");
 				}
 
