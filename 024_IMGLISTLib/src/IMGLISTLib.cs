@@ -16,7 +16,7 @@ namespace IMGLISTLib
     [ClassInterface(ClassInterfaceType.None)]
     [ComSourceInterfaces("IMGLISTLib._DImgListEvents\0\0")]
     [Guid("76D30589-64EF-11D5-A856-0010B500717D")]
-    public class ImgListClass : _DImgList, ImgList, _DImgListEvents_Event
+    public partial class ImgListClass : _DImgList, ImgList, _DImgListEvents_Event
     {
         /// <summary>
         /// The runtime supplies each extern body and forwards the call to the COM object. The

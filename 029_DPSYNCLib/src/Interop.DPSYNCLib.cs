@@ -43,7 +43,7 @@ namespace DPSYNCLib
 	[global::System.Runtime.InteropServices.TypeLibTypeAttribute(((global::System.Runtime.InteropServices.TypeLibTypeFlags)(32 | 2)))]
 	[global::System.Runtime.InteropServices.Guid("4A937E46-AD1B-11D5-A856-0010B500717D")]
 	[global::System.Runtime.InteropServices.ComImport()]
-	public class DPSyncClass : _DDPSync, DPSync, _DDPSyncEvents_Event
+	public partial class DPSyncClass : _DDPSync, DPSync, _DDPSyncEvents_Event
 	{
 		/// <summary>
 		/// Dispatch IDs 1 to 8 on this class must match the same IDs on _DDPSync, because calls go

@@ -1,0 +1,73 @@
+// Plain stand-in for the Photoshop automation type library (Photoshop itself is not to be had here). The application
+// answers that no action runs: it finds no action sets, and opening, running an action or executing a descriptor
+// throws. The option and descriptor classes only exist to be created; the enums hold the members DigitalPro names.
+using System.Runtime.InteropServices;
+
+namespace Photoshop
+{
+    public enum PsAnchorPosition { psMiddleCenter = 1 }
+    public enum PsBitsPerChannelType { psEightBits = 1 }
+    public enum PsChangeMode { psConvertToRGB = 1 }
+    public enum PsDialogModes { psDisplayAllDialogs = 1, psDisplayNoDialogs }
+    public enum PsDocumentMode { psRGB = 1 }
+    public enum PsFormatOptionsType { psStandardBaseline = 1 }
+    public enum PsGalleryConstrainType { psConstrainBoth = 1 }
+    public enum PsGallerySecurityType { psCopyright = 1 }
+    public enum PsIntent { psRelativeColorimetric = 1 }
+    public enum PsJustification { psLeftJustified = 1 }
+    public enum PsLayerKind { psTextLayer = 1 }
+    public enum PsMagnificationType { psFitPage = 1 }
+    public enum PsNewDocumentMode { psNewRGB = 1 }
+    public enum PsRasterizeType { psEntireLayer = 1 }
+    public enum PsResampleMethod { psNoResampling = 1 }
+    public enum PsSaveOptions { psDoNotSaveChanges = 1 }
+    public enum PsTextComposer { psAdobeSingleLine = 1 }
+    public enum PsTextType { psParagraphText = 1 }
+    public enum PsTiffEncodingType { psNoTIFFCompression = 1, psTiffLZW }
+    public enum PsTransitionType { psBlindsHorizontal = 1 }
+    public enum PsTypeUnits { psTypePoints = 1 }
+    public enum PsUnits { psCM = 1, psInches, psPixels, psPoints }
+
+    [ProgId("Photoshop.Application")]
+    public class ApplicationClass
+    {
+        public string Version => "0";
+
+        /// <summary>The four characters as one big-endian number, as Photoshop's own ids.</summary>
+        public int CharIDToTypeID(string charID)
+        {
+            int id = 0;
+            foreach (char c in charID.PadRight(4).Substring(0, 4)) id = (id << 8) | (c & 0xFF);
+            return id;
+        }
+
+        public int StringIDToTypeID(string stringID) => stringID.GetHashCode() & 0x7FFFFFFF;
+
+        public object ExecuteActionGet(object reference) => throw NoAction();
+        public object ExecuteAction(int eventID, object descriptor = null, object displayDialogs = null) => throw NoAction();
+        public object Open(object document, object As = null, object AsSmartObject = null) => throw NoAction();
+        public object DoAction(string action, string from) => throw NoAction();
+
+        static COMException NoAction() => new COMException("Photoshop is not installed here: no action runs.");
+    }
+
+    public class ActionDescriptorClass { }
+    public class ActionReferenceClass
+    {
+        public void putIndex(int desiredClass, int index) { }
+    }
+    public class SolidColorClass { }
+    public class RGBColorClass { }
+    public class JPEGSaveOptionsClass { }
+    public class BitmapConversionOptionsClass { }
+    public class TiffSaveOptionsClass { }
+    public class TargaSaveOptionsClass { }
+    public class PhotoshopSaveOptionsClass { }
+    public class RawFormatOpenOptionsClass { }
+    public class ContactSheetOptionsClass { }
+    public class PresentationOptionsClass { }
+    public class GalleryOptionsClass { }
+    public class GalleryImagesOptionsClass { }
+    public class GallerySecurityOptionsClass { }
+    public class GalleryThumbnailOptionsClass { }
+}
