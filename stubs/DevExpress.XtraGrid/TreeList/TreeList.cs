@@ -72,6 +72,7 @@ namespace DevExpress.XtraTreeList
     {
         internal readonly TreeView View = new TreeView { Dock = DockStyle.Fill, HideSelection = false, BorderStyle = System.Windows.Forms.BorderStyle.None };
         public new DevExpress.XtraEditors.Controls.BorderStyles BorderStyle { get; set; }
+        public ShowButtonModeEnum ShowButtonMode { get; set; }
         object dataSource;
         TreeListNode lastFocused;
         int nextId;
