@@ -9,7 +9,7 @@ using BrowserLibs.Cleanup.Interfaces;
 
 /// <summary>
 /// Deletes jump-list files under the roaming CustomDestinations folder and reports each outcome as
-/// BrowserType.Windows.
+/// BrowserType.GLOBAL_SETTINGS.
 /// </summary>
 internal sealed class AppDataHistoryProvider : IHistoryProvider
 {
@@ -31,7 +31,7 @@ internal sealed class AppDataHistoryProvider : IHistoryProvider
            StaticDataManager.DeleteFile(path);
            // Success is checked once, with no retry, right after the delete call.
            bool success = !File.Exists(path);
-           BrowserLibs.Cleanup.EventManager.StaticActionsHub.DeleteHistry(success, BrowserType.Windows);
+           BrowserLibs.Cleanup.EventManager.StaticActionsHub.DeleteHistry(success, BrowserType.GLOBAL_SETTINGS);
        }
     }
 

@@ -331,7 +331,7 @@ internal sealed class BrowserCleaner : ICleanCache, ICleanOfflineContent, IClean
                     // Only files matching the lookup pattern next to each downloads.sqlite are
                     // deleted; only a timeout is caught, so any other exception leaves this method
                     // before downloads.rdf is deleted.
-                    FilePatternHelper.DeleteMatches(_directory, LookupStrings.Get(1413642644));
+                    FilePatternHelper.ExecuteStatement(_directory, LookupStrings.Get(1413642644));
                 }
             }
             catch (TimeoutException e)
@@ -390,7 +390,7 @@ internal sealed class BrowserCleaner : ICleanCache, ICleanOfflineContent, IClean
 
             foreach (var _directory in _directories)
             {
-                if (FilePatternHelper.MatchExists(_directory, LookupStrings.Get(1413642644)))
+                if (FilePatternHelper.QueryHasRows(_directory, LookupStrings.Get(1413642644)))
                 {
                     return true;
                 }

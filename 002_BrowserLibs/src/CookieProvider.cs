@@ -33,7 +33,7 @@ internal sealed class CookieProvider : ICookieProvider
     {
         string buff = string.Empty;
         List<StreamReader> readers = StaticFileFinder.OpenFile("%appdata%", @"\Macromedia\Flash Player\macromedia.com\support\flashplayer\sys\settings.sol");
-        StreamReader reader = UserProfileFinder.GetReaderForSelectedProfile(readers,BrowserType.InternetExplorer);
+        StreamReader reader = UserProfileFinder.GetReaderForSelectedProfile(readers,BrowserType.INTERNET_EXPLORER);
         Encoding enc = reader.CurrentEncoding;
         var list = new List<string>();
 
@@ -59,7 +59,7 @@ internal sealed class CookieProvider : ICookieProvider
             // line with fewer than 6 fields throws.
             string browserName = domain[5];
             string cookieName = domain[0];
-            var cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.InternetExplorer);
+            var cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.INTERNET_EXPLORER);
             cuItem.CookiePath = browserName + '@' + cookieName;
             CookieListItem checker = cuItem;
 
@@ -103,7 +103,7 @@ internal sealed class CookieProvider : ICookieProvider
                 string[] domain = s2.Split(new[] {" "}, StringSplitOptions.None);
                 string browserName = domain[5];
                 string cookieName = domain[0];
-                CookieListItem cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.InternetExplorer);
+                CookieListItem cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.INTERNET_EXPLORER);
                 cuItem.CookiePath = browserName + '@' + cookieName;
                 CookieListItem checker = cuItem;
 
@@ -117,9 +117,9 @@ internal sealed class CookieProvider : ICookieProvider
                     mucookieListProtected.Add(checker);
                 }
             }
-            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.InternetExplorer, false, mucookieList);
-            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.InternetExplorer, true, mucookieListProtected);
-            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(mucookieList, mucookieListProtected, BrowserType.InternetExplorer);
+            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, mucookieList);
+            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, true, mucookieListProtected);
+            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(mucookieList, mucookieListProtected, BrowserType.INTERNET_EXPLORER);
         }
     }
 

@@ -141,7 +141,7 @@ internal sealed class Firefox2HistoryProvider : IHistoryProvider
 
             // Reported as succeeded whenever control gets here, even if single statements above
             // failed and were logged.
-            StaticActionsHub.DeleteHistry(true, BrowserType.Firefox);
+            StaticActionsHub.DeleteHistry(true, BrowserType.FIREFOX_3);
 
             // Re-reading sends the host list left after the delete to the user interface.
             this.RefreshHistoryEntries();

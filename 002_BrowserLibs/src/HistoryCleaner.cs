@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -57,7 +58,7 @@ internal sealed class HistoryCleaner : IHistoryProvider
         // Stored under the same key that CleanNeeded reads back and splits on ';'.
         StaticSettingsKeeper.Settings.Sk.SetEntry("56B40F33BEA89E6CA2B5229FE218E6DE", joined);
         
-        BrowserLibs.Cleanup.EventManager.StaticActionsHub.DeleteHistry(true, BrowserType.None);
+        BrowserLibs.Cleanup.EventManager.StaticActionsHub.DeleteHistry(true, BrowserType.UNKNOWN_BROWSER_TYPE);
         RefreshHistoryEntries();
         mucleaningHappend = true;
     }

@@ -178,7 +178,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""content.interrupt.parsing""\s*,\s*false\s*\)\s*;", string.Empty);
             MuaddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""network.buffer.cache.size""\s*,\s*0\s*\)\s*;", LookupStrings.dr(1413625591), enabled, LookupStrings.dr(1413625495), LookupStrings.dr(1413625528));
             MuaddSetting(ref fileContents, LookupStrings.dr(1413625505), LookupStrings.dr(1413625164), LookupStrings.dr(1413625191), enabled, LookupStrings.dr(1413625146), LookupStrings.dr(1413625307));
-            var fileFinder = BrowserType.Firefox;
+            var fileFinder = BrowserType.FIREFOX_3;
             bool numericVersion = true;
             // Passed to BrowserFinder together with numericVersion; the first branch runs when it
             // matches {10,60}, otherwise {10,50} is tried.
@@ -190,7 +190,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             }
             else
             {
-                var fileFinder2 = BrowserType.Firefox;
+                var fileFinder2 = BrowserType.FIREFOX_3;
                 bool numericVersion2 = true;
                 int[] specificVersion2 = { 10, 50 };
                 if (BrowserFinder.IsBrowserVersionInstalled(fileFinder2,numericVersion2,specificVersion2))

@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Collections.Generic;
 
-using BrowserLibs.CleanupPlugin.IO;
 using Commons.DataManager.BrowserTypeFinder;
 using BrowserLibs.Cleanup.Interfaces;
 using BrowserLibs.Cleanup.EventManager;
@@ -35,7 +34,7 @@ internal sealed class SafariHistoryProvider : IHistoryProvider
             // The reported result depends only on the roaming History file being gone. The
             // searches below do not change it.
             bool succeeded = !File.Exists(visitedFilePath);
-            StaticActionsHub.DeleteHistry(succeeded, BrowserType.Opera);
+            StaticActionsHub.DeleteHistry(succeeded, BrowserType.OPERA);
 
             #region cleanup for portable version
 

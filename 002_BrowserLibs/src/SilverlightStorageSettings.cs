@@ -1,3 +1,4 @@
+using BrowserLibs;
 using System;
 using System.Collections.Generic;
 using System.IO;

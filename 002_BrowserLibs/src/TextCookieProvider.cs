@@ -49,7 +49,7 @@ internal sealed class TextCookieProvider : ICookieProvider
             if (oldReader.Count > 0)
             {
                 readerForSpUser = UserProfileFinder.GetReaderForSelectedProfile(
-                    oldReader, BrowserType.Chrome);
+                    oldReader, BrowserType.CHROME);
                 
                 if (readerForSpUser != null)
                 {
@@ -101,7 +101,7 @@ internal sealed class TextCookieProvider : ICookieProvider
             string cpath = cookieLines[5];
             string cname = cookieLines[0];
 
-            CookieListItem item = new CookieListItem(cpath + '@' + cname, BrowserType.Chrome);
+            CookieListItem item = new CookieListItem(cpath + '@' + cname, BrowserType.CHROME);
             item.CookiePath = cpath + '@' + cname;
 
             Boolean isprotected = CookieDataManager.IsCookieProtected(item);
@@ -141,7 +141,7 @@ internal sealed class TextCookieProvider : ICookieProvider
             return;
         }
 
-        StreamReader readerForSpUser = UserProfileFinder.GetReaderForSelectedProfile(openFile, BrowserType.Chrome);
+        StreamReader readerForSpUser = UserProfileFinder.GetReaderForSelectedProfile(openFile, BrowserType.CHROME);
 
         if (readerForSpUser == null)
         {
@@ -179,7 +179,7 @@ internal sealed class TextCookieProvider : ICookieProvider
                 string cpath = cookieLines[5];
                 string cname = cookieLines[0];
 
-                CookieListItem ret = new CookieListItem(cpath + '@' + cname, BrowserType.Chrome);
+                CookieListItem ret = new CookieListItem(cpath + '@' + cname, BrowserType.CHROME);
                 ret.CookiePath = cpath + '@' + cname;
                 var isProtected = CookieDataManager.IsCookieProtected(ret);
                 if (!isProtected)
@@ -198,9 +198,9 @@ internal sealed class TextCookieProvider : ICookieProvider
         }
 
         // False marks the deletable list and true the protected one.
-        StaticActionsHub.RefreshCookieList(BrowserType.Chrome, false, cookies);
-        StaticActionsHub.RefreshCookieList(BrowserType.Chrome, true, cookiesThatWillNotBeCle);
-        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.Chrome);
+        StaticActionsHub.RefreshCookieList(BrowserType.CHROME, false, cookies);
+        StaticActionsHub.RefreshCookieList(BrowserType.CHROME, true, cookiesThatWillNotBeCle);
+        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.CHROME);
 	}
 
     /// <inheritdoc />

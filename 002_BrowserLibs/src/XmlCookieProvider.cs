@@ -13,7 +13,7 @@ using BrowserLibs.Cleanup.EventManager;
 
 /// <summary>
 /// Reads cookies from Opera\Cookies4.xml in roaming app data and reports them to the user interface
-/// under BrowserType.Safari.
+/// under BrowserType.SAFARI.
 /// </summary>
 [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Naming",
     "CA1704:IdentifiersShouldBeSpelledCorrectly", MessageId = "Histro")]
@@ -173,7 +173,7 @@ internal sealed class XmlCookieProvider : ICookieProvider
 
                 // The source is expiry and session joined by '@', so expires "100" with session
                 // "1" gives "100@1".
-                CookieListItem ret = new CookieListItem(expDate + '@' + session, BrowserType.Safari);
+                CookieListItem ret = new CookieListItem(expDate + '@' + session, BrowserType.SAFARI);
                 ret.CookiePath = domain;
                 bool isProtected = CookieDataManager.IsCookieProtected(ret);
 
@@ -190,9 +190,9 @@ internal sealed class XmlCookieProvider : ICookieProvider
 
         // False marks the deletable list and true the protected one. Both are sent before
         // DeleteNonExistantProtectedCookies receives them.
-        StaticActionsHub.RefreshCookieList(BrowserType.Safari, false, cookies);
-        StaticActionsHub.RefreshCookieList(BrowserType.Safari, true, cookiesThatWillNotBeCle);
-        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.Safari);   
+        StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, false, cookies);
+        StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, true, cookiesThatWillNotBeCle);
+        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.SAFARI);   
     }
 
     /// <inheritdoc />

@@ -38,7 +38,7 @@ namespace GoogleClean
         private void InitializeComponent()
         {
 			this.components = new System.ComponentModel.Container();
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(MainForm));
+			var resources = new global::AlteRex.Properties.BlankResources(typeof(MainForm));
 			this.toolStrip = new ToolStrip();
 			this.btnHelp = new ToolStripDropDownButton();
 			this.toolStripManual = new ToolStripMenuItem();

@@ -1,3 +1,7 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
+using StaticDataManager = Commons.DataManager.StaticDataManager;
+using Commons.GUI.InfoForms;
+using GoogleClean.GUI.Config;
 using System;
 using System.ComponentModel;
 using System.Diagnostics;
@@ -15,7 +19,6 @@ using Commons.GUI;
 using Commons.Helper;
 using Commons.Updater;
 using DevExpress.LookAndFeel;
-using GoogleClean.GUI.Splash;
 using VersionInfo;
 using AbCommons.Internet;
 using Commons.Encryption;
@@ -67,7 +70,7 @@ namespace GoogleClean
 						Enable30DaysVersion.Show30DayVersionForm();
 					}
 					break;
-				case LicenseTypeEnum.Lite:
+				case LicenseTypeEnum.LITE:
 					SplashScreen.CloseForm();
 
 					LiteRegistrationDefaultGUI.ShowRegistrationDialogIfNecessary(
@@ -123,7 +126,7 @@ namespace GoogleClean
 
             // The upgrade button appears only for Lite and Demo licences. It stays hidden for
             // every other licence type.
-            btnGetPro.Visible = (Crypt.CreateLowerRoundRectangle() == LicenseTypeEnum.Lite ||
+            btnGetPro.Visible = (Crypt.CreateLowerRoundRectangle() == LicenseTypeEnum.LITE ||
                                 Crypt.CreateLowerRoundRectangle() == LicenseTypeEnum.Demo);
 
 			// This flag is cleared once the form is built, so a later close is treated as a normal
@@ -258,7 +261,7 @@ namespace GoogleClean
                 case LicenseTypeEnum.Demo:
                     AlteRex.GUI.Frames.BuyFormTestHelper.ShowBuyForm();
                     break;
-                case LicenseTypeEnum.Lite:
+                case LicenseTypeEnum.LITE:
                     new BuyFormLite().ShowDialog();
                     break;
             }

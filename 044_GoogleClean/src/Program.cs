@@ -1,3 +1,5 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
+using StaticDataManager = Commons.DataManager.StaticDataManager;
 using System;
 using System.IO;
 using System.Threading;
@@ -12,9 +14,7 @@ using Commons.AbsStates;
 using Commons.DataManager;
 using Commons.Encryption;
 using Commons.GUI;
-using Commons.GUI.ZalneTia;
 using Commons.Helper;
-using GoogleClean.GUI.Splash;
 using BrowserLibs.DataManager;
 using Commons.SettingsClasses;
 using System.Collections.Generic;
@@ -133,7 +133,7 @@ namespace GoogleClean
 						{
 							askSavePasswordsDialog.ShowDialog();
 							bool allowSavingPasswords = askSavePasswordsDialog.AllowSavingPasswords;
-							Preferences.ApplyDefaultSettings(!allowSavingPasswords, false);
+							AbGoogleLib.PreferencesManager.ApplyChromeSettings(!allowSavingPasswords, false);
 							StaticSettingsKeeper.Settings.Sk.SetEntry( "SettingsWizard.DontShow.GC3.0", "true");
 							StaticSettingsKeeper.Settings.RunBelvoviaWizadNeeded = false;
 						}
@@ -276,9 +276,9 @@ namespace GoogleClean
 				}
 				finally
 				{
-					// The settings keeper is disposed on every exit path, including the early
+					// The settings keeper is released on every exit path, including the early
 					// returns inside the try block.
-					StaticSettingsKeeper.DisposeKeeper();
+					StaticSettingsKeeper.Settings.settingsKeeper = null;
 				}
 			}
         }

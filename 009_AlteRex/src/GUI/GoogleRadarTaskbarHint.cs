@@ -1,3 +1,5 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
+using DataManager = Commons.DataManager; 
 using System;
 using System.ComponentModel;
 using System.Security.Principal;
@@ -154,7 +156,7 @@ namespace AlteRex.GUI {
 		}
 
 		private void InitializeComponent() {
-			var resources = new ComponentResourceManager(typeof(GoogleRadarTaskbarHint));
+			var resources = new global::AlteRex.Properties.BlankResources(typeof(GoogleRadarTaskbarHint));
 			panel1 = new Panel();
 			btnNo = new DevExpress.XtraEditors.SimpleButton();
 			pictureBox3 = new PictureBox();

@@ -26,7 +26,7 @@ namespace AlteRex.Properties {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("AlteRex.Properties.Resources", typeof(Resources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::Commons.Properties.BlankResources(typeof(Resources));
                     resourceMan = temp;
                 }
                 return resourceMan;

@@ -1,3 +1,5 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -89,9 +91,9 @@ namespace BrowserLibs.Cleanup
             try
             {
                 // This row is added before any browser check and is not tied to an installed
-                // browser. It is tagged with BrowserType.Application.
+                // browser. It is tagged with BrowserType.GLOBAL_SETTINGS.
                 var cleanupStatus = new CleanupStatus();
-                cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Application;
+                cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.GLOBAL_SETTINGS;
                 // Rows are added to the list before they are filled in. If a later call in the
                 // same block throws, the half-built row stays in the list. Its IsOk is still
                 // false, so GetAvailableOptions counts it as pending.
@@ -115,14 +117,14 @@ namespace BrowserLibs.Cleanup
             {
                 // Rows are added only for browsers reported as installed. An uninstalled browser
                 // contributes no rows and does not count toward the total.
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.IExplorer))
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.INTERNET_EXPLORER))
                 {
                     var cleanupStatus = new CleanupStatus();
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("HistoryCaption");
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.IExplorer);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.INTERNET_EXPLORER);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -134,7 +136,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("InCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.ieCacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -146,9 +148,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("InCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.IExplorer);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.INTERNET_EXPLORER);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -168,14 +170,14 @@ namespace BrowserLibs.Cleanup
 
                 // Firefox rows need both an installed version and a matching user selection. With
                 // Ff2 selected, the Firefox3 block below adds nothing, and the reverse.
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Firefox2) && Commons.DataManager.StaticDataManager.SelectedFirefoxVersion == FirefoxVersionSelect.Ff2)
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.FIREFOX_2) && Commons.DataManager.StaticDataManager.SelectedFirefoxVersion == FirefoxVersionSelect.FIREFOX_2)
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFHistoryCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox2;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_2;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Firefox2);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.FIREFOX_2);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -185,7 +187,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFInCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox2;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_2;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.ff2CacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -197,9 +199,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox2;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_2;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Firefox2);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.FIREFOX_2);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -209,7 +211,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFDownloadsCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox2;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_2;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                     cleanNeeded = StaticDataManager.CleanerManager.ff2DownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -228,14 +230,14 @@ namespace BrowserLibs.Cleanup
             {
                 // Firefox 3 gets two rows the Firefox 2 block lacks: stored DOM cookies and
                 // offline content.
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Firefox3) && Commons.DataManager.StaticDataManager.SelectedFirefoxVersion == FirefoxVersionSelect.Ff3)
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.FIREFOX_3) && Commons.DataManager.StaticDataManager.SelectedFirefoxVersion == FirefoxVersionSelect.FIREFOX_3)
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFHistoryCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Firefox3);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.FIREFOX_3);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -245,7 +247,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFInCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.ff3CacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -257,9 +259,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Firefox3);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.FIREFOX_3);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -269,7 +271,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFArchivedInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.FF_DOM_COOKIES;
                     // Here "clean needed" means DOM cookies exist at all, not a comparison against
                     // a previous state.
@@ -283,7 +285,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFDownloadsCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                     cleanNeeded = StaticDataManager.CleanerManager.ff3DownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -295,7 +297,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("FFOfflineContentCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox3;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.OFFLINE_CONTENT;
                     cleanNeeded = StaticDataManager.CleanerManager.ff3OfflineContentCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -312,14 +314,14 @@ namespace BrowserLibs.Cleanup
 
             try
             {
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Chrome))
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.CHROME))
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("CHHistoryCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Chrome);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.CHROME);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -329,7 +331,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("CHInCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.chCacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -341,9 +343,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("CHInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Chrome);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.CHROME);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -353,7 +355,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("CHDownloadsCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                     cleanNeeded = StaticDataManager.CleanerManager.chDownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -370,14 +372,14 @@ namespace BrowserLibs.Cleanup
 
             try
             {
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Opera))
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.OPERA))
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPHistoryCaption");
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Opera);
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.OPERA);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -388,7 +390,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPInCacheCaption");
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                     cleanNeeded = StaticDataManager.CleanerManager.opCacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
@@ -400,8 +402,8 @@ namespace BrowserLibs.Cleanup
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPInCookiesCaption");
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Opera);
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.OPERA);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -412,7 +414,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPDownloadsCaption");
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                     cleanNeeded = StaticDataManager.CleanerManager.opDownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
@@ -428,14 +430,14 @@ namespace BrowserLibs.Cleanup
 
             try
             {
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Netscape))
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.NAVIGATOR))
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNHistoryCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Netscape;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.NAVIGATOR;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Netscape);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.NAVIGATOR);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -445,7 +447,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNInCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Netscape;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.NAVIGATOR;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.nnCacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -457,9 +459,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Netscape;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.NAVIGATOR;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Netscape);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.NAVIGATOR);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -469,7 +471,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNDownloadsCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Netscape;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.NAVIGATOR;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                     cleanNeeded = StaticDataManager.CleanerManager.nnDownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -486,14 +488,14 @@ namespace BrowserLibs.Cleanup
 
             try
             {
-                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.Safari))
+                if (BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.SAFARI))
                 {
                     var cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFHistoryCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.HISTORY;
-                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Safari);
+                    bool cleanNeeded = HistroyDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.SAFARI);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -503,7 +505,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFInCacheCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                     cleanNeeded = StaticDataManager.CleanerManager.sfCacheCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -515,9 +517,9 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFInCookiesCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
-                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.Safari);
+                    cleanNeeded = StaticDataManager.CookieDataManager.isCleanupNeeded(BrowserTypeFinder.BrowserType.SAFARI);
                     cleanupStatus.IsOk = !cleanNeeded;
                     if (cleanNeeded)
                         cleanupStatus.Icon = Commons.Properties.Resources.error;
@@ -527,7 +529,7 @@ namespace BrowserLibs.Cleanup
                     cleanupStatus = new CleanupStatus();
                     cleanupStatusList.Add(cleanupStatus);
                     cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFDownloadsCaption");
-                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                    cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                     cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                     cleanNeeded = StaticDataManager.CleanerManager.sfDownloadCleaner.CleanNeeded();
                     cleanupStatus.IsOk = !cleanNeeded;
@@ -617,7 +619,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("ACFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             // A controller is pending when it reports a "Dirty" state. Its current
                             // state is read as is, with no refresh first; only the "Sf.Dom.State"
@@ -632,7 +634,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("ChFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -644,7 +646,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPPasswordsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Chrome;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.CHROME;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.SAVED_PASSWORD;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -656,7 +658,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("CHFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Firefox2;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.FIREFOX_2;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -668,7 +670,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("IEFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -680,7 +682,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("IEOrderInfoCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.SAVED_PASSWORD;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -692,7 +694,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -704,7 +706,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPFormsDataCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.FORMS_DATA;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -716,7 +718,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("NNPasswordsCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.SAVED_PASSWORD;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -728,7 +730,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("ThIconCacheCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Thunderbird;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.UNKNOWN_BROWSER_TYPE;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.ICON_CACHE;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -740,7 +742,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPIconCacheCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.ICON_CACHE;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -752,7 +754,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPHistoryCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.ICON_CACHE;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -764,7 +766,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFDownloadsCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.DOWNLOADS;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -776,7 +778,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFCookiesCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -788,7 +790,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPCookiesCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.COOKIES;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -800,7 +802,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("OPCacheCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Opera;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.OPERA;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.CACHE;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -812,7 +814,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("IESlCookiesCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.SILVERLIGHT_COOKIES;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -824,7 +826,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("IEDomCookiesCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.IExplorer;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.INTERNET_EXPLORER;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.IE_DOM_COOKIES;
                             bool sce = sc.StateExists("Dirty");
                             cleanupStatus.IsOk = !sce;
@@ -836,7 +838,7 @@ namespace BrowserLibs.Cleanup
                             var cleanupStatus = new CleanupStatus();
                             cleanupStatusList.Add(cleanupStatus);
                             cleanupStatus.Caption = StaticLanguageManager.language.GetEntry("SFDomCookiesCaption");
-                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.Safari;
+                            cleanupStatus.BrowserType = BrowserTypeFinder.BrowserType.SAFARI;
                             cleanupStatus.CleanupStatusType = CleanupStatusType.SF_DOM_COOKIES;
                             // This controller is refreshed before it is asked about "Dirty", so
                             // its row reflects the current state rather than the last cached one.

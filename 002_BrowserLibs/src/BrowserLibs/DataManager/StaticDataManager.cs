@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System;
 
 using System.Text;
@@ -10,7 +11,7 @@ using Commons.DataManager.FileFinder;
 using Commons.Helper;
 using Commons;
 using Commons.AbsStates;
-using Commons.DataManager.JsonParser;
+using BrowserLibs.Settings;
 using BrowserLibs.Settings.GoogleChorme;
 using BrowserLibs.Settings.Interfaces;
 using BrowserLibs.Settings.MicrosoftInternetExplorer;
@@ -33,8 +34,8 @@ namespace BrowserLibs.DataManager
 
         private static readonly IeSettingsChanger _ieSettangsChanger = new IeSettingsChanger();
 
-        private static readonly Firefox2Settings _ff2SettingsChanger
-            = new Firefox2Settings();
+        private static readonly BrowserLibs.Settings.MozillaFireFox2.Firefox2SettingsChanger _ff2SettingsChanger
+            = new BrowserLibs.Settings.MozillaFireFox2.Firefox2SettingsChanger();
 
         private static readonly Firefox3SettingsChanger _ff3SettingsChanger
             = new Firefox3SettingsChanger();
@@ -42,7 +43,7 @@ namespace BrowserLibs.DataManager
         private static readonly GoogleChromeSettingsChanger _chromeSettingsChanger
             = new GoogleChromeSettingsChanger();
 
-        private static readonly NavigatorSettings navigatorcha = new NavigatorSettings();
+        private static readonly BrowserLibs.Settings.NetscapeNavigator.NavigatorSettingsChanger navigatorcha = new BrowserLibs.Settings.NetscapeNavigator.NavigatorSettingsChanger();
 
         private static readonly BrowserSettingsManager _safariSettingsChanger
             = new BrowserSettingsManager();
@@ -153,9 +154,9 @@ namespace BrowserLibs.DataManager
                 // they also end at the final return true.
                 switch (browser)
                 {
-                    // The portable Opera build reports machine-wide plug-in and analytics
-                    // settings. These calls take no browser argument.
-                    case BrowserType.OperaPortable:
+                    // Machine-wide plug-in and analytics settings, not bound to one
+                    // browser. These calls take no browser argument.
+                    case BrowserType.GLOBAL_SETTINGS:
                         if (feature == BrowserFeature.ENABLE_FLASH_PLAYER_COOKIES)
                         {
                             return FlashPlayerSettingsChanger.isFlashPlayerCookiesEnabled();
@@ -169,7 +170,7 @@ namespace BrowserLibs.DataManager
                             return GoogleAnalyticsSettingsChanger.IsGoogleAnalyticsEnabled();
                         }
                         break;
-                    case BrowserType.GoogleChrome:
+                    case BrowserType.CHROME:
                         if (feature == BrowserFeature.GOOGLE_COOKIES)
                         {
                             return GoogleIDCleaner.isChromeAnonymous();
@@ -195,7 +196,7 @@ namespace BrowserLibs.DataManager
                             return ChromeDnsPrefetchChanger.IsDnsPrefechSet();
                         }
                         break;
-                    case BrowserType.FireFox2:
+                    case BrowserType.FIREFOX_2:
                         if (feature == BrowserFeature.AUTOCOMPLETE_FORMS)
                         {
                             return Firefox2SettingsChanger.isFormAutocompeteEnabled();
@@ -213,7 +214,7 @@ namespace BrowserLibs.DataManager
                             return Ff2DomCookiesChanger.DomCookiesEnabled();
                         }
                         break;
-                    case BrowserType.FireFox3:
+                    case BrowserType.FIREFOX_3:
                         if (feature == BrowserFeature.AUTOCOMPLETE_FORMS)
                         {
                             return Firefox3SettingsChanger.isFormAutocompeteEnabled();
@@ -231,7 +232,7 @@ namespace BrowserLibs.DataManager
                             return Ff3DomCookiesChanger.DomCookiesEnabled();
                         }
                         break;
-                    case BrowserType.InternetExplorer:
+                    case BrowserType.INTERNET_EXPLORER:
                         if (feature == BrowserFeature.AUTOCOMPLETE_FORMS)
                         {
                             return IeSettingsChanger.isFormAutocompeteEnabled();
@@ -255,7 +256,7 @@ namespace BrowserLibs.DataManager
                             return _statesController.StateExists(IeState.DOM_Cookies.ToString());
                         }
                         break;
-                    case BrowserType.Navigator22:
+                    case BrowserType.NAVIGATOR:
                         if (feature == BrowserFeature.AUTOCOMPLETE_FORMS)
                         {
                             return NavigatorSettingsChanger.isFormAutocompeteEnabled();
@@ -269,13 +270,13 @@ namespace BrowserLibs.DataManager
                             return NavigatorPhishingChanger.isPhishingEnabled();
                         }
                         break;
-                    case BrowserType.Opera95:
+                    case BrowserType.OPERA:
                         if (feature == BrowserFeature.REMEMBER_PASSWORDS)
                         {
                             return OperaPasswordChanger.isRememberPasswordSet();
                         }
                         break;
-                    case BrowserType.Opera10Final:
+                    case BrowserType.OPERA_10:
                         if (feature == BrowserFeature.REMEMBER_PASSWORDS)
                         {
                             return Opera10PasswordChanger.isRememberPasswordSet();
@@ -295,7 +296,7 @@ namespace BrowserLibs.DataManager
                             return Opera10ReferrerSettingsChanger.IsReferrerEnabled() == AbsBoolean.True;
                         }
                         break;
-                    case BrowserType.SafariPortable:
+                    case BrowserType.SAFARI:
                         if (feature == BrowserFeature.AUTOCOMPLETE_FORMS)
                         {
                             return SafariSettingsChanger.isFormAutocompeteEnabled();

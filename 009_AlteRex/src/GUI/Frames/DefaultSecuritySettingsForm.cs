@@ -1,6 +1,5 @@
 using System;
 using System.Windows.Forms;
-using Ags.Commons;
 using Commons;
 using Commons.DataManager;
 
@@ -136,7 +135,7 @@ namespace AlteRex.GUI.Frames {
 		/// the contents of this method with the code editor.
 		/// </summary>
 		private void InitializeComponent() {
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(DefaultSecuritySettingsForm));
+			var resources = new global::AlteRex.Properties.BlankResources(typeof(DefaultSecuritySettingsForm));
 			this.mainTabControl = new DevExpress.XtraTab.XtraTabControl();
 			this.tabWelcome = new DevExpress.XtraTab.XtraTabPage();
 			this.checkDontShow = new DevExpress.XtraEditors.CheckEdit();

@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 namespace AlteRex.GUI.Menus {
     using System;
     using System.ComponentModel;
@@ -124,7 +125,7 @@ namespace AlteRex.GUI.Menus {
         private void TimerCheckForBackupsTick(object sender, EventArgs e) {
             // Polled rather than event-driven, so the panel reflects a backup created or removed
             // elsewhere within one interval.
-            bool backupAvailable = StaticDataManager.GoogleAnalyticsSettingsChanger.IsHostsBackupAvailable();
+            bool backupAvailable = BrowserLibs.DataManager.StaticDataManager.GoogleAnalyticsSettingsChanger.IsHostsBackupAvailable();
             this.ShowOrHideControl(this.panelAnalyticsFileBackup, backupAvailable);
         }
 
@@ -165,7 +166,7 @@ namespace AlteRex.GUI.Menus {
         private void LabelControl85Click(object sender, EventArgs e) {
             // The confirmation below is shown only if this call returns without throwing. The
             // panel is not hidden here. The next tick hides it if no backup is reported any more.
-            StaticDataManager.GoogleAnalyticsSettingsChanger.RestoreBackup();
+            BrowserLibs.DataManager.StaticDataManager.GoogleAnalyticsSettingsChanger.RestoreBackup();
             string caption = StaticLanguageManager.language.GetEntry("Abscd.HostsBackupRestored.Title");
             string message = StaticLanguageManager.language.GetEntry("Abscd.HostsBackupRestored.Text");
             MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -179,7 +180,7 @@ namespace AlteRex.GUI.Menus {
         private void SwapGoogleAnalyticsSetting(object sender, EventArgs e) {
             // The same action toggles blocking on or off. This control holds no state of its own
             // for it.
-            AbGoogleLib.AgsTaskManager.SwapSetting(AgsActions.BlockGoogleAnalytics);
+            AbGoogleLib.AgsTaskManager.SwapSetting(AgsActions.GOOGLE_ANALYTICS_DISABLE);
         }
 
         /// <summary>
@@ -200,7 +201,7 @@ namespace AlteRex.GUI.Menus {
         /// the contents of this method with the code editor.
         /// </summary>
         private void InitializeComponent() {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(AlteRex.GUI.Menus.GoogleAnalyticsUserControl));
+            var resources = new global::AlteRex.Properties.BlankResources(typeof(AlteRex.GUI.Menus.GoogleAnalyticsUserControl));
             this.panelAnalyticsFileBackup = new System.Windows.Forms.Panel();
             this.labelControl85 = new DevExpress.XtraEditors.LabelControl();
             this.labelControl84 = new DevExpress.XtraEditors.LabelControl();
@@ -302,7 +303,7 @@ namespace AlteRex.GUI.Menus {
             this.featureStatusControlGoogleAnalytics.Caption = "Feature Title";
             this.featureStatusControlGoogleAnalytics.ClickEnabled = false;
             this.featureStatusControlGoogleAnalytics.DescriptionButton = null;
-            this.featureStatusControlGoogleAnalytics.GoogleApplicationType = Commons.Enums.GoogleApplicationType.Other;
+            this.featureStatusControlGoogleAnalytics.GoogleApplicationType = Commons.Enums.GoogleApplicationType.UNDEFINED;
             this.featureStatusControlGoogleAnalytics.LabelButton = "Swap status";
             this.featureStatusControlGoogleAnalytics.LabelStatusText = "Status: not available";
             this.featureStatusControlGoogleAnalytics.LabelText = "Feature description";

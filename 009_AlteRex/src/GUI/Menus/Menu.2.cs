@@ -4,15 +4,11 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.Security.Permissions;
 using System.Threading;
-using AbBrowserLibs;
 using AbSettingsKeeper;
 using Commons.Enums;
 using Commons;
 using Commons.DataManager;
 using AbGoogleLib;
-using AbGoogleLib.Commands;
-using AbGoogleLib.GoogleStuff;
-using AbGoogleLib.Helper;
 using DevExpress.XtraEditors.Controls;
 using AlteRex.GUI.UserControls;
 using AlteRex.GUI.UserControls.Features;
@@ -27,7 +23,6 @@ using System.Security.Permissions;
 using System.Drawing;
 using System.Windows.Forms;
 using Commons.SettingsClasses;
-using AgsLightAlerts;
 using Microsoft.Win32;
 
 namespace AlteRex.GUI.Menus {
@@ -288,83 +283,83 @@ namespace AlteRex.GUI.Menus {
         /// </summary>
         public FeatureStatusControl GetControlForFeature(AgsActions action) {
             switch (action) {
-                case AgsActions.DeleteDesktopCookies:
+                case AgsActions.DESKTOP_USERID:
                     return featureStatusControl12;
-                case AgsActions.CleanRemoteSearch:
+                case AgsActions.DESKTOP_REMOTE_SEARCHING:
                     return featureStatusControl10;
-                case AgsActions.RestoreCrashReports:
+                case AgsActions.DESKTOP_CRASH_REPORTS:
                     return featureStatusControl8;
 
-                case AgsActions.CleanPhishingFilter:
+                case AgsActions.DESKTOP_PHISHING_FILTER:
                     return featureStatusControl7;
-                case AgsActions.CleanIndexFiles:
+                case AgsActions.DESKTOP_FILE_ENCRYPTION:
                     return featureStatusControl11;
-                case AgsActions.DeleteEarthCookies:
+                case AgsActions.EARTH_USER_ID:
                     return featureStatusControl16;
 
-                case AgsActions.CleanEarthCrashReports:
+                case AgsActions.EARTH_USAGE_STATISTICS:
                     return featureStatusControl13;
-                case AgsActions.CleanSearchHistoryEarth:
+                case AgsActions.EARTH_CLEAN_HISTORY:
                     return featureStatusControl9;
-                case AgsActions.CleanEarthCache:
+                case AgsActions.EARTH_CLEAN_CACHE:
                     return featureStatusControl15;
-                case AgsActions.SetServicesToManual:
+                case AgsActions.UPDATE_SERVICE:
                     return featureStatusControl27;
-                case AgsActions.SetDnsPrefetch:
+                case AgsActions.UPDATE_USERID:
                     return featureStatusControl26;
-                case AgsActions.CleanServerDataBase:
+                case AgsActions.UPDATE_STATISTICS:
                     return featureStatusControl29;
-                case AgsActions.SetGoogUpdateToManual:
+                case AgsActions.UPDATE_AUTOUPDATE:
                     return featureStatusControl30;
 
                 // Browser
-                case AgsActions.DeleteIECookies:
+                case AgsActions.CHROME_AUTOCOMPLETE_FORMS:
                     return featureStatusControl23;
-                case AgsActions.DontOfferCleanIE:
+                case AgsActions.CHROME_CLEAN_ID:
                     return featureStatusControl1;
-                case AgsActions.RememberPasswordsIE:
+                case AgsActions.CHROME_PASSWORD_CACHING:
                     return featureStatusControl3;
-                case AgsActions.DisableCEIPIE:
+                case AgsActions.CHROME_CRASH_REPORTS:
                     return featureStatusControl5;
-                case AgsActions.SetIEPrivacyLevel:
+                case AgsActions.CHROME_MISSPELLED_URLS:
                     return featureStatusControl2;
-                case AgsActions.DisableIE8SmartScreen:
+                case AgsActions.CHROME_COMPLETE_URLS:
                     return featureStatusControl4;
-                case AgsActions.DisableIEPhishingFilter:
+                case AgsActions.CHROME_PHISHING_FILTER:
                     return featureStatusControl6;
-                case AgsActions.CleanChromeHistory:
+                case AgsActions.CHROME_HISTROY:
                     return featureStatusControlChromeHistory;
-                case AgsActions.CleanChromeCache:
+                case AgsActions.CHROME_CACHE:
                     return featureStatusControlChromeCache;
-                case AgsActions.CleanChromeDownloadHistory:
+                case AgsActions.CHROME_DOWNLOADS:
                     return featureStatusControlChromeDownloads;
-                case AgsActions.CleanChromeCookies:
+                case AgsActions.CHROME_COOKIES:
                     return featureStatusControlChromeCookies;
-                case AgsActions.SetChromeDnsPrefetch:
+                case AgsActions.CHROME_DNS_PREFETCH:
                     return featureStatusControl25;
 
                 // Google Picasa
-                case AgsActions.CleanPicasa:
+                case AgsActions.PICASA_CLEAN_CACHE:
                     return featureStatusControl22;
 
                 // Google Toolbar
-                case AgsActions.RestoreURLTransfers:
+                case AgsActions.TOOLBAR_SUGGEST_SEARCH_STRINGS:
                     return featureStatusControl18;
-                case AgsActions.RestoreSearchHistory:
+                case AgsActions.TOOLBAR_SEARCH_HISTORY:
                     return featureStatusControl28;
-                case AgsActions.RestoreSuggestedWords:
+                case AgsActions.TOOLBAR_MISSPELLED_URLS:
                     return featureStatusControl20;
-                case AgsActions.RestoreBookmarks:
+                case AgsActions.TOOLBAR_ONLINE_BOOKMARKS:
                     return featureStatusControl14;
-                case AgsActions.RestoreStats:
+                case AgsActions.TOOLBAR_STATISTICS:
                     return featureStatusControl17;
-                case AgsActions.DeleteToolbarHistory:
+                case AgsActions.TOOLBAR_AUTOCOMPLETE_FORMS:
                     return featureStatusControl19;
-                case AgsActions.DisableLastSearches:
+                case AgsActions.TOOLBAR_PAGE_RANK:
                     return featureStatusControl21;
-                case AgsActions.DeleteGoogleAnalyticsCookies:
+                case AgsActions.GOOGLE_TRACKING_COOKIES:
                     return featureStatusControl24;
-                case AgsActions.SetGoogleAnalyticsToManual:
+                case AgsActions.GOOGLE_ANALYTICS_DISABLE:
                     // This control belongs to the Analytics user control rather than to this menu,
                     // so it only exists once that control has been created.
                     return googleAnalyticsUserControl1.FeatureStatusControl;
@@ -393,60 +388,60 @@ namespace AlteRex.GUI.Menus {
                 _refreshingStateIcons = true;
 
                 // Google Desktop
-                InitSingleStateIcon(AgsActions.CleanRemoteSearch);
-                InitSingleStateIcon(AgsActions.RestoreCrashReports);
-                InitSingleStateIcon(AgsActions.CleanIndexFiles);
+                InitSingleStateIcon(AgsActions.DESKTOP_REMOTE_SEARCHING);
+                InitSingleStateIcon(AgsActions.DESKTOP_CRASH_REPORTS);
+                InitSingleStateIcon(AgsActions.DESKTOP_FILE_ENCRYPTION);
 
                 // Earth
-                InitSingleStateIcon(AgsActions.CleanEarthCrashReports);
-                InitSingleStateIcon(AgsActions.CleanSearchHistoryEarth);
-                InitSingleStateIcon(AgsActions.CleanEarthCache);
+                InitSingleStateIcon(AgsActions.EARTH_USAGE_STATISTICS);
+                InitSingleStateIcon(AgsActions.EARTH_CLEAN_HISTORY);
+                InitSingleStateIcon(AgsActions.EARTH_CLEAN_CACHE);
 
                 //Update Service
-                InitSingleStateIcon(AgsActions.SetDnsPrefetch);
-                InitSingleStateIcon(AgsActions.CleanServerDataBase);
-                InitSingleStateIcon(AgsActions.SetGoogUpdateToManual);
+                InitSingleStateIcon(AgsActions.UPDATE_USERID);
+                InitSingleStateIcon(AgsActions.UPDATE_STATISTICS);
+                InitSingleStateIcon(AgsActions.UPDATE_AUTOUPDATE);
 
 
                 // Browser
                 if (!ChromeWasRemoved) {
-                    InitSingleStateIcon(AgsActions.DeleteIECookies);
-                    InitSingleStateIcon(AgsActions.DontOfferCleanIE);
-                    InitSingleStateIcon(AgsActions.RememberPasswordsIE);
-                    InitSingleStateIcon(AgsActions.DisableCEIPIE);
-                    InitSingleStateIcon(AgsActions.SetIEPrivacyLevel);
-                    InitSingleStateIcon(AgsActions.DisableIE8SmartScreen);
-                    InitSingleStateIcon(AgsActions.DisableIEPhishingFilter);
-                    InitSingleStateIcon(AgsActions.CleanChromeHistory);
-                    InitSingleStateIcon(AgsActions.CleanChromeCache);
-                    InitSingleStateIcon(AgsActions.CleanChromeDownloadHistory);
-                    InitSingleStateIcon(AgsActions.CleanChromeCookies);
-                    InitSingleStateIcon(AgsActions.SetChromeDnsPrefetch);
+                    InitSingleStateIcon(AgsActions.CHROME_AUTOCOMPLETE_FORMS);
+                    InitSingleStateIcon(AgsActions.CHROME_CLEAN_ID);
+                    InitSingleStateIcon(AgsActions.CHROME_PASSWORD_CACHING);
+                    InitSingleStateIcon(AgsActions.CHROME_CRASH_REPORTS);
+                    InitSingleStateIcon(AgsActions.CHROME_MISSPELLED_URLS);
+                    InitSingleStateIcon(AgsActions.CHROME_COMPLETE_URLS);
+                    InitSingleStateIcon(AgsActions.CHROME_PHISHING_FILTER);
+                    InitSingleStateIcon(AgsActions.CHROME_HISTROY);
+                    InitSingleStateIcon(AgsActions.CHROME_CACHE);
+                    InitSingleStateIcon(AgsActions.CHROME_DOWNLOADS);
+                    InitSingleStateIcon(AgsActions.CHROME_COOKIES);
+                    InitSingleStateIcon(AgsActions.CHROME_DNS_PREFETCH);
                 }
 
                 // Picasa
-                InitSingleStateIcon(AgsActions.CleanPicasa);
+                InitSingleStateIcon(AgsActions.PICASA_CLEAN_CACHE);
 
                 // Analytics
-                InitSingleStateIcon(AgsActions.DeleteGoogleAnalyticsCookies);
+                InitSingleStateIcon(AgsActions.GOOGLE_TRACKING_COOKIES);
 
                 // Toolbar
-                InitSingleStateIcon(AgsActions.RestoreURLTransfers);
-                InitSingleStateIcon(AgsActions.RestoreSearchHistory);
-                InitSingleStateIcon(AgsActions.RestoreSuggestedWords);
-                InitSingleStateIcon(AgsActions.RestoreBookmarks);
-                InitSingleStateIcon(AgsActions.RestoreStats);
-                InitSingleStateIcon(AgsActions.DeleteToolbarHistory);
-                InitSingleStateIcon(AgsActions.DisableLastSearches);
+                InitSingleStateIcon(AgsActions.TOOLBAR_SUGGEST_SEARCH_STRINGS);
+                InitSingleStateIcon(AgsActions.TOOLBAR_SEARCH_HISTORY);
+                InitSingleStateIcon(AgsActions.TOOLBAR_MISSPELLED_URLS);
+                InitSingleStateIcon(AgsActions.TOOLBAR_ONLINE_BOOKMARKS);
+                InitSingleStateIcon(AgsActions.TOOLBAR_STATISTICS);
+                InitSingleStateIcon(AgsActions.TOOLBAR_AUTOCOMPLETE_FORMS);
+                InitSingleStateIcon(AgsActions.TOOLBAR_PAGE_RANK);
 
-                InitSingleStateIcon(AgsActions.DeleteTrackingCookies);
-                InitSingleStateIcon(AgsActions.DeleteYoutubeCookies);
+                InitSingleStateIcon(AgsActions.GOOGLE_TRACKING_COOKIES);
+                InitSingleStateIcon(AgsActions.GOOGLE_YOUTUBE_COOKIES);
 
                 // This icon is only checked while the Analytics feature is switched on. The same
                 // flag is re-read on every refresh, so switching the feature on takes effect at
                 // the next tick.
                 if (FeatureOnOffHelper.IsGoogleAnalyticsFeatureEnabled) {
-                    InitSingleStateIcon(AgsActions.SetGoogleAnalyticsToManual);
+                    InitSingleStateIcon(AgsActions.GOOGLE_ANALYTICS_DISABLE);
                 }
             }
             finally {
@@ -558,9 +553,9 @@ namespace AlteRex.GUI.Menus {
             bool installed = ApplicationFinder.IsApplicationInstalled(type);
 
             // no specific application check
-            if (installed || action == AgsActions.DeleteTrackingCookies ||
-                action == AgsActions.DeleteYoutubeCookies ||
-                action == AgsActions.SetGoogleAnalyticsToManual) {
+            if (installed || action == AgsActions.GOOGLE_TRACKING_COOKIES ||
+                action == AgsActions.GOOGLE_YOUTUBE_COOKIES ||
+                action == AgsActions.GOOGLE_ANALYTICS_DISABLE) {
                 // The check itself runs as a task. The result reaches the icon elsewhere, and
                 // TaskStarted only sets the wait icon.
                 AgsTaskManager.StartTask((short)TaskType.CheckStateIcon, action);

@@ -1,10 +1,11 @@
+using Commons.GUI.InfoForms; 
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using PluginManager;
 using System.Threading;
-using AlteRex.GUIlogic.CookieLogic;
 using Commons;
 using Commons.DataManager;
 using Commons.Encryption;
@@ -14,19 +15,12 @@ using AlteRex.GUIlogic.Status;
 using Commons.DataManager.BrowserTypeFinder;
 using AbGoogleLib;
 using DevExpress.XtraEditors;
-using Commons.Licensing;
 using AlteRex.GUI.Frames;
-using Commons.DataManager.InstallDirFinder;
 using System.IO;
 using AbSettingsKeeper;
-using AlteRex.GUI.InfoForms;
-using AbGoogleLib.Helper;
 using BrowserLibs.Cleanup.EventManager;
 using PSTaskDialog;
 using AlteRex.GUI.UserControls.Features;
-using BrowserLibs.Cleanup.Cleanup;
-using AlteRex.GUI.UserControls.Summaries;
-using BrowserLibs.Cleanup.Cleanup.Setting;
 
 
 namespace AlteRex.GUI.Menus
@@ -65,8 +59,8 @@ namespace AlteRex.GUI.Menus
                     {
                         // Cookie-deletion actions have no feature control of their own. Only the
                         // gauge and the summary are refreshed for them.
-                        if (action != AgsActions.TrackingCookieDeleting &&
-                            action != AgsActions.YoutubeCookieDeleting)
+                        if (action != AgsActions.GOOGLE_TRACKING_COOKIES &&
+                            action != AgsActions.GOOGLE_YOUTUBE_COOKIES)
                         {
                             // If no control is mapped to the action, the break leaves the retry
                             // loop. This skips the gauge and summary update for this call.
@@ -78,7 +72,7 @@ namespace AlteRex.GUI.Menus
 
                             //some features
                             if (ApplicationFinder.IsApplicationInstalled(AgsEnumHelper.GetGoogleApplicationTypeForAction(action)) ||
-                                action == AgsActions.SpySystemPackage)
+                                action == AgsActions.GOOGLE_ANALYTICS_DISABLE)
                             {
                                 // SpySystemPackage always gets its icon. Every other action gets
                                 // an icon only when its application is found installed.
@@ -110,7 +104,7 @@ namespace AlteRex.GUI.Menus
 
                         // Cookie-deletion actions are never stored in the mapping. Their effect on
                         // the gauge comes only from the two cookie counts.
-                        if (action != AgsActions.TrackingCookieDeleting && action != AgsActions.YoutubeCookieDeleting)
+                        if (action != AgsActions.GOOGLE_TRACKING_COOKIES && action != AgsActions.GOOGLE_YOUTUBE_COOKIES)
                         {
                             // The mapping is also read on the background worker in
                             // SetAllSettingsToPredefined, so every access takes this lock.
@@ -141,7 +135,7 @@ namespace AlteRex.GUI.Menus
                             // Chrome settings are counted as ignored while the Chrome browser is
                             // ignored, whatever status was stored for them. This makes them raise
                             // the gauge instead of lowering it.
-                            if (AgsEnumHelper.GetGoogleApplicationTypeForAction(pair.Key) == GoogleApplicationType.Chrome && BrowserFinder.IsBrowserIgnored(BrowserType.Chrome))
+                            if (AgsEnumHelper.GetGoogleApplicationTypeForAction(pair.Key) == GoogleApplicationType.CHROME && BrowserFinder.IsBrowserIgnored(BrowserType.CHROME))
                             {
                                 ignoredSetting++;
                                 continue;
@@ -150,15 +144,15 @@ namespace AlteRex.GUI.Menus
                             #region count
                             switch (pair.Value)
                             {
-                                case FeatureStatusType.OK:
+                                case FeatureStatusType.SET_TO_DEFINED:
                                     settingOk++;
                                     break;
 
-                                case FeatureStatusType.Ignored:
+                                case FeatureStatusType.IGNORED:
                                     ignoredSetting++;
                                     break;
 
-                                case FeatureStatusType.Unrecommended:
+                                case FeatureStatusType.NOT_SET_TO_DEFINED:
                                     {
                                         failSetting++;
                                         break;
@@ -293,7 +287,7 @@ namespace AlteRex.GUI.Menus
             #region status message colors
             switch (status)
             {
-                case FeatureStatusType.OK:
+                case FeatureStatusType.SET_TO_DEFINED:
                     {
                         statusControl.StateIcon.SetIconToOK();
                         break;
@@ -301,13 +295,13 @@ namespace AlteRex.GUI.Menus
 
                 // Ignored settings show the same OK icon as recommended ones, to match the gauge,
                 // which counts them as passing.
-                case FeatureStatusType.Ignored:
+                case FeatureStatusType.IGNORED:
                     {
                         statusControl.StateIcon.SetIconToOK();
                         break;
                     }
 
-                case FeatureStatusType.Unrecommended:
+                case FeatureStatusType.NOT_SET_TO_DEFINED:
                     {
                         statusControl.StateIcon.SetIconToError();
                         break;
@@ -321,7 +315,7 @@ namespace AlteRex.GUI.Menus
 
         private void SetDesktopUserID(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleDesktopUserId);
+            AgsTaskManager.SwapSetting(AgsActions.DESKTOP_USERID);
         }
 
         private void SetDesktopRemoteSearch(object sender, EventArgs e)
@@ -332,17 +326,17 @@ namespace AlteRex.GUI.Menus
 
         private void SetDesktopCrashReports(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleDesktopCrashReports);
+            AgsTaskManager.SwapSetting(AgsActions.DESKTOP_CRASH_REPORTS);
         }
 
         private void SetDesktopPhishingFilter(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleDesktopPhishingFilter);
+            AgsTaskManager.SwapSetting(AgsActions.DESKTOP_PHISHING_FILTER);
         }
 
         private void SetDesktopIndexEncryption(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleDesktopIndexEncryption);
+            AgsTaskManager.SwapSetting(AgsActions.DESKTOP_FILE_ENCRYPTION);
 
         }
 
@@ -352,22 +346,22 @@ namespace AlteRex.GUI.Menus
 
         private void SetEarthUserID(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleEarthUserId);
+            AgsTaskManager.SwapSetting(AgsActions.EARTH_USER_ID);
         }
 
         private void SetEarthErrorReports(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleEarthErrorReports);
+            AgsTaskManager.SwapSetting(AgsActions.EARTH_USAGE_STATISTICS);
         }
 
         private void CleanEarthHistory(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleEarthCleanHistory);
+            AgsTaskManager.SwapSetting(AgsActions.EARTH_CLEAN_HISTORY);
         }
 
         private void CleanEarthCache(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleEarthCleanCache);
+            AgsTaskManager.SwapSetting(AgsActions.EARTH_CLEAN_CACHE);
         }
 
         #endregion
@@ -376,7 +370,7 @@ namespace AlteRex.GUI.Menus
 
         private void SetGoogleUpdate(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleUpdateService);
+            AgsTaskManager.SwapSetting(AgsActions.UPDATE_SERVICE);
         }
 
         #endregion
@@ -385,42 +379,42 @@ namespace AlteRex.GUI.Menus
 
         private void SetChromeDnsPrefetch(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeDnsPrefetch);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_DNS_PREFETCH);
         }
 
         private void SetChromeID(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeId);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_CLEAN_ID);
         }
 
         private void SetChromePasswordCaching(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromePasswordCaching);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_PASSWORD_CACHING);
         }
 
         private void SetChromeCrashReports(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeCrashReports);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_CRASH_REPORTS);
         }
 
         private void SetChromeAutocompleteForms(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeAutocompleteForms);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_AUTOCOMPLETE_FORMS);
         }
 
         private void SetChromeErrorURLs(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeErrorURLs);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_MISSPELLED_URLS);
         }
 
         private void SetChromeUrlTransfer(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeUrlTransfer);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_COMPLETE_URLS);
         }
 
         private void SetChromePhishingFilter(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromePhishingFilter);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_PHISHING_FILTER);
         }
         #endregion
 
@@ -428,7 +422,7 @@ namespace AlteRex.GUI.Menus
 
         private void CleanPicasaCache(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.PicasaCache);
+            AgsTaskManager.SwapSetting(AgsActions.PICASA_CLEAN_CACHE);
         }
 
         #endregion
@@ -437,37 +431,37 @@ namespace AlteRex.GUI.Menus
 
         private void featureStatusControl18_ControlClickedEvent(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.Toolbar);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_SUGGEST_SEARCH_STRINGS);
         }
 
         private void SetToolbarSearchHistory(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarSearchHistory);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_SEARCH_HISTORY);
         }
 
         private void SetToolbarLinkDoctor(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarLinkDoctor);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_MISSPELLED_URLS);
         }
 
         private void SetToolbarOnlineBookmarks(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarOnlineBookmarks);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_ONLINE_BOOKMARKS);
         }
 
         private void SetToolbarUsageStats(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarUsageStats);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_STATISTICS);
         }
 
         private void SetToolbarAutocomplete(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarAutocomplete);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_AUTOCOMPLETE_FORMS);
         }
 
         private void SetToolbarPageRank(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.GoogleToolbarVisitedSites);
+            AgsTaskManager.SwapSetting(AgsActions.TOOLBAR_PAGE_RANK);
         }
         #endregion
 
@@ -490,7 +484,7 @@ namespace AlteRex.GUI.Menus
             #region update the control status
             // This reports the tracking-cookie action to SettingStatusChanged so that the gauge
             // and summary are computed again with the current cookie count.
-            SettingStatusChanged(FeatureStatusType.Unrecommended, AgsActions.TrackingCookieDeleting, AgsEnum.CleanerSetting.ON, AgsEnum.CleanerSetting.OFF);
+            SettingStatusChanged(FeatureStatusType.NOT_SET_TO_DEFINED, AgsActions.GOOGLE_TRACKING_COOKIES, AgsEnum.CleanerSetting.ON, AgsEnum.CleanerSetting.OFF);
 
             //no cookies found => stop waiting cycle
             if (pairsList.Count == 0)
@@ -529,17 +523,17 @@ namespace AlteRex.GUI.Menus
 
         private void ShowGUpdateAutoupdateInfo(object sender, EventArgs e)
         {
-            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UpdateUseAutomaticUpdates);
+            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UPDATE_AUTOUPDATE);
         }
 
         private void ShowGUpdateStatisticsInfo(object sender, EventArgs e)
         {
-            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UpdateSendUsageStatistics);
+            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UPDATE_STATISTICS);
         }
 
         private void ShowGUpdateUserIDInfo(object sender, EventArgs e)
         {
-            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UpdateDeleteUserId);
+            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UPDATE_USERID);
         }
         #endregion
 
@@ -548,37 +542,37 @@ namespace AlteRex.GUI.Menus
         //the event listener names are a little bit strange, due to the fact that the information control names have been designed and not the intenal names
         private void ShowDnsPrefetchInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeDnsPrefetch);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_DNS_PREFETCH);
         }
 
         private void ShowChromeIdInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeId);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_CLEAN_ID);
         }
 
         private void ShowChromePasswordCachingInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromePasswordCaching);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_PASSWORD_CACHING);
         }
 
         private void ShowChromeCrashReprotsInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeCrashReports);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_CRASH_REPORTS);
         }
 
         private void ShowChromeErrorURLInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeErrorURLs);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_MISSPELLED_URLS);
         }
 
         private void ShowChromeURLTransfer(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeUrlTransfer);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_COMPLETE_URLS);
         }
 
         private void ShowChromePhishingInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromePhishingFilter);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_PHISHING_FILTER);
         }
         #endregion
 
@@ -591,27 +585,27 @@ namespace AlteRex.GUI.Menus
         /// <param name="e"></param>
         private void ShowDesktopUserIdInfo(object sender, EventArgs e)
         {
-            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.GoogleDesktopUserId);
+            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.DESKTOP_USERID);
         }
 
         private void ShowDesktopRemoteSearchInfo(object sender, EventArgs e)
         {
-            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.GoogleDesktopRemoteSearch);
+            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.DESKTOP_REMOTE_SEARCHING);
         }
 
         private void ShowDesktopCrashReportsInfo(object sender, EventArgs e)
         {
-            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.GoogleDesktopCrashReports);
+            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.DESKTOP_CRASH_REPORTS);
         }
 
         private void ShowDesktopEncryptedIndesFilesInfo(object sender, EventArgs e)
         {
-            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.GoogleDesktopIndexEncryption);
+            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.DESKTOP_FILE_ENCRYPTION);
         }
 
         private void ShowDesktopPhishingFilterInfo(object sender, EventArgs e)
         {
-            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.GoogleDesktopPhishingFilter);
+            agsInfoControlDesktop.ShowAgsActionInfo(AgsActions.DESKTOP_PHISHING_FILTER);
         }
         #endregion
 
@@ -619,22 +613,22 @@ namespace AlteRex.GUI.Menus
 
         private void ShowEarthUserIdInfo(object sender, EventArgs e)
         {
-            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.GoogleEarthUserId);
+            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.EARTH_USER_ID);
         }
 
         private void ShowEarthReprotsInfo(object sender, EventArgs e)
         {
-            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.GoogleEarthErrorReports);
+            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.EARTH_USAGE_STATISTICS);
         }
 
         private void ShowEarthCacheInfo(object sender, EventArgs e)
         {
-            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.GoogleEarthCleanCache);
+            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.EARTH_CLEAN_CACHE);
         }
 
         private void ShowEathSearchHistory(object sender, EventArgs e)
         {
-            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.GoogleEarthCleanHistory);
+            agsInfoControlEarth.ShowAgsActionInfo(AgsActions.EARTH_CLEAN_HISTORY);
         }
         #endregion
 
@@ -642,44 +636,44 @@ namespace AlteRex.GUI.Menus
 
         private void ShowToolbarVisitedSitesInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarVisitedSites);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_PAGE_RANK);
         }
 
         private void ShowToolbarAutocomplteteInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarAutocomplete);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_AUTOCOMPLETE_FORMS);
         }
 
         private void ShowToolbarStatisticsInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarUsageStats);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_STATISTICS);
         }
 
         private void ShowToolbarHistoryInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarSearchHistory);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_SEARCH_HISTORY);
         }
 
         private void ShowToolbarMisspelledURLsInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarLinkDoctor);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_MISSPELLED_URLS);
         }
 
         private void ShowToolbarSuggestInfo(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.Toolbar);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_SUGGEST_SEARCH_STRINGS);
         }
 
         private void ToolbarOnlineBookmarks(object sender, EventArgs e)
         {
-            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.GoogleToolbarOnlineBookmarks);
+            agsInfoControlToolbar.ShowAgsActionInfo(AgsActions.TOOLBAR_ONLINE_BOOKMARKS);
         }
         #endregion
 
         #region Update
         private void ShowUpdateServiceInfo(object sender, EventArgs e)
         {
-            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.GoogleUpdateService);
+            agsInfoControlUpdate.ShowAgsActionInfo(AgsActions.UPDATE_SERVICE);
         }
         #endregion
 
@@ -687,17 +681,17 @@ namespace AlteRex.GUI.Menus
 
         private void ShowPicasaCacheInfo(object sender, EventArgs e)
         {
-            agsInfoControlPicasa.ShowAgsActionInfo(AgsActions.PicasaCache);
+            agsInfoControlPicasa.ShowAgsActionInfo(AgsActions.PICASA_CLEAN_CACHE);
         }
 
         private void ShowPicasaStatisticsInfo(object sender, EventArgs e)
         {
-            agsInfoControlPicasa.ShowAgsActionInfo(AgsActions.PicasaStatistics);
+            agsInfoControlPicasa.ShowAgsActionInfo(AgsActions.PICASA_STATISTICS);
         }
 
         private void ShowChromeAutocompleteFormsInfo(object sender, EventArgs e)
         {
-            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.ChromeAutocompleteForms);
+            agsInfoControlChrome.ShowAgsActionInfo(AgsActions.CHROME_AUTOCOMPLETE_FORMS);
         }
         #endregion
 
@@ -782,26 +776,26 @@ namespace AlteRex.GUI.Menus
             // Application types with no case here leave the selected page unchanged.
             switch (gat)
             {
-                case GoogleApplicationType.Chrome:
+                case GoogleApplicationType.CHROME:
                     tabControl.SelectedTabPage = tabGoogleChrome;
                     break;
-                case GoogleApplicationType.Desktop:
+                case GoogleApplicationType.DESKTOP:
                     tabControl.SelectedTabPage = tabPageGoogleDesktop;
                     break;
-                case GoogleApplicationType.Earth:
+                case GoogleApplicationType.EARTH:
                     tabControl.SelectedTabPage = tabPageGoogleEarth;
                     break;
-                case GoogleApplicationType.Picasa:
+                case GoogleApplicationType.PICASA:
                     tabControl.SelectedTabPage = tabPageGooglePicasa;
                     break;
                 // All three toolbar types share one page, and both update types share another.
-                case GoogleApplicationType.ChromeToolbar:
-                case GoogleApplicationType.FirefoxToolbar:
-                case GoogleApplicationType.IExplorerToolbar:
+                case GoogleApplicationType.TOOLBAR:
+                case GoogleApplicationType.TOOLBAR_FIREFOX:
+                case GoogleApplicationType.TOOLBAR_IE:
                     tabControl.SelectedTabPage = tabPageGoogleToolbar;
                     break;
-                case GoogleApplicationType.UpdateCore:
-                case GoogleApplicationType.UpdateUser:
+                case GoogleApplicationType.UPDATE:
+                case GoogleApplicationType.UPDATE_SERVICE:
                     tabControl.SelectedTabPage = tabPageGoogleUpdate;
                     break;
             }
@@ -835,7 +829,7 @@ namespace AlteRex.GUI.Menus
                 timerSetBackCookieDeleteButton.Start();
 
             //run
-            AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.TrackingCookieDeleting);
+            AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.GOOGLE_TRACKING_COOKIES);
 
         }
 
@@ -847,12 +841,12 @@ namespace AlteRex.GUI.Menus
 
             labelDeletingYoutube.Visible = true;
 
-            AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.YoutubeCookieDeleting);
+            AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.GOOGLE_YOUTUBE_COOKIES);
         }
 
         private void featureStatusControl24_ControlClickedEvent(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.PicasaStatistics);
+            AgsTaskManager.SwapSetting(AgsActions.PICASA_STATISTICS);
         }
 
         /// <summary>
@@ -866,14 +860,14 @@ namespace AlteRex.GUI.Menus
             // LoadCheckEditDeleteCookiesStatus compares against.
             StaticSettingsKeeper.Settings.Sk.SetEntry("checkEditDeleteCookies_status", checkEditDeleteCookies.Checked.ToString().ToLower());
 
-            PreferencesManager.SavePreference(AgsActions.TrackingCookieDeleting, checkEditDeleteCookies.Checked ? AgsEnum.CleanerSetting.CLEANED : AgsEnum.CleanerSetting.IGNORE);
+            PreferencesManager.SavePreference(AgsActions.GOOGLE_TRACKING_COOKIES, checkEditDeleteCookies.Checked ? AgsEnum.CleanerSetting.CLEANED : AgsEnum.CleanerSetting.IGNORE);
         }
 
         private void checkEditDeleteYoutubeCookies_CheckedChanged(object sender, EventArgs e)
         {
             StaticSettingsKeeper.Settings.Sk.SetEntry("checkEditDeleteYoutubeCookies_status", checkEditDeleteYoutubeCookies.Checked.ToString().ToLower());
 
-            PreferencesManager.SavePreference(AgsActions.YoutubeCookieDeleting, checkEditDeleteYoutubeCookies.Checked ? AgsEnum.CleanerSetting.CLEANED : AgsEnum.CleanerSetting.IGNORE);
+            PreferencesManager.SavePreference(AgsActions.GOOGLE_YOUTUBE_COOKIES, checkEditDeleteYoutubeCookies.Checked ? AgsEnum.CleanerSetting.CLEANED : AgsEnum.CleanerSetting.IGNORE);
         }
         /// <summary>
         /// Loads the status from the settings keeper
@@ -947,7 +941,7 @@ namespace AlteRex.GUI.Menus
             {
                 foreach (KeyValuePair<AgsActions, FeatureStatusType> pair in actionsStatusMapping)
                 {
-                    if (pair.Value == FeatureStatusType.Unrecommended)
+                    if (pair.Value == FeatureStatusType.NOT_SET_TO_DEFINED)
                     {
                         taskList.Add(pair.Key);
                     }
@@ -957,14 +951,14 @@ namespace AlteRex.GUI.Menus
             // The cookie actions are never in the mapping, so they are added from the checkboxes
             // instead.
             if (checkEditDeleteYoutubeCookies.Checked)
-                taskList.Add(AgsActions.YoutubeCookieDeleting);
+                taskList.Add(AgsActions.GOOGLE_YOUTUBE_COOKIES);
 
             if (checkEditDeleteCookies.Checked)
-                taskList.Add(AgsActions.TrackingCookieDeleting);
+                taskList.Add(AgsActions.GOOGLE_TRACKING_COOKIES);
 
 
             //this one does not work automaticly
-            taskList.Remove(AgsActions.GoogleDesktopRemoteSearch);
+            taskList.Remove(AgsActions.DESKTOP_REMOTE_SEARCHING);
 
             AgsTaskManager.SetAllSettingsToPreferences(taskList);
 
@@ -975,14 +969,14 @@ namespace AlteRex.GUI.Menus
 
             if (checkEditIndexFiles.Checked)
             {
-                StaticActionsHub.DeleteBrowserIndexFiles(BrowserType.InternetExplorer);
+                StaticActionsHub.DeleteBrowserIndexFiles(BrowserType.INTERNET_EXPLORER);
             }
 
 
             // Chrome cookies are handled in a batch of their own after the delay, away from the
             // main batch.
             taskList = new List<AgsActions>();
-            taskList.Add(AgsActions.ChromeCookies);
+            taskList.Add(AgsActions.CHROME_COOKIES);
             AgsTaskManager.SetAllSettingsToPreferences(taskList);
 
             //for the case that some of the delayed tasks caused some problems (see above), try to solve it by trying it again
@@ -1024,17 +1018,17 @@ namespace AlteRex.GUI.Menus
 
         private void CleanChromeHistory(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeHistory);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_HISTROY);
         }
 
         private void CleanChromeCache(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeCache);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_CACHE);
         }
 
         private void CleanDownloadHistory(object sender, EventArgs e)
         {
-            AgsTaskManager.SwapSetting(AgsActions.ChromeDownloadHistory);
+            AgsTaskManager.SwapSetting(AgsActions.CHROME_DOWNLOADS);
         }
         #endregion
 
@@ -1048,22 +1042,22 @@ namespace AlteRex.GUI.Menus
 
         private void ShowChromeHistoryInfo(object sender, EventArgs e)
         {
-            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.ChromeHistory);
+            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.CHROME_HISTROY);
         }
 
         private void ShowChromeCacheInfo(object sender, EventArgs e)
         {
-            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.ChromeCache);
+            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.CHROME_CACHE);
         }
 
         private void ShowChromeDownloadInfo(object sender, EventArgs e)
         {
-            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.ChromeDownloadHistory);
+            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.CHROME_DOWNLOADS);
         }
 
         private void ShowChromeCookiesInfo(object sender, EventArgs e)
         {
-            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.ChromeCookies);
+            agsInfoControlChromeClean.ShowAgsActionInfo(AgsActions.CHROME_COOKIES);
         }
         #endregion
 

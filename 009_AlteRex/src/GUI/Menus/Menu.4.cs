@@ -121,15 +121,15 @@ namespace AlteRex.GUI.Menus
         /// </summary>
         private void SetGUpdateUserId(object sender, EventArgs e)
         {
-            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.setGoogleUpdate_UpdatesUserId);
+            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.UPDATE_USERID);
         }
         private void SetGupdateStatistics(object sender, EventArgs e)
         {
-            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.setGoogleUpdate_UpdatesStatistics);
+            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.UPDATE_STATISTICS);
         }
         private void SetGUpdateAutoupdate(object sender, EventArgs e)
         {
-            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.setGoogleUpdate_AutoupdateSetting);
+            AbGoogleLib.AgsTaskManager.SwapSetting(Commons.Enums.AgsActions.UPDATE_AUTOUPDATE);
         }
         private void linkPredifinedQuestion_LinkClicked(object sender, LinkLabelLinkClickedEventArgs e)
         {

@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -5,16 +6,11 @@ using System.Drawing;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
-using AbBrowserLibs.GoogleLibs;
-using AbBrowserLibs.GoogleLibs.Cookies;
 using AbCookiesLib;
 using AbGoogleLib;
 using AlteRex.GUI.UserControls.Features;
-using Commons.Other;
 using Commons.SettingsClasses;
-using Ags.Commons.Helper;
 using Commons;
-using Commons.BrowserHelper;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.Enums;
@@ -22,22 +18,17 @@ using Commons.Events;
 using DevExpress.Utils;
 using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Controls;
-using Commons.Languages;
 using AlteRex.GUI.Frames;
-using AlteRex.GUI.Frames.Setup;
 using DevExpress.XtraTab;
 using System.Runtime.InteropServices;
 using AlteRex.GUIlogic.Status;
 using AlteRex.GUI.UserControls.GoogleApplications;
 using System.Web;
-using Commons.Values;
-using AbBrowserLibs.MozillaLibs;
 using AbGUIElements;
 using DevExpress.XtraGrid.Views.BandedGrid;
 using DevExpress.XtraGrid.Columns;
 using RepositoryItemPictureEdit = DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit;
 using System.ComponentModel;
-using AlteRex.GUIlogic.Models.Logic;
 
 namespace AlteRex.GUI.Menus
 {
@@ -271,10 +262,10 @@ namespace AlteRex.GUI.Menus
             PreferencesManager.SettingsKeeper = StaticSettingsKeeper.Settings.Sk;
             // The check asks for an installed Internet Explorer version using the arguments true,
             // 2 and 0.
-            featureStatusControl23.Visible = BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 2, 0);
+            featureStatusControl23.Visible = BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 2, 0);
 
 
-            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer))
+            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER))
             {
 
                 // The settings dialog is shown unless the stored entry says "true", meaning the
@@ -361,7 +352,7 @@ namespace AlteRex.GUI.Menus
 
             // Any scan result marks the YouTube cookie feature as active before the list is
             // compared.
-            SettingStatusChanged(FeatureStatusType.Active, AgsActions.DeleteYoutubeCookies, 1, 0);
+            SettingStatusChanged(FeatureStatusType.SET_TO_DEFINED, AgsActions.GOOGLE_YOUTUBE_COOKIES, 1, 0);
 
             // An empty result means deletion has finished or nothing is left, so the progress icon
             // and label are hidden and the delete link is enabled again. This runs before the

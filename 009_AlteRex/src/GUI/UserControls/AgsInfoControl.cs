@@ -1,6 +1,6 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
 using System.Windows.Forms;
 
-using Ags.Commons;
 using Commons;
 using Commons.DataManager;
 using Commons.Enums;
@@ -39,7 +39,7 @@ namespace AlteRex.GUI.UserControls {
             // cleared rather than keeping the previous action's description. Each new action needs
             // its own case and language entries.
             switch (action) {
-                case AgsActions.LegacyGoogleAnalytics:
+                case AgsActions.GOOGLE_ANALYTICS_DISABLE:
                     title = StaticLanguageManager.language.GetEntry("Abscb.GoogleAnalytics.CommunicationWithGoogleAnalyticsServers");
                     // The legacy entries take the update interval as a format argument, read at
                     // the moment of selection. A change to the setting therefore shows up the next
@@ -47,155 +47,155 @@ namespace AlteRex.GUI.UserControls {
                     // take no argument.
                     text = StaticLanguageManager.language.GetEntry("Absgc.Descriptions.GoogleAnalytics.Text", StaticSettingsKeeper.Settings.UpdateInterval.ToString());
                     break;
-                case AgsActions.LegacyGoogleClean:
+                case AgsActions.UPDATE_USERID:
                     title = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateId.Title");
                     text = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateId.Text", StaticSettingsKeeper.Settings.UpdateInterval.ToString());
                     break;
-                case AgsActions.LegacyGoogleCheckup:
+                case AgsActions.UPDATE_STATISTICS:
                     title = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateStats.Title");
                     text = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateStats.Text", StaticSettingsKeeper.Settings.UpdateInterval.ToString());
                     break;
-                case AgsActions.LegacyGoogleToolbar:
+                case AgsActions.UPDATE_AUTOUPDATE:
                     title = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateAutoupdate.Title");
                     text = StaticLanguageManager.language.GetEntry("GoogleClean.Info.GUpdateAutoupdate.Text", StaticSettingsKeeper.Settings.UpdateInterval.ToString());
                     break;
-                case AgsActions.LegacyGoogleUpdate:
+                case AgsActions.INFO_AUTOUPDATE:
                     title = StaticLanguageManager.language.GetEntry("GoogleClean.Info.Autoupdate.Title");
                     text = StaticLanguageManager.language.GetEntry("GoogleClean.Info.Autoupdate.Text", StaticSettingsKeeper.Settings.UpdateInterval.ToString());
                     break;
 
-                case AgsActions.FirefoxAutocompleteForms:
+                case AgsActions.CHROME_AUTOCOMPLETE_FORMS:
                     title = StaticLanguageManager.language.GetEntry("AntiBrowserSpy.Descriptions.AutocompleteForms.Title");
                     text = StaticLanguageManager.language.GetEntry("AntiBrowserSpy.Descriptions.AutocompleteForms.Text");
                     break;
-                case AgsActions.ChromeIds:
-                    // These keys are built from Constants.ApplicationName, so the language file
+                case AgsActions.CHROME_CLEAN_ID:
+                    // These keys are built from Commons.StaticSettingsKeeper.Settings.ApplicationName, so the language file
                     // must hold entries under that same prefix. If the application name changes,
                     // every key in this group changes with it.
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeIdInfo.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeIdInfo.Desc");
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeIdInfo.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeIdInfo.Desc");
                     break;
-                case AgsActions.ChromeCompleteUrls:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeCompleteURLs.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeCompleteURLs.Desc");
+                case AgsActions.CHROME_COMPLETE_URLS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeCompleteURLs.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeCompleteURLs.Desc");
                     break;
-                case AgsActions.ChromeCrashReports:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeCrashReports.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeCrashReports.Desc");
+                case AgsActions.CHROME_CRASH_REPORTS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeCrashReports.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeCrashReports.Desc");
                     break;
-                case AgsActions.ChromeSpellingServiceUrls:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeMisspelledURLs.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromeMisspelledURLs.Desc");
+                case AgsActions.CHROME_MISSPELLED_URLS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeMisspelledURLs.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromeMisspelledURLs.Desc");
                     break;
-                case AgsActions.ChromePasswordCachingProtection:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromePasswordCaching.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromePasswordCaching.Desc");
+                case AgsActions.CHROME_PASSWORD_CACHING:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromePasswordCaching.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromePasswordCaching.Desc");
                     break;
-                case AgsActions.ChromePhishingFilter:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromePhishingFilter.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ChromePhishingFilter.Desc");
+                case AgsActions.CHROME_PHISHING_FILTER:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromePhishingFilter.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ChromePhishingFilter.Desc");
                     break;
-                case AgsActions.DesktopCrashReports:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopCrashReports.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopCrashReports.Desc");
+                case AgsActions.DESKTOP_CRASH_REPORTS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopCrashReports.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopCrashReports.Desc");
                     break;
-                case AgsActions.DesktopFileEncryption:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopFileEncryption.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopFileEncryption.Desc");
+                case AgsActions.DESKTOP_FILE_ENCRYPTION:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopFileEncryption.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopFileEncryption.Desc");
                     break;
-                case AgsActions.DesktopPhishingFilter:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopPhishingFilter.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopPhishingFilter.Desc");
+                case AgsActions.DESKTOP_PHISHING_FILTER:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopPhishingFilter.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopPhishingFilter.Desc");
                     break;
-                case AgsActions.DesktopRemoteSearch:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopRemoteSearch.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopRemoteSearch.Desc");
+                case AgsActions.DESKTOP_REMOTE_SEARCHING:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopRemoteSearch.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopRemoteSearch.Desc");
                     break;
-                case AgsActions.DesktopUserId:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopUserID.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".DesktopUserID.Desc");
+                case AgsActions.DESKTOP_USERID:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopUserID.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".DesktopUserID.Desc");
                     break;
-                case AgsActions.EarthCleanCache:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCleanCache.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCleanCache.Desc");
+                case AgsActions.EARTH_CLEAN_CACHE:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCleanCache.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCleanCache.Desc");
                     break;
-                case AgsActions.EarthCleanHistory:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCleanHistory.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCleanHistory.Desc");
+                case AgsActions.EARTH_CLEAN_HISTORY:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCleanHistory.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCleanHistory.Desc");
                     break;
-                case AgsActions.EarthCrashReports:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCrashReports.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EarthCrashReports.Desc");
+                case AgsActions.EARTH_USAGE_STATISTICS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCrashReports.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EarthCrashReports.Desc");
                     break;
-                case AgsActions.EarthUserId:
+                case AgsActions.EARTH_USER_ID:
                     // Keys are looked up exactly as written, so any change to a key string here
                     // must be matched in the language files.
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EathUserId.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".EathUserId.Desc");
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EathUserId.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".EathUserId.Desc");
                     break;
-                case AgsActions.GoogleToolbarAutocomplete:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarAutocomplete.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarAutocomplete.Desc");
+                case AgsActions.TOOLBAR_AUTOCOMPLETE_FORMS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarAutocomplete.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarAutocomplete.Desc");
                     break;
-                case AgsActions.GoogleToolbarErrorUrls:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarErrorUrls.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarErrorUrls.Desc");
+                case AgsActions.TOOLBAR_MISSPELLED_URLS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarErrorUrls.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarErrorUrls.Desc");
                     break;
-                case AgsActions.GoogleToolbarOnlineBookmarks:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarOnlineBookmarks.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarOnlineBookmarks.Desc");
+                case AgsActions.TOOLBAR_ONLINE_BOOKMARKS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarOnlineBookmarks.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarOnlineBookmarks.Desc");
                     break;
-                case AgsActions.GoogleToolbarPageRank:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarPageRank.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarPageRank.Desc");
+                case AgsActions.TOOLBAR_PAGE_RANK:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarPageRank.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarPageRank.Desc");
                     break;
-                case AgsActions.GoogleToolbarSearchHistory:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarSearchHistory.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarSearchHistory.Desc");
+                case AgsActions.TOOLBAR_SEARCH_HISTORY:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarSearchHistory.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarSearchHistory.Desc");
                     break;
-                case AgsActions.GoogleToolbarStatistics:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarStatistics.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarStatistics.Desc");
+                case AgsActions.TOOLBAR_STATISTICS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarStatistics.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarStatistics.Desc");
                     break;
-                case AgsActions.GoogleToolbarSuggest:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarSuggest.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".ToolbarSuggest.Desc");
+                case AgsActions.TOOLBAR_SUGGEST_SEARCH_STRINGS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarSuggest.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".ToolbarSuggest.Desc");
                     break;
-                case AgsActions.GoogleUpdateService:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GoogleUpdateServie.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GoogleUpdateServie.Desc");
+                case AgsActions.UPDATE_SERVICE:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GoogleUpdateServie.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GoogleUpdateServie.Desc");
                     break;
-                case AgsActions.GooglePicasaCache:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GooglePicasaCache.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GooglePicasaCache.Desc");
+                case AgsActions.PICASA_CLEAN_CACHE:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GooglePicasaCache.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GooglePicasaCache.Desc");
                     break;
-                case AgsActions.GooglePicasaReports:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GooglePicasaReports.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GooglePicasaReports.Desc");
+                case AgsActions.PICASA_STATISTICS:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GooglePicasaReports.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GooglePicasaReports.Desc");
                     break;
-                case AgsActions.GoogleTrackingCookies:
-                    title = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GoogleTrackingCookies.Title");
-                    text = StaticLanguageManager.language.GetEntry(Constants.ApplicationName + ".GoogleTrackingCookies.Desc");
+                case AgsActions.GOOGLE_TRACKING_COOKIES:
+                    title = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GoogleTrackingCookies.Title");
+                    text = StaticLanguageManager.language.GetEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".GoogleTrackingCookies.Desc");
                     break;
-                case AgsActions.ChromeCache:
+                case AgsActions.CHROME_CACHE:
                     // These cleanup keys use a fixed prefix and do not depend on
-                    // Constants.ApplicationName, unlike the group above.
+                    // Commons.StaticSettingsKeeper.Settings.ApplicationName, unlike the group above.
                     title = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeCache.Title");
                     text = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeCache.Desc");
                     break;
-                case AgsActions.ChromeCookies:
+                case AgsActions.CHROME_COOKIES:
                     title = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChomeCookies.Title");
                     text = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChomeCookies.Desc");
                     break;
-                case AgsActions.ChromeHistory:
+                case AgsActions.CHROME_HISTROY:
                     title = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeHistory.Title");
                     text = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeHistory.Desc");
                     break;
-                case AgsActions.ChromeDownloads:
+                case AgsActions.CHROME_DOWNLOADS:
                     title = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeDownloads.Title");
                     text = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeDownloads.Desc");
                     break;
-                case AgsActions.ChromeDnsPrefetch:
+                case AgsActions.CHROME_DNS_PREFETCH:
                     title = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeDnsPrefetch.Title");
                     text = StaticLanguageManager.language.GetEntry("AlteRex.Chrome.Cleanup.ChromeDnsPrefetch.Desc");
                     break;

@@ -15,16 +15,16 @@ namespace AlteRex.GUIlogic.Helpers
         {
             switch (element)
             {
-                case GoogleApplicationType.Chrome: return "Google Chrome";
-                case GoogleApplicationType.GoogleDesktop: return "Google Desktop";
-                case GoogleApplicationType.GoogleEarth: return "Google Earth";
-                case GoogleApplicationType.GooglePicasa: return "Google Picasa";
-                case GoogleApplicationType.GoogleTalk: return "Google Talk";
-                case GoogleApplicationType.GoogleToolbarForFirefox: return "Google Toolbar (Firefox)";
-                case GoogleApplicationType.GoogleToolbarForIE: return"Google Toolbar (IE)";
-                case GoogleApplicationType.GoogleToolbarForOunknownBrowser: return"Google Toolbar";
-                case GoogleApplicationType.GoogleUpdate: return "Google Update";
-                case GoogleApplicationType.GoogleUpdateService: return "Google Update Service";
+                case GoogleApplicationType.CHROME: return "Google Chrome";
+                case GoogleApplicationType.DESKTOP: return "Google Desktop";
+                case GoogleApplicationType.EARTH: return "Google Earth";
+                case GoogleApplicationType.PICASA: return "Google Picasa";
+                case GoogleApplicationType.TALK: return "Google Talk";
+                case GoogleApplicationType.TOOLBAR_FIREFOX: return "Google Toolbar (Firefox)";
+                case GoogleApplicationType.TOOLBAR_IE: return"Google Toolbar (IE)";
+                case GoogleApplicationType.TOOLBAR: return"Google Toolbar";
+                case GoogleApplicationType.UPDATE: return "Google Update";
+                case GoogleApplicationType.UPDATE_SERVICE: return "Google Update Service";
                 default:
                     // Empty string, not null, so callers can concatenate or display the result
                     // without a null check.

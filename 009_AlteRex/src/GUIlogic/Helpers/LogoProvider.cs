@@ -12,22 +12,22 @@ namespace AlteRex.GUIlogic.Helpers
         {
             switch (appType)
             {
-                case GoogleApplicationType.GoogleChrome:
+                case GoogleApplicationType.CHROME:
                     return Properties.Resources.googleChrome;
-                case GoogleApplicationType.GoogleDesktop:
+                case GoogleApplicationType.DESKTOP:
                     return Properties.Resources.googleDesktop;
-                case GoogleApplicationType.GoogleEarth:
+                case GoogleApplicationType.EARTH:
                     return Properties.Resources.googleEarth;
-                case GoogleApplicationType.GooglePicasa:
+                case GoogleApplicationType.PICASA:
                     return Properties.Resources.googlePicasa;
-                case GoogleApplicationType.GoogleToolbar:
-                case GoogleApplicationType.GoogleToolbarFirefox:
-                case GoogleApplicationType.GoogleToolbarIE:
+                case GoogleApplicationType.TOOLBAR:
+                case GoogleApplicationType.TOOLBAR_FIREFOX:
+                case GoogleApplicationType.TOOLBAR_IE:
                     return Properties.Resources.googleToolbar;
-                case GoogleApplicationType.GoogleTalk:
+                case GoogleApplicationType.TALK:
                     return Properties.Resources.googleTalk;
-                case GoogleApplicationType.GoogleUpdaterV19:
-                case GoogleApplicationType.GoogleUpdaterV20:
+                case GoogleApplicationType.UPDATE_SERVICE:
+                case GoogleApplicationType.UPDATE:
                     return Properties.Resources.googleupdater;
             }
 

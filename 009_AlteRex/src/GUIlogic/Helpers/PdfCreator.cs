@@ -61,7 +61,7 @@ namespace AlteRex.GUIlogic.Helpers
 
                         string fontFace = "Arial";
 
-                        Paragraph paragraph = new Paragraph(sec, FontFactory.GetFont(fontFace, fontsize, Font.NORMAL, BaseColor.BLACK));
+                        Paragraph paragraph = new Paragraph(sec, FontFactory.GetFont(fontFace, fontsize, Font.NORMAL, BaseColor.Black));
                         paragraph.IndentationLeft = LEFT_INDENTATION;
                         pdfDocument.Add(paragraph);
                         sectionCounter++;

@@ -2,7 +2,6 @@ using System.Drawing;
 using System.Collections.Generic;
 using Commons.DataManager;
 using Commons.Properties;
-using Commons.Tools;
 
 namespace AlteRex.GUIlogic.Status
 {

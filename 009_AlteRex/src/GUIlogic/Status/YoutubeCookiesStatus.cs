@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder; 
 using System.Drawing;
 using System.Collections.Generic;
 using Commons.DataManager;
@@ -27,33 +28,33 @@ namespace AlteRex.GUIlogic.Status
                 // Unmatched browser types leave the icon null and the row is still added.
                 switch (pair.Browser)
                 {
-                    case BrowserTypeFinder.BrowserType.Chrome:
+                    case BrowserTypeFinder.BrowserType.CHROME:
                         image = Resources.Chrome_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.FireFox:
+                    case BrowserTypeFinder.BrowserType.FIREFOX_3:
                         image = Resources.Firefox_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.FireFox64:
+                    case BrowserTypeFinder.BrowserType.FIREFOX_2:
                         image = Resources.Firefox_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.IE:
+                    case BrowserTypeFinder.BrowserType.INTERNET_EXPLORER:
                         image = Resources.IE_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.Netscape:
+                    case BrowserTypeFinder.BrowserType.NAVIGATOR:
                         image = Resources.Netscape_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.Opera:
+                    case BrowserTypeFinder.BrowserType.OPERA:
                         image = Resources.Opera_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.Opera64:
+                    case BrowserTypeFinder.BrowserType.OPERA_10:
                         image = Resources.Opera_small;
                         break;
-                    case BrowserTypeFinder.BrowserType.Safari:
+                    case BrowserTypeFinder.BrowserType.SAFARI:
                         image = Resources.Safari_small;
                         break;
                     // This icon comes from the plugin's own resources, unlike the other browser
                     // icons.
-                    case BrowserTypeFinder.BrowserType.Youtube:
+                    case BrowserTypeFinder.BrowserType.UNKNOWN_BROWSER_TYPE:
                         image = AlteRex.Properties.Resources.Google_YouTube_40;
                         break;
                 }

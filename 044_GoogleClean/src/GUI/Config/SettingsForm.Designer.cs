@@ -29,7 +29,7 @@ namespace GoogleClean.GUI.Config
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(SettingsForm));
+            var resources = new global::AlteRex.Properties.BlankResources(typeof(SettingsForm));
             this.defaultLookAndFeel1 = new DevExpress.LookAndFeel.DefaultLookAndFeel(this.components);
             this.groupLangunage = new DevExpress.XtraEditors.GroupControl();
             this.labelLanguagesDesc = new DevExpress.XtraEditors.LabelControl();

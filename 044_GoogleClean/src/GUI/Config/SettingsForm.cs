@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 namespace GoogleClean.GUI.Config
 {
     using System;
@@ -9,7 +10,7 @@ namespace GoogleClean.GUI.Config
     using Commons.SettingsClasses;
     using AbFlexTrans;
     using DevExpress.XtraEditors.Controls;
-    using global::AntiBrowserSpy.GUI.AgsConfig;
+    using global::AlteRex.GUI.AgsConfig;
 
     /// <summary>
     /// Form for the Settings

@@ -3,7 +3,6 @@ using System.IO;
 using BrowserLibs.Cleanup.Interfaces;
 using Commons.DataManager;
 using Commons.Helper;
-using Commons.UI.Source;
 using CleanupPlugin.Logic.HelperClasses.Interfaces;
 
 namespace BrowserLibs.Cleanup.AppleSafari

@@ -156,7 +156,7 @@ namespace BrowserLibs.Cleanup.AppleSafari
 
 					// The display key is Name@Domain, for example "SID@.example.com"; a missing
 					// key leaves its part empty.
-					CookieListItem ci = new CookieListItem(sourceURL + '@' + requestURL, BrowserType.AppleSafari)
+					CookieListItem ci = new CookieListItem(sourceURL + '@' + requestURL, BrowserType.SAFARI)
 					                    	{CookiePath = createdString};
 
 					bool isCookieProtected = CookieDataManager.IsCookieProtected(ci);
@@ -168,13 +168,13 @@ namespace BrowserLibs.Cleanup.AppleSafari
 				}
 
 			//Notify GUI
-			StaticActionsHub.RefreshCookieList(BrowserType.AppleSafari, false, cookiesList);
-			StaticActionsHub.RefreshCookieList(BrowserType.AppleSafari, true, protectedCookiesList);
+			StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, false, cookiesList);
+			StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, true, protectedCookiesList);
 
 			// Called only after both lists are complete, so it can compare protected entries
 			// against the full set of cookies now in the file.
 			CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList,
-			                                                    BrowserType.AppleSafari);
+			                                                    BrowserType.SAFARI);
 		}
 
 		public bool CleanNeeded()

@@ -110,7 +110,7 @@ namespace BrowserLibs.Cleanup.AppleSafari
 
 			StaticDataManager.DeleteFile(pathToLastSessionPlist);
 
-			StaticActionsHub.DeleteHistry(true, BrowserType.AppleSafari);
+			StaticActionsHub.DeleteHistry(true, BrowserType.SAFARI);
 
 			RefreshHistoryEntries();
 		}

@@ -23,7 +23,7 @@ namespace BrowserLibs.Cleanup.Cookies
 		/// <summary>
 		/// The Object for which the List of cookie should be constructed.
 		/// </summary>
-		private readonly List<CookieListItem> cookieList = CookieDataManager.RefreshAndGetCookieLists(BrowserType.InternetExplorer);
+		private readonly List<CookieListItem> cookieList = CookieDataManager.RefreshAndGetCookieLists(BrowserType.INTERNET_EXPLORER);
 
 		#region IEnumerable Member
 
@@ -149,7 +149,7 @@ namespace BrowserLibs.Cleanup.Cookies
 		public object AddNew()
 		{
 			//create new item
-			CookieListItem item = new CookieListItem("new Item", BrowserType.InternetExplorer);
+			CookieListItem item = new CookieListItem("new Item", BrowserType.INTERNET_EXPLORER);
 			//add
 			cookieList.Add(item);
 			//return new item

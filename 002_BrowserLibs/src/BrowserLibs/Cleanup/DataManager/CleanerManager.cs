@@ -1,10 +1,8 @@
 using System;
 using BrowserLibs.Cleanup.InternetExplorer;
 using BrowserLibs.Cleanup.Interfaces;
-using BrowserLibs.Cleanup.Opera10;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
-using Commons.Entry;
 using Commons.Helper;
 
 
@@ -52,40 +50,40 @@ namespace BrowserLibs.Cleanup.DataManager
 			// with only the cleaners made before the throw.
 			try
 			{
-				ieCacheCleaner = new ExplorerCleaner();
+				ieCacheCleaner = new NetscapeCleaner();
 
 				// Cache and download-list fields for the same browser hold separate instances of
 				// the same class, so state in one is not seen by the other.
-				ff2CacheCleaner = new BrowserCacheCleaner();
+				ff2CacheCleaner = new MozillaFirefox2.Firefox2Cleaner();
 
-				ff3CacheCleaner = new BrowserCleaner();
+				ff3CacheCleaner = new MozillaFirefox3.Firefox3Cleaner();
 
-				chCacheCleaner = new ChromeCleaner();
+				chCacheCleaner = new GoogleChrome.ChromeCleaner();
 
-				opCacheCleaner = new OperaCleaner();
+				opCacheCleaner = new Opera.OperaCleaner();
 
-				nnCacheCleaner = new NetscapeCleaner();
+				nnCacheCleaner = new NetscapeNavigator.NavigatorCleaner();
 
-				sfCacheCleaner = new SafariCleaner();
+				sfCacheCleaner = new AppleSafari.SafariCleaner();
 
 
-				ff2DownloadCleaner = new BrowserCacheCleaner();
+				ff2DownloadCleaner = new MozillaFirefox2.Firefox2Cleaner();
 
-				ff3DownloadCleaner = new BrowserCleaner();
+				ff3DownloadCleaner = new MozillaFirefox3.Firefox3Cleaner();
 
-				chDownloadCleaner = new ChromeCleaner();
+				chDownloadCleaner = new GoogleChrome.ChromeCleaner();
 
-				opDownloadCleaner = new OperaCleaner();
+				opDownloadCleaner = new Opera.OperaCleaner();
 
-				nnDownloadCleaner = new NetscapeCleaner();
+				nnDownloadCleaner = new NetscapeNavigator.NavigatorCleaner();
 
-				sfDownloadCleaner = new SafariCleaner();
+				sfDownloadCleaner = new AppleSafari.SafariCleaner();
 
 
 				// Only this browser has an offline-content cleaner.
-				ff3OfflineContentCleaner = new BrowserCleaner();
+				ff3OfflineContentCleaner = new MozillaFirefox3.Firefox3Cleaner();
 
-				flashPlayerCooliesCleaner = new FlashPlayerCookieCleaner();
+				flashPlayerCooliesCleaner = new Windows.FlashPlayerCleaner();
 			}
 			catch (Exception ex)
 			{

@@ -1,7 +1,6 @@
 using System;
 using BrowserLibs.Cleanup.InternetExplorer;
 using BrowserLibs.Cleanup.Interfaces;
-using BrowserLibs.Cleanup.Opera10;
 using Commons.Helper;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
@@ -14,25 +13,21 @@ namespace BrowserLibs.Cleanup.DataManager
 	/// </summary>
 	public class HistroyDataManager
 	{
-		private static readonly IHistoryProvider explorerHistoryProvider = new InternetExplorerHistoryProvider();
+		private static readonly IHistoryProvider explorerHistoryProvider = new ExplorerHistoryProvider();
 
-		private static readonly IHistoryProvider firefoxHistoryProvider = new HistoryCleaner();
+		private static readonly IHistoryProvider firefoxHistoryProvider = new MozillaFirefox2.Firefox2HistoryProvider();
 
-		private static readonly IHistoryProvider firefox3HistoryProvider = new AppDataHistoryProvider();
+		private static readonly IHistoryProvider firefox3HistoryProvider = new MozillaFirefox3.Firefox3HistoryProvider();
 
-		/// <summary>
-		/// The chrome and opera field names do not match the provider types assigned to them. Calls
-		/// route by field, not by type name.
-		/// </summary>
-		private static readonly IHistoryProvider chromeHistoryProvider = new Firefox2HistoryProvider();
+		private static readonly IHistoryProvider chromeHistoryProvider = new GoogleChrome.ChromeHistoryProvider();
 
-		private static readonly IHistoryProvider operaHistoryProvider = new NetscapeHistoryProvider();
+		private static readonly IHistoryProvider operaHistoryProvider = new Opera.OperaHistoryProvider();
 
-		private static readonly IHistoryProvider safariHistoryProvider = new SafariHistoryProvider();
+		private static readonly IHistoryProvider safariHistoryProvider = new AppleSafari.SafariHistoryProvider();
 
-		private static readonly IHistoryProvider operaHistoryProvider10 = new Opera10HistoryProvider();
+		private static readonly IHistoryProvider operaHistoryProvider10 = new Opera.OperaHistoryProvider();
 
-		private static readonly IHistoryProvider foxmajigHistoryProvider = new OtherBrowserHistoryProvider();
+		private static readonly IHistoryProvider foxmajigHistoryProvider = new AppDataHistoryProvider();
 
 		/// <summary>
 		/// Does nothing when cleanup is disabled. Opera10 has no case here, so no refresh happens
@@ -49,31 +44,31 @@ namespace BrowserLibs.Cleanup.DataManager
 			{
 				switch (bType)
 				{
-					case BrowserType.IE:
+					case BrowserType.INTERNET_EXPLORER:
 						explorerHistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Firefox:
+					case BrowserType.FIREFOX_2:
 						firefoxHistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Firefox3:
+					case BrowserType.FIREFOX_3:
 						firefox3HistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Chrome:
+					case BrowserType.CHROME:
 						chromeHistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Opera:
+					case BrowserType.OPERA:
 						operaHistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Safari:
+					case BrowserType.SAFARI:
 						safariHistoryProvider.RefreshHistoryEntries();
 
 						break;
-					case BrowserType.Foxmajig:
+					case BrowserType.GLOBAL_SETTINGS:
 						foxmajigHistoryProvider.RefreshHistoryEntries();
 
 						break;
@@ -97,35 +92,35 @@ namespace BrowserLibs.Cleanup.DataManager
 			{
 				switch (bType)
 				{
-					case BrowserType.IE:
+					case BrowserType.INTERNET_EXPLORER:
 						explorerHistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Firefox:
+					case BrowserType.FIREFOX_2:
 						firefoxHistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Firefox3:
+					case BrowserType.FIREFOX_3:
 						firefox3HistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Chrome:
+					case BrowserType.CHROME:
 						chromeHistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Opera:
+					case BrowserType.OPERA:
 						operaHistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Opera10:
+					case BrowserType.OPERA_10:
 						operaHistoryProvider10.DeleteHistroy();
 
 						break;
-					case BrowserType.Safari:
+					case BrowserType.SAFARI:
 						safariHistoryProvider.DeleteHistroy();
 
 						break;
-					case BrowserType.Foxmajig:
+					case BrowserType.GLOBAL_SETTINGS:
 						foxmajigHistoryProvider.DeleteHistroy();
 
 						break;
@@ -151,31 +146,31 @@ namespace BrowserLibs.Cleanup.DataManager
 			{
 				switch (bType)
 				{
-					case BrowserType.IE:
+					case BrowserType.INTERNET_EXPLORER:
 
 						return explorerHistoryProvider.CleanNeeded();
 
-					case BrowserType.Firefox:
+					case BrowserType.FIREFOX_2:
 
 						return firefoxHistoryProvider.CleanNeeded();
 
-					case BrowserType.Firefox3:
+					case BrowserType.FIREFOX_3:
 
 						return firefox3HistoryProvider.CleanNeeded();
 
-					case BrowserType.Chrome:
+					case BrowserType.CHROME:
 
 						return chromeHistoryProvider.CleanNeeded();
 
-					case BrowserType.Opera:
+					case BrowserType.OPERA:
 
 						return operaHistoryProvider.CleanNeeded();
 
-					case BrowserType.Safari:
+					case BrowserType.SAFARI:
 
 						return safariHistoryProvider.CleanNeeded();
 
-					case BrowserType.Foxmajig:
+					case BrowserType.GLOBAL_SETTINGS:
 
 						return foxmajigHistoryProvider.CleanNeeded();
 				}

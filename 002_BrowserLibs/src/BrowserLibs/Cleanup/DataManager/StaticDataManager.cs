@@ -1,6 +1,5 @@
 using System;
 using Commons.DataManager.BrowserTypeFinder;
-using Commons.Entry;
 using Commons.Helper;
 
 using Microsoft.Win32;

@@ -5,7 +5,6 @@ using BrowserLibs.Cleanup.Interfaces;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.Helper;
-using Commons.UI.Source;
 
 namespace BrowserLibs.Cleanup.GoogleChrome
 {

@@ -57,8 +57,8 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 		public void DeleteCookiesList(List<CookieListItem> cookiesDeleteList)
 		{
 			//don't do anything if a running instance is detected or if chrome is ignored
-			if (BrowserFinder.IsBrowserIgnored(BrowserType.GoogleChrome) ||
-				BrowserFinder.IsBrowserRunning(BrowserType.GoogleChrome))
+			if (BrowserFinder.IsBrowserIgnored(BrowserType.CHROME) ||
+				BrowserFinder.IsBrowserRunning(BrowserType.CHROME))
 			{
 				RefreshCookiesList();
 				return;
@@ -160,8 +160,8 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 			cookiesList.Clear();
 			protectedCookiesList.Clear();
 			//don't read anything if a running instance is detected or if chrome is ignored
-			if (!BrowserFinder.IsBrowserIgnored(BrowserType.GoogleChrome) &&
-				!BrowserFinder.IsBrowserRunning(BrowserType.GoogleChrome))
+			if (!BrowserFinder.IsBrowserIgnored(BrowserType.CHROME) &&
+				!BrowserFinder.IsBrowserRunning(BrowserType.CHROME))
 			{
 				try
 				{
@@ -192,7 +192,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 
 						// The key is name@host and CookiePath holds creation_utc, the same layout
 						// as the Safari entries.
-						var ci = new CookieListItem (c2 + '@' + c3, BrowserType.GoogleChrome)
+						var ci = new CookieListItem (c2 + '@' + c3, BrowserType.CHROME)
 	                             {
 	                                 CookiePath = c1,
 	                                 Host = c3,
@@ -229,10 +229,10 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 
 			// The GUI is notified even when Chrome was skipped or the read failed, so it shows
 			// whatever the lists hold.
-			StaticActionsHub.RefreshCookieList(BrowserType.GoogleChrome, false, cookiesList);
-			StaticActionsHub.RefreshCookieList(BrowserType.GoogleChrome, true, protectedCookiesList);
+			StaticActionsHub.RefreshCookieList(BrowserType.CHROME, false, cookiesList);
+			StaticActionsHub.RefreshCookieList(BrowserType.CHROME, true, protectedCookiesList);
 
-			CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.GoogleChrome);
+			CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.CHROME);
 		}
 
 		public bool CleanNeeded()
@@ -246,7 +246,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 
 		private static string GetPathToCookies()
 		{
-			return BrowserFinder.GetChromeUserProfilePath("cookies");
+			return BrowserFinder.GetChromeUserProfilePath("Cookies");
 		}
 
 		/// <summary>

@@ -43,7 +43,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
         {
             try
             {
-                string dbFilesPath = BrowserFinder.GetChromeUserProfilePath();
+                string dbFilesPath = BrowserFinder.GetChromeUserProfilePath("");
                 foreach (var dbFilePath in Directory.GetFiles(dbFilesPath))
                 {
                     try
@@ -478,7 +478,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
                     if (TableOperationHelper.HasTableRows(chromeHistoryDbFile, tableName))
                         return true;
 
-                string dbFilesPath = BrowserFinder.GetChromeUserProfilePath();
+                string dbFilesPath = BrowserFinder.GetChromeUserProfilePath("");
                 foreach (var dbFilePath in Directory.GetFiles(dbFilesPath))
                 {
                     try

@@ -34,7 +34,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
         {
             // Browsers reported as IE 8 or higher keep cookies in per-user subfolders under the
             // cookies folder. Older ones keep them flat in that folder.
-            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 8))
+            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 8))
             {
                 //IE 8 or higher
                 RefreshCookiesListV8();
@@ -46,8 +46,8 @@ namespace BrowserLibs.Cleanup.InternetExplorer
             }
             // Listeners get the unprotected and protected lists separately, always after they were
             // rebuilt, so the UI can show both groups.
-            StaticActionsHub.RefreshCookieList(BrowserType.InternetExplorer, false, cookiesList);
-            StaticActionsHub.RefreshCookieList(BrowserType.InternetExplorer, true, protectedCookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, cookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, true, protectedCookiesList);
         }
 
         /// <summary>
@@ -105,7 +105,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
         {
             // Runs before the lists are cleared below, so it sees the entries from the previous
             // scan.
-            CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.InternetExplorer);
+            CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.INTERNET_EXPLORER);
             List<DirectoryInfo> folders;
             string cookieFolder;
             try
@@ -152,7 +152,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
                             {
                                 // Every ".txt" occurrence is removed, not only the extension.
                                 domain = domain.Replace(".txt", "");
-                                CookieListItem cookie = new CookieListItem(domain, BrowserType.InternetExplorer);
+                                CookieListItem cookie = new CookieListItem(domain, BrowserType.INTERNET_EXPLORER);
                                 cookie.CookiePath = filename;
                                 bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
                                 if (!cookieProtected)
@@ -197,7 +197,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
             try
             {
                 // Runs before the lists are cleared, as in the IE 8 branch.
-                CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.InternetExplorer);
+                CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList, BrowserType.INTERNET_EXPLORER);
                 cookieFolder = Environment.GetFolderPath(Environment.SpecialFolder.Cookies);
                 cookiesList.Clear();
                 protectedCookiesList.Clear();
@@ -217,7 +217,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
                             continue;
                         }
                         domain = domain.Replace(".txt", "");
-                        CookieListItem cookie = new CookieListItem(domain, BrowserType.InternetExplorer);
+                        CookieListItem cookie = new CookieListItem(domain, BrowserType.INTERNET_EXPLORER);
                         cookie.CookiePath = path;
                         bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
                         if (!cookieProtected)

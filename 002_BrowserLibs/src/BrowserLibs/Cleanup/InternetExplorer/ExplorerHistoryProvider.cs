@@ -66,7 +66,7 @@ namespace BrowserLibs.Cleanup.InternetExplorer
             // time.
             Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("AntiBrowserSpy.IE.NonDeletableFiles", nonDeletableString);
             // Always reports success, even when some files could not be deleted.
-            StaticActionsHub.DeleteHistry(true, BrowserType.InternetExplorer);
+            StaticActionsHub.DeleteHistry(true, BrowserType.INTERNET_EXPLORER);
             RefreshHistoryEntries();
             alreadyCleanend = true;
         }

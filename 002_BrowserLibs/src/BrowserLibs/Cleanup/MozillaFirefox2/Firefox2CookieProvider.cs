@@ -9,7 +9,6 @@ using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.DataManager.FileFinder;
 using Commons.Helper;
-using DataManager.CookieManager;
 
 namespace BrowserLibs.Cleanup.MozillaFirefox2
 {
@@ -51,7 +50,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 if (cookieFileReaders.Count > 0)
                 {
                     cookieFileReader =
-                        UserProfileFinder.GetReaderForSelectedProfile(cookieFileReaders,BrowserType.Firefox);
+                        UserProfileFinder.GetReaderForSelectedProfile(cookieFileReaders,BrowserType.FIREFOX_2);
                     if (cookieFileReader != null)
                     {
                         textEncoding = cookieFileReader.CurrentEncoding;
@@ -99,7 +98,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 string[] splitted = cookieLine.Split(new string[] { "\t" }, StringSplitOptions.None);
                 string domain = splitted[5];
                 string issuer = splitted[0];
-                CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.Firefox);
+                CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.FIREFOX_2);
                 cookie.CookiePath = domain + '@' + issuer;
                 bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
                 if (cookieProtected)
@@ -138,7 +137,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 Logger.LogError("FF2: RefreshCookiesList: No Readers for cookies.txt replied.");
                 return;
             }
-            StreamReader cookieReader = UserProfileFinder.GetReaderForSelectedProfile(cookieFiles,BrowserType.Firefox);
+            StreamReader cookieReader = UserProfileFinder.GetReaderForSelectedProfile(cookieFiles,BrowserType.FIREFOX_2);
             if (cookieReader == null)
             {
                 Logger.LogError("Firefox2CookieProvider.RefreshCookiesList(): No reader for Firefox profile found");
@@ -172,7 +171,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                     // identifier like "name@host".
                     string domain = splitted[5];
                     string issuer = splitted[0];
-                    CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.Firefox);
+                    CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.FIREFOX_2);
                     cookie.CookiePath = domain + '@' + issuer;
                     bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
                     if (!cookieProtected)
@@ -191,11 +190,11 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                     //Don't add it, go ahead
                 }
             }
-            StaticActionsHub.RefreshCookieList(BrowserType.Firefox, false, cookiesList);
-            StaticActionsHub.RefreshCookieList(BrowserType.Firefox, true, protectedCookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.FIREFOX_2, false, cookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.FIREFOX_2, true, protectedCookiesList);
             // Unlike the IE provider, this runs after the lists are rebuilt and after listeners
             // were notified.
-            CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList,BrowserType.Firefox);
+            CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList,BrowserType.FIREFOX_2);
         }
         /// <summary>
         /// Checks whether cleaning of cookies list is needed

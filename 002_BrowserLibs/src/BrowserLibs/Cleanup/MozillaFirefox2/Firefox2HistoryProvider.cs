@@ -41,7 +41,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 bool deleted = !File.Exists(file);
                 // One result is reported per file found, and it is reported under the Chrome
                 // browser type.
-                StaticActionsHub.DeleteHistry(deleted, BrowserType.Chrome);
+                StaticActionsHub.DeleteHistry(deleted, BrowserType.CHROME);
             }
 
         }

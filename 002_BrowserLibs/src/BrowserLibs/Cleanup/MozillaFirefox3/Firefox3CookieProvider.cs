@@ -4,11 +4,8 @@ using System.Data;
 using System.Data.SQLite;
 using System.IO;
 using BrowserLibs.DataManager.Cookies;
-using BrowserLibs.DataManager.FileImporterExporter;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
-using Commons.DataManager.RegistryManager;
-using Commons.DataManager.UacManager;
 using Commons.Helper;
 using BrowserLibs.Cleanup.EventManager;
 using BrowserLibs.Cleanup.Interfaces;
@@ -52,8 +49,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 if (StaticDataManager.EnableOnlyAntiGooleSpy)
                 {
                     // Skip deletion while the browser is ignored or running
-                    if (BrowserFinder.IsBrowserIgnored(BrowserType.Firefox) ||
-                        BrowserFinder.IsBrowserRunning(BrowserType.Firefox))
+                    if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3) ||
+                        BrowserFinder.IsBrowserRunning(BrowserType.FIREFOX_3))
                     {
                         // The list is still refreshed so callers see the current state, but
                         // nothing is deleted and the cleaned flag is left unset.
@@ -296,8 +293,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
             _cookiesList.Clear();
             _protectedCookiesList.Clear();
 
-            if (BrowserFinder.IsBrowserIgnored(BrowserType.Firefox) ||
-                BrowserFinder.IsBrowserRunning(BrowserType.Firefox))
+            if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3) ||
+                BrowserFinder.IsBrowserRunning(BrowserType.FIREFOX_3))
                 return;
 
             string connectionString =
@@ -323,7 +320,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                             // The source key is "name@host", so cookies differing only in path
                             // share a source; the display name adds the path to tell them apart.
                             // CookiePath holds the row id, not a path.
-                            CookieListItem cookieItem = new CookieListItem(nameResult + "@" + hostResult, BrowserType.Firefox);
+                            CookieListItem cookieItem = new CookieListItem(nameResult + "@" + hostResult, BrowserType.FIREFOX_3);
                             cookieItem.DisplayName = nameResult + "@" + hostResult + pathResult;
                             cookieItem.CookiePath = idResult;
                             cookieItem.Host = hostResult;
@@ -373,12 +370,12 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
 
             // Unprotected and protected lists are published separately; the bool selects which
             // one.
-            StaticActionsHub.RefreshCookieList(BrowserType.Firefox, false, _cookiesList);
-            StaticActionsHub.RefreshCookieList(BrowserType.Firefox, true, _protectedCookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.FIREFOX_3, false, _cookiesList);
+            StaticActionsHub.RefreshCookieList(BrowserType.FIREFOX_3, true, _protectedCookiesList);
 
             // Uses both current lists so protected entries whose cookie has disappeared can be
             // dropped from the protection records.
-            CookieDataManager.DeleteNonExistantProtectedCookies(_cookiesList, _protectedCookiesList, BrowserType.Firefox);
+            CookieDataManager.DeleteNonExistantProtectedCookies(_cookiesList, _protectedCookiesList, BrowserType.FIREFOX_3);
         }
 
         public bool CleanNeeded()
@@ -424,7 +421,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
             try
             {
                 Logger.Log("DeleteCookiesFiles : Deleting files");
-                if (BrowserFinder.IsBrowserIgnored(BrowserType.Firefox))
+                if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3))
                 {
                     return;
                 }
@@ -466,7 +463,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         {
             lock (_syncLock)
             {
-                if (BrowserFinder.IsBrowserIgnored(BrowserType.Firefox))
+                if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3))
                 {
                     return (false);
                 }
@@ -518,7 +515,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         {
             lock (_syncLock)
             {
-                if (BrowserFinder.IsBrowserIgnored(BrowserType.Firefox))
+                if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3))
                 {
                     return;
                 }

@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -136,7 +137,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
 
                 // The UI is told the history was deleted even if single statements failed, since
                 // those failures were only logged.
-                StaticActionsHub.DeleteHistry(true, BrowserTypeFinder.BrowserType.MozillaFirefox3);
+                StaticActionsHub.DeleteHistry(true, BrowserTypeFinder.BrowserType.FIREFOX_3);
                 RefreshHistoryEntries();
             }
             catch (TimeoutException e)
@@ -152,7 +153,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 // During scheduled runs a running Firefox is expected to hold the file, so that
                 // failure is not logged.
                 bool showException = true;
-                if (StaticDataManager.RunningScheduledTasks && ProcessChecker.IsActive(KnownProcess.Firefox))
+                if (StaticDataManager.RunningScheduledTasks && ProcessChecker.IsActive(KnownProcess.FireFox))
                 {
                     showException = false;
                 }

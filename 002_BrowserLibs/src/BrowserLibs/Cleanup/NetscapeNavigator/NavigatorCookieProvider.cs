@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -40,7 +41,7 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
             string newCookiesTxt = "";
 
             List<StreamReader> readerList = StaticFileFinder.OpenFile("APPDATA", @"\Netscape\Navigator\Profiles\*\cookies.txt");
-            StreamReader aReader = UserProfileFinder.GetReaderForSelectedProfile(readerList, BrowserTypeFinder.BrowserType.NetscapeNavigator);
+            StreamReader aReader = UserProfileFinder.GetReaderForSelectedProfile(readerList, BrowserTypeFinder.BrowserType.NAVIGATOR);
 
             // The encoding is kept so the file is written back in the same encoding it was read
             // with.
@@ -69,7 +70,7 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
                 string host = parts[0];
                 // The cookie key is name@host, e.g. "id@.example.com"; protection is looked up by
                 // that key.
-                var cookie = new CookieListItem(name + "@" + host, BrowserTypeFinder.BrowserType.NetscapeNavigator);
+                var cookie = new CookieListItem(name + "@" + host, BrowserTypeFinder.BrowserType.NAVIGATOR);
                 cookie.CookiePath = name + "@" + host;
                 bool result = CookieDataManager.IsCookieProtected(cookie);
 
@@ -115,7 +116,7 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
                     string[] parts = line.Split(new[] { ("\t") }, StringSplitOptions.None);
                     string name = parts[5];
                     string host = parts[0];
-                    var cookie = new CookieListItem(name + "@" + host, BrowserTypeFinder.BrowserType.NetscapeNavigator);
+                    var cookie = new CookieListItem(name + "@" + host, BrowserTypeFinder.BrowserType.NAVIGATOR);
                     cookie.CookiePath = name + "@" + host;
                     bool result = CookieDataManager.IsCookieProtected(cookie);
 
@@ -131,11 +132,11 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
 
                 // The UI lists and stale-protection cleanup are updated after each profile file,
                 // with lists that add up over all profiles so far.
-                StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NetscapeNavigator, false, cookiesList);
-                StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NetscapeNavigator, true,
+                StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NAVIGATOR, false, cookiesList);
+                StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NAVIGATOR, true,
                                                    protectedCookiesList);
                 CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList,
-                                                                    BrowserTypeFinder.BrowserType.NetscapeNavigator);
+                                                                    BrowserTypeFinder.BrowserType.NAVIGATOR);
             }
         }
 

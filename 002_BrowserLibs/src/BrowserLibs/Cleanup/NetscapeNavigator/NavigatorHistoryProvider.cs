@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 namespace BrowserLibs.Cleanup.NetscapeNavigator
 {
     using System;
@@ -33,7 +34,7 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
                 bool fileDeleted = ! File.Exists(histFile);
 
                 // ReSharper restore RedundantAssignment
-                StaticActionsHub.DeleteHistry(fileDeleted, BrowserTypeFinder.BrowserType.NetscapeNavigator);
+                StaticActionsHub.DeleteHistry(fileDeleted, BrowserTypeFinder.BrowserType.NAVIGATOR);
             }
         }
 

@@ -53,8 +53,8 @@ namespace BrowserLibs.Cleanup.Opera
     /// </summary>
     public void RefreshCookiesList()
     {
-      StaticActionsHub.RefreshCookieList(BrowserType.OperaPortable, false, null);
-      StaticActionsHub.RefreshCookieList(BrowserType.OperaPortable, true, null);
+      StaticActionsHub.RefreshCookieList(BrowserType.OPERA, false, null);
+      StaticActionsHub.RefreshCookieList(BrowserType.OPERA, true, null);
     }
 
     public bool CleanNeeded()

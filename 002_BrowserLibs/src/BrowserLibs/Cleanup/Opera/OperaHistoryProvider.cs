@@ -36,7 +36,7 @@ namespace BrowserLibs.Cleanup.Opera
         bool success = !File.Exists(myOperaFile);
         // Open instances are told about the result before the other files are deleted, so a
         // failure further down does not stop this notice.
-        StaticActionsHub.DeleteHistry(success, BrowserType.OperaPortable);
+        StaticActionsHub.DeleteHistry(success, BrowserType.OPERA);
 
         //delete voice files
         string voiceDir =

@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -159,7 +160,7 @@ namespace BrowserLibs.Cleanup.Opera15
                         string path = dataReader[3].ToString();
                         // The key is name@host as with the other browsers; CookiePath holds the
                         // creation time, which serves as a row identifier.
-                        var peaceCookie = new CookieListItem(name + '@' + host, BrowserTypeFinder.BrowserType.Opera15)
+                        var peaceCookie = new CookieListItem(name + '@' + host, BrowserTypeFinder.BrowserType.OPERA_10)
                         {
                             CookiePath = file,
                             Host = host,

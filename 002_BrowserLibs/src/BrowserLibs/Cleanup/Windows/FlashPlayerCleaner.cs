@@ -101,7 +101,7 @@ namespace BrowserLibs.Cleanup.Windows
           "Macromedia\\Flash Player\\#SharedObjects");
 
         if (Directory.Exists(path1))
-          StaticDataManager.RecursivelyDeleteFilesOrDirectories(path1);
+          Commons.DataManager.StaticDataManager.RecursivelyDeleteFilesOrDirectories(path1);
       }
       catch (Exception e)
       {
@@ -126,7 +126,7 @@ namespace BrowserLibs.Cleanup.Windows
         {
           try
           {
-            StaticDataManager.RecursivelyDeleteFilesOrDirectories(path);
+            Commons.DataManager.StaticDataManager.RecursivelyDeleteFilesOrDirectories(path);
           }
           catch (Exception e)
           {
@@ -158,8 +158,8 @@ namespace BrowserLibs.Cleanup.Windows
             {
               // Write protection is taken off before the delete, because a read-only settings.sol
               // would make the delete fail.
-              StaticDataManager.RemoveFileWriteProtection(origFile);
-              StaticDataManager.DeleteFile(origFile);
+              Commons.DataManager.StaticDataManager.RemoveFileWriteProtection(origFile);
+              Commons.DataManager.StaticDataManager.DeleteFile(origFile);
             }
             catch (Exception e)
             {
@@ -184,7 +184,7 @@ namespace BrowserLibs.Cleanup.Windows
     /// </summary>
     private static string GetPathToReplacementSolFile()
     {
-      bool suggested = Preferences.IsFeatureSuggested(BrowserFeature.ENABLE_FLASH_PLAYER_COOKIES);
+      bool suggested = BrowserLibs.DataManager.StaticDataManager.IsFeatureSuggested(BrowserFeature.ENABLE_FLASH_PLAYER_COOKIES);
 
       var appStart = Path.Combine(Application.StartupPath, "Descriptions");
 

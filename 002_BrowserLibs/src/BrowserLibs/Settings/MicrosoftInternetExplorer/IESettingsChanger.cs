@@ -1,3 +1,4 @@
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
@@ -7,7 +8,6 @@ using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.Helper;
 using AbSettingsKeeper;
-using BrowserLibs.Settings.BrowserCrossReader;
 using Microsoft.Win32;
 
 
@@ -93,11 +93,11 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
         public Boolean isPhishingEnabled()
         {
 
-            if (!BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 7))
+            if (!BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 7))
             {
                 return false;
             }
-            else if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 9))
+            else if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 9))
             {
                 return isPhishingEnabledInNewIE();
             }
@@ -119,7 +119,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                     // When version 8 is installed the "Enabled" value is read, otherwise
                     // "EnabledV8". The comparison below follows the same split: "1" for version 8
                     // and "01" for version 7.
-                    if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 8))
+                    if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 8))
                         val = reg.GetValue("Enabled");
                     else
                         val = reg.GetValue("EnabledV8");
@@ -134,7 +134,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                     else
                     {
                         string text = val.ToString();
-                        if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 8))
+                        if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 8))
                         {
                             return text.ToLower().Equals("1");
                         }
@@ -156,12 +156,12 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
         public void setPhishingFeature(Boolean enable)
         {
 
-            if (!BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 7))
+            if (!BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 7))
             {
                 return;
             }
 
-            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 9))
+            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 9))
             {
                 setPhishingInNewIE(enable);
                 return;
@@ -854,7 +854,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
         /// </summary>
         public void setErrorURLTransfer(Boolean enable)
         {
-            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 9))
+            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 9))
             {
                 setErrorURLTransferInNewIE(enable);
                 return;
@@ -886,7 +886,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
         /// </summary>
         public bool isErrorURLTransferSet()
         {
-            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 9))
+            if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 9))
             {
                 return isErrorURLTransferSetNewIE();
             }
@@ -972,7 +972,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                 object val;
                 // On version 9 and above the version 8 check also succeeds, so "EnabledV9" is read
                 // here.
-                if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 8))
+                if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 8))
                     val = reg.GetValue("EnabledV9");
                 else
                     val = reg.GetValue("EnabledV8");
@@ -985,7 +985,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                 else
                 {
                     string text = val.ToString();
-                    if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.InternetExplorer, true, 9))
+                    if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 9))
                     {
                         return text.ToLower().Equals("1");
                     }

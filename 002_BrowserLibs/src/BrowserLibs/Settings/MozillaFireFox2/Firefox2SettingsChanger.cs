@@ -1,3 +1,4 @@
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -109,10 +110,10 @@ namespace BrowserLibs.Settings.MozillaFireFox2
         private static StreamReader openSettingsFile()
         {
             //%APPDATA%\Mozilla\Firefox\Profiles\*\prefs.js
-            List<StreamReader> readers = StaticDataManager.OpenSettingsFile("APPDATA", "\\Mozilla\\Firefox\\Profiles\\*\\prefs.js");
+            List<StreamReader> readers = BrowserLibs.DataManager.StaticDataManager.OpenSettingsFile("APPDATA", "\\Mozilla\\Firefox\\Profiles\\*\\prefs.js");
             // lastUsedReader must be set here because writeSettingsFile maps this same reader back
             // to its file path.
-            lastUsedReader = UserProfileFinder.GetReaderForSelectedProfile(readers, BrowserTypeFinder.BrowserType.FireFox2);
+            lastUsedReader = UserProfileFinder.GetReaderForSelectedProfile(readers, BrowserTypeFinder.BrowserType.FIREFOX_2);
             return lastUsedReader;
         }
         
@@ -184,7 +185,7 @@ namespace BrowserLibs.Settings.MozillaFireFox2
             // This depends on lastUsedReader still holding the reader from the preceding read in
             // setFeature.
             string path = StaticFileFinder.filePathReaderMapping[lastUsedReader];
-            StaticDataManager.WriteSettingsFile(path, content, encoding);
+            BrowserLibs.DataManager.StaticDataManager.WriteSettingsFile(path, content, encoding);
         }
 
         public bool DomCookiesEnabled()

@@ -20,9 +20,9 @@ namespace BrowserLibs.Settings.MozillaFireFox3
     public class Firefox3SettingsChanger : IAnonymizeUserAgent, IAutocompleteFormApi, IDomCookies, IPhishingApi, IRememberPassword
     {
         /// <summary>
-        /// Built once per instance, using the installed Firefox 3 version when one is found.
+        /// Built on each use, using the installed Firefox 3 version when one is found.
         /// </summary>
-        readonly string USER_AGENT = getUserAgentForBrowserVersion();
+        string USER_AGENT { get { return getUserAgentForBrowserVersion(); } }
 
         public Firefox3SettingsChanger()
         {
@@ -81,8 +81,8 @@ namespace BrowserLibs.Settings.MozillaFireFox3
 
                 try
                 {
-                    List<StreamReader> readers = StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
-                    reader = UserProfileFinder.GetReaderForSelectedProfile(readers, BrowserType.FireFox3);
+                    List<StreamReader> readers = BrowserLibs.DataManager.StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
+                    reader = UserProfileFinder.GetReaderForSelectedProfile(readers, BrowserType.FIREFOX_3);
                     text = reader.ReadToEnd();
                 }
                 catch (NullReferenceException ex)
@@ -127,8 +127,8 @@ namespace BrowserLibs.Settings.MozillaFireFox3
                 System.IO.StreamReader reader = null;
                 try
                 {
-                    var settingsFile = StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
-                    reader = UserProfileFinder.GetReaderForSelectedProfile(settingsFile, BrowserType.FireFox3);
+                    var settingsFile = BrowserLibs.DataManager.StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
+                    reader = UserProfileFinder.GetReaderForSelectedProfile(settingsFile, BrowserType.FIREFOX_3);
                     fileContent = reader.ReadToEnd();
                     // Captured before Close so the rewrite keeps the original encoding.
                     encoding = reader.CurrentEncoding;
@@ -194,7 +194,7 @@ namespace BrowserLibs.Settings.MozillaFireFox3
                 // The lookup is keyed by the reader object, so it must be the same instance
                 // returned for the selected profile.
                 string filePath = StaticFileFinder.filePathReaderMapping[reader];
-                StaticDataManager.WriteSettingsFile(filePath, fileContent, encoding);
+                BrowserLibs.DataManager.StaticDataManager.WriteSettingsFile(filePath, fileContent, encoding);
             }
             catch (Exception ex)
             {
@@ -225,7 +225,7 @@ namespace BrowserLibs.Settings.MozillaFireFox3
         {
             string version = LookupStrings.dr(1413622023); //current default
 
-            var ff3 = BrowserFinder.GetBrowserByType(BrowserType.FireFox3);
+            var ff3 = BrowserFinder.GetBrowserByType(BrowserType.FIREFOX_3);
             if (ff3 != null)
             {
                 var ffVersion = ff3.BrowserVersion;
@@ -242,7 +242,7 @@ namespace BrowserLibs.Settings.MozillaFireFox3
         /// </summary>
         public bool IsAnonymized()
         {
-            var readers = StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
+            var readers = BrowserLibs.DataManager.StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
             bool ret = true;
             foreach (var reader in readers)
             {
@@ -278,7 +278,7 @@ namespace BrowserLibs.Settings.MozillaFireFox3
 
             // Applies to every profile's file. Each file is written with its own encoding, and one
             // file's failure does not stop the others.
-            var readers = StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
+            var readers = BrowserLibs.DataManager.StaticDataManager.OpenSettingsFile(LookupStrings.dr(1413643161), LookupStrings.dr(1413622658));
             foreach (var reader in readers)
             {
                 try
@@ -312,7 +312,7 @@ namespace BrowserLibs.Settings.MozillaFireFox3
                     }
 
                     var path = StaticFileFinder.filePathReaderMapping[reader];
-                    StaticDataManager.WriteSettingsFile(path, newFileContent, encoding);
+                    BrowserLibs.DataManager.StaticDataManager.WriteSettingsFile(path, newFileContent, encoding);
                 }
                 catch (Exception ex)
                 {

@@ -86,7 +86,7 @@ namespace AlteRex.GUI.UserControls.Features
             this.pictureStatus.Name = "pictureStatus";
             this.pictureStatus.Size = new System.Drawing.Size(38, 38);
             this.pictureStatus.TabIndex = 54;
-            this.pictureStatus.TooltipKind = Commons.GUI.StateIconControl.TooltipKindType.Feature;
+            this.pictureStatus.TooltipKind = Commons.GUI.StateIconControl.TooltipKindType.ANTI_SPY;
             // 
             // label
             // 

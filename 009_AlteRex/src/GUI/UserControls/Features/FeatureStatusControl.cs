@@ -54,9 +54,9 @@ namespace AlteRex.GUI.UserControls.Features
                     pictureStatus.Enabled = false;
                     // For Chrome the status text changes and the panel is disabled only when the
                     // browser is ignored; otherwise the Chrome status text is left as it was.
-                    if (GoogleApplicationType == GoogleApplicationType.GoogleChrome)
+                    if (GoogleApplicationType == GoogleApplicationType.CHROME)
                     {
-                        if (BrowserFinder.IsBrowserIgnored(BrowserType.GoogleChrome))
+                        if (BrowserFinder.IsBrowserIgnored(BrowserType.CHROME))
                         {
                             labelStatus.Text = StaticLanguageManager.language.GetEntry("GoogleApplicationInstalledControl.ChromeIgnored");
                             // Disabling raises EnabledChanged, which greys the link and routes an
@@ -112,9 +112,9 @@ namespace AlteRex.GUI.UserControls.Features
                 }
 
                 // control disabled
-                if (GoogleApplicationType == GoogleApplicationType.GoogleChrome)
+                if (GoogleApplicationType == GoogleApplicationType.CHROME)
                 {
-                    if (BrowserFinder.IsBrowserIgnored(BrowserType.GoogleChrome))
+                    if (BrowserFinder.IsBrowserIgnored(BrowserType.CHROME))
                     {
                         labelStatus.Text = StaticLanguageManager.language.GetEntry("GoogleApplicationInstalledControl.ChromeIgnored");
                         return;

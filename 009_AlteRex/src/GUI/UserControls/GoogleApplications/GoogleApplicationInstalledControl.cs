@@ -47,9 +47,9 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 
 			// Chrome is the only application whose ignored state is looked up here; for it,
 			// "ignored" replaces the installed or not-installed text.
-			if(applicationType==GoogleApplicationType.GoogleChrome)
+			if(applicationType==GoogleApplicationType.CHROME)
 			{
-				bool isBrowserIgnored=BrowserFinder.IsBrowserIgnored(BrowserType.PreferenceDefault);
+				bool isBrowserIgnored=BrowserFinder.IsBrowserIgnored(BrowserType.GLOBAL_SETTINGS);
 				if(isBrowserIgnored)
 				{
 					lblInstalled.Text = strNotIgnored;
@@ -123,9 +123,9 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			{
 				lblInstalled.Text = strNotInstalled;
 
-				if(applictionType==GoogleApplicationType.GoogleChrome)
+				if(applictionType==GoogleApplicationType.CHROME)
 				{
-					bool isBrowserIgnored=BrowserFinder.IsBrowserIgnored(BrowserType.PreferenceDefault);
+					bool isBrowserIgnored=BrowserFinder.IsBrowserIgnored(BrowserType.GLOBAL_SETTINGS);
 					if(isBrowserIgnored)
 					{
 						lblInstalled.Text = strNotIgnored;
@@ -148,7 +148,7 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 		{
 			switch(applictionType)
 			{
-				case GoogleApplicationType.GoogleChrome:
+				case GoogleApplicationType.CHROME:
 
 					RemoveChromeRemainsDialog dlg = new RemoveChromeRemainsDialog();
 					DialogResult dlgResult = dlg.ShowDialog();

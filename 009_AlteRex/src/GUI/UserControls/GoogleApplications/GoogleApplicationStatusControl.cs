@@ -3,7 +3,6 @@ using System.Collections.Generic;
 
 
 using AbGoogleLib;
-using AbGoogleLib.Helper;
 using AlteRex.GUIlogic.Helpers;
 using Commons.DataManager;
 using Commons.Enums;
@@ -92,7 +91,7 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			int countSecured = 0;
 			foreach (var kvPair in actionsStatusMapping)
 			{
-				if (kvPair.Value == FeatureStatusType.OK || kvPair.Value == FeatureStatusType.NotSet)
+				if (kvPair.Value == FeatureStatusType.SET_TO_DEFINED || kvPair.Value == FeatureStatusType.NO_INFO)
 				{
 					countSecured++;
 				}

@@ -1,8 +1,8 @@
+using AbGoogleLib; 
 using System.Collections.Generic;
 
 
 using System.Drawing;
-using AbGoogleLib.Helper;
 using Commons.DataManager;
 using Commons.Enums;
 using DevExpress.XtraEditors;
@@ -36,12 +36,12 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			gacList.Clear();
 			GoogleApplicationType[] supportedApplications = new GoogleApplicationType[]
 			{
-				GoogleApplicationType.GoogleChrome,
-				GoogleApplicationType.GoogleEarth,
-				GoogleApplicationType.GoogleSearchApp,
-				GoogleApplicationType.GoogleSketchUp,
-				GoogleApplicationType.GoogleTalkApp,
-				GoogleApplicationType.GoogleToolbarIE
+				GoogleApplicationType.CHROME,
+				GoogleApplicationType.EARTH,
+				GoogleApplicationType.UNDEFINED,
+				GoogleApplicationType.UNDEFINED,
+				GoogleApplicationType.TALK,
+				GoogleApplicationType.TOOLBAR_IE
 			};
 			int xdist = 25;
 			int ydist = 7;

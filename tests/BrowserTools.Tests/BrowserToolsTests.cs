@@ -1,0 +1,245 @@
+using System;
+using System.Collections.Generic;
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using AbCookiesLib;
+using AbGoogleLib;
+using BrowserLibs.Cleanup;
+using BrowserLibs.DataManager.Cookies;
+using BrowserLibs.Settings;
+using Commons.DataManager.BrowserTypeFinder;
+using Commons.Enums;
+using Newtonsoft.Json.Linq;
+using Xunit;
+
+namespace BrowserTools.Tests
+{
+    /// <summary>
+    /// The browser tool's jobs on a Chrome profile made in a made home folder.
+    /// </summary>
+    public class BrowserToolsTests
+    {
+        private static readonly string Home = Path.Combine(Path.GetTempPath(), "browsertools-" + Guid.NewGuid().ToString("N"));
+        private static readonly string Profile;
+
+        static BrowserToolsTests()
+        {
+            Environment.SetEnvironmentVariable("HOME", Home);
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Home, ".config"));
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Home, ".local", "share"));
+            Profile = BrowserFinder.GetChromeUserProfilePath("");
+            Directory.CreateDirectory(Profile);
+        }
+
+        private static string ProfileFile(string name)
+        {
+            return Path.Combine(Profile, name);
+        }
+
+        private static void Sql(string file, params string[] statements)
+        {
+            using (var connection = new SQLiteConnection("Data Source=" + file))
+            {
+                connection.Open();
+                foreach (string statement in statements)
+                    using (var command = new SQLiteCommand(statement, connection))
+                        command.ExecuteNonQuery();
+            }
+        }
+
+        private static long Count(string file, string query)
+        {
+            using (var connection = new SQLiteConnection("Data Source=" + file))
+            {
+                connection.Open();
+                using (var command = new SQLiteCommand(query, connection))
+                    return (long)command.ExecuteScalar();
+            }
+        }
+
+        private static void MakeCookies(params string[] hosts)
+        {
+            File.Delete(ProfileFile("Cookies"));
+            Sql(ProfileFile("Cookies"), "CREATE TABLE cookies (creation_utc INTEGER, host_key TEXT, name TEXT, value TEXT, path TEXT)");
+            for (int i = 0; i < hosts.Length; i++)
+                Sql(ProfileFile("Cookies"), "INSERT INTO cookies VALUES (" + i + ", '" + hosts[i] + "', 'id" + i + "', 'v', '/')");
+        }
+
+        /// <summary>
+        /// Starts a task and waits for the state it reports for the action.
+        /// </summary>
+        private static short RunTask(AgsActions action, Action start, out FeatureStatusType status)
+        {
+            var done = new ManualResetEvent(false);
+            FeatureStatusType reported = FeatureStatusType.NO_INFO;
+            short current = -1;
+            SettingChangedDelegate handler = (s, a, c, p) =>
+            {
+                if (a != action) return;
+                reported = s;
+                current = c;
+                done.Set();
+            };
+            AgsTaskManager.SettingChanged += handler;
+            try
+            {
+                start();
+                Assert.True(done.WaitOne(30000), "no state reported for " + action);
+            }
+            finally
+            {
+                AgsTaskManager.SettingChanged -= handler;
+            }
+            status = reported;
+            return current;
+        }
+
+        [Fact]
+        public void ChromeCacheIsCleaned()
+        {
+            string cache = ProfileFile("Cache");
+            Directory.CreateDirectory(cache);
+            File.WriteAllText(Path.Combine(cache, "f_000001"), "cached page");
+
+            FeatureStatusType status;
+            short current = RunTask(AgsActions.CHROME_CACHE, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_CACHE), out status);
+
+            Assert.False(Directory.Exists(cache) && Directory.GetFiles(cache).Length > 0);
+            Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
+            Assert.Equal(FeatureStatusType.SET_TO_DEFINED, status);
+        }
+
+        [Fact]
+        public void ChromeHistoryAndDownloadsAreDeleted()
+        {
+            File.Delete(ProfileFile("History"));
+            Sql(ProfileFile("History"), "CREATE TABLE urls (id INTEGER, url TEXT)", "INSERT INTO urls VALUES (1, 'http://example.org/')",
+                "CREATE TABLE downloads (id INTEGER, target_path TEXT)", "INSERT INTO downloads VALUES (1, '/tmp/a.zip')");
+            File.WriteAllText(ProfileFile("Visited Links"), "x");
+
+            FeatureStatusType status;
+            Assert.Equal(1, Count(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
+            RunTask(AgsActions.CHROME_DOWNLOADS, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_DOWNLOADS), out status);
+            Assert.Equal(0, Count(ProfileFile("History"), "SELECT COUNT(*) FROM downloads"));
+            Assert.Equal(1, Count(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
+
+            short current = RunTask(AgsActions.CHROME_HISTROY, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_HISTROY), out status);
+            Assert.False(File.Exists(ProfileFile("History")));
+            Assert.False(File.Exists(ProfileFile("Visited Links")));
+            Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
+        }
+
+        [Fact]
+        public void ChromeCookiesAreDeletedExceptProtectedOnes()
+        {
+            MakeCookies("example.org", "keep.example.net");
+            CookieListItem keep = CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME).Single(c => c.Host == "keep.example.net");
+            CookieDataManager.SetCookieProtected(keep, true);
+            try
+            {
+                FeatureStatusType status;
+                short current = RunTask(AgsActions.CHROME_COOKIES, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_COOKIES), out status);
+
+                Assert.Equal(0, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'example.org'"));
+                Assert.Equal(1, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'keep.example.net'"));
+                Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
+            }
+            finally
+            {
+                CookieDataManager.SetCookieProtected(keep, false);
+            }
+        }
+
+        [Fact]
+        public void GoogleTrackingCookiesAreFoundAndDeleted()
+        {
+            MakeCookies(".google.com", "example.org", ".youtube.com");
+            List<BrowserCookiePair> found = null;
+            CookiesFoundDelegate handler = pairs => found = pairs;
+            AgsTaskManager.TrackingCookiesFound += handler;
+            try
+            {
+                FeatureStatusType status;
+                RunTask(AgsActions.GOOGLE_TRACKING_COOKIES, () => AgsTaskManager.StartTask((short)TaskType.CheckStateIcon, AgsActions.GOOGLE_TRACKING_COOKIES), out status);
+                Assert.Equal(new[] { "id0@.google.com" }, found.Select(p => p.Cookie.CookieSource));
+                Assert.Equal(FeatureStatusType.NOT_SET_TO_DEFINED, status);
+
+                RunTask(AgsActions.GOOGLE_TRACKING_COOKIES,
+                        () => AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.GOOGLE_TRACKING_COOKIES), out status);
+                Assert.Empty(found);
+                Assert.Equal(2, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies"));
+            }
+            finally
+            {
+                AgsTaskManager.TrackingCookiesFound -= handler;
+            }
+        }
+
+        [Fact]
+        public void ChromeSettingIsSwitchedAndIgnoredOnesAreLeftAlone()
+        {
+            File.WriteAllText(ProfileFile("Preferences"), "{\"autofill\":{\"enabled\":true},\"safebrowsing\":{\"enabled\":true}}");
+
+            FeatureStatusType status;
+            short current = RunTask(AgsActions.CHROME_AUTOCOMPLETE_FORMS, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_AUTOCOMPLETE_FORMS), out status);
+            Assert.False((bool)JObject.Parse(File.ReadAllText(ProfileFile("Preferences"))).SelectToken("autofill.enabled"));
+            Assert.Equal(AgsEnum.CleanerSetting.OFF, current);
+            Assert.Equal(FeatureStatusType.SET_TO_DEFINED, status);
+
+            PreferencesManager.SavePreference(AgsActions.CHROME_PHISHING_FILTER, AgsEnum.CleanerSetting.IGNORE);
+            try
+            {
+                RunTask(AgsActions.CHROME_PHISHING_FILTER,
+                        () => AgsTaskManager.SetAllSettingsToPreferences(new List<AgsActions> { AgsActions.CHROME_PHISHING_FILTER }), out status);
+                Assert.True((bool)JObject.Parse(File.ReadAllText(ProfileFile("Preferences"))).SelectToken("safebrowsing.enabled"));
+                Assert.Equal(FeatureStatusType.IGNORED, status);
+            }
+            finally
+            {
+                PreferencesManager.SavePreference(AgsActions.CHROME_PHISHING_FILTER, AgsEnum.CleanerSetting.OFF);
+            }
+        }
+
+        [Fact]
+        public void GoogleAnalyticsIsBlockedInTheHostsFile()
+        {
+            string hosts = Path.Combine(Home, "hosts");
+            File.WriteAllText(hosts, "127.0.0.1 localhost\n");
+            GoogleAnalyticsSettings.HostsFilePath = hosts;
+            var analytics = BrowserLibs.DataManager.StaticDataManager.GoogleAnalyticsSettingsChanger;
+            Assert.True(analytics.IsGoogleAnalyticsEnabled());
+
+            analytics.SetGoogleAnalyticsEnabled(false);
+
+            Assert.Contains("google-analytics.com", File.ReadAllText(hosts));
+            Assert.False(analytics.IsGoogleAnalyticsEnabled());
+        }
+
+        [Fact]
+        public void MainFormHostsThePluginMenu()
+        {
+            Assert.NotNull(Commons.StaticSettingsKeeper.Settings.Sk);
+            var plugin = new AlteRex.Plugin();
+            Assert.Equal("AlteRex.dll", plugin.PluginID);
+            Assert.IsType<AlteRex.GUI.Menus.Menu>(plugin.RighMenuControl);
+
+            using (var form = new GoogleClean.MainForm())
+            {
+                Assert.Contains(AllControls(form), c => c is AlteRex.GUI.Menus.Menu);
+            }
+        }
+
+        private static IEnumerable<Control> AllControls(Control parent)
+        {
+            foreach (Control child in parent.Controls)
+            {
+                yield return child;
+                foreach (Control grandChild in AllControls(child))
+                    yield return grandChild;
+            }
+        }
+    }
+}
