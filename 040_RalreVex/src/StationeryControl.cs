@@ -840,7 +840,6 @@ namespace RalreVex
             this.RG_Stationery.Properties.SelectedIndexChanged += new EventHandler(this.RG_Stationery_Properties_SelectedIndexChanged);
             this.RG_Stationery.Size = new Size(83, 83);
             this.RG_Stationery.TabIndex = 6;
-            this.RG_Stationery.SelectedIndexChanged += new EventHandler(this.RG_Stationery_Properties_SelectedIndexChanged);
             // 
             // BT_InsertVars
             // 

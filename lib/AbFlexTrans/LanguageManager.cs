@@ -45,5 +45,13 @@ namespace AbFlexTrans
             string text;
             return Language.Entries.TryGetValue(key, out text) ? text : defaultText;
         }
+
+        /// <summary>
+        /// The key's text in the current language, or the key itself when it has none.
+        /// </summary>
+        public string GetTranslation(string key)
+        {
+            return Language.GetEntry(key);
+        }
     }
 }

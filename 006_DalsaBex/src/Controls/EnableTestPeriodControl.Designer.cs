@@ -15,7 +15,7 @@ namespace DalsaBex.Controls
 
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(EnableTestPeriodControl));
+            System.ComponentModel.ComponentResourceManager resources = new global::DalsaBex.Properties.BlankResources(typeof(EnableTestPeriodControl));
             this.btnEnable30DaysVersion = new Vista_Api.CommandLink();
             this.btnBuyFullVersion = new Vista_Api.CommandLink();
             this.lblTitle = new System.Windows.Forms.Label();

@@ -43,7 +43,7 @@ namespace DalsaBex.Controls
         /// Parameterless constructor so the Windows Forms designer can create the control; it
         /// chains to the full constructor with fixed values.
         /// </summary>
-        public EnableTestPeriodControl() : this(30, "29,94 €" , "shop.example", new LanguageInfo(), new SettingsKeeper(ManagerType.RegistryHkcu, "DalsaBexExample", true) , "testAffiliate")
+        public EnableTestPeriodControl() : this(30, "29,94 €" , "shop.example", new LanguageInfo(), new SettingsKeeper(ManagerType.Registry, "DalsaBexExample", true) , "testAffiliate")
         {
         }
 

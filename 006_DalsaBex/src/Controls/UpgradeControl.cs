@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using AbCommons.Date;
-using AbCommons.String;
 using AbFlexTrans;
 using DalsaBex.Controls;
 using DalsaBex.Controls.Benefits;
@@ -248,7 +246,7 @@ namespace DalsaBex.Controls {
 		}
 
 		private void InitializeComponent() {
-			ComponentResourceManager resources = new ComponentResourceManager(typeof(UpgradeControl));
+			ComponentResourceManager resources = new global::DalsaBex.Properties.BlankResources(typeof(UpgradeControl));
 			this.lblBuyHead = new DevExpress.XtraEditors.LabelControl();
 			this.benefitListControl1 = new BenefitListControl();
 			this.remainingTimeControl1 = new RemainingTimeControl();

@@ -1,6 +1,5 @@
 using System.Windows.Forms;
-using AlbeLix;
-using CalviRa;
+using AbFlexTrans;
 
 namespace DalsaBex.Forms {
     /// <summary>

@@ -44,7 +44,7 @@ namespace DalsaBex.Forms
         /// Konstruktor
         /// </summary>
         public EnableTestPeriodForm()
-            : this("29,94 €", "vendor.example", new LanguageInfo(), new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.LocalIniFile, "DalsaBexExample", true), "testAffiliate")
+            : this("29,94 €", "vendor.example", new LanguageInfo(), new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.INI, "DalsaBexExample", true), "testAffiliate")
         {
         }
 

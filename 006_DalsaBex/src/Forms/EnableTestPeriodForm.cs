@@ -41,7 +41,7 @@ namespace DalsaBex.Forms
         public string Affiliate { get { return enableTestPeriodControl1.Affiliate; } set { enableTestPeriodControl1.Affiliate = value; } }
 
         public EnableTestPeriodForm()
-            : this("29,94 €", "vendor.example", new LanguageInfo(), new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.LocalIniFile, "DalsaBexExample", true), "testAffiliate")
+            : this("29,94 €", "vendor.example", new LanguageInfo(), new SettingsKeeper(AbSettingsKeeper.Managers.ManagerType.INI, "DalsaBexExample", true), "testAffiliate")
         {
         }
 

@@ -23,7 +23,7 @@ namespace DalsaBex.Forms {
         /// the contents of this method with the code editor.
         /// </summary>
         private void InitializeComponent() {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Simple2ChoicesForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::DalsaBex.Properties.BlankResources(typeof(Simple2ChoicesForm));
             this.cmdLnkBack = new Vista_Api.CommandLink();
             this.cmdLnkMoreInfo = new Vista_Api.CommandLink();
             this.titleControl1 = new DalsaBex.Controls.TitleControl();

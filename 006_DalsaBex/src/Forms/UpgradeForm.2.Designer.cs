@@ -15,7 +15,7 @@ namespace DalsaBex.Forms
 
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(UpgradeForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::DalsaBex.Properties.BlankResources(typeof(UpgradeForm));
             this.btnClose = new DevExpress.XtraEditors.SimpleButton();
             this.upgradeControl1 = new DalsaBex.Controls.UpgradeControl();
             this.SuspendLayout();

@@ -47,7 +47,7 @@ namespace RalreVex.BuyForms
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(UpgradeForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::RalreVex.Properties.BlankResources(typeof(UpgradeForm));
             this.pictureBox1 = new System.Windows.Forms.PictureBox();
             this.xtraTabControl1 = new DevExpress.XtraTab.XtraTabControl();
             this.xtraTabPage1 = new DevExpress.XtraTab.XtraTabPage();

@@ -6,8 +6,6 @@ using AbFlexTrans;
 using RalreVex.Environment;
 using RalreVex.Environment.Configuration;
 using RalreVex.Environment.Helper;
-using RalreVex.Environment.DAO;
-using RalreVex.JobList.ContextMenu;
 using AbCommons;
 using RalreVex.Properties;
 

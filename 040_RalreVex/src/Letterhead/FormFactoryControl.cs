@@ -26,11 +26,21 @@ namespace RalreVex.Letterhead
         FormManager formManager;
 
         /// <summary>
-        /// Returns a new enhanced-metafile handle rotated by the given angle; the Metafile built
-        /// from it with deleteEmf true owns and frees that handle.
+        /// Returns the page turned by the given angle, drawn onto a new picture; the
+        /// EMFLib.dll that turned the metafile itself is a Windows library.
         /// </summary>
-        [DllImport("EMFLib.dll", EntryPoint = "EMFRotate_GetHandle")]
-        private static extern System.IntPtr EMFRotate_GetHandle(System.IntPtr inHemf, int Angle);
+        private static Image Rotate(Image page, int angle)
+        {
+            Bitmap rotated = new Bitmap(page.Height, page.Width);
+            using (Graphics g = Graphics.FromImage(rotated))
+            {
+                g.Clear(Color.White);
+                g.TranslateTransform(rotated.Width / 2f, rotated.Height / 2f);
+                g.RotateTransform(angle);
+                g.DrawImage(page, -page.Width / 2f, -page.Height / 2f, page.Width, page.Height);
+            }
+            return rotated;
+        }
 		
 		public RalreVex.Environment.JobInfo JInfo
 		{
@@ -75,13 +85,11 @@ namespace RalreVex.Letterhead
                 // ps.End still close the document.
                 try
                 {
-                    Metafile emfForm = formManager.GetFormImage(FM);
+                    Image emfForm = formManager.GetFormImage(FM);
 
                     if (formManager.CurrentFormModel.isLandscape)
                     {
-                        System.IntPtr newHandle = new System.IntPtr(0);
-                        newHandle = EMFRotate_GetHandle(emfForm.GetHenhmetafile(), 90);
-                        emfForm = new Metafile(newHandle, true);
+                        emfForm = Rotate(emfForm, 90);
                     }
 
 
@@ -112,16 +120,14 @@ namespace RalreVex.Letterhead
                     // and its break is at 3300.
                     int emfPosition = i * paperHeight;
 
-                    Metafile emfForm;
+                    Image emfForm;
 
                     // formIndex was reset to 0 above, so it equals i here.
                     emfForm = RalreVex.Environment.EMFManager.FromFile(jobInfo.GetEmfNameByPage(formIndex, false, System.IntPtr.Zero));
 
                     if (jobInfo.isLandscape)
                     {
-                        System.IntPtr newHandle = new System.IntPtr(0);
-                        newHandle = EMFRotate_GetHandle(emfForm.GetHenhmetafile(), 90);
-                        emfForm = new Metafile(newHandle, true);
+                        emfForm = Rotate(emfForm, 90);
                     }
 
                     graph.DrawImage(emfForm, new RectangleF(0, (float)emfPosition, paperWidth, paperHeight));

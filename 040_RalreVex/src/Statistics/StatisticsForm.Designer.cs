@@ -66,7 +66,7 @@ namespace RalreVex.Statistics
         /// </summary>
         private void InitializeComponent()
         {
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(StatisticsForm));
+			System.ComponentModel.ComponentResourceManager resources = new global::RalreVex.Properties.BlankResources(typeof(StatisticsForm));
 			this.lblTitle2 = new System.Windows.Forms.Label();
 			this.lblTitle = new System.Windows.Forms.Label();
 			this.lPagesSaved = new System.Windows.Forms.Label();

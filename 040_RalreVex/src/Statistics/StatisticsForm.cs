@@ -1,5 +1,4 @@
 using System.Windows.Forms;
-using RalreVex.Settings;
 using DevExpress.XtraTab;
 
 namespace RalreVex.Statistics {

@@ -2,10 +2,8 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
-using AbCommons.Error;
 using AbCommons.Internet;
 using AbFlexTrans;
-using DalsaBex.Misc;
 using Vista_Api;
 using DalsaBex.Properties;
 
@@ -113,7 +111,7 @@ namespace DalsaBex.Controls.Links {
 		}
 
 		private void InitializeComponent() {
-			ComponentResourceManager resources = new ComponentResourceManager(typeof(BigCommandLink));
+			ComponentResourceManager resources = new global::DalsaBex.Properties.BlankResources(typeof(BigCommandLink));
 			this.cmdLnkBuy = new CommandLink();
 			this.pictureBox13 = new PictureBox();
 			((ISupportInitialize)(this.pictureBox13)).BeginInit();

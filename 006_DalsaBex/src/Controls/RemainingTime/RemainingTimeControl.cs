@@ -1,11 +1,9 @@
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using AlbeLix;
-using CalviRa;
-using AlvoVo;
-using ZenviRio;
-using ZenviRio.Managers;
+using AbFlexTrans;
+using AbSettingsKeeper;
+using AbSettingsKeeper.Managers;
 
 namespace DalsaBex.Controls.RemainingTime {
     /// <summary>
@@ -36,7 +34,7 @@ namespace DalsaBex.Controls.RemainingTime {
         /// <summary>
         /// A new blank RemainingTimeControl with a testtime of two days as parameter for the programTestTime.
         /// </summary>
-        public RemainingTimeControl() : this(TimeSpan.FromDays(2), new SettingsKeeper(ManagerType.Xml, "DalsaBex", true), new LanguageInfo()) { }
+        public RemainingTimeControl() : this(TimeSpan.FromDays(2), new SettingsKeeper(ManagerType.XML, "DalsaBex", true), new LanguageInfo()) { }
 
         /// <summary>
         /// Creates a new RemainingTimeControl.

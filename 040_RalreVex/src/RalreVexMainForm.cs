@@ -1,0 +1,236 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Windows.Forms;
+using AbFlexTrans;
+using DevExpress.XtraBars;
+using DevExpress.XtraEditors;
+using DevExpress.XtraTab;
+using RalreVex.BuyForms;
+using RalreVex.Environment;
+using RalreVex.Environment.Configuration;
+using RalreVex.Letterhead;
+
+namespace RalreVex
+{
+    /// <summary>
+    /// The viewer's window: the print jobs that JobManager finds on the left; on the right the preview of the selected
+    /// job or letterhead form, the stationery editor and the letterhead forms. Stationery and letterhead forms are
+    /// functions of the Professional version: after the test period they open the upgrade window instead.
+    /// </summary>
+    public class RalreVexMainForm : XtraForm
+    {
+        readonly JobList.JobList jobList = new JobList.JobList();
+        readonly StationeryDocument stationeryDocument = new StationeryDocument();
+        readonly FormManager formManager = new FormManager();
+        readonly FormFactoryControl formFactoryControl;
+        StationeryControl stationeryControl;
+
+        readonly BarManager barManager = new BarManager();
+        readonly BarEditItem itemFamily = new BarEditItem { Caption = "Font" };
+        readonly BarEditItem itemStyle = new BarEditItem { Caption = "Style" };
+        readonly BarEditItem itemSize = new BarEditItem { Caption = "Size" };
+
+        readonly XtraTabControl tabs = new XtraTabControl { Dock = DockStyle.Fill };
+        readonly XtraTabPage tabPreview = new XtraTabPage();
+        readonly XtraTabPage tabStationery = new XtraTabPage();
+        readonly XtraTabPage tabForms = new XtraTabPage();
+        readonly ListBoxControl listStationery = new ListBoxControl { Dock = DockStyle.Left, Width = 150 };
+        readonly Panel panelStationery = new Panel { Dock = DockStyle.Fill, AutoScroll = true };
+        readonly ComboBoxEdit comboApplyTo = new ComboBoxEdit { Width = 150 };
+        readonly NumericUpDown numStartOn = new NumericUpDown { Minimum = 1, Maximum = 9999, Width = 60 };
+        readonly NumericUpDown numStartNumberAt = new NumericUpDown { Minimum = 1, Maximum = 9999, Width = 60 };
+        readonly ListBoxControl listForms = new ListBoxControl { Dock = DockStyle.Fill };
+
+        public RalreVexMainForm()
+        {
+            Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.Title", "RalreVex 2012");
+            ClientSize = new Size(1000, 680);
+            StartPosition = FormStartPosition.CenterScreen;
+
+            formFactoryControl = new FormFactoryControl(formManager) { Dock = DockStyle.Fill };
+            tabPreview.Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.tabPreview", "Vorschau");
+            tabPreview.Controls.Add(formFactoryControl);
+
+            tabStationery.Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.tabStationery", "Briefpapier");
+            comboApplyTo.Properties.Items.AddRange(new object[] { "first page only", "each page", "first sheet only", "each sheet" });
+            comboApplyTo.SelectedIndexChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1 && comboApplyTo.SelectedIndex != -1) { stationeryControl.SetApplyTo((string)comboApplyTo.SelectedItem); stationeryDocument.ApplyTo = comboApplyTo.SelectedIndex; } };
+            numStartOn.ValueChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1) { stationeryControl.SetStartOn((int)numStartOn.Value); stationeryDocument.StartOnSheet = (int)numStartOn.Value; } };
+            numStartNumberAt.ValueChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1) { stationeryControl.SetStartNumberAt((int)numStartNumberAt.Value); stationeryDocument.StartSheetNumber = (int)numStartNumberAt.Value; } };
+            FlowLayoutPanel stationeryOptions = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 30 };
+            stationeryOptions.Controls.AddRange(new Control[] {
+                new Label { Text = "Apply to:", AutoSize = true, Margin = new Padding(3, 6, 3, 0) }, comboApplyTo,
+                new Label { Text = "Start on:", AutoSize = true, Margin = new Padding(3, 6, 3, 0) }, numStartOn,
+                new Label { Text = "Start number at:", AutoSize = true, Margin = new Padding(3, 6, 3, 0) }, numStartNumberAt });
+            listStationery.Items.AddRange(stationeryDocument.sm.List.ToArray());
+            listStationery.SelectedIndexChanged += (s, e) => SelectStationery(listStationery.SelectedIndex);
+            tabStationery.Controls.Add(panelStationery);
+            tabStationery.Controls.Add(stationeryOptions);
+            tabStationery.Controls.Add(listStationery);
+            panelStationery.Resize += (s, e) => { if (stationeryControl != null) stationeryControl.UpdateSize(panelStationery.ClientSize.Width, panelStationery.ClientSize.Height); };
+
+            tabForms.Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.tabForms", "Formulare");
+            SimpleButton btnAddForm = new SimpleButton { Dock = DockStyle.Top, Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnAddForm", "Formular aus Druckauftrag erstellen") };
+            SimpleButton btnRemoveForm = new SimpleButton { Dock = DockStyle.Bottom, Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnRemoveForm", "Formular löschen") };
+            btnAddForm.Click += (s, e) => AddFormFromSelectedJob();
+            btnRemoveForm.Click += (s, e) => { if (formManager.CurrentFormModel != null) { formManager.RemoveForm(formManager.CurrentFormModel); ShowForms(); } };
+            listForms.SelectedIndexChanged += (s, e) => { formManager.SetCurrentForm(listForms.SelectedIndex); formFactoryControl.FormSelectedChanged(); };
+            tabForms.Controls.Add(listForms);
+            tabForms.Controls.Add(btnAddForm);
+            tabForms.Controls.Add(btnRemoveForm);
+            ShowForms();
+
+            tabs.TabPages.AddRange(new XtraTabPage[] { tabPreview, tabStationery, tabForms });
+            tabs.Selecting += (s, e) => { if (e.TabPage != tabPreview && !ProfessionalFunctionsUsable()) e.Cancel = true; };
+
+            jobList.Dock = DockStyle.Left;
+            jobList.Width = 240;
+            jobList.jobPageActivated += jobList_jobPageActivated;
+            Controls.Add(tabs);
+            Controls.Add(jobList);
+
+            BarButtonItem btnStatistics = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnStatistics", "Statistik"));
+            BarButtonItem btnUpgrade = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnUpgrade", "Vollversion"));
+            btnStatistics.ItemClick += (s, e) => { using (Statistics.StatisticsForm form = new Statistics.StatisticsForm()) form.ShowDialog(this); };
+            btnUpgrade.ItemClick += (s, e) => { using (UpgradeForm form = new UpgradeForm(false)) form.ShowDialog(this); };
+            itemFamily.ItemClick += (s, e) => ApplyFont(e.Item);
+            itemStyle.ItemClick += (s, e) => ApplyFont(e.Item);
+            itemSize.ItemClick += (s, e) => ApplyFont(e.Item);
+            Bar bar = new Bar(barManager, "Tools");
+            foreach (BarItem item in new BarItem[] { btnStatistics, btnUpgrade, itemFamily, itemStyle, itemSize })
+                bar.ItemLinks.Add(item);
+            barManager.Form = this;
+
+            JobManager.newJobsFound += JobManager_newJobsFound;
+            JobManager.actualised += JobManager_actualised;
+            Load += (s, e) => JobManager.StartMonitoringSpoolFolder();
+            FormClosed += (s, e) => JobManager.StopListeningForPrintJobs();
+        }
+
+        /// <summary>
+        /// Shows the selected job again after a change of its stationery.
+        /// </summary>
+        public void UpdateJob()
+        {
+            formFactoryControl.RepaintForm();
+        }
+
+        /// <summary>
+        /// True while the test period runs or the program is registered; else shows the upgrade window.
+        /// </summary>
+        bool ProfessionalFunctionsUsable()
+        {
+            if (ProgramManager.IsRegistered() || ProgramManager.ProgramIsInstalledFor(RalreVexSettings.Instance.SettingsKeeper) <= Constants.testVersionTimeSpan)
+                return true;
+            using (UpgradeForm form = new UpgradeForm(true))
+                form.ShowDialog(this);
+            return false;
+        }
+
+        void JobManager_newJobsFound(List<JobInfo> jobInfoList)
+        {
+            JobManager.AddJobs(jobInfoList);
+        }
+
+        void JobManager_actualised(object sender, EventArgs e)
+        {
+            if (InvokeRequired)
+            {
+                BeginInvoke(new EventHandler(JobManager_actualised), sender, e);
+                return;
+            }
+            jobList.UpdateJobInfoData(JobManager.JobList);
+            jobList.ShowList();
+            UpdateJob();
+        }
+
+        void jobList_jobPageActivated(int jobIndex, int page)
+        {
+            JobManager.SelectedJobInfo = JobManager.JobList[jobIndex];
+            formManager.SetCurrentForm(-1);
+            tabs.SelectedTabPage = tabPreview;
+            UpdateJob();
+        }
+
+        /// <summary>
+        /// Makes the stationery at index the one edited; the editor is made anew for it and loads its header.
+        /// </summary>
+        void SelectStationery(int index)
+        {
+            stationeryDocument.CurrentIndex = index;
+            if (index == -1) return;
+            StationeryModel model = (StationeryModel)stationeryDocument.sm.stationeryForms[index];
+            stationeryDocument.HeaderFont = new Font(model.HeaderFamily, model.HeaderSize, ToFontStyle(model.HeaderStyle), GraphicsUnit.Pixel);
+            stationeryDocument.WatermarkFont = new Font(model.WatermarkFamily, model.WatermarkSize, ToFontStyle(model.WatermarkStyle), GraphicsUnit.Pixel);
+            stationeryDocument.FooterFont = new Font(model.FooterFamily, model.FooterSize, ToFontStyle(model.FooterStyle), GraphicsUnit.Pixel);
+            stationeryDocument.ApplyTo = model.ApplyTo;
+            stationeryDocument.StartOnSheet = model.StartOn;
+            stationeryDocument.StartSheetNumber = model.StartNumberAt;
+
+            if (stationeryControl != null)
+                stationeryControl.Dispose();
+            stationeryControl = new StationeryControl(stationeryDocument, this);
+            stationeryControl.m_ctrlFamily = itemFamily;
+            stationeryControl.m_ctrlStyle = itemStyle;
+            stationeryControl.m_ctrlSize = itemSize;
+            panelStationery.Controls.Add(stationeryControl);
+            stationeryControl.UpdateSize(panelStationery.ClientSize.Width, panelStationery.ClientSize.Height);
+            RadioGroup part = (RadioGroup)stationeryControl.Controls["RG_Stationery"];
+            part.EditValue = null;
+            part.EditValue = 0;
+
+            comboApplyTo.SelectedIndex = model.ApplyTo;
+            numStartOn.Value = Math.Max(1, model.StartOn);
+            numStartNumberAt.Value = Math.Max(1, model.StartNumberAt);
+        }
+
+        /// <summary>
+        /// Gives the part of the stationery being edited the font family, style ("Regular", "Italic", "Bold",
+        /// "Bold Italic") or size entered in the bar; an entry that names none is left alone.
+        /// </summary>
+        void ApplyFont(BarItem item)
+        {
+            string text = Convert.ToString(((BarEditItem)item).EditValue);
+            float size;
+            if (stationeryDocument.CurrentIndex == -1)
+                return;
+            if (item == itemFamily && Array.Exists(FontFamily.Families, f => f.Name == text))
+                stationeryControl.SetFontFamily(text);
+            else if (item == itemStyle)
+                stationeryControl.SetFontStyle(ToFontStyle(Array.IndexOf(new[] { "Regular", "Italic", "Bold", "Bold Italic" }, text)));
+            else if (item == itemSize && float.TryParse(text, out size) && size > 0)
+                stationeryControl.SetFontSize(size);
+        }
+
+        static FontStyle ToFontStyle(int style)
+        {
+            switch (style)
+            {
+                case 1: return FontStyle.Italic;
+                case 2: return FontStyle.Bold;
+                case 3: return FontStyle.Bold | FontStyle.Italic;
+                default: return FontStyle.Regular;
+            }
+        }
+
+        /// <summary>
+        /// A new letterhead form from the first page of the selected job, named after the job.
+        /// </summary>
+        void AddFormFromSelectedJob()
+        {
+            JobInfo job = JobManager.SelectedJobInfo;
+            if (job == null) return;
+            string name = job.documentTitle;
+            for (int n = 2; formManager.FormExists(name); n++)
+                name = job.documentTitle + " (" + n + ")";
+            formManager.AddForm(new FormModel { FormName = name, isLandscape = job.isLandscape }, job);
+            ShowForms();
+        }
+
+        void ShowForms()
+        {
+            listForms.Items.Clear();
+            listForms.Items.AddRange(formManager.FormList.ToArray());
+        }
+    }
+}

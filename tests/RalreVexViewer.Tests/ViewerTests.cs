@@ -1,0 +1,204 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using AbFlexTrans;
+using AbSettingsKeeper;
+using AbSettingsKeeper.Managers;
+using DevExpress.XtraBars;
+using DalsaBex.Controls.RemainingTime;
+using RalreVex.Environment;
+using RalreVex.Environment.Configuration;
+using RalreVex.JobList;
+using RalreVex.Letterhead;
+using Xunit;
+
+namespace RalreVex.Tests
+{
+    /// <summary>
+    /// The viewer RalreVex.exe (040) and the trial controls of 006.
+    /// </summary>
+    public class ViewerTests : IDisposable
+    {
+        private readonly string dir = Path.Combine(Path.GetTempPath(), "RalreVexViewerTests_" + Guid.NewGuid().ToString("N"));
+
+        public ViewerTests()
+        {
+            Constants.PrintJobFolder = Path.Combine(dir, "jobs") + Path.DirectorySeparatorChar;
+            Constants.FormFolder = Path.Combine(dir, "forms") + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(Constants.PrintJobFolder);
+            Directory.CreateDirectory(Constants.FormFolder);
+        }
+
+        public void Dispose()
+        {
+            Directory.Delete(dir, true);
+        }
+
+        /// <summary>
+        /// A job whose pages are blank one-page EMFs in the print job folder.
+        /// </summary>
+        private static JobInfo Job(string title, int pages)
+        {
+            var data = new IniEmfData { documentTitle = title };
+            for (int i = 0; i < pages; i++)
+            {
+                string name = title + i + ".emf";
+                using (var w = new BinaryWriter(File.Create(Constants.PrintJobFolder + name)))
+                    foreach (int v in new[] { 1, 108, 0, 0, 99, 99, 0, 0, 2645, 2645, 0x464D4520, 0x10000, 128, 2, 1, 0, 0, 0, 1024, 768, 320, 240, 0, 0, 0, 320000, 240000, 14, 20, 0, 16, 20 })
+                        w.Write(v);
+                data.jobPageList.Add(new JobPage { fileName = name, pageIndex = i });
+            }
+            return new JobInfo(data);
+        }
+
+        [Fact]
+        public void StationeryTextGetsItsVariablesFilled()
+        {
+            string text = StationeryControl.ComputeReallyText("Page <page>/<totalPages> of <JobName> on <printer> by <user>", "Printer 1", "Letter", 2, 5);
+
+            Assert.Equal("Page 2/5 of Letter on Printer 1 by " + System.Environment.UserName, text);
+        }
+
+        [Fact]
+        public void StationeryTextKeepsUnknownTagsAndPlainText()
+        {
+            Assert.Equal("a <b> c", StationeryControl.ComputeReallyText("a <b> c", "", "", 1, 1));
+            Assert.Equal("", StationeryControl.ComputeReallyText("", "", "", 1, 1));
+        }
+
+        [Fact]
+        public void StationeryEditorStoresTheFirstEditOfTheChosenPart()
+        {
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"SOFTWARE\Obrotia\CPS").DeleteSubKeyTree("Stationery", false);
+            StationeryDocument document = new StationeryDocument { CurrentIndex = 0 };
+            using (StationeryControl editor = new StationeryControl(document, null))
+            {
+                editor.m_ctrlFamily = new BarEditItem();
+                editor.m_ctrlStyle = new BarEditItem();
+                editor.m_ctrlSize = new BarEditItem();
+                ((DevExpress.XtraEditors.RadioGroup)editor.Controls["RG_Stationery"]).EditValue = 2;
+                editor.Controls["TB_EditTextStationery"].Text = "Page <page>";
+            }
+
+            Assert.Equal("Page <page>", ((StationeryModel)new StationeryManager().stationeryForms[0]).Footer);
+        }
+
+        [Fact]
+        public void LetterheadFormMadeFromAJobsFirstPageIsStoredAndListed()
+        {
+            JobInfo job = Job("Invoice", 2);
+            new FormManager().AddForm(new FormModel { FormName = "Invoice" }, job);
+
+            FormManager reloaded = new FormManager();
+
+            FormModel form = reloaded.GetForm("Invoice");
+            Assert.Equal(new[] { "Invoice" }, reloaded.FormList.Select(f => f.FormName));
+            Assert.Equal(File.ReadAllBytes(job.GetEmfNameByPage(0, false, IntPtr.Zero)), File.ReadAllBytes(form.FullFileName));
+        }
+
+        [Fact]
+        public void LoadingTheFormListDropsFormsWithoutFileAndUnlistedFiles()
+        {
+            FormManager manager = new FormManager();
+            manager.AddForm(new FormModel { FormName = "Gone" }, Job("Gone", 1));
+            manager.AddForm(new FormModel { FormName = "Kept" }, Job("Kept", 1));
+            File.Delete(manager.GetForm("Gone").FullFileName);
+            File.WriteAllText(Constants.FormFolder + "stray.emf", "");
+
+            FormManager reloaded = new FormManager();
+
+            Assert.Equal(new[] { "Kept" }, reloaded.FormList.Select(f => f.FormName));
+            Assert.False(File.Exists(Constants.FormFolder + "stray.emf"));
+        }
+
+        [Fact]
+        public void PreviewShowsTheSelectedLandscapeJobTurned()
+        {
+            JobInfo job = Job("Wide", 2);
+            job.isLandscape = true;
+            JobManager.SelectedJobInfo = job;
+            using (FormFactoryControl preview = new FormFactoryControl(new FormManager()))
+                preview.RepaintForm();
+            JobManager.SelectedJobInfo = null;
+        }
+
+        [Fact]
+        public void StatisticsCountPrintedAndSavedPages()
+        {
+            Type type = typeof(StationeryControl).Assembly.GetType("RalreVex.Statistics.Statistics");
+            object statistics = type.GetProperty("Instance").GetValue(null);
+            Func<string, object[], object> call = (name, args) => type.GetMethod(name, args.Select(a => a.GetType()).ToArray()).Invoke(statistics, args);
+            call("ResetData", new object[0]);
+
+            call("NewlyPrintedJob", new object[] { 10, 4 });
+            call("NewlyPrintedJob", new object[] { 3 });
+
+            Assert.Equal(4, RalreVexSettings.Instance.PagesPrintedTotal);
+            Assert.Equal(9, call("GetSavedPagesTotal", new object[0]));
+            call("NewlyPrintedJob", new object[] { 0, 20 });
+            Assert.Equal(0, call("GetSavedPagesTotal", new object[0]));
+            call("ResetData", new object[0]);
+        }
+
+        [Fact]
+        public void JobListShowsTheJobsOfJobManager()
+        {
+            JobManager.JobList = new List<JobInfo> { Job("First", 1), Job("Second", 3) };
+            using (JobList.JobList list = new JobList.JobList())
+            {
+                list.UpdateJobInfoData(JobManager.JobList);
+
+                List<JobListItem> items = All(list).OfType<JobListItem>().ToList();
+                Assert.Equal(new[] { "Second", "First" }, items.Select(i => i.JobInfo.documentTitle));
+                Assert.Contains(All(items[0]), c => c.Text == "Seiten: 3");
+            }
+        }
+
+        private static IEnumerable<Control> All(Control parent)
+        {
+            foreach (Control c in parent.Controls)
+            {
+                yield return c;
+                foreach (Control child in All(c))
+                    yield return child;
+            }
+        }
+
+        [Fact]
+        public void RemainingTimeCountsFromTheStoredInstallDate()
+        {
+            SettingsKeeper keeper = new SettingsKeeper(ManagerType.XML, Path.Combine(dir, "settings.xml"));
+            RemainingTime.Install(keeper, DateTime.Now.AddDays(-6.7));
+            LanguageInfo language = new LanguageInfo();
+            language.Entries["TorteTro.DalsaBex.Controls.RemainingTime.RemainingTimeControl.TestTimeStatus2"] = "{1} of {0} days left";
+
+            using (RemainingTimeControl control = new RemainingTimeControl(TimeSpan.FromDays(30), keeper, language))
+            {
+                Assert.Equal(24, All(control).OfType<ProgressBar>().Single().Value);
+                Assert.Contains(All(control), c => c.Text == "23 of 30 days left");
+            }
+            Assert.False(RemainingTime.InstallIfNeeded(keeper));
+        }
+
+        [Fact]
+        public void RalreVexExeBesideSendPrintJobStartsAndShowsItsWindow()
+        {
+            string exe = Path.Combine(Path.GetDirectoryName(Assembly.Load("SendPrintJob").Location), "RalreVex.exe");
+            var start = new ProcessStartInfo("mono", "\"" + exe + "\" SendPrintJob") { UseShellExecute = false };
+            start.EnvironmentVariables["HOME"] = dir;
+            start.EnvironmentVariables["XDG_DATA_HOME"] = Path.Combine(dir, "data");
+            using (Process viewer = Process.Start(start))
+            {
+                bool ended = viewer.WaitForExit(8000);
+                if (!ended)
+                    viewer.Kill();
+                Assert.False(ended);
+                Assert.True(Directory.Exists(Path.Combine(dir, "data", "RalreVex", "PrintJobs")));
+            }
+        }
+    }
+}
