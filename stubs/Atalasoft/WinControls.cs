@@ -56,6 +56,7 @@ namespace Atalasoft.Imaging.WinControls
         }
 
         public event EventHandler<ImageEventArgs> ImageChanged;
+        public event MouseEventHandler MouseMovePixel;
 
         [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
         public AtalaImage Image { get => workspace.Image; set => workspace.Image = value; }
@@ -112,6 +113,15 @@ namespace Atalasoft.Imaging.WinControls
             if (img == null || !img.IsValid) return;
             e.Graphics.InterpolationMode = AntialiasDisplay == AntialiasDisplayMode.None ? System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor : System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
             e.Graphics.DrawImage(img.Bitmap, ImageBounds);
+        }
+
+        protected override void OnMouseMove(MouseEventArgs e)
+        {
+            base.OnMouseMove(e);
+            var bounds = ImageBounds;
+            if (MouseMovePixel == null || !bounds.Contains(e.Location)) return;
+            var img = Image;
+            MouseMovePixel(this, new MouseEventArgs(e.Button, e.Clicks, (e.X - bounds.X) * img.Width / bounds.Width, (e.Y - bounds.Y) * img.Height / bounds.Height, e.Delta));
         }
 
         protected override void Dispose(bool disposing)

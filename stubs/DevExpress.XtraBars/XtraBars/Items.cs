@@ -152,6 +152,7 @@ namespace DevExpress.XtraBars
         internal readonly List<ToolStripItem> Views = new List<ToolStripItem>();
 
         public event ItemClickEventHandler ItemClick;
+        public event ItemClickEventHandler ItemPress;
 
         public BarManager Manager { get; set; }
         public string Name { get; set; }
@@ -187,6 +188,7 @@ namespace DevExpress.XtraBars
         {
             if (!enabled) return;
             var e = new ItemClickEventArgs(this, link);
+            ItemPress?.Invoke(Manager ?? (object)this, e);
             ItemClick?.Invoke(Manager ?? (object)this, e);
             Manager?.RaiseItemClick(e);
         }
