@@ -1746,10 +1746,10 @@ LeaveLoop:
                                         ' backgroundSetCell. backgroundLightTableAbort empties the
                                         ' list with each new generation.
                                         If CellsOkay.ContainsKey(CShort(x)) Then
-                                            If dpIsDJC() Then dpLog("Skipping Cell: " & x.ToString, " of: " & iImageCount.ToString, True)
+                                            If dpIsTEST() Then dpLog("Skipping Cell: " & x.ToString, " of: " & iImageCount.ToString, True)
                                             'Skip this cell we've already painted it.
                                         Else
-                                            If dpIsDJC() Then dpLog("Painting Cell: " & x.ToString, " of: " & iImageCount.ToString, True)
+                                            If dpIsTEST() Then dpLog("Painting Cell: " & x.ToString, " of: " & iImageCount.ToString, True)
                                             If CheckLTGeneration(iCurrentGeneration) Then
                                                 ' Check if this cell is already filled
                                                 Try
@@ -1765,7 +1765,7 @@ LeaveLoop:
                                                         oCellTotal = cMethodPropertyInfo.GetValue(m_LightTable, Nothing)
 
                                                     Catch ex As Exception
-                                                        If dpIsDJC() Then
+                                                        If dpIsTEST() Then
                                                             dpEx(ex, "Error Getting Cell Total for Light Table at cell: " & x.ToString, True)
                                                         Else
                                                             dpEx(ex, "Error Getting Cell Total for Light Table at cell: " & x.ToString, False)
@@ -2508,8 +2508,8 @@ LeaveLoop:
     '	Sets the display status fields, from any thread.
     '-----------------------------------------------------------------------------
 
-    Public Sub backSetStatus(ByVal sLeft As String, ByVal sMiddle As String,
-                             ByVal sRight As String, ByVal bBackground As Boolean,
+    Public Sub backSetStatus(ByVal sLeft As String, Optional ByVal sMiddle As String = "",
+                             Optional ByVal sRight As String = "", Optional ByVal bBackground As Boolean = False,
                              Optional ByVal bRefresh As Boolean = False)
         Static bInStatus As Boolean = False
 

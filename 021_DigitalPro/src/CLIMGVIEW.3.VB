@@ -34,7 +34,6 @@ Partial Friend Class clImgView
     Private bInShow As Boolean
     Private iPriorityFilter As Integer
     Private displayMode As String
-    Friend ImgCollection As DP.dpImages
     Private Howmany As Integer
     Private ImgCollectionPath As String
 #End Region
@@ -215,28 +214,28 @@ Partial Friend Class clImgView
                                 tcomparer = New TitleComparer("Descending")
                                 ReDim tCriteria(0)
                                 tCriteria(0) = tSortProp
-                            Case SortOrderValue.SORT_DATE_TAKEN_DESCENDING
+                            Case SortOrderValue.SORT_CAPTURE_DESCENDING
                                 tSortProp = New DevExpress.Xpo.SortProperty("CaptureDate", DevExpress.Xpo.DB.SortingDirection.Descending)
                                 tSortProp2 = New DevExpress.Xpo.SortProperty("FileTitle", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tcomparer = New TitleComparer("Ascending")
                                 ReDim tCriteria(1)
                                 tCriteria(0) = tSortProp
                                 tCriteria(1) = tSortProp2
-                            Case SortOrderValue.SORT_DATE_TAKEN_ASCENDING
+                            Case SortOrderValue.SORT_CAPTURE_ASCENDING
                                 tSortProp = New DevExpress.Xpo.SortProperty("CaptureDate", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tSortProp2 = New DevExpress.Xpo.SortProperty("FileTitle", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tcomparer = New TitleComparer("Ascending")
                                 ReDim tCriteria(1)
                                 tCriteria(0) = tSortProp
                                 tCriteria(1) = tSortProp2
-                            Case SortOrderValue.SORT_EXTENSION_DESCENDING
+                            Case SortOrderValue.SORT_FILE_TYPE_DESCENDING
                                 tSortProp = New DevExpress.Xpo.SortProperty("FileExtension", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tSortProp2 = New DevExpress.Xpo.SortProperty("FileTitle", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tcomparer = New ExtensionComparer("Ascending")
                                 ReDim tCriteria(1)
                                 tCriteria(0) = tSortProp
                                 tCriteria(1) = tSortProp2
-                            Case SortOrderValue.SORT_CAMERA_DESCENDING
+                            Case SortOrderValue.SORT_CAMERA
                                 tSortProp2 = New DevExpress.Xpo.SortProperty("EXIF.Model", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 Dim tSortProp3 As New DevExpress.Xpo.SortProperty("EXIF.SerialNumberString", DevExpress.Xpo.DB.SortingDirection.Ascending)
                                 tSortProp = New DevExpress.Xpo.SortProperty("CaptureDate", DevExpress.Xpo.DB.SortingDirection.Ascending)
@@ -332,7 +331,7 @@ Partial Friend Class clImgView
                             ''create image objects for each file FS
                             Try
                                 Select Case SortOrder
-                                    Case SortOrderValue.SORT_DATE_ASCENDING, SortOrderValue.SORT_DATE_DESCENDING, SortOrderValue.SORT_NAME_ASCENDING, SortOrderValue.SORT_NAME_DESCENDING, SortOrderValue.SORT_EXTENSION_DESCENDING, SortOrderValue.SORT_PRIORITY_DESCENDING
+                                    Case SortOrderValue.SORT_DATE_ASCENDING, SortOrderValue.SORT_DATE_DESCENDING, SortOrderValue.SORT_NAME_ASCENDING, SortOrderValue.SORT_NAME_DESCENDING, SortOrderValue.SORT_FILE_TYPE_DESCENDING, SortOrderValue.SORT_PRIORITY_DESCENDING
                                         For tidx = 0 To Howmany - 1
                                             Dim fsName As String = ArrayFS(tidx).FullPath
                                             If dpImaging.IsImageFile(fsName) <> dpImaging.eImageType.dp_ignore Then
@@ -347,7 +346,7 @@ Partial Friend Class clImgView
                                         If Not p_Images Is Nothing And sDir <> "" Then
                                             CleanMeta(p_Images, idx, sDir)
                                         End If
-                                    Case SortOrderValue.SORT_DATE_TAKEN_ASCENDING, SortOrderValue.SORT_DATE_TAKEN_DESCENDING, SortOrderValue.SORT_CAMERA_DESCENDING
+                                    Case SortOrderValue.SORT_CAPTURE_ASCENDING, SortOrderValue.SORT_CAPTURE_DESCENDING, SortOrderValue.SORT_CAMERA
                                         Dim nindex As Integer
                                         Dim metaInfo As ImageMetaData
                                         tidx = 0
@@ -377,7 +376,7 @@ Partial Friend Class clImgView
                                 DP.dpEx(ex, "Failed to sort files for folder: " & sDir)
                             End Try
                             Select Case SortOrder
-                                Case SortOrderValue.SORT_DATE_TAKEN_DESCENDING, SortOrderValue.SORT_DATE_TAKEN_ASCENDING, SortOrderValue.SORT_CAMERA_DESCENDING
+                                Case SortOrderValue.SORT_CAPTURE_DESCENDING, SortOrderValue.SORT_CAPTURE_ASCENDING, SortOrderValue.SORT_CAMERA
                                     For i As Integer = 0 To FullPaths.Count - 1
                                         DP.dpLog("DELAY for i: " & i.ToString)
                                         Dim l As String = CStr(FullPaths(i))

@@ -1193,7 +1193,7 @@ ByVal lpFileName As String) As Integer
 
     Private sInit As Boolean
 
-    Public Sub dpLog(ByVal sKey As String, ByVal sValue As String, Optional ByVal bForce As Boolean = False)
+    Public Sub dpLog(ByVal sKey As String, Optional ByVal sValue As String = "", Optional ByVal bForce As Boolean = False)
         ' These Static locals belong to the module, so one writer and one guard flag serve all
         ' threads for the life of the process.
         Static iInLog As Integer = 0
@@ -2120,6 +2120,7 @@ ByVal lpFileName As String) As Integer
     Public Const DP_DK_SHORT As String = "<DISTRIBUTION_KEY>"
     Private Const DP_PRODUCT_CODE As String = "DP3"
     Public Enum dpImageQuality
+        Fast = -1
         Normal = 0
         Higher = 1
         Maximum = 2

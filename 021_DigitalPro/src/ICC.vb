@@ -518,7 +518,7 @@ Module ICC
 
         '----Based upon the image type, alter the EXIF metadata
         Select Case eImageFileType
-            Case imageFileType.JPEG, imageFileType.TIFF
+            Case imageFileType.dp_image_file_JPEG, imageFileType.dp_image_file_TIF
                 '----Get the internal profile if there is one
                 emdProfile = iccJPEGProfile(eStruct)
                 If emdProfile <> "" Then
@@ -557,9 +557,9 @@ Module ICC
                             End Select
                     End Select
                 End If
-            Case imageFileType.JPEG1D
+            Case imageFileType.dp_image_file_1DRaw
                 useProfiles.inputProfile = dpAppSettings.sICC_1D
-            Case imageFileType.JPEG1DTIFF
+            Case imageFileType.dp_image_file_CanonJPEG
                 emdProfile = iccJPEGProfile(eStruct)
                 If emdProfile <> "" Then
                     '----Use the embedded profile
@@ -568,7 +568,7 @@ Module ICC
                 Else
                     useProfiles.inputProfile = dpAppSettings.sICC_1D
                 End If
-            Case imageFileType.JPEGD1
+            Case imageFileType.dp_image_file_d1raw
                 If System.IO.File.Exists(dpAppSettings.sICC_D1_RAW) Then
                     useProfiles.inputProfile = dpAppSettings.sICC_D1_RAW
                     bRawType = True
@@ -576,7 +576,7 @@ Module ICC
                     useProfiles.inputProfile = dpAppSettings.sICC_WORKING
                     Exit Select
                 End If
-            Case imageFileType.JPEGD1X
+            Case imageFileType.dp_image_file_d1xraw
                 If System.IO.File.Exists(dpAppSettings.sICC_D1X_RAW) Then
                     useProfiles.inputProfile = dpAppSettings.sICC_D1X_RAW
                     bRawType = True
@@ -588,7 +588,7 @@ Module ICC
                         Exit Select
                     End If
                 End If
-            Case imageFileType.JPEGD1H, imageFileType.JPEGD2H
+            Case imageFileType.dp_image_file_d1hraw, imageFileType.dp_image_file_d100raw
                 If System.IO.File.Exists(dpAppSettings.sICC_D1H_RAW) Then
                     useProfiles.inputProfile = dpAppSettings.sICC_D1H_RAW
                     bRawType = True
@@ -600,7 +600,7 @@ Module ICC
                         Exit Select
                     End If
                 End If
-            Case imageFileType.JPEGXAL, imageFileType.TIFFXAL
+            Case imageFileType.dp_image_file_NikonJPEG, imageFileType.dp_image_file_NikonTIFF
                 '----Look for an embedded profile
                 emdProfile = iccJPEGProfile(eStruct)
                 If emdProfile <> "" Then
@@ -610,7 +610,7 @@ Module ICC
                 Else
                     useProfiles.inputProfile = "" '----Because we already checked and there is none
                 End If
-            Case imageFileType.TIFFWORK
+            Case imageFileType.dp_image_file_Cache
                 useProfiles.inputProfile = dpAppSettings.sICC_WORKING
                 useProfiles.bDeleteInputProfile = False
             Case Else

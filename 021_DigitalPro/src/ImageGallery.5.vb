@@ -675,7 +675,7 @@ btnImageEditBatch5.ItemClick, btnImageEditBatch6.ItemClick, btnImageEditRawEdito
     Private Sub RepositoryItemLookUpEditKeyword_ButtonClick(sender As Object, e As Controls.ButtonPressedEventArgs) Handles RepositoryItemLookUpEditKeyword.ButtonClick
         Try
             Select Case e.Button.Kind
-                Case Controls.ButtonPredefines.Up
+                Case DevExpress.XtraEditors.Controls.ButtonPredefines.Up
                     ' Empty input, or input equal to the null text, is ignored. Only the Up
                     ' button is handled.
                     Dim stmp As String = CType(sender, LookUpEdit).EditValue

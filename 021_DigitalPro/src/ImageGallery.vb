@@ -93,7 +93,6 @@ Partial Class ImageGallery
     ''' part of this path, including its number, means layouts saved under the old path are no
     ''' longer found and users get the default layout again.
     ''' </summary>
-    Private Const DP_LIGHTTABLE_LAYOUT_PATH As String = "Software\ZalbeZa\DigitalPro\LightTableLayout5550\"
     ''' <summary>
     ''' -1 is never a valid cell index, so it stands for no cell yet. The first comparison against a
     ''' real index therefore always differs.

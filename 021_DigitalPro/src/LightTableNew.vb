@@ -40,7 +40,6 @@ Partial Public Class LightTable
     ''' can be appended directly. Changing the text moves where layouts are read and written, so
     ''' layouts saved under the old path would no longer be found.
     ''' </summary>
-    Private Const DP_LIGHTTABLE_LAYOUT_PATH As String = "Software\ZalbeZa\DigitalPro\LightTableLayout5550\"
     ''' <summary>
     ''' Starts at -1, which no real index of 0 or above can equal, so the first comparison against
     ''' an actual cell always counts as a change.

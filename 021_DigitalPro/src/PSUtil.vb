@@ -733,15 +733,15 @@ Module PSUtil
                 End If
                 sTemp = ""
                 Select Case Conversion.eFormat
-                    Case Submissions.DP_Image_Format.DP_JPG
+                    Case Submissions.DP_Image_Format.DP_EXIF_JPEG
                         sTemp = "jpg"
-                    Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_Edit, Submissions.DP_Image_Format.DP_TIFF_CMYK, Submissions.DP_Image_Format.DP_TIFF_LZW
+                    Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_CMYK, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED
                         sTemp = "tif"
                     Case Submissions.DP_Image_Format.DP_PNG
                         sTemp = "png"
                     Case Submissions.DP_Image_Format.DP_PSD
                         sTemp = "psd"
-                    Case Submissions.DP_Image_Format.DP_TARGA
+                    Case Submissions.DP_Image_Format.DP_TGA
                         sTemp = "tga"
                 End Select
 
@@ -1055,7 +1055,7 @@ Module PSUtil
                         Call IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sourceFile))
                     End If
                     Select Case Conversion.eFormat
-                        Case Submissions.DP_Image_Format.DP_JPG
+                        Case Submissions.DP_Image_Format.DP_EXIF_JPEG
                             jpegOpt = New Photoshop.JPEGSaveOptionsClass
                             BasicSaveOpts = New Photoshop.BitmapConversionOptionsClass
 
@@ -1082,7 +1082,7 @@ Module PSUtil
                             Call objDoc2.SaveAs(sourceFile, jpegOpt)
 
 
-                        Case Submissions.DP_Image_Format.DP_TIFF_LZW, Submissions.DP_Image_Format.DP_TIFF_RGB
+                        Case Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED, Submissions.DP_Image_Format.DP_TIFF_RGB
                             TiffSaveOptions = New Photoshop.TiffSaveOptionsClass
                             TiffSaveOptions.EmbedColorProfile = True
                             ' The document was flattened above, so the TIFF is written without
@@ -1103,7 +1103,7 @@ Module PSUtil
                             PhotoshopSaveOptions.Layers = True
                             Call objDoc2.SaveAs(sourceFile, PhotoshopSaveOptions)
 
-                        Case Submissions.DP_Image_Format.DP_TARGA
+                        Case Submissions.DP_Image_Format.DP_TGA
                             targaSave = New Photoshop.TargaSaveOptionsClass
 
                             If objDoc2.BitsPerChannel <> Photoshop.PsBitsPerChannelType.psEightBits Then

@@ -376,7 +376,7 @@ Partial Public Module Submissions
             If Val(sPriority.ToString) > 0 Then
                 ret = finalImage.WriteTag(1, Val(sPriority.ToString), "")
             End If
-            finalImage.MetaSave()
+            finalImage.MetaSave(True)
         Catch ex As Exception
             dpEx(ex, "Setting Priority tag for destination image", False)
         End Try
@@ -480,7 +480,7 @@ Partial Public Module Submissions
                 Rows = 4
                 iT1 = 200
                 iT2 = 200
-                sCopy = dpAppSettings.GetDynamicSetting(SPLicense.RegName, "Options", "copyright")
+                sCopy = dpAppSettings.GetDynamicSetting(SPLicense.RegName, "Options", "copyright", "")
                 DPWeb = ctlWeb
                 DPWeb.Reset()
                 ' Rows outside 1..999 fall back to 4 and columns outside 1..19 fall back to 2.
@@ -1144,4 +1144,57 @@ Partial Public Module Submissions
         Return True
 
     End Function
+
+    ''' <summary>
+    ''' Loads every submission template (templates\submissions\*.sub, as SaveSubmission writes them)
+    ''' into SubmissionTemplateArray, in file name order.
+    ''' </summary>
+    Friend Sub InitSubmissionTemplates()
+        Dim sDir As String = Path.Combine(Path.Combine(dpAppSettings.sWorkingDir, "templates"), "submissions")
+        Dim sFiles() As String = {}
+        If Directory.Exists(sDir) Then sFiles = Directory.GetFiles(sDir, "*.sub")
+        Array.Sort(sFiles)
+        ReDim SubmissionTemplateArray(sFiles.Length - 1)
+        For i As Integer = 0 To sFiles.Length - 1
+            Dim f As String = sFiles(i)
+            Dim k As String = "DigitalPro"
+            With SubmissionTemplateArray(i)
+                .sName = iniKeyGet(f, k, "Name", Path.GetFileNameWithoutExtension(f))
+                .sDescription = iniKeyGet(f, k, "Description", "")
+                .bBatch = Val(iniKeyGet(f, k, "BatchFlag", "0")) <> 0
+                .lResize = Val(iniKeyGet(f, k, "ImageSize", "0"))
+                .lDPI = Val(iniKeyGet(f, k, "ImageDPI", "0"))
+                .lSharpenAmount = Val(iniKeyGet(f, k, "SharpeningAmount", "0"))
+                .fSharpenRadius = Val(iniKeyGet(f, k, "SharpeningRadius", "0"))
+                .lSharpenThreshhold = Val(iniKeyGet(f, k, "SharpeningThreshhold", "0"))
+                .iEXIF = Val(iniKeyGet(f, k, "EXIF_Data", "0"))
+                .bSharpenAdaptive = iniKeyGet(f, k, "SharpeningType", "") = "Adaptive"
+                .bInterpolateLanczos = iniKeyGet(f, k, "InterpolationType", "") = "Lanczos"
+                .bAutoLevel = Val(iniKeyGet(f, k, "AutoLevel", "0")) <> 0
+                .bMagicColor = Val(iniKeyGet(f, k, "MagicColor", "0")) <> 0
+                .bPortraitMagic = Val(iniKeyGet(f, k, "PortraitMagic", "0")) <> 0
+                .eFormat = Val(iniKeyGet(f, k, "FileFormat", "0"))
+                .bWeb = Val(iniKeyGet(f, k, "GenerateHTML", "0")) <> 0
+                .bZipFile = Val(iniKeyGet(f, k, "GenerateZIPFile", "0")) <> 0
+                .iThumbnailSize = Val(iniKeyGet(f, k, "ThumbnailSize", "0"))
+                .sWebTemplate = iniKeyGet(f, k, "WebTemplate", "")
+                .iRows = Val(iniKeyGet(f, k, "Rows", "0"))
+                .iCols = Val(iniKeyGet(f, k, "Cols", "0"))
+                .bPreview = Val(iniKeyGet(f, k, "ShowPreview", "0")) <> 0
+                .sConvertToProfile = iniKeyGet(f, k, "ConvertToProfile", "")
+                .sWatermark = iniKeyGet(f, k, "Watermark", "")
+                .AddDropShadow = iniKeyGet(f, k, "DropShadow", "False") = "True"
+                .bUsePhotoshop = Val(iniKeyGet(f, k, "Submit-UsePhotoshop", "0")) <> 0
+                .bDoPhotoshopAction = Val(iniKeyGet(f, k, "Submit-DoPhotoshopAction", "0")) <> 0
+                .PSRunActionSet = iniKeyGet(f, k, "Submit-PSActionSet", "")
+                .PSRunAction = iniKeyGet(f, k, "Submit-PSAction", "")
+                .zipPassword = iniKeyGet(f, k, "Submit-ZIP-Password", "")
+                .zipRemoveConvertedFiles = iniKeyGet(f, k, "Submit-ZIP-RemoveConverted", "False") = "True"
+                .bResize = iniKeyGet(f, k, "Submit-Resize-Images", "False") = "True"
+                .bSetDPI = iniKeyGet(f, k, "Submit-SetDPI-Images", "False") = "True"
+                .bConvertFormat = iniKeyGet(f, k, "Submit-Convert-Format", "False") = "True"
+                .RawOptions = iniKeyGet(f, k, "Submit-Raw-Image-Options", "")
+            End With
+        Next
+    End Sub
 End Module

@@ -218,7 +218,7 @@ Friend Class clContactSheet
                         If ferror <> 0 OrElse dh.Image.Width <= 0 OrElse dh.Image.Height <= 0 Then
                             dpError("Unable to print: " & tImage.sFullPath & " with width: " & dh.Image.Width.ToString & ", height: " & dh.Image.Height.ToString)
                         Else
-                            tImage.SizeToFit(dh, c, r, True, False, dpImaging.imageType.dp_image_full)
+                            dpImaging.BitmapSizeToFit(dh, c, r, True, False, dpImaging.imageType.dp_image_full)
 
                             cPreview.Image = dh.ImageClone
 

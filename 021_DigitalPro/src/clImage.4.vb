@@ -31,7 +31,7 @@ Partial Public Class clImage
 
                 ' OID is read before Save, so zero or less still marks a record that was new
                 ' before this save and needs reloading.
-                Dim oid As Long = Meta.OID()
+                Dim oid As Long = Meta.OID
 
                 ' Save Changes to DB
                 ''''''''''''''''''''

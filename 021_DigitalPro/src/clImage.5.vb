@@ -51,8 +51,8 @@ Partial Public Class clImage
         Dim byHeight2 As Integer
         Dim rawScaleFactor As Atalasoft.Imaging.Codec.JpegScaleFactor
 
-        ' dpIsDJC only decides the third argument passed to every dpLog call in this method.
-        If dpIsDJC() Then tmpLoadLarge = True
+        ' dpIsTEST only decides the third argument passed to every dpLog call in this method.
+        If dpIsTEST() Then tmpLoadLarge = True
 
         'Check if the passed image is a valid image
         If Not (dpImaging.IsImageFile(Me.sFullPath) = dpImaging.eImageType.dp_image OrElse dpImaging.IsMedia(Me.sFullPath)) Then dpLog("Not an image file", "", tmpLoadLarge) : Return -20
@@ -82,9 +82,9 @@ Partial Public Class clImage
                     '------------------------------ first get previeww size
                     Try
                         Select Case dpAppSettings.ImageDisplayQuality
-                            Case ImageDisplayQuality.Matted
+                            Case dpImageQuality.Maximum
                                 applyExif = False
-                            Case ImageDisplayQuality.SuperLowRes, ImageDisplayQuality.LowQuality
+                            Case dpImageQuality.Normal, dpImageQuality.Higher
                                 byWidth2 = dpAppSettings.iPreviewWidth
                                 byHeight2 = dpAppSettings.iPreviewHeight
                                 byWidth = dpAppSettings.iSlideshowWidth
@@ -162,12 +162,12 @@ Partial Public Class clImage
                 ' preview type as requested. LowQuality promotes half to large. Matted turns
                 ' actual into full and half into large.
                 Select Case dpAppSettings.ImageDisplayQuality
-                    Case ImageDisplayQuality.SuperLowRes
-                    Case ImageDisplayQuality.LowQuality
+                    Case dpImageQuality.Normal
+                    Case dpImageQuality.Higher
                         If iPreview = dpImaging.imageType.dp_image_half Then
                             iPreview = dpImaging.imageType.dp_image_large
                         End If
-                    Case ImageDisplayQuality.Matted
+                    Case dpImageQuality.Maximum
                         Select Case iPreview
                             Case dpImaging.imageType.dp_image_actual
                                 iPreview = dpImaging.imageType.dp_image_full
@@ -386,7 +386,7 @@ Partial Public Class clImage
                                         If ec = 0 Then
                                             bNoPreview = True
                                             If imgControl.Image.ColorDepth <= 16 Then
-                                                imgControl.Image = imgControl.Image.GetChangedPixelFormat(PixelFormat.Rgb24bpp)
+                                                imgControl.Image = imgControl.Image.GetChangedPixelFormat(Atalasoft.Imaging.PixelFormat.Rgb24bpp)
                                             End If
                                             If imgControl.Image Is Nothing Then
                                                 DevExpress.XtraEditors.XtraMessageBox.Show("Error converting Grayscale image: " & Me.sTitle & " to RGB for thumbnail viewing.")
@@ -496,7 +496,7 @@ Partial Public Class clImage
                             ' the image is left unconverted.
                             Dim imgXform As New ColorTransform(imgControl.Image.ColorProfile, New ColorProfile(tmpInfo.outputProfile), RenderingIntent.RelativeColorimetric)
                             dpLog("Doing print color transform of: " & sFullPath & " to: " & tmpInfo.outputProfile, "", True)
-                            imgControl.Image = imgXform.ConvertColorSpace(imgControl.Image, PixelFormat.Rgb24bpp)
+                            imgControl.Image = imgXform.ConvertColorSpace(imgControl.Image, Atalasoft.Imaging.PixelFormat.Rgb24bpp)
 
                         Catch ex As Exception
                             dpEx(ex, "Failed to convert image: " & sFullPath & " to color profile: " & tmpInfo.outputProfile, True)

@@ -16,11 +16,6 @@ Partial Public Class clImage
 #End Region
 
 #Region "Property"
-    Public Property Meta As imageDB.ImageMetaData
-    Friend Property lHeight As Integer
-    Public Property lWidth As Integer
-    Public Property sFullPath As String
-    Public Property lIndex As Integer
 #End Region
 
 
@@ -436,7 +431,7 @@ Partial Public Class clImage
                             If Not bLoadedPreview Then
                                 ' When thumbnail quality is not requested, a full colour-managed
                                 ' load is done and a preview is then written.
-                                lReturn = LoadFile(imgControl, -1, imageType.dp_image_preview_ish, iccRequested, False, False, Nothing, False)
+                                lReturn = LoadFile(imgControl, -1, imageType.dp_image_preview, iccRequested, False, False, Nothing, False)
                                 If lReturn = 0 AndAlso dpImaging.IsValid(imgControl.Image) Then
                                     bLoadedPreview = True
                                     bDidRotate = True
@@ -631,7 +626,7 @@ EndOfLoop:
                 MetaLoad(DP.DPDB.dbSession)
             End If
             'Set the IPTC priority
-            Meta.EXIF.IPTCUrgency = SetPriority
+            Meta.IPTC.Urgency = SetPriority
             Call MetaSave(True)
 
             If Repaint Then Call PaintPriority(SetPriority)
@@ -644,7 +639,7 @@ EndOfLoop:
 
                 ' Nothing here is the default Date, so the record's modification times are updated
                 ' only when a time is returned.
-                Dim RightNow As Date = BackgroundCode.backgroundExifSetUrgency(sFullPath, SetPriority)
+                Dim RightNow As Date = exifCode.IPTCSetUrgency(sFullPath, SetPriority)
 
                 If Not RightNow = Nothing Then
 

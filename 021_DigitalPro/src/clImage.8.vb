@@ -3,12 +3,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class clImage
 
 
-  Enum eCameraMake
-    CameraMake_Canon
-    CameraMake_Nikon
-    CameraMake_Other
-    CameraMake_Unknown
-  End Enum
 
   ''' <summary>
   ''' SizeConst makes bytes marshal as a fixed block of 128 bytes inline in the structure.

@@ -196,7 +196,7 @@ Partial Public Class clImage
 #End Region
 
 
-  Friend Function MetaLoad(ByVal useSession As DevExpress.Xpo.Session, ByVal bForce As Boolean, ByVal bSilent As Boolean, Optional ByVal bTest As Boolean = False, Optional ByVal bUpdate As Boolean = True) As Integer
+  Friend Function MetaLoad(ByVal useSession As DevExpress.Xpo.Session, Optional ByVal bForce As Boolean = False, Optional ByVal bSilent As Boolean = True, Optional ByVal bTest As Boolean = False, Optional ByVal bUpdate As Boolean = True) As Integer
     Dim eCode As Integer
 
 

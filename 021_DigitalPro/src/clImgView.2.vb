@@ -5,7 +5,6 @@ Imports DevExpress.Skins
 Partial Friend Class clImgView
 
 
-    Friend WithEvents ImgList As AxIMGLISTLib.AxImgList
 
     ''' <summary>
     ''' Loads a preview or thumbnail into a grid cell, then paints it and its priority colour.
@@ -316,7 +315,7 @@ Partial Friend Class clImgView
                 resCode.fMain.pubImages.ImgList.SetCellTextBackgroundColor(cell, 0)
 
             Else
-                dPriority = resCode.dpDBF.pPriorities.get_Object(Val(sTag))
+                dPriority = DP.DPDB.priorities.Object(Val(sTag))
                 labelColor = System.Drawing.Color.FromArgb(dPriority.Color)
                 If dPriority.Color <> 0 Then
 

@@ -11,7 +11,6 @@ Partial Friend Class clImgView
 
 #Region "Properties"
 
-    Friend Property ImgList() As AxIMGLISTLib.AxImgList
 
 #End Region
 
@@ -57,7 +56,7 @@ Partial Friend Class clImgView
                             ' Hidden images, and every image when a priority filter is set, are
                             ' shown only when image(True, False) is at least PriorityFilter.
                             If image.bHide OrElse PriorityFilter <> 0 Then
-                                If image(True, False) >= PriorityFilter Then
+                                If image.Priority(True, False) >= PriorityFilter Then
                                     bShow = True
                                 Else
                                     bShow = False
@@ -309,7 +308,7 @@ Partial Friend Class clImgView
                         pImage.Cataloged = "No"
                         Exit For
                     End If
-                Case SortOrderValue.FileModifiedNew, SortOrderValue.FileModifiedOld
+                Case SortOrderValue.SORT_DATE_DESCENDING, SortOrderValue.SORT_DATE_ASCENDING
                     fiTmp = New IO.FileInfo(pImage.sFullPath)
                     If LPath.GetFullPath(pMeta.FullPath) = LPath.GetFullPath(pImage.sFullPath) Then
                         pImage.Meta = pMeta
@@ -321,7 +320,7 @@ Partial Friend Class clImgView
                         Exit For
                     End If
 
-                Case SortOrderValue.FullNameDown
+                Case SortOrderValue.SORT_NAME_DESCENDING
                     If LPath.GetFullPath(pMeta.FullPath) = LPath.GetFullPath(pImage.sFullPath) Then
                         pImage.Meta = pMeta
                         pImage.Cataloged = "Yes"
@@ -331,7 +330,7 @@ Partial Friend Class clImgView
                         pImage.Cataloged = "No"
                         Exit For
                     End If
-                Case SortOrderValue.FullNameUp
+                Case SortOrderValue.SORT_NAME_ASCENDING
 
                     If LPath.GetFullPath(pMeta.FullPath) = LPath.GetFullPath(pImage.sFullPath) Then
                         pImage.Meta = pMeta

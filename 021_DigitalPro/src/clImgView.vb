@@ -11,10 +11,8 @@ Imports System.Collections.Generic
 Partial Friend Class clImgView
     Inherits Object
 
-    Friend SortOrder As SortOrderValue
 
     ' Holds the list of images for the current collection being displayed
-    Dim p_Images As DevExpress.Xpo.XPCollection
     ' Holds bindings between criteria collection and control that uses it
 
     ' Settings for whether or not to show the captions
@@ -28,7 +26,6 @@ Partial Friend Class clImgView
         End Set
     End Property
 
-    Private mvar_StackArray As FolderStacks
 
 
     Private Const gDesiredHorizontalSpacing As Short = 3 'This is a contant so that all other
@@ -44,7 +41,6 @@ Partial Friend Class clImgView
     Private mvarCalcCols As Integer     'Derived: Number of Columns displayed by ShowSlides
     Private mvarVertical As Integer     'Derived: Slide height--excluding location text.
     Private mvarHorizontal As Integer   'Derived: Slide width
-    Private currentPath As String       'last folder selected and displayed
     Private Const cCellBorder As Short = 3
     Private mvarpDefImages As dpImages
     Private mvarpRawImages As dpImages
@@ -53,8 +49,6 @@ Partial Friend Class clImgView
 
     Private mvarimgList As AxIMGLISTLib.AxImgList 'Local copy
 
-    Private bOkaytoDisplay As Boolean
-    Private bInShow As Boolean
 
     Friend Property ImgList() As AxIMGLISTLib.AxImgList
         Get
@@ -76,11 +70,9 @@ Partial Friend Class clImgView
         End Set
     End Property
 
-    Private iPriorityFilter As Integer
 
     Friend catalogCollection As DevExpress.Xpo.XPCollection
 
-    Private displayMode As String ' "Filter", "Image", "FolderTree"
     Private aDirectory() As IO.FileSystemInfo
     Private aFilesOnly As IO.FileSystemInfo
     Private aFiles() As IO.FileInfo

@@ -177,6 +177,15 @@ Public Class ctlConvertLocations
         Me.radioDestination.EditValue = "Sub-Folder"
     End Sub
 
+    ' Shows the names of the images to be converted.
+    Private Sub btnImageList_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim sNames As String = ""
+        For Each sName As Object In lstImages.Items
+            sNames &= sName.ToString & vbCrLf
+        Next
+        DevExpress.XtraEditors.XtraMessageBox.Show(sNames, Frame1.Text)
+    End Sub
+
     Private Sub ctlConvertLocations_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Not Me.DesignMode Then

@@ -131,4 +131,50 @@ Friend Module dpOffice
             officePrintTree = False
         End Try
     End Function
+
+    '   builds a delivery memo in a new Word document from the template: the customer, then one line per image
+    Public Sub officeWordDoc(ByVal sTemplate As String, ByVal oCustomer As imageDB.Customer, ByVal oImages As DP.dpImages)
+        Dim oDoc As Word.Document = officeNewDoc(sTemplate)
+        If oDoc Is Nothing Then Exit Sub
+        Try
+            If Not oCustomer Is Nothing Then
+                With oCustomer
+                    oDoc.Paragraphs.Add().Range.InsertBefore(.OrganizationName & vbCrLf & .ContactName & vbCrLf & .StreetAddress1 & vbCrLf & .StreetAddress2 & vbCrLf & .City & " " & .State & " " & .Code & vbCrLf & .Country)
+                End With
+            End If
+            Dim iSeq As Integer = 0
+            For Each oImage As clImage In oImages
+                iSeq += 1
+                Dim sLine As String = iSeq.ToString & vbTab & oImage.sTitle
+                If Not oImage.Meta Is Nothing Then sLine &= vbTab & oImage.Meta.IPTC.Headline & vbTab & oImage.Meta.IPTC.Caption & vbTab & oImage.Meta.IPTC.Credit & vbTab & oImage.Meta.IPTC.Copyright
+                oDoc.Range().InsertAfter(vbCrLf & sLine)
+            Next
+        Catch ex As Exception
+            DP.dpEx(ex, "Creating delivery memo", True)
+        End Try
+    End Sub
+
+    '   opens a new Word document on the submission template for the customer
+    Public Sub officeSubmission(ByVal sTemplate As String, ByVal oCustomer As imageDB.Customer)
+        officeWordDoc(Path.Combine(DP.dpAppSettings.sWorkingDir, sTemplate), oCustomer, New DP.dpImages)
+    End Sub
+
+    Private Function officeNewDoc(ByVal sTemplate As String) As Word.Document
+        Try
+            Dim oWord As Word.Application = CreateObject("Word.Application")
+            Dim oDoc As Word.Document
+            If File.Exists(sTemplate) Then
+                oDoc = oWord.Documents.Add(sTemplate, , , True)
+            Else
+                oDoc = oWord.Documents.Add(, , , True)
+            End If
+            oDoc.Activate()
+            oDoc.ActiveWindow.Visible = True
+            Return oDoc
+        Catch ex As Exception
+            DP.dpEx(ex, "Creating Word document", True)
+            MsgBox("Error creating the document. Make sure a current version of Microsoft Word is installed.", MsgBoxStyle.Exclamation)
+            Return Nothing
+        End Try
+    End Function
 End Module

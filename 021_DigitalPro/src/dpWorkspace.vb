@@ -311,7 +311,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                             degradeImageAmount = 4
                                         Case DP.dpImageQuality.Normal
                                             degradeImageAmount = 2
-                                        Case DP.dpImageQuality.High
+                                        Case DP.dpImageQuality.Higher
                                             degradeImageAmount = 1
                                     End Select
 
@@ -338,7 +338,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                         DP.dpLog("After ReadScaled INPIECES of: ", sFileName & " with scale: " & biscale.ToString, False)
                                     End If
 
-                                    If DP.dpIsDJC() Then
+                                    If DP.dpIsTEST() Then
                                         ICC.FixProfile(atalaImages.Image, sFileName)
                                     End If
 
@@ -741,7 +741,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                     bTIFF = False
                     Try
 
-                        If False AndAlso dpImaging.IsNEF(tImage.sFullPath) Then
+                        If False AndAlso DP.dpIsNEF(tImage.sFullPath) Then
                             Dim rawStream As FileStream = Nothing
 
                             Try
@@ -1553,7 +1553,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                             Select Case DP.dpAppSettings.ImageDisplayQuality
                                 Case DP.dpImageQuality.Fast
                                     eMode = dpImaging.DeMosaicMode.HalfSize
-                                Case DP.dpImageQuality.Normal, DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Normal, DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.FullSize
                             End Select
                         Case dpImaging.imageType.dp_image_half
@@ -1562,7 +1562,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                     eMode = dpImaging.DeMosaicMode.HalfSize
                                 Case DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfSize
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.FullSize
                             End Select
                         Case dpImaging.imageType.dp_image_low, dpImaging.imageType.dp_image_preview
@@ -1589,7 +1589,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                             Select Case DP.dpAppSettings.ImageDisplayQuality
                                 Case DP.dpImageQuality.Fast
                                     eMode = dpImaging.DeMosaicMode.QuarterSize
-                                Case DP.dpImageQuality.Normal, DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Normal, DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.HalfSize
                             End Select
 
@@ -1599,7 +1599,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                     eMode = dpImaging.DeMosaicMode.QuarterSize
                                 Case DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.QuarterSize
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.HalfSize
                             End Select
                         Case dpImaging.imageType.dp_image_low, dpImaging.imageType.dp_image_preview
@@ -1624,7 +1624,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                             Select Case DP.dpAppSettings.ImageDisplayQuality
                                 Case DP.dpImageQuality.Fast, DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfSize
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.FullSize
                             End Select
 
@@ -1634,7 +1634,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                     eMode = dpImaging.DeMosaicMode.QuarterSize
                                 Case DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfSize
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.FullSize
                             End Select
 
@@ -1659,14 +1659,14 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                         Case dpImaging.imageType.dp_image_medium
                             ' half size unless high quality, full size is too slow on large D1x files
                             Select Case DP.dpAppSettings.ImageDisplayQuality
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.NarrowSize
                                 Case DP.dpImageQuality.Fast, DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfNarrowSize
                             End Select
                         Case dpImaging.imageType.dp_image_half
                             Select Case DP.dpAppSettings.ImageDisplayQuality
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.HalfNarrowSize
                                 Case DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfNarrowSize
@@ -1690,14 +1690,14 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                             eMode = dpImaging.DeMosaicMode.FullSize
                         Case dpImaging.imageType.dp_image_medium
                             Select Case DP.dpAppSettings.ImageDisplayQuality
-                                Case DP.dpImageQuality.High, DP.dpImageQuality.Normal
+                                Case DP.dpImageQuality.Higher, DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.FullSize
                                 Case DP.dpImageQuality.Fast
                                     eMode = dpImaging.DeMosaicMode.HalfSize
                             End Select
                         Case dpImaging.imageType.dp_image_half
                             Select Case DP.dpAppSettings.ImageDisplayQuality
-                                Case DP.dpImageQuality.High
+                                Case DP.dpImageQuality.Higher
                                     eMode = dpImaging.DeMosaicMode.FullSize
                                 Case DP.dpImageQuality.Normal
                                     eMode = dpImaging.DeMosaicMode.HalfSize

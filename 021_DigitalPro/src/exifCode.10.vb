@@ -185,7 +185,6 @@ Partial Public Module exifCode
         Motorola = 1
     End Enum
 
-    Private Delegate Function StringDelegate() As String
 
     Public Structure eICCStruct
         Public cD1Profile As String

@@ -274,7 +274,7 @@ Partial Public Module exifCode
                 Case &HE01S   '3585 [MN: ] = ORIENTATION FOR CANON!!!
                     Dim rotInfo As String = "" 'hereis the rotation
                     l = exifString(ctlEXIF, ifd, rotInfo)
-                    If dpIsDJC() AndAlso l > 0 Then
+                    If dpIsTEST() AndAlso l > 0 Then
                         ' Only the character at index 18 matters, and 99 is subtracted from it.
                         ' Results 1 to 13 give 90, 14 gives 270, and 0 or anything else leaves
                         ' RawRotation unchanged.
@@ -460,7 +460,7 @@ Partial Public Module exifCode
                     'UID Device Unique Identity Device
                     'Unique Identification information in the device. 
 
-                    If dpIsDJC() Then 'not needed for Nikon 2005 = &HBAS
+                    If dpIsTEST() Then 'not needed for Nikon 2005 = &HBAS
                         l = exifBytes(ctlEXIF, ifd, i)
                         If l > 0 Then
                             txtMisc = "Tag13, Bytes: "
@@ -513,7 +513,7 @@ Partial Public Module exifCode
                 Case 15  '15   Canon VR Info
 
                     '-- 15 &HFS
-                    If dpIsDJC() Then 'not needed for Nikon 2005 = &HBAS
+                    If dpIsTEST() Then 'not needed for Nikon 2005 = &HBAS
                         l = exifBytes(ctlEXIF, ifd, i)
                         If l > 0 Then
                             txtMisc = "Tag15, Bytes: "
@@ -524,7 +524,7 @@ Partial Public Module exifCode
                     End If
 
                 Case &H8BS '  139    [EXIF: unknown] = Canon Picture Style
-                    If dpIsDJC() Then
+                    If dpIsTEST() Then
                         l = exifBytes(ctlEXIF, ifd, i)
                         If l > 0 Then
                             txtMisc = "Tag139, Bytes: "

@@ -66,7 +66,7 @@ Partial Public Module exifCode
 
             ' XMP is read from the temporary copy only when the record holds none. If the file has
             ' none either, the clXMP seed document becomes the base.
-            If oldEStruct.XMP.RawData Is Nothing Then oldEStruct.LoadXMP(tempFileName, tempFileName)
+            If oldEStruct.XMP.RawData Is Nothing Then oldEStruct.LoadXMP(tempFileName, tempFileName, False)
             If Not oldEStruct.XMP.RawData Is Nothing Then m_Xmp = oldEStruct.XMP.RawData Else m_Xmp = XMP.XMPSeed
             ' Now write back new data
             XMP.WriteToXMP(oldEStruct, m_Xmp)
@@ -280,7 +280,7 @@ Partial Public Module exifCode
                 If File.Exists(tempFullName) Then File.Delete(tempFullName)
 
                 ' Under IsDP6 the new record takes its modified time from NudgeDate's result.
-                If DP.SPLicense.IsDP6() Then newEstruct.FileModifiedUTC = dpUtil.Files.NudgeDate(sFileName)
+                If DP.SPLicense.IsDP6(False) Then newEstruct.FileModifiedUTC = dpUtil.Files.NudgeDate(sFileName)
 
                 Return True
             Catch ex2 As Exception
@@ -434,7 +434,7 @@ Partial Public Module exifCode
                         ' Only the exact, case-sensitive text "CLEAR" writes an empty value.
                         If newText = "CLEAR" Then
                             ' this is a work-around for the dpPX4.6 bug that will not add "" tags.
-                            If dpIsDJC() Then
+                            If dpIsTEST() Then
                                 bError = CBool(ctlEXIF.IPTCUpdateTag(iTag, ""))
                             Else
                                 bError = CBool(ctlEXIF.IPTCUpdateTag(iTag, ""))
@@ -539,7 +539,7 @@ Partial Public Module exifCode
     End Function
     Private Sub IPTCAddKeyword(ByRef eStruct As imageDB.ImageMetaData, ByRef tmpString As String, Optional ByVal bWrite As Boolean = True, Optional ByVal bSave As Boolean = True)
         Const thisProcedure As String = "exifCode.IPTCAddKeyword"
-        With DP.dpDB.ThreadSafe(eStruct)
+        With CType(DP.dpDB.ThreadSafe(eStruct), imageDB.ImageMetaData)
             .AddKeywordByName(tmpString, tmpString, bWrite, bSave)
 
         End With

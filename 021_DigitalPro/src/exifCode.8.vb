@@ -253,7 +253,7 @@ Partial Public Module exifCode
                     fi.LastWriteTimeUtc = DateAccessed.ToUniversalTime
                 End If
                 DigitalPro.dpUtil.Files.SafeMove(sTempFile, sFileName, False, True)
-                If DP.SPLicense.IsDP5(False) Then dpUtil.Files.NudgeDate(sFileName)
+                If DP.SPLicense.IsDP6(False) Then dpUtil.Files.NudgeDate(sFileName)
                 Return DateAccessed
             Catch ex As Exception
                 dpEx(ex, "Failed to update image: " & sFileName & " with IPTC information.", True)

@@ -434,7 +434,7 @@ Partial Public Module exifCode
                         ' start with one. So "3 stars" gives rating 3, while "abc", "0" and "11"
                         ' leave the rating unchanged; only 1 to 10 is accepted.
                         If Val(tmpImage.Meta.IPTC.Urgency) > 0 AndAlso Val(tmpImage.Meta.IPTC.Urgency) <= 10 Then
-                            tmpImage(False, False) = Val(tmpImage.Meta.IPTC.Urgency)
+                            tmpImage.Priority(False, False) = Val(tmpImage.Meta.IPTC.Urgency)
                         End If
                     End If
                 End If

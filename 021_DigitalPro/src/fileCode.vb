@@ -311,6 +311,23 @@ NoTreeDir:
     End Try
   End Sub
 
+  Public Sub fileListWrite(ByRef sFilename As String, ByRef lstBox As ComboBox)
+    ' writes the combo box items, but the "...add to list" entry, to the list file in the lists folder
+    Dim sPath As String = IO.Path.Combine(dpAppSettings.sWorkingDir, "lists")
+    Dim sWriter As StreamWriter = Nothing
+    Try
+      IO.Directory.CreateDirectory(sPath)
+      sWriter = New StreamWriter(IO.Path.Combine(sPath, sFilename), False)
+      For Each oItem As Object In lstBox.Items
+        If CStr(oItem) <> "...add to list" Then sWriter.WriteLine(CStr(oItem))
+      Next
+    Catch ex As Exception
+      dpEx(ex, "Failure writing file", False)
+    Finally
+      If Not sWriter Is Nothing Then sWriter.Close()
+    End Try
+  End Sub
+
   Private Function cleanLine(ByVal inLine As String) As String
     ' removes quotes from beginning and end of strings - dreamweaver creates this sometimes
     If Left(inLine, 1) = Chr(34) AndAlso Right(inLine, 1) = Chr(34) Then

@@ -246,7 +246,7 @@ Partial Public Class frmCopyright
                             ' The preview is regenerated when it is not usable, because its bytes,
                             ' not the original's, go into the ZIP.
                             If Not PreviewOkay(im.FullPath, ff) Then
-                                BackGeneratePreview(im.FullPath)
+                                BackGeneratePreview(im.FullPath, 0, True)
                             End If
 
                             Dim f As New IO.FileInfo(PreviewPath(im.FullPath))

@@ -170,8 +170,8 @@ Friend Class frmDelivery
     End Sub
 
     Private Sub frmDelivery_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        ' The submission button is shown only when DP.dpIsDJC() returns True.
-        If DP.dpIsDJC() Then
+        ' The submission button is shown only when DP.dpIsTEST() returns True.
+        If DP.dpIsTEST() Then
             btnSubmission.Visible = True
         Else
             btnSubmission.Visible = False

@@ -81,7 +81,7 @@ Partial Friend Class frmFindImage
         End Try
 
         Try
-            If DP.dpIsDJC Then
+            If DP.dpIsTEST Then
                 layoutSize.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Always
             Else
                 layoutSize.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
@@ -287,9 +287,131 @@ Partial Friend Class frmFindImage
 
     End Sub
 
+    Friend Sub New()
+        MyBase.New()
+        InitializeComponent()
+        repCheckEdit = New DevExpress.XtraEditors.Repository.RepositoryItemCheckEdit
+    End Sub
+
+    ' Builds the criteria from the filters set on the form; returns how many filters are set.
+    Private Function BuildQuery(ByRef criteria As DevExpress.Data.Filtering.CriteriaOperator) As Integer
+        Dim parts As New List(Of CriteriaOperator)
+        If chkDateAfter.Checked Then parts.Add(New BinaryOperator("CaptureDate", ctlDateFrom.DateTime, BinaryOperatorType.GreaterOrEqual))
+        If chkDateBefore.Checked Then parts.Add(New BinaryOperator("CaptureDate", ctlDateTo.DateTime, BinaryOperatorType.LessOrEqual))
+        If txtInFileName.Text <> "" Then parts.Add(New BinaryOperator("FileTitle", "%" & txtInFileName.Text & "%", BinaryOperatorType.Like))
+        If txtInCaption.Text <> "" Then parts.Add(New BinaryOperator("IPTC.Caption", "%" & txtInCaption.Text & "%", BinaryOperatorType.Like))
+        If txtInCityState.Text <> "" Then
+            parts.Add(New GroupOperator(GroupOperatorType.Or, New BinaryOperator("IPTC.City", "%" & txtInCityState.Text & "%", BinaryOperatorType.Like), _
+                                        New BinaryOperator("IPTC.State", "%" & txtInCityState.Text & "%", BinaryOperatorType.Like)))
+        End If
+        If chkPriority.Checked Then parts.Add(New BinaryOperator("Priority", 0, BinaryOperatorType.Greater))
+        If chkGPSOnly.Checked Then parts.Add(New BinaryOperator("GPS.GPSLatitude", 0, BinaryOperatorType.NotEqual))
+        If chkSearchFolder.Checked AndAlso Not SearchFolder.SelectedNode Is Nothing Then
+            parts.Add(New BinaryOperator("FullPath", SearchFolder.SelectedNode.Path & "%", BinaryOperatorType.Like))
+        End If
+        ' Checked keywords and categories: any of them, or all of them.
+        Dim tags As New List(Of CriteriaOperator)
+        For Each k As imageDB.Keyword In keywords
+            If k.Selected Then tags.Add(New ContainsOperator("Keywords", New BinaryOperator("KeywordName", k.KeywordName)))
+        Next
+        If tags.Count > 0 Then parts.Add(New GroupOperator(If(chkKeywordAny.Checked, GroupOperatorType.Or, GroupOperatorType.And), tags.ToArray))
+        tags.Clear()
+        For Each c As imageDB.Category In categories
+            If c.Selected Then tags.Add(New ContainsOperator("Categories", New BinaryOperator("FullPath", c.FullPath)))
+        Next
+        If tags.Count > 0 Then parts.Add(New GroupOperator(If(chkCategoryAny.Checked, GroupOperatorType.Or, GroupOperatorType.And), tags.ToArray))
+        If parts.Count > 0 Then criteria = New GroupOperator(GroupOperatorType.And, parts.ToArray) Else criteria = Nothing
+        Return parts.Count
+    End Function
+
+    Private Sub ClearSearchResults()
+        gridImagesControl.DataSource = Nothing
+        cImages = Nothing
+        lblStatus.Caption = ""
+    End Sub
+
+    Private Sub btnClearKeywords_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearKeywords.Click
+        For Each k As imageDB.Keyword In keywords
+            k.Selected = False
+        Next
+        lstKeywords.RefreshDataSource()
+    End Sub
+
+    Private Sub btnClearCategories_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearCategories.Click
+        For Each c As imageDB.Category In categories
+            c.Selected = False
+        Next
+        treeCategories.RefreshDataSource()
+    End Sub
+
+    ' A ticked box is written to the row at once, so BuildQuery sees it.
+    Private Sub repCheckEdit_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles repCheckEdit.CheckStateChanged
+        lstKeywords.PostEditor()
+        treeCategories.PostEditor()
+    End Sub
+
+    Private Sub gridImages_CellValueChanged(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.CellValueChangedEventArgs) Handles gridImages.CellValueChanged
+        Dim meta As imageDB.ImageMetaData = TryCast(gridImages.GetRow(e.RowHandle), imageDB.ImageMetaData)
+        If Not meta Is Nothing Then meta.Save()
+    End Sub
+
+    Private Sub gridImages_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridImages.DoubleClick
+        Dim meta As imageDB.ImageMetaData = TryCast(gridImages.GetRow(gridImages.FocusedRowHandle), imageDB.ImageMetaData)
+        If Not meta Is Nothing Then DP.RunFile(meta.FullPath, False, Nothing, AppWinStyle.NormalFocus)
+    End Sub
+
+    Private Sub btnPrintReport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPrintReport.Click
+        Dim RP As frmReport = CreateReport()
+        If Not RP Is Nothing Then RP.ShowPreview()
+    End Sub
+
+    ' The four export buttons save the image report in the format their name gives.
+    Private Sub btnExport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExportPDF.Click, btnExportXLS.Click, btnExportText.Click, btnHTML.Click
+        Dim sExt As String = "pdf"
+        If sender Is btnExportXLS Then sExt = "xls"
+        If sender Is btnExportText Then sExt = "txt"
+        If sender Is btnHTML Then sExt = "htm"
+        Dim dlg As New SaveFileDialog
+        dlg.DefaultExt = sExt
+        dlg.Filter = sExt.ToUpper & " files (*." & sExt & ")|*." & sExt
+        If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        Dim RP As frmReport = CreateReport()
+        If RP Is Nothing Then Exit Sub
+        Select Case sExt
+            Case "pdf" : RP.ExportToPdf(dlg.FileName)
+            Case "xls" : RP.ExportToXls(dlg.FileName)
+            Case "txt" : RP.ExportToText(dlg.FileName)
+            Case Else : RP.ExportToHtml(dlg.FileName)
+        End Select
+    End Sub
+
+    Private Sub btnReportLoad_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnReportLoad.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "Report layouts (*.repx)|*.repx|All files (*.*)|*.*"
+        If dlg.ShowDialog(Me) = DialogResult.OK Then ReportPath = dlg.FileName
+    End Sub
+
+    Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+        dpUtil.dpHelp.ShowTopic(Me, "FindingImages")
+    End Sub
+
+    Private Sub btnViewSQL_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnViewSQL.Click
+        BuildQuery(criteriaSearch)
+        XtraMessageBox.Show(If(criteriaSearch Is Nothing, "(all images)", criteriaSearch.ToString), "Query")
+    End Sub
+
+    ' Saves the current filters as a named search, listed under Searches in the projects bar.
+    Private Sub btnSaveQuery_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSaveQuery.Click
+        If BuildQuery(criteriaSearch) = 0 Then Exit Sub
+        Dim sName As String = Interaction.InputBox("Name of the saved search:", DP.SPLicense.AppName)
+        If sName = "" Then Exit Sub
+        Dim savedSearch As New imageDB.Search(DP.DPDB.dbSession, sName, criteriaSearch.ToString)
+        savedSearch.Save()
+    End Sub
+
     ' This routine reads the form and builds a query to
     'feed the database query for images
-    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
         Dim queryParameters() As DevExpress.Data.Filtering.CriteriaOperator = Nothing
         Dim qCount As Integer = 0
         ' Clear the results before the new query runs so an earlier result set is never shown

@@ -145,8 +145,8 @@ Friend Class frmImagePreview
                             DP.dpLog("About to Load image: ", tmpImage.sFullPath, True)
                         End If
                         Select Case dpImaging.IsImageFile(tmpImage.sFullPath)
-                            Case dpImaging.eImageType.TypeImage
-                                lStatus = tmpImage.LoadFile(tempWorkspace, -1, dpImaging.imageType.Preview, udtDisplay, False, False, Nothing, False)
+                            Case dpImaging.eImageType.dp_image
+                                lStatus = tmpImage.LoadFile(tempWorkspace, -1, dpImaging.imageType.dp_image_preview, udtDisplay, False, False, Nothing, False)
                                 If (dpIsTEST()) Then
                                     DP.dpLog("After Load image: ", tmpImage.sFullPath, True)
                                 End If
@@ -157,13 +157,13 @@ Friend Class frmImagePreview
                                     ' cursor is restored.
                                     Exit Sub
                                 End If
-                            Case dpImaging.eImageType.TypeShell
+                            Case dpImaging.eImageType.dp_show
                                 ' Shell-type files are opened by their associated program instead.
                                 ' The viewer, selection and caption keep showing the previous
                                 ' image.
                                 DP.RunFile(tmpImage.sFullPath, False, Nothing, AppWinStyle.NormalFocus)
                                 Exit Sub
-                            Case dpImaging.eImageType.TypeMissing
+                            Case dpImaging.eImageType.dp_ignore
                                 ' Do nothing ... more sophisticated message could be displayed here
 
                                 Exit Sub
@@ -208,7 +208,7 @@ Friend Class frmImagePreview
                     Else
                         ' Fallback when the background slot is empty or invalid: load from disk as
                         ' in the manual path.
-                        lStatus = tmpImage.LoadFile(tempWorkspace, -1, dpImaging.imageType.Preview, udtDisplay, False, False, Nothing, False)
+                        lStatus = tmpImage.LoadFile(tempWorkspace, -1, dpImaging.imageType.dp_image_preview, udtDisplay, False, False, Nothing, False)
                         tmpPreview.Image = tempWorkspace.ImageClone
                     End If
                 End If
@@ -245,7 +245,7 @@ Friend Class frmImagePreview
         Static bSetBackground As Boolean = False
         Dim tColor As Color
         '  set the priority color
-        tColor = tImage.previewDrawSelected()
+        tColor = dpImaging.previewDrawSelected(tImage.Priority)
 
         DP.dpLog("Finished drawing selected for: ", tImage.sFullPath)
 
@@ -271,7 +271,7 @@ Friend Class frmImagePreview
 
         Me.sbPriorityColor.EditValue = tColor
 
-        If tImage.Meta.lSelected <> 0 Then
+        If tImage.Meta.Priority <> 0 Then
             btnBarSelect.Down = True
         Else
             btnBarSelect.Down = False
@@ -541,7 +541,7 @@ Friend Class frmImagePreview
         udtDisplay = New dpImaging.DisplayInfo
 
         ourWorkspace = New dpWorkspace
-        lStatus = DP.oImmediateImage.LoadFile(ourWorkspace, -1, dpImaging.imageType.OutputImage, udtDisplay, False, False, Nothing, False)
+        lStatus = DP.oImmediateImage.LoadFile(ourWorkspace, -1, dpImaging.imageType.dp_image_full, udtDisplay, False, False, Nothing, False)
         If lStatus = 0 Then
             ctlImageViewer.AutoDispose = True
             ctlImageViewer.AutoZoom = AutoZoomMode.None
@@ -556,7 +556,7 @@ Friend Class frmImagePreview
         ' The keeper is reloaded from its Original file only when a keeper exists and the
         ' comparison view is shown.
         If Not tComparisonImage Is Nothing AndAlso ctlCompareViewer.Visible Then
-            lStatus = tComparisonImage.LoadFile(compareWorkspace, -1, dpImaging.imageType.Original, udtDisplay, False, False, Nothing, False)
+            lStatus = tComparisonImage.LoadFile(compareWorkspace, -1, dpImaging.imageType.dp_image_full, udtDisplay, False, False, Nothing, False)
             If lStatus = 0 Then
                 ctlCompareViewer.AutoZoom = AutoZoomMode.None
                 ctlCompareViewer.MouseTool = MouseToolType.Pan
@@ -576,13 +576,13 @@ Friend Class frmImagePreview
                 Me.barMGR.RestoreFromRegistry(DP_PREVIEW_REGISTRY_PATH)
 
                 '   make sure it matches the current skin
-                DP.SetSkin()
+                DP.SetSkin("")
 
             Catch ex As Exception
                 '  just continue on 
                 DP.dpEx(ex, "Failed to load preview layout")
             End Try
-            dpImaging.dpFormLoadPos(Me)
+            FormState.LoadWindowPosition(Me, False)
 
             sbStatus.Manager = Me.barMGR
             sbStatus.Visible = True

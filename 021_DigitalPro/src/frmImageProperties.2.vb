@@ -92,7 +92,7 @@ Partial Friend Class frmImageProperties
         Try
             With pImage
                 Select Case CInt(.CameraMake)
-                    Case clImage.eCameraMake.canon
+                    Case clImage.eCameraMake.CameraMake_Canon
                         ' At least two elements are needed, because the loop below always
                         ' skips the first one.
                         If UBound(.Meta.EXIF.aCanonCF) > LBound(.Meta.EXIF.aCanonCF) Then
@@ -109,7 +109,7 @@ Partial Friend Class frmImageProperties
                         Else
                             XtraMessageBox.Show("No custom function information found in this image. Currently only the EOS-1D and EOS-1Ds record their custom function information.")
                         End If
-                    Case clImage.eCameraMake.nikon
+                    Case clImage.eCameraMake.CameraMake_Nikon
                         sSN = Nothing
                         lShut = exifCode.GetShutterCount(pImage.sFullPath, sSN)
                         If lShut > 0 AndAlso sSN IsNot Nothing AndAlso sSN <> "" Then
@@ -275,11 +275,11 @@ Partial Friend Class frmImageProperties
             ' There is no Case Else, so any other make value keeps the button text from the
             ' previous image.
             Select Case CInt(pImage.CameraMake)
-                Case clImage.eCameraMake.canon
+                Case clImage.eCameraMake.CameraMake_Canon
                     btnCF.Text = "CF"
-                Case clImage.eCameraMake.nikon
+                Case clImage.eCameraMake.CameraMake_Nikon
                     btnCF.Text = "Shutter"
-                Case clImage.eCameraMake.other
+                Case clImage.eCameraMake.CameraMake_Other
                     btnCF.Text = "N/A"
             End Select
 
@@ -345,7 +345,7 @@ Partial Friend Class frmImageProperties
                     ' The extra value is added only when the white balance starts with AUTO or
                     ' PRESET on a model starting with NIKON D1. The red bias must also be
                     ' above 1.8 and the blue bias above zero.
-                    If (UCase(Left(pImage.Meta.EXIF.WB, 4)) = "AUTO" Or UCase(Left(pImage.Meta.EXIF.WB, 6)) = "PRESET") AndAlso UCase(Left(pImage.Meta.EXIF.Model, 8)) = "NIKON D1" Then
+                    If (UCase(Strings.Left(pImage.Meta.EXIF.WB, 4)) = "AUTO" Or UCase(Strings.Left(pImage.Meta.EXIF.WB, 6)) = "PRESET") AndAlso UCase(Strings.Left(pImage.Meta.EXIF.Model, 8)) = "NIKON D1" Then
                         If pImage.Meta.EXIF.BiasArray_RBias > 1.8 And pImage.Meta.EXIF.BiasArray_BBias > 0 Then
                             ' CInt rounds, so a red bias of 1.9 or 2.0 gives (2 - 2) * 5000 +
                             ' 4500 = 4500, and 3.0 gives 9500. The format adds a literal K, as

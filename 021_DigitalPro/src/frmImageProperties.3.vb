@@ -75,7 +75,7 @@ Partial Friend Class frmImageProperties
     End Sub
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
         Dim bSaved As Boolean
-        Dim waitDlg As WaitDialogForm
+        Dim waitDlg As DevExpress.Utils.WaitDialogForm
         Dim strStatus As String
         Dim strCaption As String
         Dim szWait As Size
@@ -84,7 +84,7 @@ Partial Friend Class frmImageProperties
         strCaption = "Applying Property Changes"
         szWait = New Size(400, 100)
 
-        waitDlg = New WaitDialogForm(strStatus, strCaption, szWait)
+        waitDlg = New DevExpress.Utils.WaitDialogForm(strStatus, strCaption, szWait)
         Try
             waitDlg.Show()
 

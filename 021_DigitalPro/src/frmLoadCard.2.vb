@@ -447,6 +447,15 @@ Partial Friend Class frmLoadCard
     ''' Runs when the worker finishes. It resets every load flag, including the loader's shared
     ''' cancel flag, so the next card starts clean.
     ''' </summary>
+    ' Offers to format the removable card just loaded; True when the offer was made.
+    Private Function FormatCard(ByVal owner As Form, ByVal sDrive As String, ByVal sText As String) As Boolean
+        If New IO.DriveInfo(sDrive).DriveType <> IO.DriveType.Removable Then Return False
+        If XtraMessageBox.Show(sText & vbCrLf & "Do you want to format the card in " & sDrive & " now?", DP.SPLicense.AppName & " Dialog", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+            winCode.SHFormatDrive(owner.Handle.ToInt32, CShort(Asc(UCase(Strings.Left(sDrive, 1))) - Asc("A")), CShort(-1), 0)
+        End If
+        Return True
+    End Function
+
     Private Sub DoneLoading(ByVal sText As String, ByVal Count As Integer)
         LCFinished = True
         dpLoadProcessing = False

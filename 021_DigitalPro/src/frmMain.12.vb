@@ -393,7 +393,7 @@ Partial Class frmMain
             If Not sValues Is Nothing AndAlso sValues.Length > 0 AndAlso LCase(sValues(0)) = "true" Then
                 dpLog("Got Config Delayed Write = True", "", True)
                 iDebug = True
-            ElseIf CBool(sSoftDelayedWrite) OrElse dpIsDJC() Then
+            ElseIf CBool(sSoftDelayedWrite) OrElse dpIsTEST() Then
                 dpLog("Got Soft Delayed Write = True", "", True)
                 iDebug = True
             Else

@@ -91,13 +91,13 @@ Partial Friend Class frmMain
             Select Case lButton.Tag
                 Case "Week"
                     lMsg = "7 days."
-                    lFilter = imageDB.ImageFind.FindDateLastWeek(Nothing)
+                    lFilter = ImageFind.FindDateLastWeek(Nothing)
                 Case "Month"
                     lMsg = "30 days."
-                    lFilter = imageDB.ImageFind.FindDateThisMonth(Nothing)
+                    lFilter = ImageFind.FindDateThisMonth(Nothing)
                 Case "Quarter"
                     lMsg = "90 days."
-                    lFilter = imageDB.ImageFind.FindDateThisQuarter(Nothing)
+                    lFilter = ImageFind.FindDateThisQuarter(Nothing)
             End Select
 
             If lFilter Is Nothing OrElse lFilter.Count = 0 Then

@@ -12,6 +12,7 @@ Partial Class frmMain
     Friend WithEvents btnWildlifeResearchPhotography As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnZalbeZaLLC As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnCardinalPhoto As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnwwwvaltezoorg As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnNikonUSATechSupportSite As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents btnwwwnikondigitalorg As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents subWindow As DevExpress.XtraBars.BarSubItem

@@ -21,7 +21,7 @@ Partial Friend Class frmMain
     Dim keywords As New DevExpress.Xpo.XPCollection
     Public UseLayout As String = ""
     Public UserCancel As Boolean = False
-    Private pubImages As New clImgView
+    Friend pubImages As New clImgView
     ''' <summary>
     ''' These group indexes are public fields rather than constants, so their values are only
     ''' defaults that any holder of the form can reassign.
@@ -42,13 +42,13 @@ Partial Friend Class frmMain
     Public dp_IMAGE_INDEX_OFFLINE As Integer = 26
     Public dp_BACKUP_DAYS As Integer = 0
     Dim imgListLock As Object = New Object
-    Private fOffline As New frmOffline
+    Friend fOffline As New frmOffline
     ''' <summary>
     ''' SortedList keeps its keys in sorted order. Adding a key that is already present throws, and
     ''' a Nothing key is rejected.
     ''' </summary>
-    Private folderCache As New SortedList
-    Private fStats As New frmStats
+    Friend folderCache As New SortedList
+    Friend fStats As New frmStats
 
     Public Sub New()
         Dim activeImage As Atalasoft.Imaging.AtalaImage

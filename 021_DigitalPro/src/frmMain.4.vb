@@ -5,8 +5,8 @@
 Imports Microsoft.Office.Core
 Imports System.Drawing
 Imports System.Management
-Imports Interop.Photoshop
-Imports Interop.Scripting
+Imports Photoshop
+Imports Scripting
 Imports Microsoft.VisualBasic.Compatibility
 Imports System.IO
 Imports System.ComponentModel

@@ -130,7 +130,7 @@ Partial Class frmMain
         End Try
     End Sub
 
-    Private Sub btnPrintProofSheets_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProofSheets.ItemClick, btnPrintProofSheetLarge.ItemClick
+    Private Sub btnPrintProofSheets_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProofSheets.ItemClick, btnPrintProofSheetLarge.ItemClick, btnPageSetup.ItemClick
         Try
             dpLog("Checking existence of print dialog", "", True)
             ' A disposed form cannot be shown again, so a new dialog is built in that case.

@@ -221,9 +221,10 @@ Partial Friend Class frmMain
         Me.subWebSites = New DevExpress.XtraBars.BarSubItem
         Me.btnDigitalProProductPage = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnDigitalProSupportResources = New DevExpress.XtraBars.BarLargeButtonItem
-        Me.btnTorsaBex = New DevExpress.XtraBars.BarLargeButtonItem
+        Me.btnWildlifeResearchPhotography = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnZalbeZaLLC = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnCardinalPhoto = New DevExpress.XtraBars.BarLargeButtonItem
+        Me.btnwwwvaltezoorg = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnNikonUSATechSupportSite = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnwwwnikondigitalorg = New DevExpress.XtraBars.BarLargeButtonItem
         Me.subWindow = New DevExpress.XtraBars.BarSubItem

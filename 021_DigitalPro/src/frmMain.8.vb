@@ -117,7 +117,7 @@ Partial Friend Class frmMain
             fStats.Hide()
         End If
     End Sub
-    Private Sub btnWebURL_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnObviDex.ItemClick, btnLexarMedia.ItemClick, btnNikonUSATechSupportSite.ItemClick, btnZalbeZaLLC.ItemClick, btnTorsaBex.ItemClick
+    Private Sub btnWebURL_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnCardinalPhoto.ItemClick, btnLexarMedia.ItemClick, btnNikonUSATechSupportSite.ItemClick, btnZalbeZaLLC.ItemClick, btnWildlifeResearchPhotography.ItemClick, btnwwwvaltezoorg.ItemClick, btnProShootersLLC.ItemClick
 
         webCode.webBrowseURL(CStr(e.Item.Tag))
 
@@ -592,7 +592,7 @@ Partial Friend Class frmMain
         Dim Zf As New dpFolder
         Dim iCnt As Integer
         Dim sFiles() As String
-        Dim cPoint As Drawing.Point
+        Dim cPoint As System.Drawing.Point
         Dim ParentGroup As NavBarGroup
         Dim hitInfo As NavBarHitInfo
 

@@ -432,7 +432,7 @@ Partial Class frmMain
             dispInfo.outputType = "Monitor"
             cFloatViewerPicture.AutoZoom = AutoZoomMode.BestFit
 
-            Load = dpImage.LoadFile(tempImage, -1, dpImaging.imageType.fullSize, dispInfo, False, False, Nothing, False)
+            Load = dpImage.LoadFile(tempImage, -1, dpImaging.imageType.dp_image_full, dispInfo, False, False, Nothing, False)
             ' A result of 0 means the file loaded. On any other result the previous image, caption
             ' and title stay.
             If Load = 0 Then

@@ -1,7 +1,7 @@
 Imports DevExpress.LookAndFeel
 Imports System.Management 'used for windows 7 security warning
 Imports DevExpress.XtraEditors
-Imports Interop.Photoshop 'used to inspect list of actions during photoshop launch
+Imports Photoshop 'used to inspect list of actions during photoshop launch
 Imports System.Threading 'used to run photoshop actions
 Imports DevExpress.Xpo
 Imports Atalasoft.Imaging.WinControls

@@ -69,6 +69,39 @@ Partial Friend Class frmOptions
                End Try
 	End Sub
 
+    Friend Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    ' Shows how many megabytes the preview cache holds now.
+    Private Sub btnCalculateCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalculateCache.Click
+        Dim lBytes As Long = 0
+        If Directory.Exists(dpAppSettings.sCacheDir) Then
+            For Each oFile As FileInfo In New DirectoryInfo(dpAppSettings.sCacheDir).GetFiles
+                lBytes += oFile.Length
+            Next
+        End If
+        Me.lblCurrentCache.Text = Str(lBytes \ 1048576) & " MBytes"
+    End Sub
+
+    ' Removes the previews whose images are gone, then shows the new cache size.
+    Private Sub btnCleanCache_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCleanCache.Click
+        Cursor.Current = Cursors.WaitCursor
+        pubCache.CleanCache()
+        Cursor.Current = Cursors.Default
+        btnCalculateCache_Click(sender, e)
+    End Sub
+
+    ' Each button's Tag (1 to 6) names its editor; the chosen program shows in txtEditorLocation<n>
+    ' and is saved when the options are accepted.
+    Private Sub btnEditorLocation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditorLocation1.Click, btnEditorLocation2.Click, btnEditorLocation3.Click, btnEditorLocation4.Click, btnEditorLocation5.Click, btnEditorLocation6.Click
+        Dim sIndex As String = CStr(CType(sender, DevExpress.XtraEditors.SimpleButton).Tag)
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "Programs (*.exe)|*.exe|All files (*.*)|*.*"
+        If dlg.ShowDialog(Me) = DialogResult.OK Then Me.Controls.Find("txtEditorLocation" & sIndex, True)(0).Text = dlg.FileName
+    End Sub
+
     Private Sub ctlCacheSize_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctlCacheSize.ValueChanged
 		' Str adds a leading space for non-negative numbers, so 256 shows as " 256 MBytes".
 		Me.lblCacheSize.Text = Str(ctlCacheSize.Value) & " MBytes"
@@ -293,17 +326,17 @@ Partial Friend Class frmOptions
         Dim fd As New FontDialog
         fd.ShowDialog(Me)
 
-        If fd.Font Is Nothing = False Then Globals.dpAppSettings.LTFont = fd.Font
+        If fd.Font Is Nothing = False Then dpAppSettings.LTFont = fd.Font
 
 
-        fMain.pubImages.ImgList.CaptionFont = Globals.dpAppSettings.LTFont.Name
+        fMain.pubImages.ImgList.CaptionFont = dpAppSettings.LTFont.Name
         ' CShort rounds the point size to the nearest whole number, so a 9.75 pt font gives a
         ' caption size of 10.
-        fMain.pubImages.ImgList.CaptionFontSize = CShort(Globals.dpAppSettings.LTFont.Size)
-        Globals.dpAppSettings.SaveDynamicSetting(SPLicense.RegName, "Display", "LTFontName", Globals.dpAppSettings.LTFont.Name)
+        fMain.pubImages.ImgList.CaptionFontSize = CShort(dpAppSettings.LTFont.Size)
+        dpAppSettings.SaveDynamicSetting(SPLicense.RegName, "Display", "LTFontName", dpAppSettings.LTFont.Name)
         ' The size is stored as text in the current culture's format, for example "9.75".
-        Globals.dpAppSettings.SaveDynamicSetting(SPLicense.RegName, "Display", "LTFontSize", Globals.dpAppSettings.LTFont.Size.ToString)
-        lblLTFont.Text = Globals.dpAppSettings.LTFont.Name & " " & Globals.dpAppSettings.LTFont.Size.ToString
+        dpAppSettings.SaveDynamicSetting(SPLicense.RegName, "Display", "LTFontSize", dpAppSettings.LTFont.Size.ToString)
+        lblLTFont.Text = dpAppSettings.LTFont.Name & " " & dpAppSettings.LTFont.Size.ToString
 
 
     End Sub

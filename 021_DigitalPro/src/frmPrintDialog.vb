@@ -225,6 +225,57 @@ Friend Class frmPrintDialog
         End If
     End Sub
 
+    ' Called each time the dialog is shown: lists the images currently selected.
+    Friend Sub InitPrint()
+        If _optPrintScope_0.Checked Then
+            optPrintScope_CheckedChanged(_optPrintScope_0, EventArgs.Empty)
+        Else
+            _optPrintScope_0.Checked = True
+        End If
+    End Sub
+
+    ' Reads the proof sheet templates: one file templates\print\<name>.ini in the working folder a
+    ' template, its keys in section [Template].
+    Private Sub initPrintTemplates()
+        Dim sFiles() As String = {}
+        Dim sFolder As String = Path.Combine(Path.Combine(DP.dpAppSettings.sWorkingDir, "templates"), "print")
+        If Directory.Exists(sFolder) Then sFiles = Directory.GetFiles(sFolder, "*.ini")
+        ReDim PrintTemplateArray(Math.Max(sFiles.Length - 1, 0))
+        For Ind As Integer = 0 To sFiles.Length - 1
+            Dim f As String = sFiles(Ind)
+            With PrintTemplateArray(Ind)
+                .Name_Renamed = Path.GetFileNameWithoutExtension(f)
+                .Description = iniCode.iniKeyGet(f, "Template", "Description", .Name_Renamed)
+                .ImagesAcross = Val(iniCode.iniKeyGet(f, "Template", "ImagesAcross", "4"))
+                .ImagesDown = Val(iniCode.iniKeyGet(f, "Template", "ImagesDown", "5"))
+                .SpaceVertical = Val(iniCode.iniKeyGet(f, "Template", "SpaceVertical", "0.2"))
+                .SpaceHorizontal = Val(iniCode.iniKeyGet(f, "Template", "SpaceHorizontal", "0.2"))
+                .PortraitMode = iniCode.iniKeyGet(f, "Template", "PortraitMode", "True") = "True"
+                .SideMargin = Val(iniCode.iniKeyGet(f, "Template", "SideMargin", "0.5"))
+                .TopMargin = Val(iniCode.iniKeyGet(f, "Template", "TopMargin", "0.5"))
+                .BottomMargin = Val(iniCode.iniKeyGet(f, "Template", "BottomMargin", "0.5"))
+                .PrintPageTitle = iniCode.iniKeyGet(f, "Template", "PrintPageTitle", "True") = "True"
+                .PageTitle = iniCode.iniKeyGet(f, "Template", "PageTitle", "")
+                .PageFooter = iniCode.iniKeyGet(f, "Template", "PageFooter", "")
+                .FontName = iniCode.iniKeyGet(f, "Template", "FontName", "Arial")
+                .FontSize = Val(iniCode.iniKeyGet(f, "Template", "FontSize", "8"))
+                .TitleFontSize = Val(iniCode.iniKeyGet(f, "Template", "TitleFontSize", "14"))
+                .bHeader = iniCode.iniKeyGet(f, "Template", "bHeader", "True") = "True"
+                .bImageNames = iniCode.iniKeyGet(f, "Template", "bImageNames", "True") = "True"
+                .bImageDescription = iniCode.iniKeyGet(f, "Template", "bImageDescription", "False") = "True"
+            End With
+        Next
+    End Sub
+
+    ' Shows the names of the images to be printed.
+    Private Sub btnImageList_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Dim sNames As String = ""
+        For Each sName As Object In lstPrintImages.Items
+            sNames &= sName.ToString & vbCrLf
+        Next
+        DevExpress.XtraEditors.XtraMessageBox.Show(sNames, frmPrintImages.Text)
+    End Sub
+
     ' Here to the end of the class is some code for working with the printing
     ' components.
     Private Function printUseLEAD() As Boolean

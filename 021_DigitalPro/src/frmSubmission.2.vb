@@ -211,7 +211,7 @@ Partial Friend Class frmSubmission
 				Me.chkPhotoInfo.Enabled = False
 			End If
 			
-			If dpIsDJC() Then
+			If dpIsTEST() Then
 				Me.chkAutoLevel.Visible = True
 			Else
 				Me.chkAutoLevel.Visible = False

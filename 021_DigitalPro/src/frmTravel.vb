@@ -324,6 +324,20 @@ Friend Class frmTravel
             " you have created on your trip will also be created on the server automatically."
     End Sub
 
+    ' Counts each step the sync control reports: folders entered and created, files copied or moved.
+    Private Sub ctlSync_Notify(ByVal sender As Object, ByVal e As AxDPSYNCLib._DDPSyncEvents_NotifyEvent)
+        Select Case e.type
+            Case 0 ' folder entered
+                pFolderTotal += 1
+            Case 2 ' folder created
+                pFolderCounter += 1
+            Case 3, 4 ' file moved or copied
+                pFileCount += 1
+                Dim sFile As String = If(IO.File.Exists(e.pDest), e.pDest, e.pSrc)
+                If IO.File.Exists(sFile) Then pFileKBytes += New IO.FileInfo(sFile).Length \ 1024
+        End Select
+    End Sub
+
     Public Sub init()
 
         FormState.LoadWindowPosition(Me, True)

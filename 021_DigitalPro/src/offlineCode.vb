@@ -135,7 +135,7 @@ Public Module offlineCode
                     If dpImaging.IsImageFile(myFileInfo.FullName) = dpImaging.eImageType.dp_image Then
                         myImage.Init(myFileInfo.FullName, Nothing, True)
                         sProxyFile = Path.Combine(sThumbPath, DP.dpSafeName(myFileInfo.Name, DP_OFFLINE_EXTENSION))
-                        lError = myImage.LoadFile(al, 0, dpImaging.imageType.will_print, DisplayInfo, True, False, Nothing, False)
+                        lError = myImage.LoadFile(al, 0, dpImaging.imageType.dp_image_full, DisplayInfo, True, False, Nothing, False)
                         ' A non-zero load result only shows a message; the run continues with the
                         ' next file.
                         If lError = 0 Then
@@ -253,5 +253,14 @@ offlineGetDriveInfoError:
 
     Sub offlineUpdateDrives()
     End Sub
+
+    'Returns the root of the loaded drive that holds the offline volume, or "" when it isn't loaded
+    Function offlineIsLoaded(ByRef sVolumeSN As String, ByRef sVolumeName As String) As String
+        Dim oFs As New Scripting.FileSystemObject
+        For Each oDrive As Scripting.Drive In oFs.Drives
+            If Format(oDrive.SerialNumber) = sVolumeSN AndAlso oDrive.VolumeName = sVolumeName Then Return oDrive.Path
+        Next
+        Return ""
+    End Function
 
 End Module

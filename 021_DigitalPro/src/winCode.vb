@@ -137,8 +137,15 @@ Public Module winCode
 
     Public Declare Function GetTickCount Lib "kernel32" () As Int32
 
-    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef Frequency As Long) As Boolean
-    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef Counter As Long) As Boolean
+    ' The high-resolution counter through Stopwatch, which reads it on every platform.
+    Public Function QueryPerformanceFrequency(ByRef Frequency As Long) As Boolean
+        Frequency = Stopwatch.Frequency
+        Return Stopwatch.IsHighResolution
+    End Function
+    Public Function QueryPerformanceCounter(ByRef Counter As Long) As Boolean
+        Counter = Stopwatch.GetTimestamp
+        Return True
+    End Function
 
     'GDI32 API Declarations
 
@@ -605,7 +612,7 @@ Public Module winCode
         dinfo.outputType = "Monitor"
         Dim iImage As clImage = New clImage
         iImage.Init(FileName, Nothing, True)
-        Dim error_code As Integer = iImage.LoadFile(input, -1, dpImaging.imageType.dp_image_full, dinfo)
+        Dim error_code As Integer = iImage.LoadFile(input, -1, dpImaging.imageType.dp_image_full, dinfo, False)
         If error_code <> 0 Then
             DP.dpError("loading file for wallpaper")
             Windows.Forms.Cursor.Current = Cursors.Arrow

@@ -3,7 +3,7 @@ Imports System.Collections
 Imports System.IO
 Imports RalroMex.DP
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 ''' <summary>
 ''' Orders MinFileInfo items by modification date, then by title ignoring case; "Ascending" is the
 ''' default and any other string sorts in reverse.

@@ -17,17 +17,15 @@ Imports Atalasoft.Imaging.Codec.Tiff
 
 #End Region
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Public Class clImage
 
 #Region "Properties"
 
-    Private ImageMetaData As dpMeta
 
     ''' <summary>
     ''' DROP_SHADOW_CANVAS_SIZE is split in half for each side, so it must stay even.
     ''' </summary>
-    Private Const DROP_SHADOW_CANVAS_SIZE = 100 ' how big to make the output and drop shadow (must be even number)
 
 #End Region
 
@@ -87,7 +85,7 @@ Partial Public Class clImage
             ' DRet is overwritten by LoadFile, so only a LoadFile failure stops processing.
             DRet = MetaLoad(DP.DPDB.dbSession, False, False, False, True)
 
-            DRet = Me.LoadFile(newImage, -1, dpImaging.imageType.dp_image_original, CreateICCInfo, True, False, Meta, False)
+            DRet = Me.LoadFile(newImage, -1, dpImaging.imageType.dp_image_full, CreateICCInfo, True, False, Meta, False)
 
             DP.dpLog("Processimage Loaded File for: ", sToName, False)
 
@@ -270,12 +268,12 @@ Partial Public Class clImage
             ' Every branch sets lQuality to nQuality, so any value the caller put in aTransform is
             ' overwritten. The JPEG quality set later uses this value.
             Select Case aTransform.eFormat
-                Case Submissions.DP_Image_Format.DP_JPG
+                Case Submissions.DP_Image_Format.DP_EXIF_JPEG
                     CommonEncoder = New JpegEncoder(nQuality)
                     FileProcessed = "jpg"
                     bUseClassEncoder = True
                     aTransform.lQuality = nQuality
-                Case Submissions.DP_Image_Format.DP_TIF
+                Case Submissions.DP_Image_Format.DP_TIFF_RGB
                     CommonEncoder = New TiffEncoder(TiffCompression.Default)
                     ' SaveRichTiffIptc is set on every TIFF encoder so IPTC goes into the rich
                     ' TIFF block.
@@ -293,14 +291,14 @@ Partial Public Class clImage
                     FileProcessed = "png"
                     bUseClassEncoder = False
                     aTransform.lQuality = nQuality
-                Case Submissions.DP_Image_Format.DP_TIFFCMYK
+                Case Submissions.DP_Image_Format.DP_TIFF_CMYK
                     CommonEncoder = New TiffEncoder(TiffCompression.Default)
                     DirectCast(CommonEncoder, TiffEncoder).SaveRichTiffIptc = True
                     FileProcessed = "tif"
                     bUseClassEncoder = True
                     bJPEG = True
                     aTransform.lQuality = nQuality
-                Case Submissions.DP_Image_Format.DP_TIFFLZW
+                Case Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED
                     CommonEncoder = New TiffEncoder(TiffCompression.Lzw)
                     DirectCast(CommonEncoder, TiffEncoder).SaveRichTiffIptc = True
                     FileProcessed = "tif"
@@ -312,7 +310,7 @@ Partial Public Class clImage
                     FileProcessed = "tga"
                     bUseClassEncoder = True
                     aTransform.lQuality = nQuality
-                Case Submissions.DP_Image_Format.DP_TIF_JPEG
+                Case Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED
                     CommonEncoder = New TiffEncoder(TiffCompression.Lzw)
                     DirectCast(CommonEncoder, TiffEncoder).SaveRichTiffIptc = True
                     FileProcessed = "tif"

@@ -10,21 +10,15 @@ Imports System
 Imports DevExpress.XtraPrinting
 Imports System.Drawing.Printing
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Friend Class clImgView
 
     'XPO Variables
-    Friend catalogCollection As DevExpress.Xpo.XPCollection
     '*********Meta Search variables
 
-    Dim displayMode As String
 
     '*//--Performance
-    Friend ImgCollection As DP.dpImages
-    Private Keywords As DevExpress.Xpo.XPCollection
 
-    Private mvar_StackArray As FolderStacks
-    Friend WithEvents ImgList As AxIMGLISTLib.AxImgList
 
     ''' <summary>
     ''' These values go straight to SetCellGlyph and come back into GlyphHit as integers, so
@@ -59,6 +53,8 @@ Partial Friend Class clImgView
         SORT_PRIORITY_DESCENDING = 6
         SORT_FILE_TYPE_DESCENDING = 7
         SORT_CAMERA = 8
+        FileCreatedNew = 9
+        FileCreatedOld = 10
     End Enum
 
     ''' <summary>
@@ -493,7 +489,7 @@ Partial Friend Class clImgView
 
                                 ' The status is only refreshed when cleanup returns 0.
                                 If iContinue = 0 Then
-                                    UpdateStatus(Nothing)
+                                    dpImaging.UpdateStatus(Nothing)
                                 End If
 
 

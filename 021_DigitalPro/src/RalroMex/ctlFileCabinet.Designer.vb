@@ -1,5 +1,5 @@
 Imports DigitalPro
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ctlFileCabinet
     Inherits DevExpress.XtraEditors.XtraUserControl

@@ -1,5 +1,5 @@
 Imports DigitalPro
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 ''' <summary>
 ''' Folder-tree panel with four views (Desktop, Drives, File Cabinet, Favorites). The view name is
 ''' kept in currentMode, and the last folder double-clicked in each view is kept per view and
@@ -744,20 +744,20 @@ Public Class ctlFileCabinet
                     Me.barStatus.Visible = False
                     Me.ShowCustomized(Me.folderTree, True) 'Show based on customization list
                 Case MODE_FC
-                    If RalroMex.dpUtil.Files.DirectoryPathOkay(RalroMex.dpUtil.FC.Location) Then
+                    If DigitalPro.dpUtil.Files.DirectoryPathOkay(DigitalPro.dpUtil.FC.Location) Then
                         Me.ShowCustomized(Me.folderTree, False)
                         Me.folderTree.ShowCheckBoxes = False
                         btnCustomize.Caption = "Customize..."
                         btnCustomize.ShowCaptionOnBar = False
                         'Get File Cabinet Location and make it the root of this view
-                        Me.folderTree.RootFolder = RalroMex.dpUtil.FC.Location
+                        Me.folderTree.RootFolder = DigitalPro.dpUtil.FC.Location
 
                         'Select the last used File Cabinet Location
                         If dpUtil.Files.DirectoryPathOkay(Me.folderFC) Then
                             Me.folderTree.SelectNode(Me.folderFC, True)
                         End If
                     Else
-                        DevExpress.XtraEditors.XtraMessageBox.Show("Your file cabinet folder: " & RalroMex.dpUtil.FC.Location & " does not exist. Please change the location so it can be displayed.")
+                        DevExpress.XtraEditors.XtraMessageBox.Show("Your file cabinet folder: " & DigitalPro.dpUtil.FC.Location & " does not exist. Please change the location so it can be displayed.")
                     End If
                 Case MODE_DESKTOP
                     Me.ShowCustomized(Me.folderTree, False)

@@ -2,20 +2,13 @@ Imports DigitalPro
 Imports DevExpress.XtraEditors
 Imports RalroMex.imageDB
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Public Class ctlIPTCEditor
     Inherits XtraUserControl
 
 #Region " Private Member Variables "
 
-    Private bSettingData As Boolean
-    Private bEdited As Boolean
-    Friend bInit As Boolean
-    Private newEstruct As ImageMetaStruct
-    Private SetIPTCOnType As Boolean
 
-    Public WithEvents cmbPriority As System.Windows.Forms.ComboBox
-    Friend WithEvents ctlIPTCDateTime As DateEdit
 
 #End Region
 
@@ -160,11 +153,11 @@ Partial Public Class ctlIPTCEditor
 
     Private Sub lookupEditScene_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles lookupEditScene.ProcessNewValue
         ' This runs without the InitOkay check and does not set bEdited.
-        newEstruct.AddScene(New Scene(DPDB.dbSession, e.DisplayValue.ToString), True, False)
+        newEstruct.AddScene(New imageDB.Scene(DPDB.dbSession, e.DisplayValue.ToString), True, False)
     End Sub
 
     Private Sub lookupEditSubject_ProcessNewValue(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles lookupEditSubject.ProcessNewValue
-        newEstruct.AddSubject(New SubjectCode(DPDB.dbSession, e.DisplayValue.ToString), True, False)
+        newEstruct.AddSubject(New imageDB.SubjectCode(DPDB.dbSession, e.DisplayValue.ToString), True, False)
     End Sub
 
     Private Sub ctlIPTCEditor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -12,7 +12,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.Xpo
 Imports RalroMex.dpUtil
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Public Class dpImaging
 
 #Region " dpImaging Declarations "
@@ -31,6 +31,9 @@ Partial Public Class dpImaging
         dp_image_thumb_large 'Thumbnail
         dp_image_thumb_any 'Might display an image instead of a thumbnail if an image can be downsized adequately
         dp_image_actual 'Not Bitmap, but KB16 or file stream
+        dp_image_medium
+        dp_image_low
+        dp_image_preview
     End Enum
 
     'The types of image files which have custom loading procedures
@@ -1226,14 +1229,14 @@ Partial Public Class dpImaging
 
 #Region " Image Loading "
 
-    Public Shared Function LoadPreview(ByRef ctlImage As RalroMex.dpWorkspace, ByRef tmpImage As clImage) As Boolean
+    Public Shared Function LoadPreview(ByRef ctlImage As DigitalPro.dpWorkspace, ByRef tmpImage As clImage) As Boolean
         Dim previewFileName As String
         Try
             previewFileName = PreviewPath(tmpImage.sFullPath)
             ' ctlImage is replaced only when a preview exists and is not older than the image.
             ' When False comes from this test, ctlImage is left as it was.
             If previewFileName <> "" AndAlso PreviewOkay(tmpImage.sFullPath, Nothing) Then
-                ctlImage = New RalroMex.dpWorkspace
+                ctlImage = New DigitalPro.dpWorkspace
                 ctlImage.Open(previewFileName)
             Else
                 Return False
@@ -1245,7 +1248,7 @@ Partial Public Class dpImaging
         End Try
     End Function
 
-    Public Shared Function BackGeneratePreview(ByVal sFileName As String, ByVal iSelected As Short, ByVal bUseTurbo As Boolean, Optional ByVal tImage As clImage = Nothing, Optional ByRef ctlPreview As RalroMex.dpWorkspace = Nothing) As clImage
+    Public Shared Function BackGeneratePreview(ByVal sFileName As String, ByVal iSelected As Short, ByVal bUseTurbo As Boolean, Optional ByVal tImage As clImage = Nothing, Optional ByRef ctlPreview As DigitalPro.dpWorkspace = Nothing) As clImage
         'Loads a bitmap and file from a clGalleryImage
         'This only loads full/raw images for some of the file formats here
         Dim bUseExistingControl As Boolean
@@ -1284,7 +1287,7 @@ Partial Public Class dpImaging
             ' When no workspace is passed, a new one is created and handed back through
             ' ctlPreview.
             If ctlPreview Is Nothing Then
-                ctlPreview = New RalroMex.dpWorkspace
+                ctlPreview = New DigitalPro.dpWorkspace
                 bUseExistingControl = False
             End If
 
@@ -1303,7 +1306,7 @@ Partial Public Class dpImaging
 
     End Function
 
-    Public Shared Function BitmapSizeToFit(ByRef imgControl As RalroMex.dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, ByVal bAdjust As Boolean, ByVal bUpscale As Boolean, Optional ByVal eSize As imageType = imageType.dp_image_half, Optional ByVal InterpolationType As String = "") As Boolean
+    Public Shared Function BitmapSizeToFit(ByRef imgControl As DigitalPro.dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, ByVal bAdjust As Boolean, ByVal bUpscale As Boolean, Optional ByVal eSize As imageType = imageType.dp_image_half, Optional ByVal InterpolationType As String = "") As Boolean
         'lWidth and lHeight in this procedure should be a little larger than the 
         'real X,Y lenghts needed as the calling funciton's PictureBox doesn't
         'have the same scaled DPI, which may differ across different monitor DPI
@@ -1360,21 +1363,21 @@ Partial Public Class dpImaging
                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.NearestNeighbor
                 Else
                     Select Case DP.dpAppSettings.ImageDisplayQuality
-                        Case DP.dpImageQuality.High
+                        Case DP.dpImageQuality.Higher
                             Select Case eSize
                                 Case imageType.dp_image_thumb_large, imageType.dp_image_thumb_any 'at scale, too small to show
                                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.Default
                                 Case Else
                                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.BiCubic
                             End Select
-                        Case DP.dpImageQuality.Medium
+                        Case DP.dpImageQuality.Normal
                             Select Case eSize
                                 Case imageType.dp_image_thumb_large, imageType.dp_image_thumb_any 'at scale, too small to show
                                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.Default
                                 Case Else
                                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.Default
                             End Select
-                        Case DP.dpImageQuality.Low
+                        Case DP.dpImageQuality.Fast
                             Select Case eSize
                                 Case imageType.dp_image_thumb_large, imageType.dp_image_thumb_any 'at scale, too small to show
                                     Quality = Atalasoft.Imaging.ImageProcessing.ResampleMethod.Default
@@ -1438,6 +1441,15 @@ Partial Public Class dpImaging
         Dim tmpImages As New DP.dpImages
         Call resCode.fMain.pubImages.GetSelected(tmpImages, False)
         If tmpImages.Count > 0 Then Call ReThumbnailCollection(tmpImages)
+    End Sub
+
+    ' Drops the cached previews of the images and makes them again.
+    Public Shared Sub ReThumbnailCollection(ByVal tmpImages As DP.dpImages)
+        For Each tmpImage As clImage In tmpImages
+            pubCache.DeleteImage(tmpImage.sFullPath)
+            BackGeneratePreview(tmpImage.sFullPath, 0, True, tmpImage)
+        Next
+        resCode.fMain.pubImages.ImgList.Refresh()
     End Sub
 
     Public Shared Sub SetWallpaperSelected()
@@ -1653,11 +1665,11 @@ Partial Public Class dpImaging
     'This function returns the color used to draw a priority in the preview window
     Public Shared Function previewDrawSelected(ByRef Priority As Integer) As Color
         ' Static loads the collection on the first call and reuses it afterwards.
-        Static pPriorities As XPCollection = New XPCollection(GetType(RalroMex.imageDB.Priority))
-        Dim tPriority As RalroMex.imageDB.Priority
+        Static pPriorities As XPCollection = New XPCollection(GetType(DigitalPro.imageDB.Priority))
+        Dim tPriority As DigitalPro.imageDB.Priority
         ' Priority is ByRef, so a caller's 10 becomes 0.
         If Priority = 10 Then Priority = 0
-        tPriority = CType(pPriorities.Object(CInt(Val(Priority.ToString))), RalroMex.imageDB.Priority)
+        tPriority = CType(pPriorities.Object(CInt(Val(Priority.ToString))), DigitalPro.imageDB.Priority)
         ' Only priorities 1 to 9 get their stored color; 0 and 10 draw black.
         Select Case Val(Priority)
             Case 1, 2, 3, 4, 5, 6, 7, 8, 9
@@ -1706,7 +1718,7 @@ Partial Public Class dpImaging
     End Function
 
 
-    Public Shared Sub BackPreviewSize(ByRef imgloadcontrol As RalroMex.dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, Optional ByVal Tiny As Boolean = False)
+    Public Shared Sub BackPreviewSize(ByRef imgloadcontrol As DigitalPro.dpWorkspace, ByVal lWidth As Integer, ByVal lHeight As Integer, Optional ByVal Tiny As Boolean = False)
         Dim lNewHeight As Single, lNewWidth As Single
 
         Dim newSize As Size
@@ -1882,7 +1894,7 @@ Partial Public Class dpImaging
 #Region "Balance and Unbalance Nikon D1 Raw Color Information"
     'This function handles either balancing or unbalancing the raw color matrix
     ' <param name="eStruct">The image's EXIF metadata structure</param>
-    Public Shared Function BalanceCRW(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef eStruct As RalroMex.imageDB.ImageMetaData, _
+    Public Shared Function BalanceCRW(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef eStruct As DigitalPro.imageDB.ImageMetaData, _
                                  Optional ByVal Balance As Boolean = True) As Boolean
         If Balance Then
             'Setup color balance for Canon 10D

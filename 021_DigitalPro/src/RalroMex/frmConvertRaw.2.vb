@@ -10,7 +10,7 @@ Imports System.Runtime.InteropServices
 Imports Atalasoft
 Imports Microsoft.Office.Interop
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Friend Class frmConvertRaw
     Inherits DevExpress.XtraEditors.XtraForm
 
@@ -20,10 +20,6 @@ Partial Friend Class frmConvertRaw
     ''' </summary>
     Public Delegate Sub ProgressCallback(ByVal ImageName As String, ByVal Percentage As Integer, ByRef Cancel As Boolean, ByVal ImagePath As String)
 
-    Public WithEvents cmbSubmissions As DevExpress.XtraEditors.ComboBoxEdit
-    Public WithEvents lstWebTemplates As DevExpress.XtraEditors.ComboBoxEdit
-    Public WithEvents lblWatermarkFont As System.Windows.Forms.Label
-    Public WithEvents lstFileFormats As DevExpress.XtraEditors.ListBoxControl
 
 #Region " Submission Processing "
 
@@ -441,7 +437,7 @@ Partial Friend Class frmConvertRaw
         If oFont.Bold Then fs += " Bold"
         If oFont.Italic Then fs += " Italic"
         If oFont.Underline Then fs += " Underline"
-        lblFont = New Font(oFont.FontFamily, 12, oFont.Style, Drawing.GraphicsUnit.Point)
+        lblFont = New Font(oFont.FontFamily, 12, oFont.Style, System.Drawing.GraphicsUnit.Point)
         lblControl.Font = lblFont
         lblControl.ForeColor = oColor
         lblControl.Text = fs

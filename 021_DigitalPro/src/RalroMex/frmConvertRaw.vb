@@ -13,7 +13,7 @@ Imports Atalasoft.Imaging.AdvancedFilters
 Imports SetupAutomation.SetupAutomation
 Imports System.Windows.Forms
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 ''' <summary>
 ''' Main File Conversion Form
 ''' </summary>
@@ -112,98 +112,6 @@ Partial Friend Class frmConvertRaw
     Friend WithEvents pgImages As ActiproSoftware.Wizard.WizardPage
     Friend WithEvents pgOptions As ActiproSoftware.Wizard.WizardPage
     Friend WithEvents pgGo As ActiproSoftware.Wizard.WizardPage
-    Friend WithEvents pgEnd As ActiproSoftware.Wizard.WizardPage
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox1 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents txtJPEGQuality As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents lblJPEGQuality As System.Windows.Forms.Label
-    Friend WithEvents GroupBox2 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents cmbUnits As DevExpress.XtraEditors.ComboBoxEdit
-    Friend WithEvents txtDPI As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents Label15 As System.Windows.Forms.Label
-    Friend WithEvents txtMaxSize As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents chkResize As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents Label14 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox6 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents lblProgress As System.Windows.Forms.Label
-    Friend WithEvents ctlProgress As DevExpress.XtraEditors.ProgressBarControl
-    Friend WithEvents lblDest As System.Windows.Forms.Label
-    Friend WithEvents lblCount As System.Windows.Forms.Label
-    Friend WithEvents cConvertLocations As ctlConvertLocations
-    Friend WithEvents LabelControl2 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents LabelControl1 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents Frame5 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents chkConvertFormat As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents pgConversionEngine As ActiproSoftware.Wizard.WizardPage
-    Friend WithEvents WizardPage1 As ActiproSoftware.Wizard.WizardPage
-    Friend WithEvents pgWebZipOptions As ActiproSoftware.Wizard.WizardPage
-    Friend WithEvents Frame4 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents btnWebAdvanced As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents txtColumns As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtRows As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents chkPreview As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents txtThumbnailSize As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents _btnFolderLocation_2 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents chkWebPages As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents lblColumns As System.Windows.Forms.Label
-    Friend WithEvents lblRows As System.Windows.Forms.Label
-    Friend WithEvents lblThumbnailSize As System.Windows.Forms.Label
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox7 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents lblSummaryMisc As System.Windows.Forms.Label
-    Friend WithEvents lblSummaryOptions As System.Windows.Forms.Label
-    Friend WithEvents lblSummaryEngine As System.Windows.Forms.Label
-    Friend WithEvents Label11 As System.Windows.Forms.Label
-    Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents GroupControl2 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents GroupBox3 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents chkFirstImage As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkSampleImage As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkUsePhotoshop As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkRunPhotoshopAction As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents lblPhotoshopAction As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents btnGetPhotoshopAction As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents GroupControl1 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents SimpleButton2 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
-    Friend WithEvents TextBox1 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents TextBox2 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents CheckEdit1 As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents TextBox3 As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents SimpleButton3 As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents CheckEdit2 As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents Label16 As System.Windows.Forms.Label
-    Friend WithEvents GroupControl4 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents chkZIPEmail As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkRemoveWhenZipped As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents LabelControl3 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents txtPassword As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents chkZIPIncludeWeb As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkZIPFile As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents GroupControl5 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents chkInterpolateLanczos As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkSharpenAdaptive As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents txtSharpenThreshhold As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtSharpenRadius As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents txtSharpenAmount As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents lblSharpening As System.Windows.Forms.Label
-    Friend WithEvents lblThreshhold As System.Windows.Forms.Label
-    Friend WithEvents lblRadius As System.Windows.Forms.Label
-    Friend WithEvents lblAmount As System.Windows.Forms.Label
-    Friend WithEvents GroupControl6 As DevExpress.XtraEditors.GroupControl
-    Friend WithEvents chkPortraitMagic As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkMagicColor As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkConvertsRGB As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkPhotoInfo As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents chkDropShadow As DevExpress.XtraEditors.CheckEdit
-    Friend WithEvents btnWatermarkFont As DevExpress.XtraEditors.SimpleButton
-    Friend WithEvents txtWatermark As DevExpress.XtraEditors.TextEdit
-    Friend WithEvents lblWatermark As System.Windows.Forms.Label
 #End Region
 
 #Region " Phase 1 "

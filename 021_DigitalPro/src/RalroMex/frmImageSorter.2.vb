@@ -3,7 +3,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraNavBar
 Imports System.Runtime.InteropServices
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Public Class frmImageSorter
     Inherits DevExpress.XtraEditors.XtraForm
 #Region "Image Sorter PopulateTree"
@@ -93,7 +93,7 @@ Partial Public Class frmImageSorter
                             End Try
 
                             Try
-                                If RalroMex.DP.dpAppSettings.UseJPEGStamps = False Or bDraw = True Then
+                                If DigitalPro.DP.dpAppSettings.UseJPEGStamps = False Or bDraw = True Then
                                 End If
                             Catch ex As Exception
                                 DP.dpEx(ex, "Error starting preview generation for: " & ithumb.sFullPath, True)

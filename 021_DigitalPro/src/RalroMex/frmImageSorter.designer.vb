@@ -1,5 +1,5 @@
 Imports DigitalPro
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Class frmImageSorter
     Inherits DevExpress.XtraEditors.XtraForm
 

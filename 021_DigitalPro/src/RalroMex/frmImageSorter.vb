@@ -8,22 +8,11 @@ Imports Atalasoft.Imaging.ImageProcessing.Color
 Imports DevExpress.Utils
 Imports DevExpress.XtraBars.Ribbon.ViewInfo
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Public Class frmImageSorter
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Friend WithEvents colGridImage As DevExpress.XtraGrid.Columns.GridColumn
-    Friend WithEvents galImages As DevExpress.XtraBars.Ribbon.GalleryControl
-    Friend WithEvents layoutGallery As DevExpress.XtraLayout.LayoutControlItem
-    Friend WithEvents GalleryControlGallery1 As DevExpress.XtraBars.Ribbon.Gallery.GalleryControlGallery
-    Friend WithEvents zoomSlider As DevExpress.XtraEditors.ZoomTrackBarControl
-    Friend WithEvents layoutZoomSlider As DevExpress.XtraLayout.LayoutControlItem
-    Friend WithEvents GalleryControlGallery2 As DevExpress.XtraBars.Ribbon.Gallery.GalleryControlGallery
 
-    Private ourImages As clImgView
-    Private mvar_CellWidth As Integer
-    Private mvar_CellHeight As Integer
-    Private mvar_ImageCache As System.Collections.Hashtable
 
 #Region "Containment and Layout Code"
     Public Sub Init(ByVal ImageCollection As SortedList, ByVal useStyle As SorterStyle)
@@ -74,11 +63,11 @@ Partial Public Class frmImageSorter
                             ' the rest still load.
                             Try
 
-                                Using xImage As New DP.dpWorkspace
+                                Using xImage As New dpWorkspace
                                     Dim LoadedRes As Boolean = False
                                     If True Then
                                         Dim bHi As Boolean = False
-                                        Dim ldInfo As New DP.dpImaging.DisplayInfo
+                                        Dim ldInfo As New dpImaging.DisplayInfo
                                         ldInfo.outputType = "Monitor"
                                         LoadedRes = clImg.LoadBestThumbnail(xImage, bHi, ldInfo, False, False, dpImaging.imageType.dp_image_thumb_any, False)
                                     Else
@@ -87,7 +76,7 @@ Partial Public Class frmImageSorter
                                     ' A picture whose thumbnail fails still gets an item with no
                                     ' image, so every selected picture appears in the gallery.
                                     If LoadedRes = True Then
-                                        Dim gitem As New DP.dpGalleryItem(xImage.Image.ToBitmap, clImg.sTitle, clImg.Meta.EXIF.Model)
+                                        Dim gitem As New dpGalleryItem(xImage.Image.ToBitmap, clImg.sTitle, clImg.Meta.EXIF.Model)
                                         gitem.ourImage = clImg
                                         galgroup.Items.Add(gitem)
                                     Else
@@ -278,7 +267,6 @@ Partial Public Class frmImageSorter
 #End Region
 
 #Region "Bind Functions to populate the grid"
-    Private mvar_ImageCollection As System.Collections.SortedList
 
     Private Sub viewGallery_CustomUnboundColumnData(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Base.CustomColumnDataEventArgs) Handles viewGallery.CustomUnboundColumnData
         Try
@@ -298,7 +286,7 @@ Partial Public Class frmImageSorter
             ' scrolls reuse the stored bitmap.
             If mvar_ImageCache.ContainsKey(ourImage.sFullPath) = False Then
                 Try
-                    Dim LoadInfo As New DP.dpImaging.DisplayInfo
+                    Dim LoadInfo As New dpImaging.DisplayInfo
                     LoadInfo.outputType = "Monitor"
                     Using TBimage As New dpWorkspace
                         If ourImage.LoadBestThumbnail(TBimage, False, LoadInfo, False, False, dpImaging.imageType.dp_image_thumb_any, False) Then
@@ -361,7 +349,7 @@ Partial Public Class frmImageSorter
 
             If mvar_ImageCache.ContainsKey(ourImage.sFullPath) = False Then
                 Try
-                    Dim LoadInfo As New DP.dpImaging.DisplayInfo
+                    Dim LoadInfo As New dpImaging.DisplayInfo
                     LoadInfo.outputType = "Monitor"
                     Using TBimage As New dpWorkspace
                         If ourImage.LoadBestThumbnail(TBimage, False, LoadInfo, False, False, dpImaging.imageType.dp_image_thumb_any, False) Then

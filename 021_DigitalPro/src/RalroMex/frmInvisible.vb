@@ -1,5 +1,5 @@
 Imports DigitalPro
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 ''' <summary>
 ''' Hidden helper form; its controls are set up in the designer partial.
 ''' </summary>

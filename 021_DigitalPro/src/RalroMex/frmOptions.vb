@@ -4,7 +4,7 @@ Imports DevExpress.XtraEditors
 Imports RalroMex.dpUtil
 Imports RalroMex.resCode
 
-Namespace Global.RalroMex
+Namespace Global.DigitalPro
 Partial Friend Class frmOptions
     Inherits DevExpress.XtraEditors.XtraForm
 

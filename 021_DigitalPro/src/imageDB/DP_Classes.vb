@@ -109,7 +109,7 @@ Friend Class Category
     End Sub
 
     Protected Overrides Sub OnSaving()
-        TrimData(Me)
+        dbUtilities.TrimData(Me)
         '    REQUIRES trim in order to call Base()
     End Sub
 
@@ -259,7 +259,7 @@ Friend Class DPEvent
         Public ClientSold As Customer
 #End Region
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
     End Class
@@ -339,7 +339,7 @@ Friend Class DPEvent
         Public DeliveryDescription As String
 
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 
@@ -417,7 +417,7 @@ Friend Class DPEvent
         Public Notes As String
 
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 
@@ -444,7 +444,7 @@ Friend Class Priority
         Public Color As Integer
 
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 
@@ -473,7 +473,7 @@ Friend Class Priority
         Public Query As String    'Query in DB format
 
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 #Region " Search pre-built queries "
@@ -555,7 +555,7 @@ Friend Class Priority
         <Size(32)> _
         Public Title As String
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 
@@ -574,7 +574,7 @@ Friend Class Priority
         Public FromTime, ToTime As DateTime
         Public Altitude As Integer
         Protected Overrides Sub OnSaving()
-            TrimData(Me)
+            dbUtilities.TrimData(Me)
             '    REQUIRES trim in order to call Base()
         End Sub
 

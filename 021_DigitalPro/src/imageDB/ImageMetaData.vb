@@ -267,7 +267,7 @@ HasEXIF:
                     ' GetValues returns Nothing when the key is absent, hence the null check
                     ' before indexing.
                     sValues = System.Configuration.ConfigurationManager.AppSettings.GetValues("view_offline_images")
-                    If (Not sValues Is Nothing AndAlso Not sValues(0) Is Nothing AndAlso LCase(sValues(0)) = "true") OrElse dpIsDJC() Then
+                    If (Not sValues Is Nothing AndAlso Not sValues(0) Is Nothing AndAlso LCase(sValues(0)) = "true") OrElse dpIsTEST() Then
                         bViewOfflineFiles = True
                     End If
                     bConfigRead = True

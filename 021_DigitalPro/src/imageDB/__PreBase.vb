@@ -34,7 +34,7 @@ Public MustInherit Class DPBaseObject
         MyBase.OnSaved()
         mvar_IsDirty = False
     End Sub
-    Protected Sub OnChanged(ByVal propName As String, ByVal oldV As Object, ByVal newV As Object)
+    Protected Overloads Sub OnChanged(ByVal propName As String, ByVal oldV As Object, ByVal newV As Object)
         Try
             ' Assignments made while the record loads do not mark it dirty.
             If Not IsLoading Then
