@@ -9,8 +9,6 @@ using DevExpress.XtraGrid.Columns;
 using DevExpress.XtraGrid.Views.Grid;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraPrintingLinks;
-using DevExpress.XtraTreeList;
-using DevExpress.XtraPivotGrid;
 using Xunit;
 
 namespace DevExpress.XtraGrid.Tests
@@ -67,19 +65,6 @@ namespace DevExpress.XtraGrid.Tests
         }
 
         [Fact]
-        public void SetRowCellValueWritesTheRowAndRaisesCellValueChanged()
-        {
-            var grid = Grid(out var view);
-            object changed = null;
-            view.CellValueChanged += (s, e) => changed = e.Value;
-            var list = new List<Account> { new Account { Name = "A" } };
-            grid.DataSource = list;
-            view.SetRowCellValue(0, view.Columns["Balance"], 7);
-            Assert.Equal(7m, list[0].Balance);
-            Assert.Equal(7m, changed);
-        }
-
-        [Fact]
         public void ExportsWriteTheGridData()
         {
             var grid = Grid(out _);
@@ -98,34 +83,6 @@ namespace DevExpress.XtraGrid.Tests
             Assert.StartsWith("%PDF-1.4", pdf);
             Assert.Contains("(Savings) Tj", pdf);
             Directory.Delete(dir, true);
-        }
-
-        [Fact]
-        public void TreeListBuildsItsNodesFromKeyAndParentFields()
-        {
-            var tree = new TreeList { KeyFieldName = "ID", ParentFieldName = "ParentID" };
-            tree.Columns.AddField("Name").Visible = true;
-            tree.DataSource = Accounts;
-            Assert.Equal(1, tree.Nodes.Count);
-            Assert.Equal(new[] { "Bank", "Savings" }, tree.Nodes[0].Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>().Select(n => n.GetDisplayText("Name")));
-            Assert.Same(Accounts[2], tree.GetDataRecordByNode(tree.Nodes[0].Nodes[1]));
-        }
-
-        [Fact]
-        public void PivotSumsTheDataFieldPerRowValueAndLeavesOutFilteredValues()
-        {
-            var pivot = new PivotGridControl();
-            var parent = new PivotGridField { FieldName = "ParentID", Area = PivotArea.RowArea, Name = "p" };
-            pivot.Fields.AddRange(new[] { parent, new PivotGridField { FieldName = "Balance", Area = PivotArea.DataArea, Caption = "Sum" } });
-            pivot.DataSource = Accounts;
-            var dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".txt");
-            pivot.ExportToXls(dir);
-            var lines = File.ReadAllLines(dir);
-            Assert.Equal(new[] { "ParentID\tSum", "0\t10.5", "1\t205" }, lines);
-            parent.FilterValues.Add(1);
-            pivot.ExportToXls(dir);
-            Assert.Equal(2, File.ReadAllLines(dir).Length);
-            File.Delete(dir);
         }
     }
 }

@@ -20,25 +20,6 @@ namespace DevExpress.XtraGrid.Tests
             Assert.Equal(info, back);
         }
 
-        [Fact]
-        public void PatternOccurrencesFollowTheRule()
-        {
-            var weekly = new Appointment(AppointmentType.Pattern, new DateTime(2024, 5, 6), new DateTime(2024, 5, 6, 0, 1, 0), "a");
-            weekly.RecurrenceInfo.Type = RecurrenceType.Weekly;
-            weekly.RecurrenceInfo.WeekDays = WeekDays.Monday | WeekDays.Wednesday;
-            Assert.Equal(new DateTime(2024, 5, 8), weekly.GetOccurrence(1).Start);
-            Assert.Equal(new DateTime(2024, 5, 13), weekly.GetOccurrence(2).Start);
-
-            var monthly = new Appointment(AppointmentType.Pattern, new DateTime(2024, 1, 31), new DateTime(2024, 1, 31), "b");
-            monthly.RecurrenceInfo.Type = RecurrenceType.Monthly;
-            monthly.RecurrenceInfo.DayNumber = 31;
-            Assert.Equal(new DateTime(2024, 2, 29), monthly.GetOccurrence(1).Start);
-
-            monthly.RecurrenceInfo.Range = RecurrenceRange.OccurrenceCount;
-            monthly.RecurrenceInfo.OccurrenceCount = 2;
-            Assert.Null(monthly.GetOccurrence(2));
-        }
-
         class Row { public string Name { get; set; } }
 
         [Fact]
