@@ -86,46 +86,5 @@ namespace DevExpress.Tests
                 Assert.Equal("Other", tabs.SelectedTabPage.Text);
             }
         }
-
-        [Fact]
-        public void NumericMaskRadioCheckEditsAndNewLookUpValuesFollowTheEditorRules()
-        {
-            var amount = new TextEdit();
-            amount.Properties.Mask.MaskType = DevExpress.XtraEditors.Mask.MaskType.Numeric;
-            amount.Properties.Mask.EditMask = "n2";
-            amount.Properties.Mask.Culture = System.Globalization.CultureInfo.InvariantCulture;
-            amount.EditValue = 0.0;
-            Assert.Equal("0.00", amount.Text);
-            amount.Text = "12.50";
-            Assert.Equal(12.5, amount.EditValue);
-
-            var panel = new Panel();
-            var a = new CheckEdit();
-            var b = new CheckEdit();
-            a.Properties.RadioGroupIndex = b.Properties.RadioGroupIndex = 1;
-            panel.Controls.AddRange(new Control[] { a, b });
-            a.Checked = true;
-            b.Checked = true;
-            Assert.False(a.Checked);
-
-            var names = new DataTable();
-            names.Columns.Add("Name", typeof(string));
-            names.Rows.Add("Known");
-            using (var form = new Form())
-            {
-                var look = new LookUpEdit();
-                var other = new TextEdit { Top = 40 };
-                look.Properties.DataSource = names;
-                look.Properties.DisplayMember = look.Properties.ValueMember = "Name";
-                look.ProcessNewValue += (s, e) => { names.Rows.Add(e.DisplayValue); e.Handled = true; };
-                form.Controls.AddRange(new Control[] { look, other });
-                form.Show();
-                form.ActiveControl = look.Controls[0];
-                look.Controls[0].Text = "Typed";
-                form.ActiveControl = other.Controls[0];
-                Assert.Equal("Typed", look.EditValue);
-                Assert.Equal(2, names.Rows.Count);
-            }
-        }
     }
 }

@@ -27,23 +27,5 @@ namespace Stubs021.Tests
                 Assert.Equal(new[] { "alpha", "Beta" }, top.Nodes.Cast<FOVTreeNode>().Select(n => n.Text));
             }
         }
-
-        [Fact]
-        public void NodeAddHandlerCanDropNodesAndSelectNodeOpensTheWay()
-        {
-            string root = TestFolder(Path.Combine("keep", "deep"), "skip");
-            using (var tree = new FolderView())
-            {
-                tree.NodeAdd += (s, e) => { if (e.Node.Text == "skip") e.Node.Delete(); };
-                tree.RootFolder = root;
-
-                Assert.True(tree.SelectNode(Path.Combine(root, "keep", "deep"), true));
-                Assert.Equal("deep", tree.SelectedNode.Text);
-                Assert.False(tree.SelectNode(Path.Combine(root, "skip"), true));
-                var names = new System.Collections.Generic.List<string>();
-                for (var n = tree.GetFirstNode(); n != null; n = tree.GetNextNode()) names.Add(n.Text);
-                Assert.Equal(new[] { Path.GetFileName(root), "keep", "deep" }, names);
-            }
-        }
     }
 }

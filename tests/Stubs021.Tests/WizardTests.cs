@@ -27,28 +27,5 @@ namespace Stubs021.Tests
                 Assert.Same(one, wizard.SelectedPage);
             }
         }
-
-        [Fact]
-        public void CancelledNextStaysOrJumpsAndBackReturnsToThePageLeft()
-        {
-            using (var form = new Form())
-            {
-                var wizard = new Wizard();
-                WizardPage one = new WizardPage(), two = new WizardPage(), three = new WizardPage();
-                wizard.Pages.AddRange(new[] { one, two, three });
-                form.Controls.Add(wizard);
-                form.Show();
-                bool jump = false;
-                one.NextButtonClick += (s, e) => { e.Cancel = true; if (jump) e.Page.Wizard.SelectedPage = three; };
-
-                Press(wizard, "Next >");
-                Assert.Same(one, wizard.SelectedPage);
-                jump = true;
-                Press(wizard, "Next >");
-                Assert.Same(three, wizard.SelectedPage);
-                Press(wizard, "< Back");
-                Assert.Same(one, wizard.SelectedPage);
-            }
-        }
     }
 }

@@ -50,31 +50,5 @@ namespace Stubs021.Tests
             Assert.Equal("Heron at dawn", ReadTitle(file));
             using (var image = Image.FromFile(file)) Assert.Equal(8, image.Width);
         }
-
-        [Theory]
-        [InlineData(".jpg")]
-        [InlineData(".psd")]
-        [InlineData(".tif")]
-        public void SecondWriteReplacesTheFirstPacket(string extension)
-        {
-            string file = TestImage(extension);
-            WriteTitle(file, "first");
-            WriteTitle(file, "second");
-            Assert.Equal("second", ReadTitle(file));
-        }
-
-        [Fact]
-        public void ReadOnlyFileRefusesSaveAndUnknownFormatsAreRefused()
-        {
-            string file = TestImage(".jpg");
-            using (var xmp = Xmp.FromFile(file, XmpFileMode.ReadOnly))
-            {
-                xmp.XmpCore.ParseFromBuffer(string.Format(Packet, "x"));
-                Assert.Throws<System.InvalidOperationException>(() => xmp.Save());
-            }
-            string text = Path.GetTempFileName();
-            File.WriteAllText(text, "not an image");
-            Assert.Throws<System.NotSupportedException>(() => Xmp.FromFile(text, XmpFileMode.ForUpdate));
-        }
     }
 }

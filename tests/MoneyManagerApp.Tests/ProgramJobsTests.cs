@@ -1,0 +1,155 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using DevExpress.XtraEditors;
+using DevExpress.XtraPivotGrid;
+using Obrotia.MoneyManager;
+using Obrotia.MoneyManager.BO;
+using Obrotia.MoneyManager.DAL;
+using Obrotia.MoneyManager.OnlineBanking;
+using Xunit;
+
+namespace MoneyManagerApp.Tests
+{
+    /// <summary>
+    /// The money manager's jobs through its own screens and helpers, on a new profile. The data layer
+    /// holds one loaded profile, so all cases share it and run one after another.
+    /// </summary>
+    public class ProgramJobsTests
+    {
+        private static readonly Account account;
+
+        static ProgramJobsTests()
+        {
+            // The program's data and settings folders follow the user's; point them at a new folder.
+            string home = Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests");
+            if (Directory.Exists(home))
+            {
+                Directory.Delete(home, true);
+            }
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(home, "data"));
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, "config"));
+            Profile profile = new Profile { Name = "Test", DataLocation = Path.Combine("Test", "Test.profile"), DefaultCurrencyCode = "USD" };
+            DBManager.Instance.Profiles.Add(profile);
+            DBManager.Instance.LoadProfile(profile, null);
+            account = new Account { Name = "Checking", AccountType = "Bank", CurrencyCode = "USD" };
+            DALManager.AddEditAccount(account);
+            // The opening balance, booked as the account editors do.
+            Category accounts = DALManager.GetAllCategories().Find(c => c.Name == CategoryTranslation.getAccountTranslation());
+            DALManager.AddEditTransaction(new Transaction
+            {
+                TransactionType = TransactionType.Special, AccountID = account.ID, Amount = 100, Date = DateTime.Today.AddDays(-10),
+                CategoryID = accounts.ID, SubCategoryID = DALManager.GetAllSubCategories().Find(s => s.CategoryID == accounts.ID && s.Name == CategoryTranslation.getOpeningTranslation()).ID,
+                PayeeID = account.ID, CurrencyCode = "USD"
+            });
+        }
+
+        private static T Field<T>(object owner, string name)
+        {
+            return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(owner);
+        }
+
+        private static void Call(object owner, string name)
+        {
+            owner.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, new object[] { null, EventArgs.Empty });
+        }
+
+        [Fact]
+        public void PaymentSavedThroughTheEditorLandsInTheDatabaseUnderAnExpenseCategory()
+        {
+            int categories = DALManager.GetAllCategories().Count;
+            using (ManageTransaction dialog = new ManageTransaction(Guid.Empty.ToString(), TransactionType.Payment, account.ID))
+            {
+                Field<AddEditTransaction>(dialog, "addEditTransaction").UpdateValues(TransactionType.Payment, account.ID, "7", "Household", "", "Grocer", "weekly", 12.5, 0);
+                Field<DateEdit>(dialog, "dtpDate").EditValue = DateTime.Today;
+                Call(dialog, "btnOK_Click");
+                Assert.NotNull(dialog.Result);
+            }
+
+            DBManager.Instance.UnloadProfile();
+            DBManager.Instance.LoadProfile(DBManager.Instance.Profiles[0], null);
+            Transaction saved = DALManager.GetAllTransactions().Find(t => t.PayeeName == "Grocer");
+            Assert.Equal(-12.5, saved.Amount);
+            Assert.Equal(TransactionType.Payment, saved.TransactionType);
+            Assert.Equal(ExpenseType.Expense, DALManager.GetAllCategories().Find(c => c.ID == saved.CategoryID).ExpenseType);
+            // The payee is new, the category is the existing one.
+            Assert.Equal(categories, DALManager.GetAllCategories().Count);
+        }
+
+        [Fact]
+        public void MainWindowOpensTheProfileWithOneTabPerView()
+        {
+            using (Mainform form = new Mainform())
+            {
+                MethodInfo open = typeof(Mainform).GetMethod("OpenProfile", BindingFlags.NonPublic | BindingFlags.Instance);
+                Assert.True((bool)open.Invoke(form, new object[] { DBManager.Instance.Profiles[0] }));
+                Assert.Equal(14, Field<DevExpress.XtraTab.XtraTabControl>(form, "tabs").TabPages.Count);
+                Assert.Contains("Test", form.Text);
+            }
+        }
+
+        [Fact]
+        public void RateUpdaterReadsTheRatesOfTheCurrenciesAsked()
+        {
+            string file = Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests", "rates.json");
+            File.WriteAllText(file, "{\"base\":\"USD\",\"date\":\"2024-01-02\",\"rates\":{\"EUR\":0.91,\"GBP\":0.79,\"JPY\":141.5}}");
+            RateUpdater.updateUrl = new Uri(file).AbsoluteUri;
+
+            Dictionary<string, double> rates = RateUpdater.DownloadRates("USD", new List<string> { "EUR", "GBP", "CHF" });
+
+            Assert.Equal(0.91, rates["EUR"]);
+            Assert.Equal(0.79, rates["GBP"]);
+            Assert.Equal(1, rates["USD"]);
+            Assert.False(rates.ContainsKey("CHF"));
+            Assert.False(rates.ContainsKey("JPY"));
+        }
+
+        [Fact]
+        public void RateUpdaterGivesNothingWhenTheServiceIsAway()
+        {
+            RateUpdater.updateUrl = new Uri(Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests", "none.json")).AbsoluteUri;
+            Assert.Empty(RateUpdater.DownloadRates("USD", new List<string> { "EUR" }));
+        }
+
+        [Fact]
+        public void EveryPredefinedReportLoadsItsLayout()
+        {
+            using (SummaryView view = new SummaryView())
+            {
+                view.RefreshData();
+                Control views = Field<Control>(view, "cboViews");
+                for (int index = 0; index <= 22; index++)
+                {
+                    views.Tag = index.ToString();
+                    Call(view, "cboViews_EditValueChanged");
+                }
+                // The last one, balance by year: accounts in rows, years in columns.
+                Assert.Equal(PivotArea.RowArea, Field<PivotGridField>(view, "fieldAccount").Area);
+                Assert.True(Field<PivotGridField>(view, "fieldAccount").Visible);
+                Assert.False(Field<PivotGridField>(view, "fieldMonth").Visible);
+            }
+        }
+
+        [Fact]
+        public void StatementLineMatchingAPurposeTemplateIsAssignedAutomatically()
+        {
+            Category household = DALManager.GetAllCategories().Find(c => c.Name == "Household");
+            DALManager.AddEdiobleNorTamplate(new OnlineBankingTemplate
+            {
+                Type = TemplateType.Verwendungszweck, Content = "rent", Exact = false, Income = false, CategoryId = household.ID, AccountId = account.ID
+            });
+            BankTransaction line = new BankTransaction { Value = -500, BookingDate = DateTime.Today, Currency = "USD", Purposes = new List<string> { "Rent January" } };
+            BankTransaction other = new BankTransaction { Value = -20, BookingDate = DateTime.Today, Currency = "USD", Purposes = new List<string> { "Cinema" } };
+
+            Assert.True(OnlineBankingHelper.checkTamplate(line, account, null));
+            Assert.False(OnlineBankingHelper.checkTamplate(other, account, null));
+
+            Assert.Equal(Assign.Auto, line.Imported);
+            Assert.Equal(Assign.Not, other.Imported);
+            Assert.Equal(TransactionType.Payment, line.Transaction.TransactionType);
+            Assert.Equal(household.ID, line.Transaction.CategoryID);
+        }
+    }
+}
