@@ -41,7 +41,7 @@ namespace AntiBrowserSpy.GUI
 		/// </summary>
 		private void InitializeComponent()
 		{
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(InfoForm));
+			System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(InfoForm));
 			this.loggo = new DevExpress.XtraEditors.PictureEdit();
 			this.llblNameIntro = new DevExpress.XtraEditors.LabelControl();
 			this.llblUserTextIntro = new DevExpress.XtraEditors.LabelControl();

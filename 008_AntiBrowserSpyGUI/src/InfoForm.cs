@@ -9,11 +9,11 @@ namespace AntiBrowserSpy.GUI
 	using DevExpress.XtraEditors.Controls;
 
 	using Commons.Helper;
-	using Ags.Commons;
+	using Commons.GUI;
 
 	using DevExpress.XtraEditors;
 	using Commons;
-	using AbSettingsKeeper.Settings;
+	using Commons.StaticSettingsKeeper;
 	using Commons.DataManager;
 
 	/// <summary>

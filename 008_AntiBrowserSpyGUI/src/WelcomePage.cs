@@ -1,12 +1,13 @@
 using System;
 using System.Windows.Forms;
-using AntiBrowserSpy.Commons;
-using AntiBrowserSpy.Commons.DataManager;
-using AntiBrowserSpy.Commons.Encryption;
-using AntiBrowserSpy.Commons.GUI;
-using AntiBrowserSpy.Commons.GUI.InfoForms;
-using AntiBrowserSpy.Commons.Helper;
-using AntiBrowserSpy.Commons.Updater;
+using Commons;
+using Commons.DataManager;
+using Commons.Encryption;
+using Commons.GUI;
+using Commons.GUI.InfoForms;
+using Commons.Helper;
+using Commons.Updater;
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using AntiBrowserSpy.GUI.Properties;
 using CleanupPlugin.GUI.UserControls;
 using DevExpress.XtraEditors;
@@ -61,7 +62,7 @@ namespace AntiBrowserSpy.GUI
 			}
 			catch (Exception exc)
 			{
-				AntiBrowserSpy.Commons.Helper.Logger.LogException(exc);
+				Commons.Helper.Logger.LogException(exc);
 			}
 
 			// The handler is attached only on a normal start and is never detached, so the shared
@@ -153,7 +154,7 @@ namespace AntiBrowserSpy.GUI
 		/// </summary>
 		private void InitializeComponent()
 		{
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof (WelcomePage));
+			System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof (WelcomePage));
 			gcInstalledBrowsers = new GroupControl();
 			gcOverallStatus = new GroupControl();
 			lblOverallStatus = new LabelControl();

@@ -55,7 +55,7 @@ sealed class BackupSchedulingOption : SchedulingOption
 
             // Parts are not zero-padded, so month 3, day 7, hour 9 and minute 5 give
             // "...\Y-3-7-9-5\", and two runs within the same minute write to one folder.
-            string timestamp = destination + "\\" + DateTime.Now.Year + "-" + DateTime.Now.Month + "-" + DateTime.Now.Day + "-" + DateTime.Now.Hour + "-" + DateTime.Now.Minute + "\\";
+            string timestamp = System.IO.Path.Combine(destination, DateTime.Now.Year + "-" + DateTime.Now.Month + "-" + DateTime.Now.Day + "-" + DateTime.Now.Hour + "-" + DateTime.Now.Minute) + System.IO.Path.DirectorySeparatorChar;
             destination = timestamp;
             try
             {

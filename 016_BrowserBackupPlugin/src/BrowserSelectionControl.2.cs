@@ -130,31 +130,31 @@ internal sealed partial class BrowserSelectionControl : PluginMenuControl
         {
             switch (browserType)
             {
-                case BrowserType.FireFox:
+                case BrowserType.FIREFOX_3:
                     firefoxPage.PageEnabled = true;
                     break;
                 // Both Firefox type values map to the same tab.
-                case BrowserType.FF:
+                case BrowserType.FIREFOX_2:
                     firefoxPage.PageEnabled = true;
                     break;
-                case BrowserType.IE:
+                case BrowserType.INTERNET_EXPLORER:
                     iePage.PageEnabled = true;
                     break;
-                case BrowserType.Opera:
+                case BrowserType.OPERA:
                     operaPage.PageEnabled = true;
                     break;
-                case BrowserType.Maxthon:
+                case BrowserType.UNKNOWN_BROWSER_TYPE:
                     maxthonPage.PageEnabled = true;
                     break;
-                case BrowserType.Chrome:
+                case BrowserType.CHROME:
                     chromePage.PageEnabled = true;
                     break;
-                case BrowserType.Safari:
+                case BrowserType.SAFARI:
                     safariPage.PageEnabled = true;
                     break;
                 // The new Opera replaces the old Opera tab, so the old tab is removed when it is
                 // detected.
-                case BrowserType.OperaNew:
+                case BrowserType.OPERA_10:
                     operaNewPage.PageEnabled = true;
                     browserTabControl.TabPages.Remove(operaPage);
                     break;
@@ -166,7 +166,7 @@ internal sealed partial class BrowserSelectionControl : PluginMenuControl
         Directory.CreateDirectory(StaticDataManager.SaveAllTempDirectoryPath);
         // ObleNor has no tab of its own; it shares the IE tab, which gets the branded logo when
         // that browser is installed.
-        if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.TO))
+        if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.TELEKOM))
         {
             iePage.Image = (Image)Commons.Properties.Resources.ie_logo_tkom_small;
         }

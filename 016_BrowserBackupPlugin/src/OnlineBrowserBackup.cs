@@ -6,6 +6,7 @@ using Commons.AbsStates.XmlAccess;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using BrowserBackupPlugin.BrowserFunktions;
+using RalreVex.Environment.Helper;
 
 /// <summary>
 /// Backup handler for the ObleNor browser; it only reads the browser's files, so export copies them
@@ -22,6 +23,11 @@ internal sealed class OnlineBrowserBackup : basic
         // Wildcard pattern; CopySettings treats a name containing "*" as a set of files to copy
         // into a "settings" subfolder.
         p_settingsname = "Bookmark_*.bbu";
+    }
+
+    public override BrowserType BrowserType
+    {
+        get { return BrowserType.TELEKOM; }
     }
 
     public override void CreateBrowserNameXML()
@@ -49,11 +55,11 @@ internal sealed class OnlineBrowserBackup : basic
 
         browserObject.browsername = CurrentBrowserName;
         Commons.Helper.Logger.LogError("E104");
-        browserObject.createdDate = DateTime.Now.ToString();
+        browserObject.createdDate = System.DateTime.Now.ToString();
         Commons.Helper.Logger.LogError("E105");
         browserObject.comment = CurrentComment;
         Commons.Helper.Logger.LogError("E106");
-        browserObject.browserVersion = CurrentBrowserVersion(BrowserType.TO);
+        browserObject.browserVersion = CurrentBrowserVersion(BrowserType.TELEKOM);
         Commons.Helper.Logger.LogError("E107");
 
         // Written to the unzip folder as the backup's descriptor, alongside the copied files.

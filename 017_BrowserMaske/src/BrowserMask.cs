@@ -11,6 +11,7 @@ namespace BrowserMaske
 	using DevExpress.XtraTab;
 
 	using Commons;
+	using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 	using Commons.Helper;
 
 	using Microsoft.Win32;
@@ -352,11 +353,12 @@ namespace BrowserMaske
 			for (int i = 1; i <= 12; i++)
 			{
 				bool createdNew;
-				using (new Mutex(initiallyOwned: true, name: StaticVariables.APPLICATION_EXIT_MUTEX, createdNew: out createdNew))
+				using (var mutex = new Mutex(initiallyOwned: true, name: StaticVariables.APPLICATION_EXIT_MUTEX, createdNew: out createdNew))
 				{
 					// when mutex not currently exists: the call of "new" will create the mutex and "createdNew" will be true; otherwise, if mutex currently exists, the function call will return false
 					if (createdNew)  //we can create our own mutex, so other process doesn't exist
 					{
+						mutex.ReleaseMutex();
 						return;
 					}
 				}

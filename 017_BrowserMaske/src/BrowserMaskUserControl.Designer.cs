@@ -29,7 +29,7 @@ namespace BrowserMaske
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(BrowserMaskUserControl));
+            System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(BrowserMaskUserControl));
             this.lblActions = new DevExpress.XtraEditors.LabelControl();
             this.imageListBoxControl = new DevExpress.XtraEditors.ImageListBoxControl();
             this.lblRunningCH = new DevExpress.XtraEditors.LabelControl();

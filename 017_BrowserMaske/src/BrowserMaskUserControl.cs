@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using Commons.DataManager;
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using DevExpress.XtraEditors;
 
 namespace BrowserMaske
@@ -72,9 +73,9 @@ namespace BrowserMaske
             {
                 Localize();
                 // am anfang ist alles nicht aktiv
-                BrowserClosedDetected(BrowserTypeFinder.BrowserType.Firefox);
-                BrowserClosedDetected(BrowserTypeFinder.BrowserType.InternetExplorer);
-                BrowserClosedDetected(BrowserTypeFinder.BrowserType.Chrome);
+                BrowserClosedDetected(BrowserTypeFinder.BrowserType.FIREFOX_3);
+                BrowserClosedDetected(BrowserTypeFinder.BrowserType.INTERNET_EXPLORER);
+                BrowserClosedDetected(BrowserTypeFinder.BrowserType.CHROME);
 
                 // The handlers are attached before Start so that events raised as soon as watching
                 // begins are not lost.
@@ -141,13 +142,13 @@ namespace BrowserMaske
             string name = "";
             switch (browser)
             {
-                case BrowserTypeFinder.BrowserType.InternetExplorer:
+                case BrowserTypeFinder.BrowserType.INTERNET_EXPLORER:
                     name = InternetExplorerStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Firefox:
+                case BrowserTypeFinder.BrowserType.FIREFOX_3:
                     name = FirefoxStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Chrome:
+                case BrowserTypeFinder.BrowserType.CHROME:
                     name = ChromeStr;
                     break;
             }
@@ -163,19 +164,19 @@ namespace BrowserMaske
             int imageIndex = 0;
             switch (browser)
             {
-                case BrowserTypeFinder.BrowserType.InternetExplorer:
+                case BrowserTypeFinder.BrowserType.INTERNET_EXPLORER:
                     imageIndex = 4;
                     EnableOrDisableControl(picIE, true);
                     SetLabelText(lblRunningIE, _isRunning);
                     name = InternetExplorerStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Firefox:
+                case BrowserTypeFinder.BrowserType.FIREFOX_3:
                     imageIndex = 3;
                     EnableOrDisableControl(picFF, true);
                     SetLabelText(lblRunningFF, _isRunning);
                     name = FirefoxStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Chrome:
+                case BrowserTypeFinder.BrowserType.CHROME:
                     imageIndex = 2;
                     EnableOrDisableControl(picCH, true);
                     SetLabelText(lblRunningCH, _isRunning);
@@ -189,17 +190,17 @@ namespace BrowserMaske
             string name = "";
             switch (browser)
             {
-                case BrowserTypeFinder.BrowserType.InternetExplorer:
+                case BrowserTypeFinder.BrowserType.INTERNET_EXPLORER:
                     EnableOrDisableControl(picIE, false);
                     SetLabelText(lblRunningIE, _notRunning);
                     name = InternetExplorerStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Firefox:
+                case BrowserTypeFinder.BrowserType.FIREFOX_3:
                     EnableOrDisableControl(picFF, false);
                     SetLabelText(lblRunningFF, _notRunning);
                     name = FirefoxStr;
                     break;
-                case BrowserTypeFinder.BrowserType.Chrome:
+                case BrowserTypeFinder.BrowserType.CHROME:
                     EnableOrDisableControl(picCH, false);
                     SetLabelText(lblRunningCH, _notRunning);
                     name = ChromeStr;

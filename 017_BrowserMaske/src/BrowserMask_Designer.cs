@@ -28,7 +28,7 @@ namespace BrowserMaske
 		/// </summary>
 		private void InitializeComponent()
 		{
-			var resources = new ComponentResourceManager(typeof(BrowserMask));
+			var resources = new BlankResources(typeof(BrowserMask));
 			this.notifyIcon1 = new NotifyIcon();
 			this.contextMenuStrip1 = new ContextMenuStrip();
 			this.toolStripMenuItem1 = new ToolStripMenuItem();

@@ -155,9 +155,11 @@ namespace BrowserMaskPlugin.GUI
             // Probing by name: if the tray tool already holds this named mutex, createdNew comes
             // back false. The handle is closed at once, so the probe keeps nothing open between
             // ticks.
-            using (new Mutex(true, BrowserMaske.StaticVariables.APPLICATION_MUTEX_NAME, out createdNew))
+            using (var mutex = new Mutex(true, BrowserMaske.StaticVariables.APPLICATION_MUTEX_NAME, out createdNew))
             {
                 isRunning = !createdNew;
+                if (createdNew)
+                    mutex.ReleaseMutex();
             }
 
             // The enable and disable buttons are always set to opposite states, each following
@@ -222,7 +224,7 @@ namespace BrowserMaskPlugin.GUI
             {
                 var startInfo = new ProcessStartInfo
                                     {
-                                        FileName = System.Windows.Forms.Application.StartupPath + "\\AntiBrowserSpyBrowserMaske.exe"
+                                        FileName = Path.Combine(System.Windows.Forms.Application.StartupPath, "AntiBrowserSpyBrowserMaske.exe")
                                     };
 
                 if (!File.Exists(startInfo.FileName))
@@ -248,9 +250,11 @@ namespace BrowserMaskPlugin.GUI
             ShowOrHideControl(pictDisable, true);
             bool isRunning;
             bool createdNew;
-            using (new Mutex(true, BrowserMaske.StaticVariables.APPLICATION_MUTEX_NAME, out createdNew))
+            using (var mutex = new Mutex(true, BrowserMaske.StaticVariables.APPLICATION_MUTEX_NAME, out createdNew))
             {
                 isRunning = !createdNew;
+                if (createdNew)
+                    mutex.ReleaseMutex();
             }
             // If the tool is not running, the method returns here. The disable indicator then
             // stays visible until the next tick hides it.

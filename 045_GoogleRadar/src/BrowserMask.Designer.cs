@@ -46,7 +46,7 @@ namespace GoogleRadar {
         /// the contents of this method with the code editor.
         /// </summary>
         private void InitializeComponent() {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(BrowserMask));
+            System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(BrowserMask));
             this.browserMaskUserControl1 = new BrowserMaskUserControl();
             this.lblWhatsBrowserMask = new DevExpress.XtraEditors.LabelControl();
             this.checkActivate = new System.Windows.Forms.CheckBox();

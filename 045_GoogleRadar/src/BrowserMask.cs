@@ -83,9 +83,11 @@ namespace GoogleRadar {
             bool isRunningAbs;
             // If the mutex name already exists, createdNew is false, and that is taken to mean the
             // other application is running.
-            using (new Mutex(true, StaticVariables.APPLICATION_MUTEX_NAME, out result)) {
+            using (var mutex = new Mutex(true, StaticVariables.APPLICATION_MUTEX_NAME, out result)) {
                 // if can create own mutex then ABS is not started
                 isRunningAbs = !result;
+                if (result)
+                    mutex.ReleaseMutex();
             }
 
             ShowOrHideControl(lblAbsRunning, isRunningAbs);

@@ -10,7 +10,12 @@ namespace AbGauge
     /// </summary>
     public class AbGaugeControl : Control
     {
+        public enum AnimationSpeed { Slow, Medium, Fast }
+
+        public enum GlassImage { None, Super }
+
         private int percent;
+        private bool showPercent = true;
 
         public AbGaugeControl()
         {
@@ -23,6 +28,20 @@ namespace AbGauge
             set
             {
                 percent = Math.Max(0, Math.Min(100, value));
+                Invalidate();
+            }
+        }
+
+        public AnimationSpeed ArrowSpeed { get; set; }
+
+        public GlassImage Glass { get; set; }
+
+        public bool ShowPercent
+        {
+            get { return showPercent; }
+            set
+            {
+                showPercent = value;
                 Invalidate();
             }
         }
@@ -49,7 +68,8 @@ namespace AbGauge
             var tip = new PointF(center.X + (float)(Math.Cos(angle) * size * 0.42), center.Y + (float)(Math.Sin(angle) * size * 0.42));
             using (var needle = new Pen(ForeColor, 3))
                 g.DrawLine(needle, center, tip);
-            TextRenderer.DrawText(g, percent + " %", Font, new Point((int)center.X - 16, (int)center.Y - Font.Height - 4), ForeColor);
+            if (showPercent)
+                TextRenderer.DrawText(g, percent + " %", Font, new Point((int)center.X - 16, (int)center.Y - Font.Height - 4), ForeColor);
         }
     }
 }

@@ -181,13 +181,29 @@ namespace BrowserTools2.Tests
                     using (var command = new SQLiteCommand(sql, connection))
                         command.ExecuteNonQuery();
             }
-            StaticDataManager.StopAll = false;
-
             using (var radar = new GoogleRadar.GRadar())
             {
+                StaticDataManager.StopAll = true;
+                Assert.Empty((List<AgsActions>)Call(radar, "CheckForTraces"));
+                StaticDataManager.StopAll = false;
                 var found = (List<AgsActions>)Call(radar, "CheckForTraces");
                 Assert.Contains(AgsActions.GOOGLE_TRACKING_COOKIES, found);
                 Assert.Empty((List<AgsActions>)Call(radar, "CheckForTraces"));
+            }
+        }
+
+        // 008: the host's start page and about box open.
+        [Fact]
+        public void StartPageAndInfoFormOpen()
+        {
+            using (var form = new Form())
+            using (var info = new AntiBrowserSpy.GUI.InfoForm())
+            {
+                form.Controls.Add(new AntiBrowserSpy.GUI.WelcomePage { Dock = DockStyle.Fill });
+                form.Show();
+                info.Show();
+                Application.DoEvents();
+                Assert.True(form.Controls[0].Visible && info.Visible);
             }
         }
     }

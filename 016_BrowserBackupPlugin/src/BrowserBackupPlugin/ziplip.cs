@@ -115,7 +115,7 @@ namespace BrowserBackupPlugin
             {
                 int num = 0;
                 var s = a;
-                string[] test = s.Split('\\');
+                string[] test = s.Split(Path.DirectorySeparatorChar);
                 foreach (var a1 in test)
                 {
                     num++;
@@ -226,10 +226,10 @@ namespace BrowserBackupPlugin
                         // The entry name keeps the path from dir's own last folder downward. For
                         // dir "C:\P\prof" and file "C:\P\prof\sub\a.txt", num goes from 3 to 2 and
                         // count is 3, giving "prof\sub\a.txt".
-                        strArray = dir.Split('\\');
+                        strArray = dir.Split(Path.DirectorySeparatorChar);
                         num = strArray.Length;
                         str = file;
-                        strArray = str.Split('\\');
+                        strArray = str.Split(Path.DirectorySeparatorChar);
                         num--;
                         // Paths containing sessionstore.js keep one more parent folder:
                         // "C:\P\prof\sessionstore.js" becomes "P\prof\sessionstore.js".
@@ -248,7 +248,7 @@ namespace BrowserBackupPlugin
                             }
                             else
                             {
-                                str2 = str2 + @"\" + strArray[num];
+                                str2 = str2 + Path.DirectorySeparatorChar + strArray[num];
                             }
                             num++;
                         }
@@ -331,28 +331,28 @@ namespace BrowserBackupPlugin
                         throw new Exception(BrowserBackupPlugin.Resources.passwordcancled);
                     }
 
-                    directoryname = Path.GetDirectoryName(entry.Name) + @"\";
+                    directoryname = Path.GetDirectoryName(entry.Name) + Path.DirectorySeparatorChar;
                     filename = Path.GetFileName(entry.Name);
 
                     // This is checked before CreateDirectory, so an entry pointing outside
                     // OutputDir never creates a folder there; such entries are skipped, not fatal.
-                    if (!IsWithinDirectory(OutputDir, OutputDir + "\\" + directoryname))
+                    if (!IsWithinDirectory(OutputDir, OutputDir + Path.DirectorySeparatorChar + directoryname))
                     {
                         continue;
                     }
 
-                    if (!Directory.Exists(OutputDir + "\\" + directoryname))
+                    if (!Directory.Exists(OutputDir + Path.DirectorySeparatorChar + directoryname))
                     {
-                        Directory.CreateDirectory(OutputDir + "\\" + directoryname);
+                        Directory.CreateDirectory(OutputDir + Path.DirectorySeparatorChar + directoryname);
                     }
                     // For an entry at the archive root, GetDirectoryName gives an empty string, so
                     // directoryname is a lone backslash; clearing it avoids a doubled separator in
                     // path.
-                    if (directoryname == @"\")
+                    if (directoryname == Path.DirectorySeparatorChar.ToString())
                     {
                         directoryname = string.Empty;
                     }
-                    path = OutputDir + @"\" + directoryname + filename;
+                    path = OutputDir + Path.DirectorySeparatorChar + directoryname + filename;
 
                     // The full path, file name included, is checked again before anything is
                     // written.
@@ -435,7 +435,7 @@ namespace BrowserBackupPlugin
             // The trailing backslash keeps a sibling such as "C:\out2" from passing as inside
             // "C:\out". GetFullPath resolves ".." first, so an entry name that climbs out of the
             // base fails the prefix test.
-            string root = Path.GetFullPath(baseDir + @"\");
+            string root = Path.GetFullPath(baseDir + Path.DirectorySeparatorChar);
             string full = Path.GetFullPath(candidate);
             return full.StartsWith(root, StringComparison.OrdinalIgnoreCase);
         }

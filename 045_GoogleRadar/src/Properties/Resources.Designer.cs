@@ -26,7 +26,7 @@ namespace GoogleRadar.Properties {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if ((resourceMan == null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("GoogleRadar.Properties.Resources", typeof(Resources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::BrowserMaske.Properties.BlankResources(typeof(Resources), "GcWarningLogo", "GoogleClean", "GoogleRadarWorking");
                     resourceMan = temp;
                 }
                 return resourceMan;

@@ -28,7 +28,7 @@ namespace SchedulingPlugin.GUI.Controls
         /// </summary>
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ScheduledTaskControl));
+            System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(ScheduledTaskControl));
             this.groupOption = new DevExpress.XtraEditors.GroupControl();
             this.buttonExecute = new DevExpress.XtraEditors.SimpleButton();
             this.labelNextExecutionTime = new DevExpress.XtraEditors.LabelControl();

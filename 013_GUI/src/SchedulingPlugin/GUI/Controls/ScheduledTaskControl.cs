@@ -131,27 +131,27 @@ namespace SchedulingPlugin.GUI.Controls
                 {
                     switch(type)
                     {
-                        case BrowserType.IE:
+                        case BrowserType.INTERNET_EXPLORER:
                             checkIE.Checked = true;
                             break;
-                        case BrowserType.Firefox:
+                        case BrowserType.FIREFOX_3:
                             checkFirefox.Checked = true;
                             break;
                         // Firefox and FirefoxCache share one checkbox. checkFirefoxCheckedChanged
                         // adds or removes both together.
-                        case BrowserType.FirefoxCache:
+                        case BrowserType.FIREFOX_2:
                             checkFirefox.Checked = true;
                             break;
-                        case BrowserType.Opera:
+                        case BrowserType.OPERA:
                             checkOpera.Checked = true;
                             break;
-                        case BrowserType.Safari:
+                        case BrowserType.SAFARI:
                             checkSafari.Checked = true;
                             break;
-                        case BrowserType.Netscape:
+                        case BrowserType.NAVIGATOR:
                             checkNetscape.Checked = true;
                             break;
-                        case BrowserType.Chrome:
+                        case BrowserType.CHROME:
                             checkChrome.Checked = true;
                             break;
                     }
@@ -245,25 +245,25 @@ namespace SchedulingPlugin.GUI.Controls
             {
                 switch (browser.BrowserType)
                 {
-                    case BrowserType.IE:
+                    case BrowserType.INTERNET_EXPLORER:
                         checkIE.Enabled = enabled;
                         break;
-                    case BrowserType.Firefox:
+                    case BrowserType.FIREFOX_3:
                         checkFirefox.Enabled = enabled;
                         break;
-                    case BrowserType.FirefoxCache:
+                    case BrowserType.FIREFOX_2:
                         checkFirefox.Enabled = enabled;
                         break;
-                    case BrowserType.Opera:
+                    case BrowserType.OPERA:
                         checkOpera.Enabled = enabled;
                         break;
-                    case BrowserType.Safari:
+                    case BrowserType.SAFARI:
                         checkSafari.Enabled = enabled;
                         break;
-                    case BrowserType.Netscape:
+                    case BrowserType.NAVIGATOR:
                         checkNetscape.Enabled = enabled;
                         break;
-                    case BrowserType.Chrome:
+                    case BrowserType.CHROME:
                         checkChrome.Enabled = enabled;
                         break;
                 }
@@ -294,7 +294,7 @@ namespace SchedulingPlugin.GUI.Controls
         void checkIECheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.IE, checkIE.Checked);
+            AlterBrowserType(BrowserType.INTERNET_EXPLORER, checkIE.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
 
             
@@ -303,8 +303,8 @@ namespace SchedulingPlugin.GUI.Controls
         void checkFirefoxCheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.Firefox, checkFirefox.Checked);
-            AlterBrowserType(BrowserType.FirefoxCache, checkFirefox.Checked);
+            AlterBrowserType(BrowserType.FIREFOX_3, checkFirefox.Checked);
+            AlterBrowserType(BrowserType.FIREFOX_2, checkFirefox.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
             
             checkedListUserProfiles.Enabled = (checkFirefox.Checked || checkNetscape.Checked);
@@ -325,14 +325,14 @@ namespace SchedulingPlugin.GUI.Controls
         void checkSafariCheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.Safari, checkSafari.Checked);
+            AlterBrowserType(BrowserType.SAFARI, checkSafari.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
         }
 
         void checkNetscapeCheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.Netscape, checkNetscape.Checked);
+            AlterBrowserType(BrowserType.NAVIGATOR, checkNetscape.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
             
             checkedListUserProfiles.Enabled = (checkFirefox.Checked || checkNetscape.Checked);
@@ -351,14 +351,14 @@ namespace SchedulingPlugin.GUI.Controls
         void checkChromeCheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.Chrome, checkChrome.Checked);
+            AlterBrowserType(BrowserType.CHROME, checkChrome.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
         }
 
         void checkOperaCheckedChanged(object sender, EventArgs e)
         {
             if (selfChangeFlag) return;
-            AlterBrowserType(BrowserType.Opera, checkOpera.Checked);
+            AlterBrowserType(BrowserType.OPERA, checkOpera.Checked);
             timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
         }
 

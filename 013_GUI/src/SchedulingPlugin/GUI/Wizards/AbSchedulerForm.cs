@@ -5,6 +5,7 @@ using DevExpress.XtraScheduler;
 using System.Drawing;
 
 using Commons;
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using Commons.Helper;
 using Commons.DataManager;
 using AbScheduler;
@@ -129,7 +130,7 @@ namespace SchedulingPlugin.GUI.Wizards {
         /// Der Inhalt der Methode darf nicht mit dem Code-Editor geändert werden.
         /// </summary>
         private void InitializeComponent() {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(AbSchedulerForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(AbSchedulerForm));
             this.SuspendLayout();
             // 
             // AbSchedulerForm

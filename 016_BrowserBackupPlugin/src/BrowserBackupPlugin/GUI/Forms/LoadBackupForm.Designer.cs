@@ -17,7 +17,7 @@ namespace BrowserBackupPlugin.GUI.Forms
 
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(LoadBackupForm));
+            System.ComponentModel.ComponentResourceManager resources = new global::BrowserMaske.Properties.BlankResources(typeof(LoadBackupForm));
             this.btnSelectPath = new DevExpress.XtraEditors.SimpleButton();
             this.panelControl1 = new DevExpress.XtraEditors.PanelControl();
             this.lblParentProfile = new DevExpress.XtraEditors.LabelControl();

@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using BrowserBackupPlugin.BrowserFunktions;
 using Commons;
 using Commons.DataManager;
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using ICSharpCode.SharpZipLib.Zip;
 using System.IO;
 using System.Windows.Forms;
@@ -164,7 +166,7 @@ namespace BrowserBackupPlugin.GUI.Forms
             try
             {
                 // Every browser restores from the same temporary extraction folder.
-                String extractPath = StaticDataManager.TempDirectoryPath + "\\browserdata"; //temporäre ExtrahierPfad
+                String extractPath = Path.Combine(StaticDataManager.TempDirectoryPath, "browserdata"); //temporäre ExtrahierPfad
                 switch (basic.BrowserName)
                 {
                     case "FireFox3"://In Abhängkigkeit der gewünschten Methode wird das entsprechen verwendet
@@ -193,7 +195,7 @@ namespace BrowserBackupPlugin.GUI.Forms
                         // This second restore runs only when that browser version is installed and
                         // the backup file exists; it reads from the unzipped folder, not from the
                         // shared extraction path.
-                        if ((BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.ObleNorBrowser9)) && (File.Exists(PathOblenorBuu)))
+                        if ((BrowserTypeFinder.BrowserFinder.IsBrowserVersionInstalled(BrowserTypeFinder.BrowserType.TELEKOM)) && (File.Exists(PathOblenorBuu)))
                         {
                             String unzip = basic.dezipp(PathOblenorBuu);
                             OnlineBrowserBackup TB9 = new OnlineBrowserBackup();

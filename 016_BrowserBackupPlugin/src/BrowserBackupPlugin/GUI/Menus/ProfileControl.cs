@@ -7,6 +7,8 @@ using DevExpress.XtraEditors.Controls;
 using Commons;
 using Commons.Helper;
 using Commons.DataManager;
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System.Drawing;
 
 namespace BrowserBackupPlugin.GUI.Menus
@@ -139,13 +141,13 @@ namespace BrowserBackupPlugin.GUI.Menus
                 // Any browser text containing "chrome", in any case, shows the Chrome logo; every
                 // other text, including Firefox, shows the Internet Explorer logo. A null value
                 // throws here.
-                GetOSNGui(value.ToLower().Contains("chrome") ? BrowserTypeFinder.BrowserType.Chrome : BrowserTypeFinder.BrowserType.IE);
+                GetOSNGui(value.ToLower().Contains("chrome") ? BrowserTypeFinder.BrowserType.CHROME : BrowserTypeFinder.BrowserType.INTERNET_EXPLORER);
             }
         }
 
         private void GetOSNGui(BrowserTypeFinder.BrowserType checker)
         {
-            if (checker == BrowserTypeFinder.BrowserType.IE)
+            if (checker == BrowserTypeFinder.BrowserType.INTERNET_EXPLORER)
             {
                 pe_chrome_logo.Visible = false;
                 pe_internetexplorer_logo.Visible = true;
