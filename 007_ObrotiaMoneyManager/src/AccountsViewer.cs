@@ -60,10 +60,10 @@ namespace Obrotia.MoneyManager
 
         public void OnAdd()
         {
-            // German-language setups use the online-banking dialog unless the licence is FullUK
+            // German-language setups use the online-banking dialog unless the licence is PRO
             // without BankingLite. OnEdit applies the same test, so both paths open the same kind
             // of dialog.
-            if (Config.isGerman && (Config.License != MMSLicense.FullUK || Config.BankingLite)) 
+            if (Config.isGerman && (Config.License != AbCommons.Enums.LicenseTypeEnum.PRO || Config.BankingLite)) 
             {
                 // An empty Guid as the ID opens the dialog for a new account rather than an
                 // existing one.
@@ -84,7 +84,7 @@ namespace Obrotia.MoneyManager
             if (gvAccounts.SelectedRowsCount == 0)
                 return;
 
-            if (Config.isGerman && (Config.License != MMSLicense.FullUK || Config.BankingLite))
+            if (Config.isGerman && (Config.License != AbCommons.Enums.LicenseTypeEnum.PRO || Config.BankingLite))
             {
                 // The selected row handle is mapped back to its data source index, so sorting the
                 // grid still picks the right entry in accounts. Only the first selected row is

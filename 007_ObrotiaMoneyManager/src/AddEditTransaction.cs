@@ -12,7 +12,7 @@ namespace Obrotia.MoneyManager
 {
     public partial class AddEditTransaction : DevExpress.XtraEditors.XtraUserControl
     {
-        private TransactionType transactionType = TransactionType.REVENUE;
+        private TransactionType transactionType = TransactionType.Deposit;
         private bool set;
 
         public AddEditTransaction()
@@ -267,7 +267,7 @@ namespace Obrotia.MoneyManager
                 //
                 // Aktualisiere den Rest
                 //
-                if (transactionType != TransactionType.TRANSFERE)
+                if (transactionType != TransactionType.Transfer)
                 {
                     if (!string.IsNullOrEmpty(payeeName))
                     {
@@ -354,7 +354,7 @@ namespace Obrotia.MoneyManager
             //
             // This sets the source tab for booking
             //
-            tabType.SelectedTabPageIndex = (this.transactionType != TransactionType.TRANSFERE ? 0 : 1);
+            tabType.SelectedTabPageIndex = (this.transactionType != TransactionType.Transfer ? 0 : 1);
 
             //
             // Set the default currency for both masks
@@ -414,19 +414,19 @@ namespace Obrotia.MoneyManager
                 cboPayee.Properties.Items.Add(newText);
 
                 List<Category> categories = DALManager.GetAllCategories();
-                // Expense transactions list categories of type EARNING, and revenue transactions
-                // list categories of type EXPENSE. FillTransaction and
+                // Payments list categories of type Expense, and deposits
+                // list categories of type Income. FillTransaction and
                 // cboCategory_SelectedIndexChanged use the same pairing, so all three places must
                 // change together.
-                if (transactionType == TransactionType.EXPENSE)
+                if (transactionType == TransactionType.Payment)
                 {
-                    List<Category> newCategories = categories.FindAll(c => c.ExpenseType == ExpenseType.EARNING);
+                    List<Category> newCategories = categories.FindAll(c => c.ExpenseType == ExpenseType.Expense);
                     newCategories.Sort();
                     cboCategory.Properties.Items.AddRange(newCategories);
                 }
-                if (transactionType == TransactionType.REVENUE)
+                if (transactionType == TransactionType.Deposit)
                 {
-                    List<Category> newCategories = categories.FindAll(c => c.ExpenseType == ExpenseType.EXPENSE);
+                    List<Category> newCategories = categories.FindAll(c => c.ExpenseType == ExpenseType.Income);
                     newCategories.Sort();
                     cboCategory.Properties.Items.AddRange(newCategories);
                 }
@@ -446,7 +446,7 @@ namespace Obrotia.MoneyManager
                     txtNumber.Text = number;
                 }
 
-                if (transactionType != TransactionType.TRANSFERE)
+                if (transactionType != TransactionType.Transfer)
                 {
                     if (!string.IsNullOrEmpty(payeeName))
                     {
@@ -573,7 +573,7 @@ namespace Obrotia.MoneyManager
                 error = true;
             }
 
-            if (transactionType == TransactionType.TRANSFERE && cboTo.SelectedIndex == -1)
+            if (transactionType == TransactionType.Transfer && cboTo.SelectedIndex == -1)
             {
                 this.error.SetError(cboTo, Config.Language.GetTranslation("Transaction.AccountError", "Please select an account"));
                 error = true;
@@ -598,19 +598,19 @@ namespace Obrotia.MoneyManager
                 amount4 = Convert.ToDouble(txtAmount0.EditValue);
             }
 
-            if (transactionType == TransactionType.TRANSFERE && amount1 == 0.0d)
+            if (transactionType == TransactionType.Transfer && amount1 == 0.0d)
             {
                 this.error.SetError(txtAmount1, Config.Language.GetTranslation("Transaction.AmountError", "Please enter a value greater than zero!"));
                 error = true;
             }
 
-            if (transactionType == TransactionType.TRANSFERE && amount2 == 0.0d)
+            if (transactionType == TransactionType.Transfer && amount2 == 0.0d)
             {
                 this.error.SetError(txtAmount2, Config.Language.GetTranslation("Transaction.AmountError", "Please enter a value greater than zero!"));
                 error = true;
             }
 
-            if (transactionType == TransactionType.REVENUE || transactionType == TransactionType.EXPENSE)
+            if (transactionType == TransactionType.Deposit || transactionType == TransactionType.Payment)
             {
                 if (amount4 == 0.0d)
                 {
@@ -642,7 +642,7 @@ namespace Obrotia.MoneyManager
                 transaction.Number = txtNumber.Text;
                 transaction.CurrencyCode = fromAccount.CurrencyCode;
 
-                if (transactionType == TransactionType.EXPENSE || transactionType == TransactionType.REVENUE)
+                if (transactionType == TransactionType.Payment || transactionType == TransactionType.Deposit)
                 {
                     string newText = Config.Language.GetTranslation("Transaction.new", "new");
 
@@ -666,12 +666,12 @@ namespace Obrotia.MoneyManager
                     {
                         // Category lookup ignores case and is limited to the type matching the
                         // transaction. A missing category is created with that type.
-                        Category category = DALManager.GetAllCategories().Find(c => c.Name.ToLower() == cboCategory.Text.ToLower() && c.ExpenseType == (transactionType == TransactionType.EXPENSE ? ExpenseType.EARNING : ExpenseType.EXPENSE));
+                        Category category = DALManager.GetAllCategories().Find(c => c.Name.ToLower() == cboCategory.Text.ToLower() && c.ExpenseType == (transactionType == TransactionType.Payment ? ExpenseType.Expense : ExpenseType.Income));
                         if (category == null)
                         {
                             category = new Category();
                             category.Name = cboCategory.Text;
-                            category.ExpenseType = (transactionType == TransactionType.EXPENSE ? ExpenseType.EARNING : ExpenseType.EXPENSE);
+                            category.ExpenseType = (transactionType == TransactionType.Payment ? ExpenseType.Expense : ExpenseType.Income);
                             DALManager.AddEditCategory(category);
                         }
                         transaction.CategoryID = category.ID;
@@ -696,7 +696,7 @@ namespace Obrotia.MoneyManager
                     transaction.Amount = Convert.ToDouble(txtAmount0.EditValue);
                     
                     // Expenses are stored as negative amounts and revenues as positive ones.
-                    if (transactionType == TransactionType.EXPENSE)
+                    if (transactionType == TransactionType.Payment)
                         transaction.Amount = -transaction.Amount;
                 }
                 else //Wenn es eine Umbuchung ist!
@@ -713,7 +713,7 @@ namespace Obrotia.MoneyManager
                     // Transfers are filed under the category and subcategory whose names come from
                     // CategoryTranslation. If no entry matches, Find returns null and the ID
                     // access throws, which the catch logs and rethrows.
-                    transaction.CategoryID = DALManager.GetAllCategories().Find(c => c.ExpenseType == ExpenseType.TRANSFER && c.Name == CategoryTranslation.getAccountTranslation()).ID;
+                    transaction.CategoryID = DALManager.GetAllCategories().Find(c => c.ExpenseType == ExpenseType.Income && c.Name == CategoryTranslation.getAccountTranslation()).ID;
                     transaction.SubCategoryID = DALManager.GetAllSubCategories().Find(s => s.Name == CategoryTranslation.getTransferTranslation() && s.CategoryID == transaction.CategoryID).ID;
 
                     transaction.Memo = txtMemo2.Text;
@@ -1105,12 +1105,12 @@ namespace Obrotia.MoneyManager
                     AddEditCategory frmtype = new AddEditCategory(true, null, 0.0d);
                     if (frmtype.ShowDialog() == DialogResult.OK)
                     {
-                        // This uses the same type pairing as LoadValues: revenue with EXPENSE,
-                        // otherwise EARNING.
-                        ExpenseType Etype = ExpenseType.EARNING;
-                        if (transactionType == TransactionType.REVENUE)
+                        // This uses the same type pairing as LoadValues: deposit with Income,
+                        // otherwise Expense.
+                        ExpenseType Etype = ExpenseType.Expense;
+                        if (transactionType == TransactionType.Deposit)
                         {
-                            Etype = ExpenseType.EXPENSE;
+                            Etype = ExpenseType.Income;
                         }
 
                         Category category = DALManager.GetAllCategories().Find(p => p.Name.ToLower() == frmtype.NewName.ToLower() && p.ExpenseType == Etype);

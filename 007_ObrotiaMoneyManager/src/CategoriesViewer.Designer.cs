@@ -16,7 +16,7 @@ namespace Obrotia.MoneyManager
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(CategoriesViewer));
+            System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(CategoriesViewer));
             this.colMonthlyLimit = new DevExpress.XtraTreeList.Columns.TreeListColumn();
             this.pnlTop = new DevExpress.XtraEditors.PanelControl();
             this.lblTitle = new DevExpress.XtraEditors.LabelControl();

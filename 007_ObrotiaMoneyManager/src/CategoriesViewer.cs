@@ -153,7 +153,7 @@ namespace Obrotia.MoneyManager
             }
 
             bool isCategory = false;
-            ExpenseType et = ExpenseType.None;
+            ExpenseType et = ExpenseType.Other;
             if (node.Tag.GetType() == typeof(ExpenseType))
             {
                 isCategory = true;

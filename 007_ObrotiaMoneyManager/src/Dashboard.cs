@@ -36,7 +36,7 @@ namespace Obrotia.MoneyManager
             // Range names are added in DateRange order, so an item's index is also its DateRange
             // value.
             cboRange.Properties.Items.AddRange(DateHelper.GetDateRangeNames());
-            cboRange.SelectedIndex = (int)DateRange.ThisMonth;
+            cboRange.SelectedIndex = (int)DateRange.CurrentMonth;
             // Index 0 is the "All Accounts" entry added in RefreshData. Until the profile loads,
             // the list may be empty and SelectedIndex stays -1.
             cboAccounts.SelectedIndex = 0;

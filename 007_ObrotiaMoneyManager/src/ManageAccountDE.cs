@@ -17,6 +17,7 @@ using Obrotia.Configuration;
 
 
 using DevExpress.XtraEditors;
+using DevExpress.XtraEditors.DXErrorProvider;
 using System.Reflection;
 using System.IO;
 
@@ -256,7 +257,7 @@ namespace Obrotia.MoneyManager
                 if (addBalance)
                 {
                     Transaction transaction = new Transaction();
-                    transaction.TransactionType	= BO.TransactionType.Other;
+                    transaction.TransactionType	= BO.TransactionType.Special;
                     transaction.AccountID		= this.account.ID;
                     // The balance editor holds a decimal, stored here as a double. A balance of
                     // zero is still booked as a transaction.

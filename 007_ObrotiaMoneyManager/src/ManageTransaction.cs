@@ -100,7 +100,7 @@ namespace Obrotia.MoneyManager {
 
       #region Templates
       // A cash transfer leaves possibleBookings null, which the template link handler checks for.
-      if (transactionType == TransactionType.CashTransfer) {
+      if (transactionType == TransactionType.Special) {
         linkLabel_UseTemplate.Visible = false;
         return;
       }

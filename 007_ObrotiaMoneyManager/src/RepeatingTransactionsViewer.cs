@@ -243,7 +243,7 @@ namespace Obrotia.MoneyManager
                 // itself is the fallback text.
                 if (e.Column == this.gvBookings.Columns[2] && e.Column.ColumnType.Name == "RecurrenceType")
                 {
-                    RecurrenceType type = (RecurrenceType)e.CellValue;
+                    BO.RecurrenceType type = (BO.RecurrenceType)e.CellValue;
 
                     e.DisplayText = Config.Language.GetTranslation("RecurrenceType." + type.ToString(), type.ToString()); ;
                 }

@@ -508,7 +508,7 @@ namespace Obrotia.MoneyManager {
                 // filter on the available transaction types
                 object[] types = fieldTransactionType.GetUniqueValues();
                 if (types.Length <= 0) {
-                    types = new object[] { TransactionType.Expense, TransactionType.Income, TransactionType.Transfer };
+                    types = new object[] { TransactionType.Payment, TransactionType.Deposit, TransactionType.Transfer };
                 }
                 grdTransactions.BeginUpdate();
                 try {
@@ -519,7 +519,7 @@ namespace Obrotia.MoneyManager {
                     }
                     // Indices 0-7 remove Income, leaving expenses (and transfers). Indices 8-15
                     // remove Expense, leaving income.
-                    fieldTransactionType.FilterValues.Remove(index <= 7 ? TransactionType.Income : TransactionType.Expense);
+                    fieldTransactionType.FilterValues.Remove(index <= 7 ? TransactionType.Deposit : TransactionType.Payment);
                 }
                 finally {
                     grdTransactions.EndUpdate();
@@ -536,7 +536,7 @@ namespace Obrotia.MoneyManager {
                 // filter on the available transaction types
                 object[] types = fieldTransactionType.GetUniqueValues();
                 if (types.Length <= 0) {
-                    types = new object[] { TransactionType.Expense, TransactionType.Income, TransactionType.Transfer };
+                    types = new object[] { TransactionType.Payment, TransactionType.Deposit, TransactionType.Transfer };
                 }
                 grdTransactions.BeginUpdate();
                 try {
@@ -545,8 +545,8 @@ namespace Obrotia.MoneyManager {
                     foreach (object transactionType in types) {
                         fieldTransactionType.FilterValues.Add(transactionType);
                     }
-                    fieldTransactionType.FilterValues.Remove(TransactionType.Income);
-                    fieldTransactionType.FilterValues.Remove(TransactionType.Expense);
+                    fieldTransactionType.FilterValues.Remove(TransactionType.Deposit);
+                    fieldTransactionType.FilterValues.Remove(TransactionType.Payment);
                 }
                 finally {
                     grdTransactions.EndUpdate();

@@ -51,7 +51,7 @@ namespace Obrotia.MoneyManager
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof (TransactionsViewer));
+            System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof (TransactionsViewer));
             this.pnlTop = new DevExpress.XtraEditors.PanelControl();
             this.panel1 = new System.Windows.Forms.Panel();
             this.lblTitle = new DevExpress.XtraEditors.LabelControl();
@@ -762,7 +762,7 @@ namespace Obrotia.MoneyManager
                 addScheduledText.ApplyToRow = true;
                 addScheduledText.Column = colTransactionType1;
                 addScheduledText.Condition = DevExpress.XtraGrid.FormatConditionEnum.Equal;
-                addScheduledText.Value1 = TransactionType.BookingHelper;
+                addScheduledText.Value1 = TransactionType.Special;
 
 
 
@@ -788,7 +788,7 @@ namespace Obrotia.MoneyManager
             }
 
 
-            if (transactionType == TransactionType.BookingHelper)
+            if (transactionType == TransactionType.Special)
             {
                 AddTransactionFromBooking dlg = new AddTransactionFromBooking();
                 if (dlg.ShowDialog() == DialogResult.OK)
@@ -1074,7 +1074,7 @@ namespace Obrotia.MoneyManager
                         newT.CategoryName = CategoryTranslation.getAccountTranslation();
                         newT.SubCategoryName = CategoryTranslation.getNewYearTranslation();
                         newT.CurrencyCode = account.CurrencyCode;
-                        newT.TransactionType = TransactionType.BookingHelper;
+                        newT.TransactionType = TransactionType.Special;
                         newT.Date = dates[0];
                         newT.Amount = 0;
                         newT.Amount2 = 0;
@@ -1174,7 +1174,7 @@ namespace Obrotia.MoneyManager
         }
         private void addBookingToolStripMenuItem_Click(object sender, EventArgs e)
         {
-            OnAdd(TransactionType.BookingHelper);
+            OnAdd(TransactionType.Special);
         }
 
         private void btnFilter_Click(object sender, EventArgs e)

@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using AbCommons.Enums;
 using AbSettingsKeeper;
 using AbSettingsKeeper.Managers;
 
@@ -16,6 +17,11 @@ namespace Obrotia.Configuration
 
         private static SettingsKeeper settingsKeeper;
         private static Language language;
+
+        public static SettingsKeeper SettingsKeeper
+        {
+            get { return Settings; }
+        }
 
         private static SettingsKeeper Settings
         {
@@ -41,12 +47,12 @@ namespace Obrotia.Configuration
             }
         }
 
-        private static string LocalAppData
+        public static string LocalAppData
         {
             get { return Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Obrotia"), InternName); }
         }
 
-        private static string GetAppDirectory()
+        public static string GetAppDirectory()
         {
             return Path.GetDirectoryName(typeof(Config).Assembly.Location);
         }
@@ -118,5 +124,101 @@ namespace Obrotia.Configuration
         {
             return Path.Combine(Path.Combine(ProfileFolder, profileName), SummaryViewsFolderName);
         }
+    
+        public const string InternApplicationName = InternName;
+        public const string InternVersion = "1.0";
+        public const float UpdateVersion = 1.0f;
+        /// <summary>Version of the profile database that this program creates (see DBManager's upgrades).</summary>
+        public const double ProfileVersion = 3.0d;
+
+        public static string ApplicationNameWithoutVersion
+        {
+            get { return InternName; }
+        }
+
+        public static string ApplicationName
+        {
+            get { return ApplicationNameWithoutVersion + " " + InternVersion; }
+        }
+
+        /// <summary>The edition; the program sets it at its start.</summary>
+        public static LicenseTypeEnum License { get; set; }
+
+        /// <summary>The edition without online banking.</summary>
+        public static bool BankingLite
+        {
+            get { return false; }
+        }
+
+        /// <summary>True when the program speaks German: German users get the online-banking account editor.</summary>
+        public static bool isGerman
+        {
+            get { return Language.LanguageInfo.LanguageCultureName == "de"; }
+        }
+
+        /// <summary>Folder of the running program.</summary>
+        public static string StartPath { get; set; }
+
+        /// <summary>Start of the trial.</summary>
+        public static DateTime? Installed
+        {
+            get
+            {
+                SettingEntry entry = Settings.GetEntry(InternName + ".installed");
+                return entry == null ? null : entry.DateValue;
+            }
+            set { Settings.SetEntry(InternName + ".installed", value.Value); }
+        }
+
+        /// <summary>Version whose trial runs; 0 before the first recorded run.</summary>
+        public static decimal InstVersion
+        {
+            get { return Settings.GetValue(InternName + ".instVersion", 0m); }
+            set { Settings.SetEntry(InternName + ".instVersion", value); }
+        }
+
+        /// <summary>Look for a new version at the start.</summary>
+        public static bool Update
+        {
+            get { return Settings.GetValue(InternName + ".update", true); }
+            set { Settings.SetEntry(InternName + ".update", value); }
+        }
+
+        public static bool DownloadCurrencyRates
+        {
+            get { return Settings.GetValue(InternName + ".downloadCurrencyRates", false); }
+            set { Settings.SetEntry(InternName + ".downloadCurrencyRates", value); }
+        }
+
+        public static bool NoChristmas
+        {
+            get { return Settings.GetValue(InternName + ".noChristmas", false); }
+            set { Settings.SetEntry(InternName + ".noChristmas", value); }
+        }
+
+        /// <summary>What the main window shows at its start: 0 the overview, 1 the transactions, 2 the reports.</summary>
+        public static int ShowTransactionsAtStart
+        {
+            get { return Settings.GetValue(InternName + ".showTransactionsAtStart", 0); }
+            set { Settings.SetEntry(InternName + ".showTransactionsAtStart", value); }
+        }
+
+        /// <summary>The saved layout of the transactions grid.</summary>
+        public static string TransactionLayoutFile
+        {
+            get { return Path.Combine(SettingFolderPath, "TransactionLayout.xml"); }
+        }
+
+        /// <summary>The PDF manual beside the program.</summary>
+        public static string Manual
+        {
+            get { return Path.Combine(GetAppDirectory(), isGerman ? "Handbuch.pdf" : "Manual.pdf"); }
+        }
+
+        /// <summary>The website; on this machine.</summary>
+        public const string SupportUrl = "http://127.0.0.1/";
+
+        /// <summary>The page to buy the full edition; on this machine.</summary>
+        public const string UpgradeURL = "http://127.0.0.1/upgrade";
     }
 }

@@ -1,7 +1,6 @@
 using System.Windows.Forms;
 using Obrotia.Configuration;
 using Obrotia.MoneyManager.BO;
-using Obrotia.Tools;
 using AbCommons;
 
 namespace Obrotia.MoneyManager.ImportExport

@@ -292,11 +292,11 @@ namespace Obrotia.MoneyManager.OnlineBanking
 				{
 					// transfer
 					bm.TransactionType = TransactionType.Transfer;
-					// The transfer category is looked up by ExpenseType.Transfer plus its
+					// The transfer category is looked up by ExpenseType.Income plus its
 					// translated name, and the subcategory by translated name within that
 					// category. If either lookup finds nothing, Find returns null and reading .ID
 					// throws.
-					bm.CategoryID = DALManager.GetAllCategories().Find(delegate(Category c) { return c.ExpenseType == ExpenseType.Transfer && c.Name == CategoryTranslation.getAccountTranslation(); }).ID;
+					bm.CategoryID = DALManager.GetAllCategories().Find(delegate(Category c) { return c.ExpenseType == ExpenseType.Income && c.Name == CategoryTranslation.getAccountTranslation(); }).ID;
 					bm.SubCategoryID = DALManager.GetAllSubCategories().Find(delegate(SubCategory s) { return s.Name == CategoryTranslation.getTransferTranslation() && s.CategoryID == bm.CategoryID; }).ID;
 					bm.Memo = this.memoExEdit_MemoTransfer.Text;
 					Account acc = this.comboBoxEdit_AccountTo.SelectedItem as Account;
@@ -323,8 +323,8 @@ namespace Obrotia.MoneyManager.OnlineBanking
 				}
 				else
 				{
-					if (income) bm.TransactionType = TransactionType.Income;
-					else bm.TransactionType = TransactionType.Expense;
+					if (income) bm.TransactionType = TransactionType.Deposit;
+					else bm.TransactionType = TransactionType.Payment;
 
 					string newAdd = Config.Language.GetTranslation("Transaction.new", "new");
 					// The "new" placeholder text and empty selections are skipped, so CategoryID,
@@ -770,7 +770,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
 		private void InitializeComponent()
 		{
 			this.components = new System.ComponentModel.Container();
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(AssignOnlineTransaction));
+			System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(AssignOnlineTransaction));
 			this.pictureBox1 = new System.Windows.Forms.PictureBox();
 			this.simpleButton1 = new DevExpress.XtraEditors.SimpleButton();
 			this.simpleButton2 = new DevExpress.XtraEditors.SimpleButton();

@@ -527,7 +527,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                             Transaction t = transactions.Find(p => p.TransactionHashCode == transaction.HashCode);
                             if (t != null)
                             {
-                                transactionParameter.Imported = Assign.imported;
+                                transactionParameter.Imported = Assign.Exists;
                                 transactionParameter.ToImport = false;
                             }
                             if (backgroundWorker_Read.CancellationPending)
@@ -553,7 +553,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                             {
                                 // Entries already matched by hash are not compared against
                                 // transfers again.
-                                if (transactionParameter.Imported != Assign.imported)
+                                if (transactionParameter.Imported != Assign.Exists)
                                 {
                                     foreach (Transaction transaction in transfers)
                                     {
@@ -567,13 +567,13 @@ namespace Obrotia.MoneyManager.OnlineBanking
                                         // Transaction. Either match marks the entry as imported.
                                         if (OnlineBankingHelper.CheckTransferHashCode(account.ID, transactionParameter, bankaccount, transaction.TransferHashCode))
                                         {
-                                            transactionParameter.Imported = Assign.imported;
+                                            transactionParameter.Imported = Assign.Exists;
                                             transactionParameter.ToImport = false;
                                             break;
                                         }
                                         if (OnlineBankingHelper.CheckTransferHashCode(account.ID, transactionParameter, bankaccount, transaction))
                                         {
-                                            transactionParameter.Imported = Assign.imported;
+                                            transactionParameter.Imported = Assign.Exists;
                                             transactionParameter.ToImport = false;
                                             break;
                                         }
@@ -583,7 +583,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                                         double amount = Convert.ToDouble(transactionParameter.Value);
                                         if (transaction.Date == transactionParameter.BookingDate && transaction.Amount == amount && transaction.Number == transactionParameter.Purpose)
                                         {
-                                            transactionParameter.Imported = Assign.possibleImported;
+                                            transactionParameter.Imported = Assign.MaybeManuallyImported;
                                             transactionParameter.ToImport = false;
                                             break;
                                         }
@@ -603,18 +603,18 @@ namespace Obrotia.MoneyManager.OnlineBanking
                             // This pass looks only at entries still unassigned and compares them
                             // with manual bookings, the ones where Online is false. Booking dates
                             // are compared by day only, so the time of day has no effect.
-                            if (transactionParameter.Imported == Assign.manuell)
+                            if (transactionParameter.Imported == Assign.Not)
                             {
                                 foreach (Transaction transaction in transactions)
                                 {
                                     if (!transaction.Online)
                                     {
-                                        double amount = transactionParameter.Value;
+                                        double amount = Convert.ToDouble(transactionParameter.Value);
                                         if (transaction.Amount == amount && transaction.Number == transactionParameter.Purpose)
                                         {
                                             if (transaction.Date.Date == transactionParameter.BookingDate.Date)
                                             {
-                                                transactionParameter.Imported = Assign.possibleImported;
+                                                transactionParameter.Imported = Assign.MaybeManuallyImported;
                                                 transactionParameter.ToImport = false;
                                                 break;
                                             }
@@ -636,7 +636,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     {
                         // Templates are applied only to entries that no earlier pass has marked. A
                         // match found earlier is never replaced by a template.
-                        if (transactionsList[i].Imported == Assign.manuell)
+                        if (transactionsList[i].Imported == Assign.Not)
                         {
                             OnlineBankingHelper.checkTamplate(transactionsList[i], account, this);
                         }
@@ -780,7 +780,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
             // a Transaction.
             if (result == DialogResult.OK && trans.Transaction != null)
             {
-                trans.Imported = Assign.userAssigned;
+                trans.Imported = Assign.Manually;
                 gridView1.RefreshData();
             }
         }
@@ -875,9 +875,9 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     {
                         var transaction = new Transaction
                                                  {
-                                                     TransactionType = TransactionType.CHARGEBACK,
+                                                     TransactionType = TransactionType.Special,
                                                      AccountID = account.ID,
-                                                     CategoryID = DALManager.GetAllCategories().Find(c => c.Name == CategoryTranslation.getAccountTranslation() && c.ExpenseType == ExpenseType.BOTH).ID
+                                                     CategoryID = DALManager.GetAllCategories().Find(c => c.Name == CategoryTranslation.getAccountTranslation() && c.ExpenseType == ExpenseType.Income).ID
                                                  };
                         transaction.SubCategoryID = DALManager.GetAllSubCategories().Find(s => s.Name == CategoryTranslation.getChargebackTranslation() && s.CategoryID == transaction.CategoryID).ID;
                         transaction.PayeeID = account.ID;
@@ -942,7 +942,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
         private void InitializeComponent()
         {
             components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(BankStatement));
+            System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(BankStatement));
             wizardControl = new DevExpress.XtraWizard.WizardControl();
             groupControl_Legend = new DevExpress.XtraEditors.GroupControl();
             labelControl6 = new DevExpress.XtraEditors.LabelControl();

@@ -36,7 +36,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ManageOnlineTamplates));
+            System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(ManageOnlineTamplates));
             this.simpleButton_Ok = new DevExpress.XtraEditors.SimpleButton();
             this.simpleButton_Cancel = new DevExpress.XtraEditors.SimpleButton();
             this.xtraTabControl = new DevExpress.XtraTab.XtraTabControl();
@@ -615,7 +615,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
 
             if (template != null)
             {
-                if (template.Type == TemplateType.BankConnection)
+                if (template.Type == TemplateType.Bankverbindung)
                 {
                     radioGroup_Type.SelectedIndex = 1;
                     if ((!string.IsNullOrEmpty(template.Content)) && (template.Content.Contains("/")))
@@ -628,7 +628,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                         }
                     }
                 }
-                else if (template.Type == TemplateType.Purpose)
+                else if (template.Type == TemplateType.Verwendungszweck)
                 {
                     radioGroup_Type.SelectedIndex = 0;
                     if (!string.IsNullOrEmpty(template.Content))
@@ -776,7 +776,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     {
                         foreach (OnlineBankingTemplate t in templates)
                         {
-                            if (t.Type == TemplateType.Purpose && (t.Content.ToLower() == textEdit_VZweck.Text.ToLower()))
+                            if (t.Type == TemplateType.Verwendungszweck && (t.Content.ToLower() == textEdit_VZweck.Text.ToLower()))
                             {
                                 if (t.Transfer || radioGroup_Selection.SelectedIndex == 2)
                                 {
@@ -796,7 +796,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     }
                 }
                 
-                template.Type = TemplateType.Purpose;
+                template.Type = TemplateType.Verwendungszweck;
                 template.Content = textEdit_VZweck.Text;
                 template.Exact = checkEdit_Exact.Checked;
             }
@@ -822,7 +822,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     {
                         foreach (OnlineBankingTemplate t in templates)
                         {
-                            if (t.Type == TemplateType.BankConnection && (t.Content == bankString))
+                            if (t.Type == TemplateType.Bankverbindung && (t.Content == bankString))
                             {
                                 dxErrorProvider1.SetError(textEdit_VZweck, "Es exitiert bereits eine Vorlage mit dieser Bankverbindung!");
                                 return;
@@ -832,7 +832,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     }
                 }
 
-                template.Type = TemplateType.BankConnection;
+                template.Type = TemplateType.Bankverbindung;
                 template.Content = bankString;
             }
 

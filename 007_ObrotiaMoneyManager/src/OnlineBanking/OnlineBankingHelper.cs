@@ -413,11 +413,11 @@ namespace Obrotia.MoneyManager.OnlineBanking
                 BO.Transaction transaction = new BO.Transaction();
                 if (bankTransaction.Value >= 0)
                 {
-                    transaction.TransactionType = BO.TransactionType.Income;
+                    transaction.TransactionType = BO.TransactionType.Deposit;
                 }
                 else
                 {
-                    transaction.TransactionType = BO.TransactionType.Expense;
+                    transaction.TransactionType = BO.TransactionType.Payment;
                 }
                 transaction.Date = bankTransaction.BookingDate;
                 transaction.AccountID = account.ID;
@@ -530,7 +530,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                 // templates.
                 if (temp.Transfer || (!temp.Transfer && temp.Income && transaction.Value > 0) || (!temp.Transfer && !temp.Income && transaction.Value < 0))
                 {
-                    if (temp.Type == BO.TemplateType.VZweck)
+                    if (temp.Type == BO.TemplateType.Verwendungszweck)
                     {
                         if (!string.IsNullOrEmpty(temp.Content) && !string.IsNullOrEmpty(transaction.Purpose))
                         {
@@ -555,7 +555,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                             }
                         }
                     }
-                    else if (temp.Type == BO.TemplateType.Bank && !string.IsNullOrEmpty(temp.Content))
+                    else if (temp.Type == BO.TemplateType.Bankverbindung && !string.IsNullOrEmpty(temp.Content))
                     {
                         // Account templates store "bankCode/accountNumber" and need both parts to
                         // equal the booking's counterparty exactly.
@@ -583,7 +583,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     return false;
                 }
                 transaction.Transaction = trans;
-                transaction.Imported = BO.Assign.Imported;
+                transaction.Imported = BO.Assign.Auto;
                 return true;
             }
             else if (matches.Count() > 1)
@@ -603,7 +603,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                             if (trans != null)
                             {
                                 transaction.Transaction = trans;
-                                transaction.Imported = BO.Assign.Imported;
+                                transaction.Imported = BO.Assign.Auto;
                                 result = true;
                             }
                         }
@@ -646,7 +646,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                 transaction.TransactionType = BO.TransactionType.Transfer;
                 // Transfers use the fixed transfer category and subcategory found by translated
                 // name; Find returns null if they are missing, and reading ID then throws.
-                transaction.CategoryID = (DALManager.GetAllCategories().Find(c => (c.ExpenseType == BO.ExpenseType.Transfer && c.Name == DAL.CategoryTranslation.getAccountTranslation()))).ID;
+                transaction.CategoryID = (DALManager.GetAllCategories().Find(c => (c.ExpenseType == BO.ExpenseType.Income && c.Name == DAL.CategoryTranslation.getAccountTranslation()))).ID;
                 transaction.SubCategoryID = (DALManager.GetAllSubCategories().Find((s) => (s.Name == DAL.CategoryTranslation.getTransferTranslation() && s.CategoryID == transaction.CategoryID))).ID;
                 if (!string.IsNullOrEmpty(template.AccountId) && !template.AccountId.Equals(account.ID))
                 {
@@ -665,11 +665,11 @@ namespace Obrotia.MoneyManager.OnlineBanking
             {
                 if (template.Income)
                 {
-                    transaction.TransactionType = BO.TransactionType.Income;
+                    transaction.TransactionType = BO.TransactionType.Deposit;
                 }
                 else
                 {
-                    transaction.TransactionType = BO.TransactionType.Expense;
+                    transaction.TransactionType = BO.TransactionType.Payment;
                 }
                 if (!string.IsNullOrEmpty(template.CategoryId))
                 {

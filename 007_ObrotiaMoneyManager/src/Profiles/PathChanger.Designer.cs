@@ -17,7 +17,7 @@ namespace Obrotia.MoneyManager.Profiles
 
         private void InitializeComponent()
         {
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(PathChanger));
+            System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(PathChanger));
             this.pictureBox1 = new System.Windows.Forms.PictureBox();
             this.radioButtonStandard = new System.Windows.Forms.RadioButton();
             this.radioButtonSelf = new System.Windows.Forms.RadioButton();

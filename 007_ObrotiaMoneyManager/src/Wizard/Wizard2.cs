@@ -12,8 +12,6 @@ using Obrotia.Configuration;
 using Obrotia.MoneyManager.BO;
 using Obrotia.MoneyManager.DAL;
 using MyLog;
-using Obrotia.MoneyManager.Setup;
-using Obrotia.MoneyManager.Resources;
 
 namespace Obrotia.MoneyManager.Wizard
 {
@@ -261,10 +259,10 @@ namespace Obrotia.MoneyManager.Wizard
 					DALManager.AddEditPayee(payee);
 				}
 
-				// German users get ManageAccountDE unless the license is MiveNorPro without
-				// BankingLite. Example: isGerman with MiveNorPro and BankingLite false takes the
+				// German users get ManageAccountDE unless the license is PRO without
+				// BankingLite. Example: isGerman with PRO and BankingLite false takes the
 				// else branch.
-				if(Config.isGerman == true && (Config.License != LicenseTypes.MiveNorPro || Config.BankingLite == true)) {
+				if(Config.isGerman == true && (Config.License != AbCommons.Enums.LicenseTypeEnum.PRO || Config.BankingLite == true)) {
 					ManageAccountDE manage = new ManageAccountDE(null);
 					// Anything but OK, including closing the dialog, keeps the user on the name
 					// page, so the wizard only moves to the account question after an account
@@ -321,7 +319,7 @@ namespace Obrotia.MoneyManager.Wizard
 		private void InitializeComponent()
 		{
 			this.components = new System.ComponentModel.Container();
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(Wizard2));
+			System.ComponentModel.ComponentResourceManager resources = new Obrotia.MoneyManager.Properties.BlankResources(typeof(Wizard2));
 			this.wizardControl1 = new DevExpress.XtraWizard.WizardControl();
 			this.wizardPage_CreateAccount = new DevExpress.XtraWizard.WelcomeWizardPage();
 			this.textEdit_Name = new DevExpress.XtraEditors.TextEdit();

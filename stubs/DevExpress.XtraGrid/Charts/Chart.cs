@@ -290,7 +290,7 @@ namespace DevExpress.XtraCharts
         public AxisRange Range { get; } = new AxisRange();
         public double GridSpacing { get; set; } = 1;
         public bool GridSpacingAuto { get; set; } = true;
-        public bool[] VisibleInPanesSerializable { get; set; }
+        public string VisibleInPanesSerializable { get; set; }
         public DateTimeMeasurementUnit DateTimeMeasureUnit { get; set; }
         public DateTimeMeasurementUnit DateTimeGridAlignment { get; set; }
         public DateTimeOptions DateTimeOptions { get; } = new DateTimeOptions();
@@ -302,7 +302,7 @@ namespace DevExpress.XtraCharts
     public enum DateTimeFormat { General, ShortDate, LongDate, MonthAndDay, MonthAndYear, Custom }
     public class DateTimeOptions { public DateTimeFormat Format { get; set; } public string FormatString { get; set; } }
     public class XYDiagramPane { public Color BackColor { get; set; } }
-    public class Diagram { }
+    public class Diagram : ISupportInitialize { public void BeginInit() { } public void EndInit() { } }
     public class XYDiagram : Diagram
     {
         public Axis AxisX { get; } = new Axis();

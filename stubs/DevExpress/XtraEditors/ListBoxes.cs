@@ -29,9 +29,23 @@ namespace DevExpress.XtraEditors
 
     public class ListBoxControl : BaseListBoxControl { }
 
+    public class ImageListBoxItemCollection
+    {
+        readonly ListBox.ObjectCollection items;
+        internal ImageListBoxItemCollection(ListBox.ObjectCollection items) { this.items = items; }
+        public int Count => items.Count;
+        public object this[int index] { get { return items[index]; } set { items[index] = value; } }
+        public int Add(object item) { return items.Add(item); }
+        public int Add(object value, int imageIndex) { return items.Add(new ImageListBoxItem(value, imageIndex)); }
+        public void Insert(int index, object item) { items.Insert(index, item); }
+        public void RemoveAt(int index) { items.RemoveAt(index); }
+        public void Clear() { items.Clear(); }
+    }
+
     public class ImageListBoxControl : BaseListBoxControl
     {
-        public ImageListBoxControl() { DrawMode = DrawMode.OwnerDrawFixed; ItemHeight = 18; }
+        public ImageListBoxControl() { DrawMode = DrawMode.OwnerDrawFixed; ItemHeight = 18; Items = new ImageListBoxItemCollection(base.Items); }
+        public new ImageListBoxItemCollection Items { get; }
         protected override void OnDrawItem(DrawItemEventArgs e)
         {
             e.DrawBackground();

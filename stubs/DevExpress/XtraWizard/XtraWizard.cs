@@ -47,7 +47,7 @@ namespace DevExpress.XtraWizard
         internal WizardPageCollection(WizardControl owner) { this.owner = owner; }
         public BaseWizardPage this[int index] => (BaseWizardPage)List[index];
         // A page added again moves to the end, so AddRange after Controls.Add gives the designer's order.
-        public int Add(BaseWizardPage page) { List.Remove(page); return List.Add(page); }
+        public int Add(BaseWizardPage page) { if (List.Contains(page)) List.Remove(page); return List.Add(page); }
         public void AddRange(BaseWizardPage[] pages) { foreach (var p in pages) Add(p); }
         public void Insert(int index, BaseWizardPage page) { List.Insert(index, page); }
         public void Remove(BaseWizardPage page) { List.Remove(page); }
@@ -91,7 +91,8 @@ namespace DevExpress.XtraWizard
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public WizardStyle WizardStyle { get; set; }
         public Image Image { get; set; }
-        public bool UseCancelButton { get { return cancel.Visible; } set { cancel.Visible = value; } }
+        bool useCancel = true;
+        public bool UseCancelButton { get { return useCancel; } set { useCancel = value; cancel.Visible = value; } }
         public string NextText { get { return nextText; } set { nextText = value; UpdateButtons(); } }
         public string PreviousText { get { return back.Text; } set { back.Text = value; } }
         public string CancelText { get { return cancel.Text; } set { cancel.Text = value; } }
@@ -105,8 +106,8 @@ namespace DevExpress.XtraWizard
         internal void OnPageAdded(BaseWizardPage page)
         {
             if (page.Parent != this) Controls.Add(page);
-            page.Visible = selected == null;
             if (selected == null) ShowPage(page);
+            page.Visible = page == selected;
             PerformLayout();
         }
 
@@ -179,6 +180,7 @@ namespace DevExpress.XtraWizard
             cancel.Enabled = selected?.AllowCancel ?? true;
         }
 
+        protected override void OnResize(EventArgs e) { base.OnResize(e); PerformLayout(); }
         protected override void OnLayout(LayoutEventArgs e)
         {
             base.OnLayout(e);
@@ -189,7 +191,7 @@ namespace DevExpress.XtraWizard
             foreach (BaseWizardPage p in Pages) p.SetBounds(m, top, Math.Max(0, w - 2 * m), Math.Max(0, bottom - top));
             int x = w - m;
             foreach (var b in new[] { cancel, next, back })
-                if (b.Visible) { x -= bw; b.SetBounds(x, h - bh - m, bw, bh); x -= 6; }
+                if (b != cancel || useCancel) { x -= bw; b.SetBounds(x, h - bh - m, bw, bh); x -= 6; }
         }
 
         public void BeginInit() { }
