@@ -181,6 +181,12 @@ namespace Atalasoft.Imaging.Metadata
 
     public class PhotoshopResourceCollection : Collection<PhotoshopResource>
     {
+        public PhotoshopResource LookupResource(int id)
+        {
+            foreach (var r in this) if (r.ID == id) return r;
+            return null;
+        }
+
         /// <summary>8BIM image resource blocks, as an APP13 segment holds them after "Photoshop 3.0\0".</summary>
         public byte[] ToByteArray()
         {

@@ -51,7 +51,7 @@ namespace Atalasoft.Imaging.WinControls
 
         public WorkspaceViewer()
         {
-            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true);
             workspace.ImageChanged += (s, e) => { ImageChanged?.Invoke(this, e); Invalidate(); };
         }
 
@@ -134,6 +134,7 @@ namespace Atalasoft.Imaging.WinControls
     public class Thumbnail
     {
         public Thumbnail(string filePath, int frame, string text) { FilePath = filePath; Frame = frame; Text = text; }
+        public Thumbnail(string filePath, int frame, string text, string toolTipText) : this(filePath, frame, text) { }
         public string FilePath { get; set; }
         public int Frame { get; set; }
         public string Text { get; set; }
@@ -167,7 +168,7 @@ namespace Atalasoft.Imaging.WinControls
         public ThumbnailView()
         {
             Items = new ThumbnailCollection { Owner = this };
-            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true);
             AutoScroll = true;
         }
 

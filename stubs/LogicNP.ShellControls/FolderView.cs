@@ -115,6 +115,7 @@ namespace LogicNP.FolderViewControl
 
         public bool AllowZipFolders { get; set; }
         public bool AutoUpdate { get; set; }
+        public bool HasButtons { get => ShowPlusMinus; set => ShowPlusMinus = value; }
         /// <summary>Every folder node shows an expand button until it is opened, as with this set to False.</summary>
         public bool QueryHasSubFolders { get; set; }
         public int NodeHeight { get => ItemHeight; set => ItemHeight = value; }

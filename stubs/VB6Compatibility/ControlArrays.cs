@@ -29,6 +29,8 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
 
         protected Control BaseGetItem(short index) => items[index];
 
+        public int Count => items.Count;
+
         /// <summary>Joins the member's events to the array's events.</summary>
         protected abstract void HookUpControlEvents(Control o);
 

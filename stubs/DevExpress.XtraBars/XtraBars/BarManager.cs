@@ -242,7 +242,7 @@ namespace DevExpress.XtraBars
         public Bar(BarManager manager) : this() { manager?.Bars.Add(this); }
         public Bar(BarManager manager, string name) : this(manager) { BarName = name; Text = name; }
 
-        public BarManager Manager { get; internal set; }
+        public BarManager Manager { get; set; }
         public string BarName { get; set; }
         public string Text { get; set; }
         public BarDockStyle DockStyle { get; set; } = BarDockStyle.Top;

@@ -51,8 +51,7 @@ namespace DevExpress.XtraBars
     {
         // Callers that import this namespace reach Visual Basic's Strings.Left through this name.
         public static string Left(string str, int length) { return Microsoft.VisualBasic.Strings.Left(str, length); }
-        public void AddRange(IEnumerable<string> items) { foreach (var s in items) Add(s); }
-        public void AddRange(string[] items) { AddRange((IEnumerable<string>)items); }
+        public void AddRange(object[] items) { foreach (var s in items) Add(Convert.ToString(s)); }
     }
 
     public class LinkPersistInfo
@@ -409,6 +408,7 @@ namespace DevExpress.XtraBars
     {
         object editValue;
         RepositoryItem edit;
+        bool updating;
         public event EventHandler EditValueChanged;
         public RepositoryItem Edit { get { return edit; } set { edit = value; } }
         public bool AutoHideEdit { get; set; } = true;
@@ -432,15 +432,19 @@ namespace DevExpress.XtraBars
             var box = new ToolStripTextBox { Text = Convert.ToString(editValue) };
             if (Width > 0) box.Width = Width;
             if (link.Width > 0) box.Width = link.Width;
-            box.TextChanged += (s, e) => EditValue = box.Text;
+            box.TextChanged += (s, e) => { if (!updating) EditValue = box.Text; };
             box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) OnClick(link); };
             return box;
         }
 
+        // The box shows the edit value, not the caption; redrawing it raises no EditValueChanged.
         internal override void UpdateView(ToolStripItem view)
         {
+            updating = true;
             base.UpdateView(view);
+            view.Text = Convert.ToString(editValue);
             view.DisplayStyle = ToolStripItemDisplayStyle.Text;
+            updating = false;
         }
     }
 

@@ -284,6 +284,8 @@ namespace DevExpress.XtraReports.UI
 
         void Ensure() { if (PrintingSystem.Doc.Pages.Count == 0) CreateDocument(); }
         public void ShowPreview() { Ensure(); PrintingSystem.ShowPreview(); }
+        // No report designer here: the report is shown as its preview.
+        public void ShowDesigner() { ShowPreview(); }
         public void ShowPreviewDialog() { Ensure(); PrintingSystem.ShowPreviewDialog(); }
         public void Print() { Ensure(); PrintingSystem.Print(); }
         public void PrintDialog() { Ensure(); PrintingSystem.PrintDlg(); }

@@ -253,6 +253,9 @@ namespace DevExpress.XtraTreeList
 
         // A bound tree makes a node per record and hangs each under the record whose key is its parent field.
         public object DataSource { get { return dataSource; } set { dataSource = value; RefreshDataSource(); } }
+        // Cell edits are written to the node at once; nothing waits to be posted.
+        public void PostEditor() { }
+
         public void RefreshDataSource()
         {
             var list = dataSource == null ? null : ListBindingHelper.GetList(dataSource, DataMember) as IList;

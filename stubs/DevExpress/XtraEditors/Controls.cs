@@ -155,7 +155,15 @@ namespace DevExpress.XtraEditors
     {
         SplitPanelVisibility panelVisibility;
         int splitterPosition = -1;
-        public SplitContainerControl() { Orientation = Orientation.Vertical; SplitterMoved += (s, e) => KeepPosition(); }
+        public SplitContainerControl()
+        {
+            Orientation = Orientation.Vertical;
+            SplitterMoved += (s, e) => KeepPosition();
+            Panel1 = new SplitGroupPanel(this, base.Panel1, true);
+            Panel2 = new SplitGroupPanel(this, base.Panel2, false);
+        }
+        public new SplitGroupPanel Panel1 { get; }
+        public new SplitGroupPanel Panel2 { get; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public BorderStyles BorderStyle { get; set; }
@@ -186,5 +194,30 @@ namespace DevExpress.XtraEditors
             int size = Orientation == Orientation.Vertical ? Width : Height;
             if (splitterPosition >= 0) splitterPosition = FixedPanel == FixedPanel.Panel2 ? size - SplitterDistance - SplitterWidth : SplitterDistance;
         }
+    }
+
+    public class SplitGroupPanel
+    {
+        readonly SplitContainerControl owner;
+        readonly SplitterPanel panel;
+        readonly bool first;
+        internal SplitGroupPanel(SplitContainerControl owner, SplitterPanel panel, bool first) { this.owner = owner; this.panel = panel; this.first = first; }
+        public Control.ControlCollection Controls => panel.Controls;
+        public string Text { get { return panel.Text; } set { panel.Text = value; } }
+        public string Name { get { return panel.Name; } set { panel.Name = value; } }
+        public bool ShowCaption { get; set; }
+        public int MinSize
+        {
+            get { return first ? owner.Panel1MinSize : owner.Panel2MinSize; }
+            set { try { if (first) owner.Panel1MinSize = value; else owner.Panel2MinSize = value; } catch (ArgumentOutOfRangeException) { } }
+        }
+        // The panels' place and size follow the splitter; the designer's values are kept only.
+        public int TabIndex { get; set; }
+        public Size Size { get; set; }
+        public Point Location { get; set; }
+        public DockStyle Dock { get; set; }
+        public void SuspendLayout() { panel.SuspendLayout(); }
+        public void ResumeLayout() { panel.ResumeLayout(); }
+        public void ResumeLayout(bool performLayout) { panel.ResumeLayout(performLayout); }
     }
 }
