@@ -16,7 +16,7 @@ namespace VelroRix
     /// </summary>
     public class ManualUpdateCheck
     {
-        /// <summary>The update server; a setting points it at this machine.</summary>
+        /// <summary>The update server; on this machine.</summary>
         public static string UpdateServerURL = "http://127.0.0.1/update/";
 
         private const string SETTINGS_VERSION_KEY = "VelroRix.SettingsVersion";

@@ -24,7 +24,7 @@ namespace VersionInfo
         /// <summary>Sales partner id the program was sold through; empty for none.</summary>
         public static string Affiliate = "";
 
-        /// <summary>The shop; a setting points it at this machine.</summary>
+        /// <summary>The shop; on this machine.</summary>
         public static string BuyBaseURL = "http://127.0.0.1/buy";
 
         /// <summary>

@@ -51,7 +51,6 @@ namespace DevExpress.Xpo
         }
 
         public Session Session { get { return session ?? (session = Session.DefaultSession); } set { session = value; Reset(); } }
-        public XPClassInfo ObjectClassInfo { get { return classInfo; } }
         public Type ObjectType { get { return classInfo?.ClassType; } set { classInfo = value == null ? null : XPClassInfo.Get(value); Reset(); } }
         public CriteriaOperator Criteria { get { return criteria; } set { criteria = value; Reset(); } }
         public SortingCollection Sorting { get { return sorting; } set { sorting = value ?? new SortingCollection(); Reset(); } }

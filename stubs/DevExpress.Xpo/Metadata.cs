@@ -302,7 +302,6 @@ namespace DevExpress.Xpo.Metadata
         public bool IsAggregated { get; }
         public bool IsCollection { get; }
         public bool IsReadOnly { get; }
-        public bool IsAssociation { get { return AssociationName != null; } }
         public bool IsAssociationList { get { return IsCollection && AssociationName != null; } }
         public bool IsIndexed { get; }
         internal bool IsUnique { get; }

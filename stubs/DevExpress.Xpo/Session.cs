@@ -195,7 +195,6 @@ namespace DevExpress.Xpo
         public LockingOption LockingOption { get; set; } = LockingOption.Optimistic;
         public IDataLayer DataLayer { get { return dataLayer; } }
         public XPDictionary Dictionary { get { return dataLayer?.Dictionary ?? dictionary; } }
-        public bool IsConnected { get { return dataLayer != null; } }
         Session Helpers.ISessionProvider.Session { get { return this; } }
 
         // The session's own connection string comes first, then XpoDefault.DataLayer.

@@ -181,12 +181,6 @@ namespace LogicNP.EZShellExtensions
             return e.Menu;
         }
 
-        /// <summary>Shell call: runs the chosen item.</summary>
-        public bool InvokeCommand(ShellMenuItem item)
-        {
-            return OnExecuteMenuItem(new ExecuteItemEventArgs(item));
-        }
-
         /// <summary>Shell call: the size of an owner-drawn item.</summary>
         public Size MeasureItem(Graphics graphics, ShellMenuItem item)
         {

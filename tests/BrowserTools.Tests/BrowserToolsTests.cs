@@ -137,7 +137,8 @@ namespace BrowserTools.Tests
         {
             MakeCookies("example.org", "keep.example.net");
             CookieListItem keep = CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME).Single(c => c.Host == "keep.example.net");
-            CookieDataManager.SetCookieProtected(keep, true);
+            // The user's list of protected cookies, as the cookie providers read it.
+            Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ProtectedCookies", keep.BrowserType + "|" + keep.CookieSource);
             try
             {
                 FeatureStatusType status;
@@ -149,7 +150,7 @@ namespace BrowserTools.Tests
             }
             finally
             {
-                CookieDataManager.SetCookieProtected(keep, false);
+                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("ProtectedCookies");
             }
         }
 

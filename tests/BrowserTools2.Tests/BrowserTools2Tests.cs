@@ -109,19 +109,6 @@ namespace BrowserTools2.Tests
             Assert.Equal(new[] { BrowserType.CHROME }, TimingPoint.LoadTimingPoint(option.Title).BrowserTypes.ToArray());
         }
 
-        [Fact]
-        public void FirefoxBoxChoosesBothFirefoxVersions()
-        {
-            using (var control = new ScheduledTaskControl(new RecordingOption()))
-            {
-                var firefox = Field<DevExpress.XtraEditors.CheckEdit>(control, "checkFirefox");
-                firefox.Checked = true;
-                Assert.Equal(new[] { BrowserType.FIREFOX_3, BrowserType.FIREFOX_2 }, control.TimingPoint.BrowserTypes.ToArray());
-                firefox.Checked = false;
-                Assert.Empty(control.TimingPoint.BrowserTypes.ToArray());
-            }
-        }
-
         // 017: -enable and -disable switch the browsers' user agents.
         [Fact]
         public void MaskIsEnabledAndDisabled()

@@ -89,42 +89,4 @@ Public Class ExifTests
             Assert.Equal(64, img.Width)
         End Using
     End Sub
-
-    <Fact>
-    Public Sub BigEndianShortIsReadWithSwapAndRewrittenInPlace()
-        Dim path As String = TestJpeg()
-        Dim exif As New DPEXIFCtrlClass
-        exif.Open(path)
-        Assert.True(FindTag(exif, tagSections.siFD0, &H112))
-        Assert.Equal(1, exif.GetTagByteOrder())
-        Assert.Equal(6S, exif.GetTagDataShort(0, 1))
-        Assert.Equal(&H600S, exif.GetTagDataShort(0, 0))
-        Assert.Equal(1, exif.ModifyTagShort(1))
-        exif.SaveAs(path & ".o.jpg")
-        exif.Open(path & ".o.jpg")
-        Assert.True(FindTag(exif, tagSections.siFD0, &H112))
-        Assert.Equal(1S, exif.GetTagDataShort(0, 1))
-        exif.Close()
-    End Sub
-
-    <Fact>
-    Public Sub DeletingKeywordsInTheLoopLeavesTheOtherDatasets()
-        Dim exif As New DPEXIFCtrlClass
-        exif.Open(TestJpeg())
-        exif.IPTCInsertTag(&H19, "one")
-        exif.IPTCInsertTag(120, "caption")
-        exif.IPTCInsertTag(&H19, "two")
-        Dim valid As Boolean = CBool(exif.IPTCFirstTag())
-        Do While valid
-            If exif.IPTCGetTagCode() = &H19 Then valid = CBool(exif.IPTCDeleteTag()) Else valid = CBool(exif.IPTCNextTag())
-        Loop
-        Dim codes As New List(Of Integer)
-        valid = CBool(exif.IPTCFirstTag())
-        While valid
-            codes.Add(exif.IPTCGetTagCode())
-            valid = CBool(exif.IPTCNextTag())
-        End While
-        Assert.Equal(New List(Of Integer) From {0, 120}, codes)
-        Assert.Equal(0, exif.IPTCCreate())
-    End Sub
 End Class

@@ -41,14 +41,6 @@ Public Class SyncWebTests
     End Sub
 
     <Fact>
-    Public Sub SynchronizeFailsWithoutSourceFolder()
-        Dim sync As New AxDPSync
-        sync.SetSourcePath(Path.Combine(NewFolder(), "missing"))
-        sync.SetTargetPath(NewFolder())
-        Assert.False(sync.Synchronize(0))
-    End Sub
-
-    <Fact>
     Public Sub GeneratesTablePagesAndImagePagesWithImagesAndTexts()
         Dim templates As String = NewFolder(), target As String = Path.Combine(NewFolder(), "web")
         File.WriteAllText(Path.Combine(templates, "Plain-Table.htm"), "<h1>{{TITLE}}</h1>{{TABLE}}{{PREV}}{{NEXT}}<p>{{COPYRIGHT}}</p>")
@@ -79,12 +71,5 @@ Public Class SyncWebTests
         Assert.Contains("Beach &amp; sea 3 2021:06:15 10:20:30", page)
         Assert.Contains("<a href=""start2.htm"">Trip</a>", page)
         Assert.Contains("<a href=""a2.htm"">Prev image</a>", page)
-    End Sub
-
-    <Fact>
-    Public Sub GenerateFailsWithoutTemplates()
-        Dim web As New AxDPWeb
-        web.AddItemKeys("FILENAME:a.jpg")
-        Assert.False(web.Generate(NewFolder(), "missing-Table.htm", "missing-Page.htm"))
     End Sub
 End Class

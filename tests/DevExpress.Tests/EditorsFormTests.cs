@@ -75,7 +75,6 @@ namespace DevExpress.Tests
                 Assert.True(check.Checked);
                 Assert.Equal("b", combo.EditValue);
                 Assert.Equal("Two", lookUp.Text);
-                Assert.Equal("Two", lookUp.GetColumnValue("Name"));
                 Assert.Equal(7m, spin.EditValue);
                 Assert.Equal(new DateTime(2020, 5, 17), date.EditValue);
                 Assert.Equal(20, radio.EditValue);

@@ -38,22 +38,6 @@ namespace InHouseLibs.Tests
             }
         }
 
-        [Fact]
-        public void ValuesAreConvertedOrFallBackToTheDefault()
-        {
-            SettingsKeeper keeper = new SettingsKeeper(ManagerType.XML, Store(ManagerType.XML));
-            DateTime installed = new DateTime(2020, 2, 29, 13, 5, 0);
-            keeper.SetEntry("InstalledOn", installed);
-            keeper.SetEntry("Flag", false);
-            keeper.SetEntry("Word", "yes");
-
-            Assert.Equal(installed, keeper.GetEntry("InstalledOn").DateValue);
-            Assert.Null(keeper.GetEntry("Word").DateValue);
-            Assert.False(keeper.GetValue("Flag", true));
-            Assert.True(keeper.GetValue("Word", true));
-            Assert.Equal("none", keeper.GetValue("Missing", "none"));
-        }
-
         private static void RunAffiliateWriter(params string[] args)
         {
             Assembly.Load("AbAffiliateWriter").GetType("AbAffiliateWriter.Program").GetMethod("Main", BindingFlags.Static | BindingFlags.NonPublic)

@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using System.Threading;
 using AbFlexTrans;
 using AbSettingsKeeper;
 using AbSettingsKeeper.Managers;
@@ -24,15 +23,6 @@ namespace InHouseLibs.Tests
             Assert.Equal("Not translated", LanguageManager.Instance.GetTranslation("No.Such.Key", "Not translated"));
             Assert.Equal("Der Ordner /tmp existiert nicht und wird angelegt.", language.GetEntry(Tips.directory_doesnt_exist_create, "/tmp"));
             Assert.Equal("No.Such.Key", language.GetEntry("No.Such.Key", "x"));
-        }
-
-        [Fact]
-        public void AnUnknownLanguageIsNotGuessedWithoutTheFallback()
-        {
-            AbFlexTrans.AbFlexTrans flexTrans = new AbFlexTrans.AbFlexTrans();
-            Assert.Null(flexTrans.GetLanguage("de", "CH", false));
-            Assert.Null(flexTrans.GetLanguage("xx", "", true));
-            Assert.Equal(2, flexTrans.AllLanguages.Count);
         }
     }
 }

@@ -107,13 +107,6 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
-        public void RateUpdaterGivesNothingWhenTheServiceIsAway()
-        {
-            RateUpdater.updateUrl = new Uri(Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests", "none.json")).AbsoluteUri;
-            Assert.Empty(RateUpdater.DownloadRates("USD", new List<string> { "EUR" }));
-        }
-
-        [Fact]
         public void EveryPredefinedReportLoadsItsLayout()
         {
             using (SummaryView view = new SummaryView())

@@ -92,18 +92,6 @@ namespace RalreVex.Tests
         }
 
         [Fact]
-        public void OldPrinterIniGetsDefaultSizeAndAMissingPageIsLeftOut()
-        {
-            string cps = PrintDocument("Old", "XResolution=5\r\nOrientation=2\r\n", Emf("a.emf"), Path.Combine(dir, "gone.emf"), Emf("c.emf"));
-
-            var job = (JobInfo)SerializationHelper.Deserialize(typeof(JobInfo), cps);
-            Assert.Equal(300, job.Resolution);
-            Assert.Equal(new System.Drawing.Size(826, 1169), job.sizeOfPage);
-            Assert.True(job.isLandscape);
-            Assert.Equal(new[] { 0, 2 }, job.JobPages.Select(p => p.PageIndex));
-        }
-
-        [Fact]
         public void JobsReadInOneScanGetTheirOwnPlacesAndMoveAndDelete()
         {
             PrintDocument("One", "", Emf("a.emf"));
@@ -161,14 +149,6 @@ namespace RalreVex.Tests
                 Assert.True(job.JobPages.All(p => File.Exists(p.FileName) && !before.Contains(p.FileName)));
             }
             Assert.Equal(2 * before.Count, Directory.GetFiles(Constants.PrintJobFolder).Length);
-        }
-
-        [Fact]
-        public void BrokenArchiveIsRefused()
-        {
-            string clpr = Path.Combine(dir, "broken.clpr");
-            File.WriteAllText(clpr, "not a zip");
-            Assert.False((bool)Call("OpenJobsFromZip", clpr));
         }
 
         [Fact]

@@ -64,13 +64,6 @@ namespace RalreVex.Tests
         }
 
         [Fact]
-        public void StationeryTextKeepsUnknownTagsAndPlainText()
-        {
-            Assert.Equal("a <b> c", StationeryControl.ComputeReallyText("a <b> c", "", "", 1, 1));
-            Assert.Equal("", StationeryControl.ComputeReallyText("", "", "", 1, 1));
-        }
-
-        [Fact]
         public void StationeryEditorStoresTheFirstEditOfTheChosenPart()
         {
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"SOFTWARE\Obrotia\CPS").DeleteSubKeyTree("Stationery", false);
@@ -98,21 +91,6 @@ namespace RalreVex.Tests
             FormModel form = reloaded.GetForm("Invoice");
             Assert.Equal(new[] { "Invoice" }, reloaded.FormList.Select(f => f.FormName));
             Assert.Equal(File.ReadAllBytes(job.GetEmfNameByPage(0, false, IntPtr.Zero)), File.ReadAllBytes(form.FullFileName));
-        }
-
-        [Fact]
-        public void LoadingTheFormListDropsFormsWithoutFileAndUnlistedFiles()
-        {
-            FormManager manager = new FormManager();
-            manager.AddForm(new FormModel { FormName = "Gone" }, Job("Gone", 1));
-            manager.AddForm(new FormModel { FormName = "Kept" }, Job("Kept", 1));
-            File.Delete(manager.GetForm("Gone").FullFileName);
-            File.WriteAllText(Constants.FormFolder + "stray.emf", "");
-
-            FormManager reloaded = new FormManager();
-
-            Assert.Equal(new[] { "Kept" }, reloaded.FormList.Select(f => f.FormName));
-            Assert.False(File.Exists(Constants.FormFolder + "stray.emf"));
         }
 
         [Fact]

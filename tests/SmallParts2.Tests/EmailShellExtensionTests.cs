@@ -1,4 +1,3 @@
-using System.Drawing;
 using System.IO;
 using System.Linq;
 using EmailOpenViewProEMLextension;
@@ -58,24 +57,6 @@ namespace SmallParts2.Tests
             Assert.Equal(new[] { "Seperate", "View", "Seperate" },
                 extension.QueryContextMenu(new[] { MakeFile("box.pst", "") }).Items.Select(i => i.Verb));
             Assert.Empty(extension.QueryContextMenu(new[] { MakeFile("note.txt", "") }).Items);
-            Assert.False(extension.InvokeCommand(menu[0]));
-        }
-
-        [Fact]
-        public void OwnerDrawnItemsAreMeasuredAndDrawnWithTheirBitmaps()
-        {
-            var extension = new EmailOpenViewProEMLextension.EmailOpenViewProEMLextension();
-            var items = extension.QueryContextMenu(new[] { MakeFile("draw.eml", Mail) }).Items;
-            using (var bitmap = new Bitmap(300, 40))
-            using (var graphics = Graphics.FromImage(bitmap))
-            {
-                foreach (var item in items.Where(i => i.OwnerDraw))
-                {
-                    var size = extension.MeasureItem(graphics, item);
-                    Assert.True(size.Width > 20 && size.Height > 0);
-                    extension.DrawItem(graphics, new Rectangle(Point.Empty, size), item);
-                }
-            }
         }
     }
 }

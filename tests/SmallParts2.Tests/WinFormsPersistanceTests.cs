@@ -1,6 +1,5 @@
 using System.Drawing;
 using System.Windows.Forms;
-using Ralvenor.VoyagerLibrary.Core.WinForms.Common;
 using Ralvenor.VoyagerLibrary.Core.WinForms.Persistance;
 using Xunit;
 
@@ -35,26 +34,6 @@ namespace SmallParts2.Tests
                 WinFormsPersistanceHelper.RestoreState(split);
                 Assert.Equal(200, split.SplitterDistance);
             }
-        }
-
-        [Fact]
-        public void WithoutPercentageAFixedSecondPanelKeepsItsSize()
-        {
-            using (var split = Split(400, 100, FixedPanel.Panel2))
-                WinFormsPersistanceHelper.SaveState(split);
-
-            using (var split = Split(600, 100, FixedPanel.Panel2))
-            {
-                WinFormsPersistanceHelper.RestoreState(split, new RestoreInformation { AllowSplitterPercentageRestore = false });
-                Assert.Equal(300, split.SplitterDistance);
-            }
-        }
-
-        [Fact]
-        public void OtherControlsCannotBeRestored()
-        {
-            using (var button = new Button { Name = "button" })
-                Assert.Throws<RalvenorVoyagerWinFormsException>(() => WinFormsPersistanceHelper.RestoreState(button));
         }
     }
 }

@@ -77,7 +77,7 @@ public class FinWizardSelectCommAddress : FinWizardPanel
     internal override bool OnPanelNext(FinWizardForm aWiz)
     {
 	string sCommAddress = m_aCommAddressTextBox.Text.Trim();
-	// ValidateCommAddress reports None for an unusable address; the page then stays open and the
+	// ValidateCommAddress reports Null for an unusable address; the page then stays open and the
 	// address is selected for correction.
 	FinCommService nCommService = FinAdmin.ValidateCommAddress(sCommAddress, aWiz.Contact.IsPinTan);
 	if (nCommService == FinCommService.Null)

@@ -104,7 +104,7 @@ namespace Galvira.FinTS.Admin
 			// continues. The same value is used later for the new key file.
 			FinAuthenticateResult nAuthResult = aChangeWiz.OldContact.Authenticate (sPassphrase);
 
-			// None means success; any other result keeps the user on this panel.
+			// Success lets the wizard go on; any other result keeps the user on this panel.
 			if (nAuthResult != FinAuthenticateResult.Success)
 			{
 				MessageBox.Show (Galvira.FinTS.Online.FinOnlineBanking.GetAuthenticateResultMessage (nAuthResult, aChangeWiz.OldContact.SecurityMediaType),

@@ -2784,7 +2784,7 @@ namespace Galvira.FinTS.Online
         /// ignored.
         /// </param>
         /// <param name="nStatus">
-        /// Status of TAN media to look for or None if any TAN medium should be
+        /// Status of TAN media to look for or Undefined if any TAN medium should be
         /// returned whatever its status.
         /// </param>
         private FinTanMedia _FindFirstTanMedia(string sTanMediaClass,

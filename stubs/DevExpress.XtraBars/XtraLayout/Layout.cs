@@ -85,9 +85,6 @@ namespace DevExpress.XtraLayout
         public EmptySpaceItem(LayoutControlGroup parent) : this() { parent?.Items.Add(this); }
     }
 
-    public class SimpleSeparator : BaseLayoutItem { }
-    public class SimpleLabelItem : BaseLayoutItem { }
-    public class SplitterItem : BaseLayoutItem { }
 
     public class LayoutGroupItemCollection : Collection<BaseLayoutItem>
     {

@@ -360,6 +360,4 @@ namespace DevExpress.XtraNavBar.ViewInfo
 {
     public class BaseViewInfoRegistrator { }
     public class SkinNavigationPaneViewInfoRegistrator : BaseViewInfoRegistrator { }
-    public class SkinExplorerBarViewInfoRegistrator : BaseViewInfoRegistrator { }
-    public class NavigationPaneViewInfoRegistrator : BaseViewInfoRegistrator { }
 }

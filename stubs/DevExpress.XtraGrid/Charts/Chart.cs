@@ -80,12 +80,10 @@ namespace DevExpress.XtraCharts
     {
         public PointView PointView { get; set; }
         public NumericOptions ValueNumericOptions { get; } = new NumericOptions();
-        public NumericOptions ArgumentNumericOptions { get; } = new NumericOptions();
         public string Pattern { get; set; }
     }
     public class PiePointOptions : PointOptions
     {
-        public NumericOptions PercentOptions { get; } = new NumericOptions();
     }
 
     public class SeriesLabelBase : ISupportInitialize
@@ -97,15 +95,12 @@ namespace DevExpress.XtraCharts
         public Font Font { get; set; }
         public bool Antialiasing { get; set; }
         public ResolveOverlappingMode ResolveOverlappingMode { get; set; }
-        public int ResolveOverlappingMinIndent { get; set; }
-        public int LineLength { get; set; }
         public BorderOptions Border { get; } = new BorderOptions();
         public void BeginInit() { }
         public void EndInit() { }
     }
     public class PieSeriesLabel : SeriesLabelBase
     {
-        public int ColumnIndent { get; set; }
     }
     public class PointSeriesLabel : SeriesLabelBase
     {
@@ -113,7 +108,6 @@ namespace DevExpress.XtraCharts
     }
     public class SideBySideBarSeriesLabel : SeriesLabelBase
     {
-        public bool ShowForZeroValues { get; set; }
     }
 
     public class SeriesViewBase : ISupportInitialize
@@ -126,7 +120,6 @@ namespace DevExpress.XtraCharts
     {
         public PieExplodeMode ExplodeMode { get; set; }
         public bool RuntimeExploding { get; set; }
-        public int ExplodedDistancePercentage { get; set; } = 10;
     }
     public class XYDiagramSeriesViewBase : SeriesViewBase
     {
@@ -136,16 +129,13 @@ namespace DevExpress.XtraCharts
     public class LineSeriesView : XYDiagramSeriesViewBase
     {
         public LineStyle LineStyle { get; } = new LineStyle();
-        public Marker LineMarkerOptions { get; } = new Marker();
     }
     public class StepLineSeriesView : LineSeriesView
     {
-        public bool InvertedStep { get; set; }
     }
     public class SideBySideBarSeriesView : XYDiagramSeriesViewBase
     {
         public bool ColorEach { get; set; }
-        public double BarWidth { get; set; } = 0.6;
     }
     public class LineStyle { public int Thickness { get; set; } = 2; }
     public class Marker { public bool Visible { get; set; } = true; public int Size { get; set; } = 6; }
@@ -169,7 +159,6 @@ namespace DevExpress.XtraCharts
         public object DataSource { get; set; }
         public string ArgumentDataMember { get; set; }
         public ScaleType ArgumentScaleType { get; set; }
-        public ScaleType ValueScaleType { get; set; }
         public string SummaryFunction { get; set; }
         public ValueDataMemberCollection ValueDataMembers { get; } = new ValueDataMemberCollection();
         public string ValueDataMembersSerializable { get { return string.Join(";", ValueDataMembers); } set { ValueDataMembers.Clear(); ValueDataMembers.AddRange((value ?? "").Split(new[] { ';' }, StringSplitOptions.RemoveEmptyEntries)); } }
@@ -183,7 +172,6 @@ namespace DevExpress.XtraCharts
         public SortingMode SeriesPointsSorting { get; set; }
         public SeriesPointKey SeriesPointsSortingKey { get; set; }
         public TopNOptions TopNOptions { get; } = new TopNOptions();
-        public bool ShowInLegend { get; set; } = true;
         public string LegendText { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
@@ -266,7 +254,6 @@ namespace DevExpress.XtraCharts
     {
         public NumericOptions NumericOptions { get; } = new NumericOptions();
         public bool Visible { get; set; } = true;
-        public string TextPattern { get; set; }
         public int Angle { get; set; }
         public bool Antialiasing { get; set; }
         public bool Staggered { get; set; }
@@ -291,14 +278,11 @@ namespace DevExpress.XtraCharts
         public double GridSpacing { get; set; } = 1;
         public bool GridSpacingAuto { get; set; } = true;
         public string VisibleInPanesSerializable { get; set; }
-        public DateTimeMeasurementUnit DateTimeMeasureUnit { get; set; }
-        public DateTimeMeasurementUnit DateTimeGridAlignment { get; set; }
         public DateTimeOptions DateTimeOptions { get; } = new DateTimeOptions();
         public AxisTitle Title { get; } = new AxisTitle();
     }
     public class AxisXBase : Axis { }
     public class AxisYBase : Axis { }
-    public enum DateTimeMeasurementUnit { Millisecond, Second, Minute, Hour, Day, Week, Month, Quarter, Year }
     public enum DateTimeFormat { General, ShortDate, LongDate, MonthAndDay, MonthAndYear, Custom }
     public class DateTimeOptions { public DateTimeFormat Format { get; set; } public string FormatString { get; set; } }
     public class XYDiagramPane { public Color BackColor { get; set; } }
@@ -311,7 +295,6 @@ namespace DevExpress.XtraCharts
         public bool Rotated { get; set; }
         public int LabelsResolveOverlappingMinIndent { get; set; }
     }
-    public class SimpleDiagram : Diagram { }
 
     public class HotTrackEventArgs : EventArgs
     {
@@ -344,7 +327,6 @@ namespace DevExpress.XtraCharts
         public string PaletteName { get; set; }
         public bool RuntimeSelection { get; set; }
         public SeriesSelectionMode RuntimeSeriesSelectionMode { get; set; }
-        public bool RuntimeHitTesting { get; set; }
         public object SelectedObject { get; private set; }
 
         public event HotTrackEventHandler ObjectHotTracked;

@@ -22,7 +22,6 @@ namespace DevExpress.XtraGrid.Columns
         public string Name { get; set; }
         public string FieldName { get; set; } = "";
         public string Caption { get { return caption; } set { caption = value; Changed(); } }
-        public string CustomizationCaption { get; set; }
         public string ToolTip { get; set; }
         public object Tag { get; set; }
         public bool Visible
@@ -41,23 +40,17 @@ namespace DevExpress.XtraGrid.Columns
         public int ImageIndex { get; set; } = -1;
         public StringAlignment ImageAlignment { get; set; }
         public RepositoryItem ColumnEdit { get; set; }
-        public RepositoryItem RealColumnEdit { get { return ColumnEdit; } }
         public UnboundColumnType UnboundType { get; set; }
-        public string UnboundExpression { get; set; }
         public ColumnSortOrder SortOrder { get; set; }
         public ColumnSortMode SortMode { get; set; }
-        public int SortIndex { get; set; } = -1;
         public int GroupIndex { get; set; } = -1;
-        public ColumnGroupInterval GroupInterval { get; set; }
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo GroupFormat { get; } = new FormatInfo();
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
         public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
-        public GridSummaryItem SummaryItem { get; } = new GridSummaryItem();
         public Type ColumnType { get { return UnboundType.ToType(); } }
-        public ColumnView ViewBase { get { return View; } }
 
         public string GetTextCaption() { return string.IsNullOrEmpty(caption) ? FieldName : caption; }
         public string GetCaption() { return GetTextCaption(); }
@@ -86,12 +79,6 @@ namespace DevExpress.XtraGrid.Columns
         public bool AllowAutoFilter { get; set; } = true;
         public bool ImmediateUpdateAutoFilter { get; set; } = true;
     }
-    public class GridSummaryItem
-    {
-        public SummaryItemType SummaryType { get; set; } = SummaryItemType.None;
-        public string DisplayFormat { get; set; }
-        public string FieldName { get; set; }
-    }
 
     public class GridColumnCollection : CollectionBase
     {
@@ -104,7 +91,6 @@ namespace DevExpress.XtraGrid.Columns
             foreach (GridColumn c in List) if (string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase)) return c;
             return null;
         }
-        public GridColumn ColumnByName(string name) { foreach (GridColumn c in List) if (c.Name == name) return c; return null; }
         public int Add(GridColumn column) { column.View = view; int i = List.Add(column); Changed(); return i; }
         public void AddRange(GridColumn[] columns) { foreach (var c in columns) { c.View = view; List.Add(c); } Changed(); }
         public GridColumn AddField(string fieldName) { var c = view.CreateColumn(); c.FieldName = fieldName; c.Name = "col" + fieldName; Add(c); return c; }

@@ -15,8 +15,6 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     {
         public GridBand OwnerBand { get; set; }
         public int RowIndex { get; set; }
-        public int ColVIndex { get; set; }
-        public bool AutoFillDown { get; set; }
     }
 
     public class GridBand
@@ -39,7 +37,6 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public bool AllowMove { get; set; } = true;
         public bool AllowSize { get; set; } = true;
         public bool ShowCaption { get; set; } = true;
-        public bool AllowPress { get; set; } = true;
     }
 
     public class BandedGridColumnCollection : CollectionBase
@@ -54,7 +51,6 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     {
         public GridBand this[int index] { get { return (GridBand)List[index]; } }
         public int Add(GridBand b) { return List.Add(b); }
-        public GridBand AddBand(string caption) { var b = new GridBand { Caption = caption }; Add(b); return b; }
         public void AddRange(GridBand[] bands) { foreach (var b in bands) Add(b); }
     }
 
@@ -63,18 +59,12 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public BandedGridView() { }
         public BandedGridView(GridControl grid) : base(grid) { }
         public GridBandCollection Bands { get; } = new GridBandCollection();
-        public BandedGridOptionsView OptionsBandView { get; } = new BandedGridOptionsView();
         internal protected override GridColumn CreateColumn() { return new BandedGridColumn(); }
     }
     public class AdvBandedGridView : BandedGridView
     {
         public AdvBandedGridView() { }
         public AdvBandedGridView(GridControl grid) : base(grid) { }
-    }
-    public class BandedGridOptionsView
-    {
-        public bool ShowBands { get; set; } = true;
-        public bool ShowColumnHeaders { get; set; } = true;
     }
 }
 
@@ -94,15 +84,10 @@ namespace DevExpress.XtraGrid.Views.Layout
     public class LayoutViewOptionsView
     {
         public LayoutViewMode ViewMode { get; set; }
-        public bool ShowCardCaption { get; set; } = true;
-        public bool ShowHeaderPanel { get; set; } = true;
-        public bool ShowCardExpandButton { get; set; } = true;
     }
     public class LayoutViewOptionsMultiRecordMode
     {
         public ScrollBarOrientation MultiRowScrollBarOrientation { get; set; }
-        public int MaxCardColumns { get; set; }
-        public int MaxCardRows { get; set; }
     }
     public class LayoutViewAppearances : GridViewAppearances
     {
@@ -113,7 +98,6 @@ namespace DevExpress.XtraGrid.Views.Layout
         public AppearanceObject SeparatorLine { get; } = new AppearanceObject();
         public AppearanceObject FieldValue { get; } = new AppearanceObject();
         public AppearanceObject FieldCaption { get; } = new AppearanceObject();
-        public AppearanceObject FieldEditingValue { get; } = new AppearanceObject();
         public AppearanceObject EmptySpace { get; } = new AppearanceObject();
         public AppearanceObject Card { get; } = new AppearanceObject();
     }
@@ -149,11 +133,8 @@ namespace DevExpress.XtraGrid.Views.Card
         public CardView() { }
         public CardView(GridControl grid) { GridControl = grid; }
         public Layout.LayoutViewAppearances Appearance { get; } = new Layout.LayoutViewAppearances();
-        public int CardWidth { get; set; } = 200;
         public int FocusedCardTopFieldIndex { get; set; }
         public int DetailHeight { get; set; } = 350;
-        public string CardCaptionFormat { get; set; }
-        public int MaximumCardColumns { get; set; } = -1;
         public ScrollVisibility VertScrollVisibility { get; set; }
     }
 }

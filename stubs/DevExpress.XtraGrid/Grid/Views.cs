@@ -54,7 +54,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public GridColumn Column { get; private set; }
         public object Value { get; private set; }
         public string DisplayText { get; set; }
-        public bool IsForGroupRow { get { return false; } }
     }
     public delegate void CustomColumnDisplayTextEventHandler(object sender, CustomColumnDisplayTextEventArgs e);
 
@@ -67,7 +66,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public object Row { get; private set; }
         public object Value { get; set; }
         public bool IsGetData { get; private set; }
-        public bool IsSetData { get { return !IsGetData; } }
     }
     public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
 
@@ -143,13 +141,9 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual void EndInit() { IsLoading = false; grid?.Bind(); }
         public void BeginUpdate() { }
         public void EndUpdate() { grid?.Bind(); }
-        public void BeginDataUpdate() { }
-        public void EndDataUpdate() { grid?.RefreshDataSource(); }
-        public void LayoutChanged() { grid?.Bind(); }
         public void Invalidate() { grid?.Grid.Invalidate(); }
         public virtual void RefreshData() { grid?.RefreshDataSource(); }
         public void Focus() { grid?.Grid.Focus(); }
-        public bool IsFocusedView { get { return grid != null && grid.Grid.Focused; } }
 
         protected DataGridView Dgv { get { return grid?.Grid; } }
 
@@ -204,7 +198,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public event CellValueChangedEventHandler CellValueChanged;
         public event CellValueChangedEventHandler CellValueChanging;
         public event FocusedRowChangedEventHandler FocusedRowChanged;
-        public event EventHandler ColumnFilterChanged;
         public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
         public event CustomColumnDataEventHandler CustomUnboundColumnData;
         public event CustomColumnSortEventHandler CustomColumnSort;
@@ -212,11 +205,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public IList DataSource { get { return GridControl?.List; } }
         public virtual int RowCount { get { return DataSource?.Count ?? 0; } }
-        public int DataRowCount { get { return RowCount; } }
         public bool IsValidRowHandle(int rowHandle) { return rowHandle >= 0 && rowHandle < RowCount; }
-        public bool IsDataRow(int rowHandle) { return IsValidRowHandle(rowHandle); }
-        public bool IsGroupRow(int rowHandle) { return false; }
-        public bool IsNewItemRow(int rowHandle) { return rowHandle == GridControl.NewItemRowHandle; }
 
         public int FocusedRowHandle
         {
@@ -246,17 +235,10 @@ namespace DevExpress.XtraGrid.Views.Base
             get { var c = Dgv?.CurrentCell; return c == null ? null : Dgv.Columns[c.ColumnIndex].Tag as GridColumn; }
             set { }
         }
-        public object FocusedValue { get { return GetRowCellValue(FocusedRowHandle, FocusedColumn); } }
-        public string FocusedRowHandleText { get { return FocusedRowHandle.ToString(); } }
 
         public object GetRow(int rowHandle) { var l = DataSource; return l != null && rowHandle >= 0 && rowHandle < l.Count ? l[rowHandle] : null; }
         public object GetFocusedRow() { return GetRow(FocusedRowHandle); }
-        public System.Data.DataRow GetDataRow(int rowHandle) { return (GetRow(rowHandle) as System.Data.DataRowView)?.Row; }
-        public System.Data.DataRow GetFocusedDataRow() { return GetDataRow(FocusedRowHandle); }
         public int GetDataSourceRowIndex(int rowHandle) { return rowHandle; }
-        public int GetRowHandle(int dataSourceIndex) { return dataSourceIndex; }
-        public int GetVisibleIndex(int rowHandle) { return rowHandle; }
-        public int GetVisibleRowHandle(int visibleIndex) { return visibleIndex; }
 
         internal object ValueOf(object row, int index, GridColumn column)
         {
@@ -278,7 +260,6 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public string GetRowCellDisplayText(int rowHandle, GridColumn column) { return DisplayText(rowHandle, column, GetRowCellValue(rowHandle, column)); }
         public string GetRowCellDisplayText(int rowHandle, string fieldName) { return GetRowCellDisplayText(rowHandle, Columns[fieldName]); }
-        public string GetFocusedRowCellDisplayText(GridColumn column) { return GetRowCellDisplayText(FocusedRowHandle, column); }
 
         internal string DisplayText(int rowHandle, GridColumn column, object value)
         {
@@ -321,31 +302,16 @@ namespace DevExpress.XtraGrid.Views.Base
             return IsValidRowHandle(f) ? new[] { f } : new int[0];
         }
         public int SelectedRowsCount { get { return GetSelectedRows().Length; } }
-        public void SelectRow(int rowHandle) { if (Dgv != null && rowHandle >= 0 && rowHandle < Dgv.Rows.Count) Dgv.Rows[rowHandle].Selected = true; }
-        public void UnselectRow(int rowHandle) { if (Dgv != null && rowHandle >= 0 && rowHandle < Dgv.Rows.Count) Dgv.Rows[rowHandle].Selected = false; }
         public void SelectAll() { Dgv?.SelectAll(); }
         public void ClearSelection() { Dgv?.ClearSelection(); }
-        public bool IsRowSelected(int rowHandle) { return GetSelectedRows().Contains(rowHandle); }
 
         public void MoveFirst() { FocusedRowHandle = 0; }
-        public void MoveLast() { FocusedRowHandle = RowCount - 1; }
         public void MoveNext() { if (FocusedRowHandle < RowCount - 1) FocusedRowHandle++; }
-        public void MovePrev() { if (FocusedRowHandle > 0) FocusedRowHandle--; }
-        public void MoveBy(int delta) { FocusedRowHandle = Math.Max(0, Math.Min(RowCount - 1, FocusedRowHandle + delta)); }
 
-        public void DeleteRow(int rowHandle) { var l = DataSource; if (l != null && rowHandle >= 0 && rowHandle < l.Count && !l.IsFixedSize) { l.RemoveAt(rowHandle); RefreshData(); } }
-        public void DeleteSelectedRows() { foreach (var r in GetSelectedRows().Reverse()) DeleteRow(r); }
-        public void AddNewRow() { (DataSource as IBindingList)?.AddNew(); }
-        public void RefreshRow(int rowHandle) { Dgv?.InvalidateRow(rowHandle); }
         public void PostEditor() { Dgv?.EndEdit(); }
         public bool UpdateCurrentRow() { return Dgv?.EndEdit() ?? true; }
         public void CloseEditor() { Dgv?.EndEdit(); }
-        public void ShowEditor() { Dgv?.BeginEdit(true); }
-        public void HideEditor() { Dgv?.CancelEdit(); }
-        public void ClearSorting() { SortInfo.Clear(); foreach (GridColumn c in Columns) c.SortOrder = DevExpress.Data.ColumnSortOrder.None; }
-        public void ClearColumnsFilter() { ActiveFilterString = ""; }
         public void PopulateColumns() { Columns.Clear(); AddAutoColumns(); GridControl?.Bind(); }
-        public void ShowCustomization() { }
         internal protected virtual GridColumn CreateColumn() { return new GridColumn(); }
         public void HideCustomization() { }
 
@@ -505,8 +471,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool ReadOnly { get; set; }
         public bool KeepSelectedOnClick { get; set; }
         public bool AutoExpandAllGroups { get; set; }
-        public bool AllowIncrementalSearch { get; set; }
-        public bool AutoSelectAllInEditor { get; set; }
         public ScrollVisibility ScrollVisibility { get; set; }
         public bool FieldAutoHeight { get; set; }
     }
@@ -515,7 +479,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool MultiSelect { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
         public bool EnableAppearanceFocusedRow { get; set; } = true;
-        public bool EnableAppearanceHideSelection { get; set; } = true;
         public bool UseIndicatorForSelection { get; set; }
         public bool InvertSelection { get; set; }
     }
@@ -523,7 +486,6 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         public bool AllowFilterEditor { get; set; } = true;
         public bool AllowColumnMRUFilterList { get; set; } = true;
-        public bool AllowMRUFilterList { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowAutoFilter { get; set; }
         public bool ImmediateUpdateAutoFilter { get; set; }
@@ -531,7 +493,6 @@ namespace DevExpress.XtraGrid.Views.Base
     public class OptionsLayoutGrid
     {
         public bool StoreAppearance { get; set; }
-        public bool StoreAllOptions { get; set; }
         public string LayoutVersion { get; set; }
     }
 }
@@ -541,7 +502,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     using DevExpress.XtraGrid.Views.Base;
 
     public enum DrawFocusRectStyle { None, CellFocus, RowFocus, RowFullFocus }
-    public enum GridGroupPanelStyle { Default }
 
     public class RowClickEventArgs : MouseEventArgs
     {
@@ -558,10 +518,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridViewOptionsView OptionsView { get; } = new GridViewOptionsView();
         public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
         public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
-        public GridOptionsDetail OptionsDetail { get; } = new GridOptionsDetail();
-        public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
         public GridViewAppearances Appearance { get; } = new GridViewAppearances();
-        public GridViewAppearances AppearancePrint { get; } = new GridViewAppearances();
         public string GroupPanelText { get; set; }
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public int RowHeight { get; set; } = -1;
@@ -569,10 +526,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public object Images { get; set; }
         public BorderStyles BorderStyle { get; set; }
         public int DetailHeight { get; set; } = 350;
-        public int TopRowIndex { get { return Dgv?.FirstDisplayedScrollingRowIndex ?? 0; } set { if (Dgv != null && value >= 0 && value < Dgv.Rows.Count) Dgv.FirstDisplayedScrollingRowIndex = value; } }
         public Rectangle CustomizationFormBounds { get; set; }
         public string PreviewFieldName { get; set; }
-        public int HorzScrollStep { get; set; }
         public ScrollVisibility HorzScrollVisibility { get; set; }
         public ScrollVisibility VertScrollVisibility { get; set; }
 
@@ -593,7 +548,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void HideCustomizationForm() { }
         public void DestroyCustomization() { }
         public void ShowFilterEditor(GridColumn column) { }
-        public void MakeRowVisible(int rowHandle) { TopRowIndex = rowHandle; }
 
         public ViewInfo.GridHitInfo CalcHitInfo(Point pt)
         {
@@ -687,9 +641,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool EnableAppearanceOddRow { get; set; }
         public bool AutoCalcPreviewLineCount { get; set; }
         public bool AutoScaleBands { get; set; }
-        public bool ShowBands { get; set; } = true;
         public bool ShowButtons { get; set; } = true;
-        public DefaultBoolean ShowGroupedColumns { get; set; }
     }
     public class GridOptionsCustomization
     {
@@ -697,11 +649,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool AllowSort { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowColumnMoving { get; set; } = true;
-        public bool AllowColumnResizing { get; set; } = true;
-        public bool AllowRowSizing { get; set; }
-        public bool AllowQuickHideColumns { get; set; } = true;
-        public bool AllowBandMoving { get; set; } = true;
-        public bool AllowChangeColumnParent { get; set; }
     }
     public class GridOptionsMenu
     {
@@ -709,20 +656,9 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool EnableFooterMenu { get; set; } = true;
         public bool EnableGroupPanelMenu { get; set; } = true;
     }
-    public class GridOptionsDetail
-    {
-        public bool EnableMasterViewMode { get; set; } = true;
-        public bool ShowDetailTabs { get; set; } = true;
-    }
-    public class GridOptionsNavigation
-    {
-        public bool AutoFocusNewRow { get; set; }
-        public bool EnterMoveNextColumn { get; set; }
-    }
     public class GridViewPrintOptions
     {
         public bool PrintDetails { get; set; }
-        public bool PrintHeader { get; set; } = true;
         public bool AutoWidth { get; set; } = true;
     }
     public class GridViewAppearances
@@ -746,16 +682,11 @@ namespace DevExpress.XtraGrid.Views.Grid
         public AppearanceObject VertLine { get; } = new AppearanceObject();
         public AppearanceObject ColumnFilterButton { get; } = new AppearanceObject();
         public AppearanceObject ColumnFilterButtonActive { get; } = new AppearanceObject();
-        public AppearanceObject CustomizationFormHint { get; } = new AppearanceObject();
         public AppearanceObject DetailTip { get; } = new AppearanceObject();
         public AppearanceObject FilterCloseButton { get; } = new AppearanceObject();
         public AppearanceObject FilterPanel { get; } = new AppearanceObject();
         public AppearanceObject FixedLine { get; } = new AppearanceObject();
         public AppearanceObject RowSeparator { get; } = new AppearanceObject();
-        public AppearanceObject TopNewRow { get; } = new AppearanceObject();
-        public AppearanceObject BandPanel { get; } = new AppearanceObject();
-        public AppearanceObject BandPanelBackground { get; } = new AppearanceObject();
-        public AppearanceObject HeaderPanelBackground { get; } = new AppearanceObject();
         public AppearanceObject ViewCaption { get; } = new AppearanceObject();
     }
 }
@@ -770,7 +701,6 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public Rectangle Bounds { get; set; }
         public Rectangle ButtonBounds { get; set; }
         public object EditValue { get; set; }
-        public string GroupText { get; set; }
     }
 
     public class GridHitInfo
@@ -779,10 +709,6 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public int RowHandle { get; set; } = GridControl.InvalidRowHandle;
         public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
         public GridHitTest HitTest { get; set; }
-        public bool InRow { get { return HitTest == GridHitTest.Row || HitTest == GridHitTest.RowCell; } }
-        public bool InRowCell { get { return HitTest == GridHitTest.RowCell; } }
-        public bool InColumn { get { return HitTest == GridHitTest.Column; } }
-        public bool InGroupRow { get { return false; } }
         public bool IsValid { get { return true; } }
     }
 }

@@ -19,7 +19,6 @@ namespace DevExpress.XtraPivotGrid
 {
     public enum PivotArea { RowArea, ColumnArea, FilterArea, DataArea }
     public enum PivotChartFieldValuesProvideMode { Default, Value, DisplayText }
-    public enum PivotSummaryType { Sum, Count, Average, Min, Max }
 
     public class CustomFieldDataEventArgs : EventArgs
     {
@@ -56,10 +55,8 @@ namespace DevExpress.XtraPivotGrid
         public int Width { get; set; } = 100;
         public string UnboundFieldName { get; set; }
         public UnboundColumnType UnboundType { get; set; }
-        public PivotSummaryType SummaryType { get; set; }
         public FormatInfo CellFormat { get; } = new FormatInfo();
         public FormatInfo ValueFormat { get; } = new FormatInfo();
-        public FormatInfo TotalValueFormat { get; } = new FormatInfo();
         public PivotGridFieldFilterValues FilterValues { get; } = new PivotGridFieldFilterValues();
         public int TopValueCount { get; set; }
         public bool TopValueShowOthers { get; set; }
@@ -78,7 +75,6 @@ namespace DevExpress.XtraPivotGrid
         public bool AllowDrag { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowSort { get; set; } = true;
-        public bool ShowGrandTotal { get; set; } = true;
     }
 
     public class PivotGridFieldCollection : CollectionBase
@@ -105,7 +101,6 @@ namespace DevExpress.XtraPivotGrid
     {
         public PivotChartFieldValuesProvideMode FieldValuesProvideMode { get; set; }
         public bool ProvideColumnGrandTotals { get; set; } = true;
-        public bool ProvideRowGrandTotals { get; set; } = true;
         public bool ProvideDataByColumns { get; set; } = true;
     }
     public class PivotGridOptionsCustomization
@@ -116,14 +111,10 @@ namespace DevExpress.XtraPivotGrid
     }
     public class PivotGridOptionsView
     {
-        public bool ShowColumnGrandTotals { get; set; } = true;
-        public bool ShowRowGrandTotals { get; set; } = true;
-        public bool ShowFilterHeaders { get; set; } = true;
     }
     public class Prefilter
     {
         public bool Enabled { get; set; } = true;
-        public string CriteriaString { get; set; }
         public void ChangePrefilterVisible() { }
     }
 

@@ -74,7 +74,6 @@ namespace DevExpress.XtraPrinting
         public StringAlignment Alignment { get; private set; }
         public StringAlignment LineAlignment { get; private set; }
         public BrickStringFormat ChangeLineAlignment(StringAlignment a) { return new BrickStringFormat(Alignment, a); }
-        public BrickStringFormat ChangeAlignment(StringAlignment a) { return new BrickStringFormat(a, LineAlignment); }
     }
 
     public class BrickGraphics
@@ -224,7 +223,6 @@ namespace DevExpress.XtraPrinting
 
         public void ExportToPdf(string path) { Final().ExportPdf(path); }
         public void ExportToHtml(string path) { Final().ExportHtml(path); }
-        public void ExportToMht(string path) { Final().ExportHtml(path); }
         public void ExportToRtf(string path) { Final().ExportRtf(path); }
         public void ExportToXls(string path) { Final().ExportText(path, "\t"); }
         public void ExportToXlsx(string path) { Final().ExportText(path, "\t"); }

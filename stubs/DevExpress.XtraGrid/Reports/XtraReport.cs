@@ -17,7 +17,6 @@ namespace DevExpress.XtraReports.UI
 {
     public enum ReportUnit { HundredthsOfAnInch, TenthsOfAMillimeter, Pixels }
     public enum LineDirection { Horizontal, Vertical, Slant, BackSlant }
-    public enum ImageSizeMode { Normal, StretchImage, AutoSize, ZoomImage, CenterImage, Squeeze }
 
     public class StyleUsing
     {
@@ -27,7 +26,6 @@ namespace DevExpress.XtraReports.UI
         public bool UseBorders { get; set; } = true;
         public bool UseBorderWidth { get; set; } = true;
         public bool UseBorderColor { get; set; } = true;
-        public bool UseTextAlignment { get; set; } = true;
     }
 
     public class XRBinding
@@ -75,8 +73,6 @@ namespace DevExpress.XtraReports.UI
         public BorderSide Borders { get; set; }
         public int BorderWidth { get; set; } = 1;
         public bool Visible { get; set; } = true;
-        public bool CanGrow { get; set; } = true;
-        public bool CanShrink { get; set; }
         public bool Multiline { get; set; }
         public bool WordWrap { get; set; } = true;
         public object Tag { get; set; }
@@ -86,10 +82,8 @@ namespace DevExpress.XtraReports.UI
         public XRControlCollection Controls { get; private set; }
         public XRControl Parent { get; internal set; }
         public XtraReport Report { get { var p = this; while (p != null && !(p is XtraReport)) p = p.Parent; return (XtraReport)p; } }
-        public RectangleF BoundsF { get { return new RectangleF(Location, Size); } }
 
         public event PrintEventHandler BeforePrint;
-        public event EventHandler AfterPrint;
 
         internal Font EffectiveFont { get { return Font ?? Parent?.EffectiveFont ?? new Font("Times New Roman", 9.75f); } }
 
@@ -118,7 +112,6 @@ namespace DevExpress.XtraReports.UI
             foreach (var c in Controls.Where(c => c.Visible)) c.Emit(items, r.Location, page, pages);
         }
         internal IEnumerable<XRControl> All() { yield return this; foreach (var c in Controls) foreach (var d in c.All()) yield return d; }
-        internal void RaiseAfterPrint() { AfterPrint?.Invoke(this, EventArgs.Empty); }
     }
 
     public class XRLabel : XRControl
@@ -139,8 +132,6 @@ namespace DevExpress.XtraReports.UI
     public class XRPictureBox : XRControl
     {
         public Image Image { get; set; }
-        public string ImageUrl { get; set; }
-        public ImageSizeMode Sizing { get; set; }
         internal override void Emit(List<DocItem> items, PointF origin, int page, int pages)
         {
             base.Emit(items, origin, page, pages);
@@ -167,11 +158,8 @@ namespace DevExpress.XtraReports.UI
     public class PageHeaderBand : Band { }
     public class PageFooterBand : Band { }
     public class GroupHeaderBand : Band { }
-    public class GroupFooterBand : Band { }
     public class ReportHeaderBand : Band { }
     public class ReportFooterBand : Band { }
-    public class TopMarginBand : Band { }
-    public class BottomMarginBand : Band { }
 
     public class BandCollection : List<Band>
     {
@@ -197,8 +185,6 @@ namespace DevExpress.XtraReports.UI
         public ReportUnit ReportUnit { get; set; }
         public string Version { get; set; }
         public string DisplayName { get; set; }
-        public int PageWidth { get { return Landscape ? 1100 : 850; } }
-        public int PageHeight { get { return Landscape ? 850 : 1100; } }
         public PrintingSystem PrintingSystem { get { return ps ?? (ps = new PrintingSystem()); } }
 
         public void BeginInit() { }

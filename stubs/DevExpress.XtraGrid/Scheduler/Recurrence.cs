@@ -164,7 +164,6 @@ namespace DevExpress.XtraScheduler
         public string Description { get; set; }
         public bool AllDay { get; set; }
         public RecurrenceInfo RecurrenceInfo { get; private set; }
-        public bool IsRecurring { get { return RecurrenceInfo != null; } }
 
         // The index-th occurrence of a pattern, or null past its range.
         public Appointment GetOccurrence(int index)

@@ -128,14 +128,12 @@ namespace DevExpress.XtraTreeList
         public string ParentFieldName { get; set; } = "ParentID";
         public string PreviewFieldName { get; set; }
         public string DataMember { get; set; }
-        public object RootValue { get; set; } = 0;
         public int TreeLevelWidth { get { return View.Indent; } set { View.Indent = Math.Max(0, value); } }
         public bool BestFitVisibleOnly { get; set; }
         public ScrollVisibility HorzScrollVisibility { get; set; }
         public ScrollVisibility VertScrollVisibility { get; set; }
         public object SelectImageList { get { return View.ImageList; } set { View.ImageList = Images(value); } }
         public object StateImageList { get { return View.StateImageList; } set { View.StateImageList = Images(value); } }
-        public int FixedLineWidth { get; set; }
         public int RowHeight { get; set; } = -1;
         public int AllNodesCount { get { return AllNodes().Count(); } }
 
@@ -211,20 +209,8 @@ namespace DevExpress.XtraTreeList
         public void MoveFirst() { FocusedNode = Nodes.FirstNode; }
         public TreeListNode GetFirstNode() { return Nodes.FirstNode; }
         public TreeListNode GetNextNode(TreeListNode node) { return node?.NextNode; }
-        public TreeListNode GetNodeByVisibleIndex(int index) { return AllNodes().ElementAtOrDefault(index); }
-        public int GetVisibleIndexByNode(TreeListNode node) { return AllNodes().ToList().IndexOf(node); }
         public TreeListNode FindNodeByID(int id) { return AllNodes().FirstOrDefault(n => n.Id == id); }
         public TreeListNode FindNodeByKeyID(object key) { return AllNodes().FirstOrDefault(n => Equals(Field(n.Record, KeyFieldName), key)); }
-        public TreeListNode FindNodeByFieldValue(string fieldName, object value)
-        {
-            var c = Columns[fieldName];
-            return AllNodes().FirstOrDefault(n => Equals(c != null ? n.GetValue(c) : Field(n.Record, fieldName), value));
-        }
-        public object GetDataRecordByNode(TreeListNode node) { return node?.Record; }
-        public void RefreshNode(TreeListNode node) { node?.UpdateText(); }
-        public void SetNodeIndex(TreeListNode node, int index) { node?.Owner.Move(node, index); }
-        public int GetNodeIndex(TreeListNode node) { return node?.Owner.IndexOf(node) ?? -1; }
-        public void MoveNode(TreeListNode node, TreeListNode destination) { if (node == null) return; node.Owner.Remove(node); (destination?.Nodes ?? Nodes).Add(node); }
 
         internal IEnumerable<TreeListNode> AllNodes() { return Walk(Nodes); }
         static IEnumerable<TreeListNode> Walk(TreeListNodes nodes)
@@ -335,7 +321,6 @@ namespace DevExpress.XtraTreeList
         public bool ShowRoot { get; set; } = true;
         public bool ShowCheckBoxes { get; set; }
         public bool ShowFocusedFrame { get; set; } = true;
-        public bool ShowSummaryFooter { get; set; }
         public bool ShowPreview { get; set; }
         public bool AutoWidth { get; set; } = true;
         public bool EnableAppearanceEvenRow { get; set; }
@@ -349,11 +334,6 @@ namespace DevExpress.XtraTreeList
         public bool AutoMoveRowFocus { get; set; }
         public bool AutoFocusNewNode { get; set; }
         public bool KeepSelectedOnClick { get; set; } = true;
-        public bool EnableFiltering { get; set; }
-        public bool PopulateServiceColumns { get; set; }
-        public bool AllowIndeterminateCheckState { get; set; }
-        public bool ResizeNodes { get; set; } = true;
-        public bool ImmediateEditor { get; set; } = true;
     }
     public class TreeListOptionsSelection
     {
@@ -374,9 +354,6 @@ namespace DevExpress.XtraTreeList
     }
     public class TreeListOptionsPrint
     {
-        public bool PrintTree { get; set; } = true;
-        public bool PrintHorzLines { get; set; }
-        public bool PrintVertLines { get; set; }
     }
     public class TreeListAppearanceCollection : DevExpress.XtraGrid.Views.Grid.GridViewAppearances
     {
@@ -439,7 +416,6 @@ namespace DevExpress.XtraTreeList.Nodes
         public TreeListNodes Nodes { get; private set; }
         public object Tag { get; set; }
         public TreeListNode ParentNode { get { return Owner?.ParentNode; } }
-        public TreeListNode RootNode { get { var n = this; while (n.ParentNode != null) n = n.ParentNode; return n; } }
         public bool HasChildren { get { return Nodes.Count > 0; } }
         public int Level { get { return ParentNode == null ? 0 : ParentNode.Level + 1; } }
         public bool Expanded { get { return TreeNode.IsExpanded; } set { if (value) TreeNode.Expand(); else TreeNode.Collapse(); } }
@@ -449,12 +425,10 @@ namespace DevExpress.XtraTreeList.Nodes
         public bool Focused { get { return Selected; } }
         public bool Visible { get; set; } = true;
         public int ImageIndex { get { return TreeNode.ImageIndex; } set { TreeNode.ImageIndex = value; } }
-        public int SelectImageIndex { get { return TreeNode.SelectedImageIndex; } set { TreeNode.SelectedImageIndex = value; } }
         public int StateImageIndex { get { return TreeNode.StateImageIndex; } set { TreeNode.StateImageIndex = value; } }
         public TreeListNode FirstNode { get { return Nodes.FirstNode; } }
         public TreeListNode LastNode { get { return Nodes.LastNode; } }
         public TreeListNode NextNode { get { int i = Owner?.IndexOf(this) ?? -1; return i >= 0 && i + 1 < Owner.Count ? Owner[i + 1] : null; } }
-        public TreeListNode PrevNode { get { int i = Owner?.IndexOf(this) ?? -1; return i > 0 ? Owner[i - 1] : null; } }
 
         public object this[object columnId] { get { return GetValue(columnId); } set { SetValue(columnId, value); } }
 
@@ -503,7 +477,6 @@ namespace DevExpress.XtraTreeList.Nodes
         public void ExpandAll() { TreeNode.ExpandAll(); }
         public void Collapse() { TreeNode.Collapse(); }
         public void Expand() { TreeNode.Expand(); }
-        public bool HasAsParent(TreeListNode node) { for (var p = ParentNode; p != null; p = p.ParentNode) if (p == node) return true; return false; }
 
         internal void UpdateText()
         {

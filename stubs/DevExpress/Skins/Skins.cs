@@ -21,6 +21,5 @@ namespace DevExpress.Skins
         public List<SkinContainer> Skins { get; } = new List<SkinContainer>();
         public void RegisterSkin(string name) { if (!Skins.Exists(s => s.SkinName == name)) Skins.Add(new SkinContainer(name)); }
         public static void EnableFormSkinsIfNotVista() { formSkins = true; }
-        public static bool AllowFormSkins => formSkins;
     }
 }

@@ -20,12 +20,5 @@ namespace DevExpress.Utils
         public Image this[int index] => index >= 0 && index < Images.Count ? Images[index] : null;
         public void AddImage(Image image) { Images.Add(image); }
         public void Clear() { Images.Clear(); }
-
-        public ImageList ToImageList()
-        {
-            var list = new ImageList { ImageSize = ImageSize };
-            foreach (var i in Images) list.Images.Add(i);
-            return list;
-        }
     }
 }

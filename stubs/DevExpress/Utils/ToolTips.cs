@@ -63,14 +63,6 @@ namespace DevExpress.Utils
         public string GetToolTip(Control control) { return tip.GetToolTip(control); }
         public void SetTitle(Control control, string title) { tip.ToolTipTitle = title; }
 
-        // Asks the handler what the pointed-at object's tip is; a control that hosts items calls this.
-        public ToolTipControlInfo RaiseGetActiveObjectInfo(Control control, object selected, System.Drawing.Point p)
-        {
-            var e = new ToolTipControllerGetActiveObjectInfoEventArgs(control, selected, p);
-            GetActiveObjectInfo?.Invoke(this, e);
-            return e.Info;
-        }
-
         protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
     }
 }

@@ -77,11 +77,9 @@ namespace DevExpress.XtraEditors
         public BorderStyles BorderStyle { get { return Properties.BorderStyle; } set { Properties.BorderStyle = value; } }
         public string ErrorText { get; set; }
         public ErrorIconAlignment ErrorIconAlignment { get; set; }
-        public bool IsEditorActive => ContainsFocus;
         public bool EditorContainsFocus => ContainsFocus;
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
-        public AppearanceObject BackgroundAppearance => Properties.Appearance;
 
         public override string Text
         {

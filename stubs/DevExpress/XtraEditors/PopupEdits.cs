@@ -210,8 +210,6 @@ namespace DevExpress.XtraEditors
             set { EditValue = Properties.GetKeyValueByDisplayText(value); }
         }
         public int ItemIndex { get { return Properties.FindRow(EditValue); } set { var rows = Properties.GetRows(); EditValue = value >= 0 && value < rows.Count ? Properties.GetKeyValue(rows[value]) : null; } }
-        public object GetSelectedDataRow() { return Properties.GetDataSourceRowByKeyValue(EditValue); }
-        public object GetColumnValue(string fieldName) { var r = GetSelectedDataRow(); return r == null ? null : ListSource.GetValue(r, fieldName); }
         public override void ShowPopup() { Combo.DroppedDown = true; }
         public override void ClosePopup() { Combo.DroppedDown = false; }
     }

@@ -92,7 +92,6 @@ namespace DevExpress.XtraWizard
         public WizardStyle WizardStyle { get; set; }
         public Image Image { get; set; }
         bool useCancel = true;
-        public bool UseCancelButton { get { return useCancel; } set { useCancel = value; cancel.Visible = value; } }
         public string NextText { get { return nextText; } set { nextText = value; UpdateButtons(); } }
         public string PreviousText { get { return back.Text; } set { back.Text = value; } }
         public string CancelText { get { return cancel.Text; } set { cancel.Text = value; } }

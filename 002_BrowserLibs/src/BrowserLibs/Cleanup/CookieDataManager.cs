@@ -84,15 +84,6 @@ namespace BrowserLibs.Cleanup
             return LoadProtected().Contains(Key(item));
         }
 
-        public static void SetCookieProtected(CookieListItem item, bool isProtected)
-        {
-            List<string> list = LoadProtected();
-            list.Remove(Key(item));
-            if (isProtected)
-                list.Add(Key(item));
-            SaveProtected(list);
-        }
-
         /// <summary>
         /// Drops from the protected list the browser's entries that no longer stand in its cookies.
         /// </summary>

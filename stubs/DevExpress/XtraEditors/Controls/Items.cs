@@ -175,7 +175,6 @@ namespace DevExpress.XtraEditors.Controls
         { get { foreach (LookUpColumnInfo c in List) if (c.FieldName == fieldName) return c; return null; } }
         public int Add(LookUpColumnInfo column) { return List.Add(column); }
         public void AddRange(LookUpColumnInfo[] columns) { foreach (var c in columns) List.Add(c); }
-        public int VisibleCount { get { int n = 0; foreach (LookUpColumnInfo c in List) if (c.Visible) n++; return n; } }
     }
 
     public class ButtonPressedEventArgs : EventArgs

@@ -47,12 +47,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool IsLoading { get; private set; }
 
         protected virtual BaseEdit CreateEditorCore() { return new TextEdit(); }
-        public virtual BaseEdit CreateEditor()
-        {
-            var edit = CreateEditorCore();
-            edit.Properties.Assign(this);
-            return edit;
-        }
 
         public virtual string GetDisplayText(object editValue)
         {

@@ -125,7 +125,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowHeader { get; set; } = true;
         public bool ShowFooter { get; set; } = true;
         public SearchMode SearchMode { get; set; }
-        public TextEditStyles TextEditStyleDefault => TextEditStyle;
         public bool ImmediatePopup { get; set; }
         public bool CaseSensitiveSearch { get; set; }
 
@@ -148,12 +147,6 @@ namespace DevExpress.XtraEditors.Repository
         {
             int i = FindRow(keyValue);
             return i < 0 ? null : GetDisplayValue(GetRows()[i]);
-        }
-        public object GetDataSourceRowByKeyValue(object keyValue) { int i = FindRow(keyValue); return i < 0 ? null : GetRows()[i]; }
-        public object GetDataSourceValue(string fieldName, int rowIndex)
-        {
-            var rows = GetRows();
-            return rowIndex < 0 || rowIndex >= rows.Count ? null : GetRowValue(rows[rowIndex], fieldName);
         }
         public override string GetDisplayText(object editValue)
         {

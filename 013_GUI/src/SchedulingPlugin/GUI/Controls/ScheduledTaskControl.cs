@@ -137,7 +137,7 @@ namespace SchedulingPlugin.GUI.Controls
                         case BrowserType.FIREFOX_3:
                             checkFirefox.Checked = true;
                             break;
-                        // Firefox and FirefoxCache share one checkbox. checkFirefoxCheckedChanged
+                        // FIREFOX_3 and FIREFOX_2 share one checkbox. checkFirefoxCheckedChanged
                         // adds or removes both together.
                         case BrowserType.FIREFOX_2:
                             checkFirefox.Checked = true;
