@@ -574,7 +574,7 @@ bottom:
                 imgT = fMain.lstGlyphs.Images(iCount)
                 ' The glyph id is the position in fMain.lstGlyphs, so reordering that list changes
                 ' which picture each id shows.
-                ImgList.SetGlyph(iCount, imgT.GetHbitmap.ToInt32, "ToolTip", iCount)
+                ImgList.SetGlyph(iCount, Atalasoft.Imaging.HBitmapTable.Add(imgT), "ToolTip", iCount)
             Next
         Catch ex As Exception
             DP.dpEx(ex, "Error initializing glyphs", True)

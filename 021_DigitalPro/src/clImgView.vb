@@ -511,9 +511,9 @@ Partial Friend Class clImgView
             currentCaption = MakeCaptionLong(cell, tmpImage)
 
             atalaBitmap = ctlImage.ToBitmap
-            ' GetHbitmap creates a new GDI bitmap on every call, and the caller has to free it
+            ' The bitmap gets an Int32 handle in the shared handle table, and the caller has to free it
             ' with DeleteObject.
-            newBitmapHandle = atalaBitmap.GetHbitmap().ToInt32
+            newBitmapHandle = Atalasoft.Imaging.HBitmapTable.Add(atalaBitmap)
             dpLog(String.Format("==SetBitmap #: {0} to: {1}", cell, newBitmapHandle), "", False)
             'UPGRADE_WARNING: Couldn't resolve default property of object ImgList.SetCell(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
             'UPGRADE_WARNING: Couldn't resolve default property of object newBitmapHandle. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'

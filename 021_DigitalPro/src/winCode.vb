@@ -133,7 +133,10 @@ Public Module winCode
 
     Public Declare Function GetLastError Lib "kernel32" () As Int32
 
-    Public Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Int32) As Int32
+    ' Bitmap handles are ids in the shared handle table (Atalasoft.Imaging.HBitmapTable); this frees one.
+    Public Function DeleteObject(ByVal hObject As Int32) As Int32
+        Return If(Atalasoft.Imaging.HBitmapTable.Remove(hObject), 1, 0)
+    End Function
 
     Public Declare Function GetTickCount Lib "kernel32" () As Int32
 

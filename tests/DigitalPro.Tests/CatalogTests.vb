@@ -29,8 +29,10 @@ Public Class CatalogTests
         Assert.Equal(meta.FileTitle, CType(found(0), imageDB.ImageMetaData).FileTitle)
     End Sub
 
+    ' No licence is read on this machine, so the Pro features stay closed.
     <Fact>
-    Public Sub LicenceCheckFindsNoLicenceHere()
-        Assert.False(DP.SPLicense.ReadLicenseInfo())
+    Public Sub ProFeaturesStayClosedWithoutLicence()
+        Assert.False(DP.SPLicense.IsDP6(True))
+        Assert.True(DP.SPLicense.IsDP6(False))
     End Sub
 End Class

@@ -489,10 +489,9 @@ Partial Public Class dpImaging
             DP.dpEx(ex, "Error color managing light table", False)
         End Try
 
-        ' GetHbitmap creates a new GDI bitmap. Whoever receives this handle owns it and must
-        ' release it with DeleteObject.
-        Dim hBitmapPtr As IntPtr = tWorkspace.Image.ToBitmap.GetHbitmap
-        Return hBitmapPtr.ToInt32
+        ' The bitmap gets an Int32 handle in the shared handle table. Whoever receives this handle
+        ' owns it and must release it with DeleteObject.
+        Return Atalasoft.Imaging.HBitmapTable.Add(tWorkspace.Image.ToBitmap)
 
     End Function
 
