@@ -73,7 +73,7 @@ Class dpMeta
                 ctlexif = New DPEXIFLib.DPEXIFCtrl
             End If
             Dim nRetVal As Integer = ctlexif.Open(FileName)
-            If nRetVal = 0 Then
+            If nRetVal <> 0 Then
                 nRetVal = GetStandardTags()
             End If
             Return nRetVal
@@ -271,6 +271,7 @@ Class dpMeta
         Catch ex As Exception
             DP.dpEx(ex, "Unable to read photoshop resources from : " & mvar_FileName, False)
         End Try
+        Return True
     End Function
     ''' <summary>
     ''' Merges edited metadata into the collections loaded by GetStandardTags: IPTC, XMP, TIFF tags

@@ -409,6 +409,31 @@ Partial Friend Class frmFindImage
         savedSearch.Save()
     End Sub
 
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.Close()
+    End Sub
+
+    ' Clears every term BuildQuery reads.
+    Private Sub btnClear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClear.Click
+        txtInFileName.Text = "" : txtInCaption.Text = "" : txtInCityState.Text = ""
+        chkDateAfter.Checked = False : chkDateBefore.Checked = False : chkPriority.Checked = False
+        chkGPSOnly.Checked = False : chkSearchFolder.Checked = False
+        btnClearKeywords_Click(sender, e)
+        btnClearCategories_Click(sender, e)
+    End Sub
+
+    ' Shows the found images on the light table, as a saved search's link does.
+    Private Sub btnDisplay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDisplay.Click
+        If cImages Is Nothing OrElse cImages.Count = 0 Then Exit Sub
+        resCode.fMain.SetCaptions("Search", "Image Finder", "")
+        resCode.fMain.pubImages.DisplayImages(cImages, "Search", "Image Finder")
+    End Sub
+
+    ' Turns the caption line (PreviewFieldName) under each found image on or off.
+    Private Sub btnViewCaptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnViewCaptions.Click
+        gridImages.OptionsView.ShowPreview = Not gridImages.OptionsView.ShowPreview
+    End Sub
+
     ' This routine reads the form and builds a query to
     'feed the database query for images
     Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click

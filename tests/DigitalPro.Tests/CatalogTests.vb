@@ -2,18 +2,25 @@ Imports DigitalPro
 Imports DevExpress.Data.Filtering
 Imports DevExpress.Xpo
 
-' The catalog as the start path opens it (IniInit: New clDB, init) in the working folder, and the licence check.
+' The catalog as the start path opens it (IniInit: New clDB, init), in a new folder (catalog_location), and the licence check.
+<Collection("Catalog")>
 Public Class CatalogTests
-    Shared Sub New()
-        If DP.DPDB Is Nothing Then
-            DP.DPDB = New clDB()
-            DP.DPDB.init()
-        End If
+    Friend Shared Sub Open()
+        If DP.DPDB IsNot Nothing Then Exit Sub
+        Dim sFolder As String = Configuration.ConfigurationManager.AppSettings("catalog_location")
+        If Directory.Exists(sFolder) Then Directory.Delete(sFolder, True)
+        Directory.CreateDirectory(sFolder)
+        DP.DPDB = New clDB()
+        DP.DPDB.init()
+    End Sub
+
+    Public Sub New()
+        Open()
     End Sub
 
     <Fact>
     Public Sub NewCatalogIsCreatedWithItsPriorities()
-        Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sWorkingDir, "Catalogs", "DigitalPro_Catalog.db")))
+        Assert.True(File.Exists(Path.Combine(clDB.dbFolder, "DigitalPro_Catalog.db")))
         Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
     End Sub
 
@@ -27,6 +34,38 @@ Public Class CatalogTests
         Dim found As New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath))
         Assert.Equal(1, found.Count)
         Assert.Equal(meta.FileTitle, CType(found(0), imageDB.ImageMetaData).FileTitle)
+    End Sub
+
+    ' An image with a keyword and a category, found again once its session is closed and a new clDB opens the file anew.
+    <Fact>
+    Public Sub KeywordsAndCategoriesAreFoundAfterReopen()
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = "/shoots/eagle.jpg"
+        meta.AddKeyword(DP.DPDB.CreateKeyword("Eagle", "Eagle", Nothing), False, True)
+        meta.AddCategory(DP.DPDB.CreateCategory("Wildlife", "Wildlife", "0"), False, True)
+        Dim oldSession As Session = DP.DPDB.dbSession
+        DP.DPDB = New clDB()
+        DP.DPDB.dbSessionReopen(oldSession)
+        DP.DPDB.init()
+
+        Dim tables = CType(XpoDefault.DataLayer.ConnectionProvider, DB.ConnectionProviderSql).GetStorageTables("Keywords", "Categories")
+        Assert.NotNull(tables(0).GetColumn("KeywordName"))
+        Assert.NotNull(tables(1).GetColumn("CategoryName"))
+        Dim image As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
+                                                              New BinaryOperator("FullPath", "/shoots/eagle.jpg")).Cast(Of imageDB.ImageMetaData).Single
+        Assert.Equal("Eagle", CType(image.Keywords(0), imageDB.Keyword).KeywordName)
+        Assert.Equal("Wildlife", CType(image.Categories(0), imageDB.Category).CategoryName)
+
+        Dim finder As New frmFindImage
+        finder.init()
+        finder.Show()
+        finder.keywords.Cast(Of imageDB.Keyword).Single(Function(k) k.KeywordName = "Eagle").Selected = True
+        finder.categories.Cast(Of imageDB.Category).Single(Function(c) c.CategoryName = "Wildlife").Selected = True
+        finder.btnFind.PerformClick()
+        Dim found As XPCollection = finder.gridImagesControl.DataSource
+        Assert.Equal("/shoots/eagle.jpg", found.Cast(Of imageDB.ImageMetaData).Single.FullPath)
+        finder.btnCancel.PerformClick()
+        Assert.True(finder.IsDisposed)
     End Sub
 
     ' No licence is read on this machine, so the Pro features stay closed.

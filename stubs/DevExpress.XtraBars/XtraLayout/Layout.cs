@@ -25,8 +25,10 @@ namespace DevExpress.XtraLayout
     public enum SizeConstraintsType { Default, SupportHorzAlignment, SupportVertAlignment, Custom }
     public enum ExpandButtonLocation { AfterText, BeforeText }
 
-    public class BaseLayoutItem : Component
+    public class BaseLayoutItem : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         LayoutVisibility visibility;
         bool shown;
         public event EventHandler Shown;

@@ -1,0 +1,71 @@
+Imports DigitalPro
+Imports System.Drawing
+
+' A JPEG as a camera writes it: its EXIF holds the capture date and a thumbnail (IFD1).
+<Collection("Catalog")>
+Public Class ImageTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    Private Shared Function JpegBytes(ByVal width As Integer, ByVal height As Integer) As Byte()
+        Using bmp As New Bitmap(width, height), ms As New MemoryStream
+            Graphics.FromImage(bmp).Clear(Color.SteelBlue)
+            bmp.Save(ms, Imaging.ImageFormat.Jpeg)
+            Return ms.ToArray
+        End Using
+    End Function
+
+    Private Shared Sub Entry(ByVal w As BinaryWriter, ByVal tag As Integer, ByVal type As Integer, ByVal count As Integer, ByVal value As Integer)
+        w.Write(CUShort(tag)) : w.Write(CUShort(type)) : w.Write(count) : w.Write(value)
+    End Sub
+
+    ' Little-endian TIFF block: IFD0 at 8 (Exif IFD at 26, next IFD1 at 64), DateTimeOriginal at 44, thumbnail at 94.
+    Private Shared Function MakeJpeg() As String
+        Dim thumb As Byte() = JpegBytes(160, 120), main As Byte() = JpegBytes(640, 480)
+        Dim tiff As New MemoryStream, w As New BinaryWriter(tiff)
+        w.Write(New Byte() {&H49, &H49, 42, 0}) : w.Write(8)
+        w.Write(CShort(1)) : Entry(w, 34665, 4, 1, 26) : w.Write(64)
+        w.Write(CShort(1)) : Entry(w, 36867, 2, 20, 44) : w.Write(0)
+        w.Write(System.Text.Encoding.ASCII.GetBytes("2010:05:17 14:30:00" & vbNullChar))
+        w.Write(CShort(2)) : Entry(w, 513, 4, 1, 94) : Entry(w, 514, 4, 1, thumb.Length) : w.Write(0)
+        w.Write(thumb)
+        Dim n As Integer = CInt(tiff.Length) + 8
+        Dim sPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
+        Using f As New FileStream(sPath, FileMode.Create)
+            f.Write(main, 0, 2)
+            f.Write(New Byte() {&HFF, &HE1, CByte(n >> 8), CByte(n And 255)}, 0, 4)
+            f.Write(System.Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar), 0, 6)
+            tiff.WriteTo(f)
+            f.Write(main, 2, main.Length - 2)
+        End Using
+        Return sPath
+    End Function
+
+    <Fact>
+    Public Sub ThumbnailIsLoadedFromTheExifBlock()
+        Dim img As New clImage
+        img.Init(MakeJpeg())
+        Dim ws As New dpWorkspace
+        Assert.True(ws.LoadThumbnail(img))
+        Assert.Equal(160, ws.Image.Width)
+    End Sub
+
+    <Fact>
+    Public Sub ExifDateBecomesTheCaptureDate()
+        Dim img As New clImage
+        img.Init(MakeJpeg())
+        Assert.Equal(0, exifCode.exifLoad(img, Nothing, False))
+        Assert.Equal(#5/17/2010 2:30:00 PM#, img.Meta.CaptureDate)
+    End Sub
+
+    ' dpMeta reads the tags it saves back once the EXIF control has opened the file.
+    <Fact>
+    Public Sub MetaOpenReadsTheTagsOfAnOpenedFile()
+        Dim img As New clImage
+        img.Init(MakeJpeg())
+        Dim meta As New dpMeta(img)
+        Assert.NotEqual(0, meta.Open(Nothing, img.sFullPath))
+        Assert.NotNull(meta.EXIFTags)
+    End Sub
+End Class
