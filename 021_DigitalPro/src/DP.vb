@@ -92,18 +92,7 @@ Public Module DP
         ByVal lpFileName As String) As Short
 
 
-    ''' <summary>
-    ''' ANSI entry point. The caller must pre-size lpReturnedString, for example with
-    ''' Space(255), and text outside the ANSI code page is lost. The return is the number of
-    ''' characters copied.
-    ''' </summary>
-    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" ( _
-ByVal lpApplicationName As String, _
-ByVal lpKeyName As String, _
-ByVal lpDefault As String, _
-ByVal lpReturnedString As String, _
-ByVal nSize As Integer, _
-ByVal lpFileName As String) As Integer
+    ' GetPrivateProfileString and WritePrivateProfileString: stubs/Win32 (Win32.Kernel32, a project import).
 
     Public Declare Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" ( _
 ByVal lpAppName As String, _
@@ -118,11 +107,6 @@ ByVal lpFileName As String) As Integer
 
 
 
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" ( _
-ByVal lpApplicationName As String, _
-ByVal lpKeyName As String, _
-ByVal lpString As String, _
-ByVal lpFileName As String) As Integer
 
 
     Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
@@ -1758,7 +1742,7 @@ ByVal lpFileName As String) As Integer
     ''' </summary>
     Friend Class SoundClass
 
-        Declare Auto Function PlaySound Lib "winmm.dll" (ByVal name As String, ByVal hmod As Integer, ByVal flags As Integer) As Integer
+        ' PlaySound: stubs/Win32 (Win32.Winmm, a project import).
         Public Const SND_SYNC As Integer = 0
         Public Const SND_ASYNC As Integer = 1
         Public Const SND_FILENAME As Integer = 131072

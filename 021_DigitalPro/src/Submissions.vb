@@ -921,7 +921,7 @@ Partial Public Module Submissions
                 .DefaultExt = ".sub"
                 .Title = "Save Submission Template as..."
                 .Filter = "As Submission (*.sub)|*.sub"
-                .InitialDirectory = Path.Combine(dpAppSettings.sWorkingDir, "templates\submissions")
+                .InitialDirectory = Path.Combine(dpAppSettings.sWorkingDir, "templates", "submissions")
                 .ShowDialog()
                 If .FileName <> "" Then sFileName = .FileName
             End With

@@ -77,7 +77,9 @@ Module fileCode
     Dim iImage As Integer
   End Structure
 
-  Private Declare Function SHFileOperation Lib "shell32.dll" Alias "SHFileOperationA" (ByRef lpFileOp As SHFILEOPSTRUCT) As Integer
+  Private Function SHFileOperation(ByRef lpFileOp As SHFILEOPSTRUCT) As Integer
+    Return Win32.Shell32.SHFileOperation(lpFileOp.wFunc, lpFileOp.pFrom, lpFileOp.pTo, lpFileOp.fFlags)
+  End Function
   Private Declare Function GetTempFileName Lib "kernel32" Alias "GetTempFileNameA" (ByVal lpszPath As String, ByVal lpPrefixString As String, ByVal wUnique As Integer, ByVal lpTempFileName As String) As Integer
   Private Declare Function SHBrowseForFolder Lib "shell32" Alias "SHBrowseForFolder" (ByRef bi As BrowseInfo) As Integer
   Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal itemID As Integer, ByVal path As String) As Integer

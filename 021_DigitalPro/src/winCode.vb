@@ -100,11 +100,11 @@ Public Module winCode
 
     Private Declare Function OpenPrinter Lib "winspool.drv" Alias "OpenPrinterA" (ByVal pPrinterName As String, ByRef phPrinter As Integer, ByRef pDefault As PRINTER_DEFAULTS) As Integer
 
+    ' SHGetFolderPath, GetDesktopWindow, GetColorDirectory: stubs/Win32 (Win32.Shell32, User32, Mscms, project imports).
     ''' <summary>
     ''' Handles and pointers throughout these declarations are Int32, so they match the native
     ''' sizes only when the process runs as 32-bit.
     ''' </summary>
-    Public Declare Function SHGetFolderPath Lib "shell32.dll" Alias "SHGetFolderPathA" (ByVal hwndOwner As Int32, ByVal nFolder As Int32, ByVal hToken As Int32, ByVal dwFlags As Int32, ByVal lpszPath As String) As Int32
     Public Declare Function ShowWindow Lib "user32" (ByVal hWind As Int32, ByVal nCommand As Int32) As Boolean
     Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Int32
     Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Int32, ByRef lpdwProcessId As Int32) As Int32
@@ -114,7 +114,9 @@ Public Module winCode
     Public Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As Int32, ByVal uExitCode As Int32) As Int32
     Public Declare Function GetCurrentProcess Lib "kernel32" () As Int32
 
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
+    Public Sub Sleep(ByVal dwMilliseconds As Int32)
+        Win32.Kernel32.Sleep(dwMilliseconds)
+    End Sub
 
     Public Declare Function HeapAlloc Lib "kernel32" (ByVal hHeap As Int32, ByVal dwFlags As Int32, ByVal dwBytes As Int32) As Int32
     Public Declare Function HeapReAlloc Lib "kernel32" (ByVal hHeap As Int32, ByVal dwFlags As Int32, ByVal lpMem As Int32, ByVal dwBytes As Int32) As Int32
@@ -169,12 +171,6 @@ Public Module winCode
          ByVal n As Int32) As Int32
 
     'MSCMS.dll API Declarations
-
-    Public Declare Function GetColorDirectory _
-        Lib "mscms.dll" Alias "GetColorDirectoryA" _
-        (ByVal pcstr As String, _
-         ByVal pstr As String, _
-         ByRef pdword As Int32) As Int32
 
     Public Declare Function OpenColorProfile _
         Lib "mscms.dll" Alias "OpenColorProfileA" _
@@ -298,7 +294,9 @@ Public Module winCode
 
     'API declaration
 
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Int32, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Int32) As Int32
+    Public Function ShellExecute(ByVal hwnd As Int32, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Int32) As Int32
+        Return Win32.Shell32.ShellExecute(hwnd, lpOperation, lpFile, lpParameters, lpDirectory, nShowCmd)
+    End Function
 
     Public Declare Function GetTimeZoneInformation Lib "kernel32" (ByRef lpTimeZoneInformation As TIME_ZONE_INFORMATION) As Int32
 
@@ -307,7 +305,6 @@ Public Module winCode
     Private Declare Function FileTimeToLocalFileTime Lib "kernel32" (ByRef lpFileTime As FILETIME, ByRef lpLocalFileTime As FILETIME) As Long
     Private Declare Function GetCursorPos Lib "user32" (ByRef lpPoint As POINTAPI) As Int32
     Private Declare Function ScreenToClient Lib "user32" (ByVal hwnd As Int32, ByRef lpPoint As POINTAPI) As Int32
-    Private Declare Function GetDesktopWindow Lib "user32" () As Int32
 
 #End Region
 

@@ -1,0 +1,97 @@
+Imports DigitalPro
+
+' The jobs that rest on the Windows DLL calls of stubs/Win32: INI files (print and submission templates, dpinfo.txt),
+' the recycle bin, external editors and the setup wizard's folder.
+Public Class Win32Tests
+    Private Shared Function WorkFile(ByVal sFolder As String, ByVal sName As String) As String
+        Dim sDir As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", sFolder)
+        Directory.CreateDirectory(sDir)
+        Return Path.Combine(sDir, sName)
+    End Function
+
+    <Fact>
+    Public Sub ProofSheetTemplatesAreListedFromTheirIniFiles()
+        Dim f As String = WorkFile("print", "Win32Test.ini")
+        iniCode.iniKeySet(f, "Template", "Description", "Contact sheet 3 x 2")
+        Dim dlg As New frmPrintDialog
+        Try
+            dlg.Show()
+            Assert.True(dlg.lstTemplates.Items.Contains("Contact sheet 3 x 2"))
+            Assert.Equal("Use Printer's Color Management", dlg.lstProfiles.Items(0).ToString)
+        Finally
+            dlg.Close()
+            File.Delete(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SubmissionTemplateIsSavedAndLoadedBack()
+        Dim f As String = WorkFile("submissions", "Win32Test.sub")
+        Dim s As New Submissions.DP_Submission_Settings
+        s.bBatch = True
+        s.lResize = 800
+        s.sWebTemplate = "Classic-Table.htm"
+        Try
+            Assert.True(Submissions.SaveSubmission(s, f))
+            Submissions.InitSubmissionTemplates()
+            Dim t = Submissions.SubmissionTemplateArray.Single(Function(x) x.sName = "Win32Test")
+            Assert.True(t.bBatch)
+            Assert.Equal(800, t.lResize)
+            Assert.Equal("Classic-Table.htm", t.sWebTemplate)
+        Finally
+            File.Delete(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FolderFilingSequenceIsKeptInDpinfo()
+        Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)).FullName
+        Dim sPrefix As New Text.StringBuilder, sNumber As New Text.StringBuilder
+        DP.dpSetFilingInfo(sDir, "Trip_", "0042")
+        DP.dpGetFilingInfo(sDir, sPrefix, "Img_", sNumber, "0001")
+        Assert.Equal("Trip_|0042", sPrefix.ToString & "|" & sNumber.ToString)
+        Directory.Delete(sDir, True)
+    End Sub
+
+    ' iniKeySet: "0" or "" removes the key, an empty key the section; reads trim (Str's leading space) and cut at 127.
+    <Fact>
+    Public Sub IniValuesAreRemovedTrimmedAndCut()
+        Dim f As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
+        iniCode.iniKeySet(f, "Priority_Tags", "a.jpg", Str(3))
+        iniCode.iniKeySet(f, "Priority_Tags", "b.jpg", "5")
+        iniCode.iniKeySet(f, "b.jpg", "Proxy", New String("x"c, 200))
+        Assert.Equal("3", iniCode.iniKeyGet(f, "priority_tags", "A.JPG", ""))
+        Assert.Equal(127, iniCode.iniKeyGet(f, "b.jpg", "Proxy", "").Length)
+        iniCode.iniKeySet(f, "Priority_Tags", "a.jpg", "0")
+        iniCode.iniKeySet(f, "b.jpg", "", "0")
+        Assert.Equal("none|5|none", iniCode.iniKeyGet(f, "Priority_Tags", "a.jpg", "none") & "|" &
+                     iniCode.iniKeyGet(f, "Priority_Tags", "b.jpg", "none") & "|" & iniCode.iniKeyGet(f, "b.jpg", "Proxy", "none"))
+        File.Delete(f)
+    End Sub
+
+    <Fact>
+    Public Sub RecycledImageGoesToTheTrash()
+        Dim sName As String = Guid.NewGuid.ToString & ".jpg"
+        Dim f As String = Path.Combine(Path.GetTempPath(), sName)
+        File.WriteAllText(f, "x")
+        Assert.Equal(0, fileCode.fileRecycle(f, False))
+        Assert.False(File.Exists(f))
+        Dim sTrash As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Trash")
+        Assert.True(File.Exists(Path.Combine(sTrash, "files", sName)))
+        File.Delete(Path.Combine(sTrash, "files", sName))
+        File.Delete(Path.Combine(sTrash, "info", sName & ".trashinfo"))
+    End Sub
+
+    <Fact>
+    Public Sub ExternalEditorIsStartedOnTheFile()
+        Dim f As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
+        DP.RunFileEditor("/usr/bin/touch", f)
+        Assert.True(File.Exists(f))
+        File.Delete(f)
+    End Sub
+
+    <Fact>
+    Public Sub SetupWizardProposesMyPictures()
+        Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures), winCode.getDefaultPath("My Pictures"))
+    End Sub
+End Class
