@@ -1724,7 +1724,8 @@ ByVal lpFileName As String) As Integer
         Public Shared Function GetFullPath(ByVal sFile As String) As String
             If sFile Is Nothing OrElse sFile = "" Then Return ""
             ' Resolves a relative path against the current directory. Empty or Nothing returns
-            ' "".
+            ' "". Lower-cased only where file names ignore case, so the path still opens the file.
+            If Path.DirectorySeparatorChar = "/"c Then Return Trim(Path.GetFullPath(sFile))
             Return LCase(Trim(Path.GetFullPath(sFile)))
         End Function
 

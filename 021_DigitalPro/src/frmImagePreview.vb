@@ -245,7 +245,7 @@ Friend Class frmImagePreview
         Static bSetBackground As Boolean = False
         Dim tColor As Color
         '  set the priority color
-        tColor = dpImaging.previewDrawSelected(tImage.Priority)
+        tColor = dpImaging.previewDrawSelected(CInt(tImage.Priority))
 
         DP.dpLog("Finished drawing selected for: ", tImage.sFullPath)
 

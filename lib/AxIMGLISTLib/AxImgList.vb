@@ -339,8 +339,8 @@ Public Class AxImgList
         Return True
     End Function
 
-    ''' <summary>Sets bitmap (copied; 0 for none), caption lines (vbCr/vbLf separated) and user data; clears the
-    ''' user string.</summary>
+    ''' <summary>Sets bitmap (copied; 0 for none), caption lines (vbCr/vbLf separated) and user data; the user string
+    ''' (the cell's key) stays.</summary>
     Public Sub SetCell(ByVal cell As Short, ByVal bitmap As Integer, ByVal caption As String, ByVal userData As Integer)
         Dim source As Bitmap = HBitmapTable.Get(bitmap)
         SyncLock cellLock
@@ -350,7 +350,6 @@ Public Class AxImgList
             c.Image = If(source Is Nothing, Nothing, New Bitmap(source))
             c.Caption = If(caption, "")
             c.UserData = userData
-            c.UserString = ""
             c.Requested = False
         End SyncLock
         Redraw()

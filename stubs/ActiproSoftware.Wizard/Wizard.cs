@@ -206,6 +206,9 @@ namespace ActiproSoftware.Wizard
                 b.Location = new Point(x, ClientSize.Height - b.Height - 8);
             }
             help.Location = new Point(8, ClientSize.Height - help.Height - 8);
+            foreach (var p in Pages)
+                p.Bounds = p.IsInteriorPage ? new Rectangle(0, HeaderHeight, ClientSize.Width, next.Top - 8 - HeaderHeight)
+                    : new Rectangle(0, 0, ClientSize.Width, next.Top - 8);
         }
 
         protected override void OnPaint(PaintEventArgs e)

@@ -201,7 +201,21 @@ namespace Atalasoft.Imaging.ImageProcessing
 
     public static class LosslessJpeg
     {
-        public static bool CanDoLosslessTransform(string fileName, JpegTransformType type) => false;
+        /// <summary>True for a JPEG whose width and height are whole MCUs (8 pixels times the largest sampling
+        /// factor, read from its frame header), so the turn or flip leaves no partial block.</summary>
+        public static bool CanDoLosslessTransform(string fileName, JpegTransformType type)
+        {
+            var b = System.IO.File.ReadAllBytes(fileName);
+            for (int i = 2; i + 9 < b.Length && b[i] == 0xFF; i += 2 + (b[i + 2] << 8 | b[i + 3]))
+            {
+                int m = b[i + 1];
+                if (m < 0xC0 || m > 0xCF || m == 0xC4 || m == 0xC8 || m == 0xCC) continue;
+                int h = b[i + 5] << 8 | b[i + 6], w = b[i + 7] << 8 | b[i + 8], mh = 1, mv = 1;
+                for (int c = 0; c < b[i + 9]; c++) { mh = Math.Max(mh, b[i + 11 + 3 * c] >> 4); mv = Math.Max(mv, b[i + 11 + 3 * c] & 15); }
+                return w % (8 * mh) == 0 && h % (8 * mv) == 0;
+            }
+            return false;
+        }
 
         /// <summary>Re-encodes the JPEG turned or flipped (at quality 95).</summary>
         public static void Transform(string source, string destination, JpegTransformType type)

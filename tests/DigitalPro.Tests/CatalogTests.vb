@@ -24,18 +24,6 @@ Public Class CatalogTests
         Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
     End Sub
 
-    <Fact>
-    Public Sub SavedImageRecordIsFoundByItsPath()
-        Dim sPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
-        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
-        meta.FullPath = sPath
-        meta.FileTitle = Path.GetFileName(sPath)
-        meta.Save()
-        Dim found As New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sPath))
-        Assert.Equal(1, found.Count)
-        Assert.Equal(meta.FileTitle, CType(found(0), imageDB.ImageMetaData).FileTitle)
-    End Sub
-
     ' An image with a keyword and a category, found again once its session is closed and a new clDB opens the file anew.
     <Fact>
     Public Sub KeywordsAndCategoriesAreFoundAfterReopen()

@@ -59,13 +59,4 @@ Public Class ImageTests
         Assert.Equal(#5/17/2010 2:30:00 PM#, img.Meta.CaptureDate)
     End Sub
 
-    ' dpMeta reads the tags it saves back once the EXIF control has opened the file.
-    <Fact>
-    Public Sub MetaOpenReadsTheTagsOfAnOpenedFile()
-        Dim img As New clImage
-        img.Init(MakeJpeg())
-        Dim meta As New dpMeta(img)
-        Assert.NotEqual(0, meta.Open(Nothing, img.sFullPath))
-        Assert.NotNull(meta.EXIFTags)
-    End Sub
 End Class

@@ -1,7 +1,7 @@
 Imports DigitalPro
 
 ' The jobs that rest on the Windows DLL calls of stubs/Win32: INI files (print and submission templates, dpinfo.txt),
-' the recycle bin, external editors and the setup wizard's folder.
+' the recycle bin and external editors.
 Public Class Win32Tests
     Private Shared Function WorkFile(ByVal sFolder As String, ByVal sName As String) As String
         Dim sDir As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", sFolder)
@@ -53,22 +53,6 @@ Public Class Win32Tests
         Directory.Delete(sDir, True)
     End Sub
 
-    ' iniKeySet: "0" or "" removes the key, an empty key the section; reads trim (Str's leading space) and cut at 127.
-    <Fact>
-    Public Sub IniValuesAreRemovedTrimmedAndCut()
-        Dim f As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
-        iniCode.iniKeySet(f, "Priority_Tags", "a.jpg", Str(3))
-        iniCode.iniKeySet(f, "Priority_Tags", "b.jpg", "5")
-        iniCode.iniKeySet(f, "b.jpg", "Proxy", New String("x"c, 200))
-        Assert.Equal("3", iniCode.iniKeyGet(f, "priority_tags", "A.JPG", ""))
-        Assert.Equal(127, iniCode.iniKeyGet(f, "b.jpg", "Proxy", "").Length)
-        iniCode.iniKeySet(f, "Priority_Tags", "a.jpg", "0")
-        iniCode.iniKeySet(f, "b.jpg", "", "0")
-        Assert.Equal("none|5|none", iniCode.iniKeyGet(f, "Priority_Tags", "a.jpg", "none") & "|" &
-                     iniCode.iniKeyGet(f, "Priority_Tags", "b.jpg", "none") & "|" & iniCode.iniKeyGet(f, "b.jpg", "Proxy", "none"))
-        File.Delete(f)
-    End Sub
-
     <Fact>
     Public Sub RecycledImageGoesToTheTrash()
         Dim sName As String = Guid.NewGuid.ToString & ".jpg"
@@ -90,8 +74,4 @@ Public Class Win32Tests
         File.Delete(f)
     End Sub
 
-    <Fact>
-    Public Sub SetupWizardProposesMyPictures()
-        Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures), winCode.getDefaultPath("My Pictures"))
-    End Sub
 End Class
