@@ -1194,6 +1194,15 @@ Partial Public Module Submissions
                 .bSetDPI = iniKeyGet(f, k, "Submit-SetDPI-Images", "False") = "True"
                 .bConvertFormat = iniKeyGet(f, k, "Submit-Convert-Format", "False") = "True"
                 .RawOptions = iniKeyGet(f, k, "Submit-Raw-Image-Options", "")
+                Dim sFont As String = iniKeyGet(f, k, "Submit-FontName", "")
+                If sFont <> "" Then
+                    Dim fStyle As FontStyle = FontStyle.Regular
+                    If iniKeyGet(f, k, "Submit-FontB", "False") = "True" Then fStyle = fStyle Or FontStyle.Bold
+                    If iniKeyGet(f, k, "Submit-FontI", "False") = "True" Then fStyle = fStyle Or FontStyle.Italic
+                    If iniKeyGet(f, k, "Submit-FontU", "False") = "True" Then fStyle = fStyle Or FontStyle.Underline
+                    .fontWatermark = New Font(sFont, CSng(Val(iniKeyGet(f, k, "Submit-FontSize", "10"))), fStyle)
+                    .fontColor = Color.FromArgb(CInt(Val(iniKeyGet(f, k, "Submit-FontColor", "-1"))))
+                End If
             End With
         Next
     End Sub
