@@ -277,11 +277,11 @@ Partial Public Module Submissions
     End Function
     Public Function getSubmissionsDir() As String
         Dim dirInf As DirectoryInfo
-        ' A configured folder that exists wins. Otherwise the working-dir "Submissions" folder is
+        ' A configured folder that exists wins. Otherwise the working-dir "submissions" folder is
         ' created if needed and saved back, so later calls take this first check.
         If Directory.Exists(dpAppSettings.sSubmissionDir) Then Return dpAppSettings.sSubmissionDir
         If pSubmissionsDir = "" Then
-            pSubmissionsDir = Path.Combine(dpAppSettings.sWorkingDir, "Submissions")
+            pSubmissionsDir = Path.Combine(dpAppSettings.sWorkingDir, "submissions")
         End If
         If Not Directory.Exists(pSubmissionsDir) Then
             dirInf = Directory.CreateDirectory(pSubmissionsDir)

@@ -364,7 +364,7 @@ Partial Public Class clImage
       ' Paths are compared trimmed and lowercased. A missing source, or a destination equal to the
       ' source, returns -105. The other codes are -199 when the move fails, -996 on an exception,
       ' and 0 otherwise.
-      If File.Exists(LCase(Trim(Me.sFullPath))) AndAlso LCase(Trim(Me.sFullPath)) <> LCase(Trim(sDestination)) Then
+      If File.Exists(Trim(Me.sFullPath)) AndAlso LCase(Trim(Me.sFullPath)) <> LCase(Trim(sDestination)) Then
       Else
         dpLog("Failed to move file: " & Me.sFullPath & " because it doesn't exist.", "", True)
         Return -105

@@ -59,4 +59,18 @@ Public Class ImageTests
         Assert.Equal(#5/17/2010 2:30:00 PM#, img.Meta.CaptureDate)
     End Sub
 
+    ' Filing copies the image into a File Cabinet folder; a folder name with capitals is found as it is spelled.
+    <Fact>
+    Public Sub ImageIsFiledIntoACabinetFolder()
+        Dim sFolder As String = Path.Combine(Path.GetTempPath(), "Shoot " & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(sFolder)
+        DP.dpAppSettings.sPreviewDir = Path.Combine(sFolder, "Previews")
+        Dim sImage As String = Path.Combine(sFolder, "Eagle.jpg")
+        File.Move(MakeJpeg(), sImage)
+        Dim img As New clImage
+        img.Init(sImage)
+        Assert.Equal(0, img.MoveFile(Path.Combine(sFolder, "Filed.jpg"), True, False))
+        Assert.True(File.Exists(Path.Combine(sFolder, "Filed.jpg")))
+    End Sub
+
 End Class

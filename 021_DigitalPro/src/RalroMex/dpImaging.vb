@@ -1595,10 +1595,10 @@ Partial Public Class dpImaging
                 XtraMessageBox.Show("Panic: preview folder is: " & DP.dpAppSettings.sPreviewDir)
                 Return ""
             End If
-            ' Leading backslashes are stripped because Path.Combine returns its second argument
+            ' Leading backslashes (and slashes) are stripped because Path.Combine returns its second argument
             ' alone when that argument is rooted. A UNC folder such as \\server\share would
             ' otherwise land outside the preview folder.
-            While Left(sDir, 1) = "\"
+            While Left(sDir, 1) = "\" OrElse Left(sDir, 1) = "/"
                 sDir = Right(sDir, Len(sDir) - 1)
             End While
             sDirPrev = Path.Combine(DP.dpAppSettings.sPreviewDir, sDir)

@@ -128,7 +128,7 @@ namespace DevExpress.XtraLayout
     {
         readonly TabbedControlGroup owner;
         internal TabbedGroupPageCollection(TabbedControlGroup owner) { this.owner = owner; }
-        public void AddRange(LayoutControlGroup[] pages) { foreach (var p in pages) Add(p); }
+        public void AddRange(BaseLayoutItem[] pages) { foreach (LayoutControlGroup p in pages) Add(p); }
         protected override void InsertItem(int index, LayoutControlGroup page) { page.ParentTabbed = owner; base.InsertItem(index, page); }
     }
 
