@@ -43,6 +43,7 @@ Partial Public Class ctlIPTCEditor
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        InitControls()
 
     End Sub
 

@@ -73,4 +73,16 @@ Public Class ImageTests
         Assert.True(File.Exists(Path.Combine(sFolder, "Filed.jpg")))
     End Sub
 
+    ' The IPTC editor fills its lists when made, so an image's priority shows before the editor is shown.
+    <Fact>
+    Public Sub EditorShowsThePriorityBeforeItIsShown()
+        Dim img As New clImage
+        img.Init(MakeJpeg())
+        img.MetaLoad(DP.DPDB.dbSession, False, True, False, True)
+        img.Meta.IPTC.Urgency = "3"
+        Dim ctl As New ctlIPTCEditor
+        ctl.LoadImageInfo(img, False, False)
+        Assert.Equal(4, ctl.cmbPriority.SelectedIndex)
+    End Sub
+
 End Class

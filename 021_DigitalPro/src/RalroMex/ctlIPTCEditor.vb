@@ -51,8 +51,8 @@ Partial Public Class ctlIPTCEditor
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
-        ' MyBase.OnLoad raises Load, so InitControls runs while bInit is still False, and changes
-        ' it makes are not treated as edits.
+        ' InitControls runs from Sub New, so the lists are filled before a caller sets the data;
+        ' bInit turns True only once the control is shown, so changes made before are not edits.
         bInit = True
     End Sub
 
@@ -160,9 +160,6 @@ Partial Public Class ctlIPTCEditor
         newEstruct.AddSubject(New imageDB.SubjectCode(DPDB.dbSession, e.DisplayValue.ToString), True, False)
     End Sub
 
-    Private Sub ctlIPTCEditor_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        InitControls()
-    End Sub
 #End Region
 
 
