@@ -183,7 +183,7 @@ namespace DevExpress.Xpo
             IEnumerable<string> paths;
             if (!string.IsNullOrEmpty(DisplayableProperties)) paths = DisplayableProperties.Split(';').Where(p => p != "");
             else if (classInfo != null)
-                paths = classInfo.Members.Where(m => !m.IsCollection)
+                paths = classInfo.Members.Where(m => !m.IsCollection && !m.Name.Contains("."))
                     .SelectMany(m => new[] { m.Name }.Concat(m.ReferenceType == null ? m.SubMembers.Select(s => m.Name + "." + s.Name) : new string[0]));
             else paths = new string[0];
             var type = classInfo?.ClassType ?? typeof(object);

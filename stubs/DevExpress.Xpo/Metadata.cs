@@ -122,7 +122,11 @@ namespace DevExpress.Xpo.Metadata
 
         public IList<XPMemberInfo> Members
         {
-            get { lock (cache) return members ?? (members = (BaseClass?.Members ?? new XPMemberInfo[0]).Concat(OwnMembers).ToList()); }
+            get
+            {
+                lock (cache) return members ?? (members = (BaseClass?.Members ?? new XPMemberInfo[0]).Concat(OwnMembers)
+                    .Concat(OwnMembers.Where(m => m.IsPersistent && m.IsStruct).SelectMany(m => m.SubMembers.Select(f => new XPMemberInfo(m, f)))).ToList());
+            }
         }
         IList<XPMemberInfo> persistentProperties, collectionProperties;
         public IList<XPMemberInfo> PersistentProperties { get { lock (cache) return persistentProperties ?? (persistentProperties = Members.Where(m => m.IsPersistent).ToList()); } }
@@ -248,6 +252,15 @@ namespace DevExpress.Xpo.Metadata
         XPClassInfo referenceType;
         bool referenceResolved;
         List<XPMemberInfo> subMembers;
+        readonly XPMemberInfo structMember;
+
+        // A field of a struct member, listed among the class's members under its dotted name (Struct.Field); the
+        // struct member itself is what is stored and copied.
+        internal XPMemberInfo(XPMemberInfo structMember, XPMemberInfo field) : this(field.member, structMember.Owner)
+        {
+            this.structMember = structMember;
+            IsPersistent = false;
+        }
 
         internal XPMemberInfo(MemberInfo member, XPClassInfo owner)
         {
@@ -291,7 +304,7 @@ namespace DevExpress.Xpo.Metadata
         T Attr<T>() where T : Attribute { return (T)Attribute.GetCustomAttribute(member, typeof(T), true); }
 
         internal override ICustomAttributeProvider AttributeSource { get { return member; } }
-        public string Name { get { return member.Name; } }
+        public string Name { get { return structMember == null ? member.Name : structMember.Name + "." + member.Name; } }
         public XPClassInfo Owner { get; }
         public Type MemberType { get; }
         public string MappingField { get; }
@@ -364,13 +377,14 @@ namespace DevExpress.Xpo.Metadata
 
         public object GetValue(object theObject)
         {
+            if (structMember != null) theObject = structMember.GetValue(theObject);
             return member is PropertyInfo p ? p.GetValue(theObject, null) : ((FieldInfo)member).GetValue(theObject);
         }
 
         // Read-only members (collections, calculated properties) keep their value.
         public void SetValue(object theObject, object theValue)
         {
-            if (IsReadOnly || IsCollection) return;
+            if (IsReadOnly || IsCollection || structMember != null) return;
             var v = ColumnInfo.ConvertTo(theValue, MemberType);
             if (member is PropertyInfo p) p.SetValue(theObject, v, null);
             else ((FieldInfo)member).SetValue(theObject, v);
@@ -385,7 +399,7 @@ namespace DevExpress.Xpo.Metadata.Helpers
     // XPO's service columns; the stand-in keeps its type column inside its table maps instead.
     public class ServiceField : XPMemberInfo
     {
-        ServiceField() : base(null, null) { }
+        ServiceField() : base((MemberInfo)null, null) { }
     }
 }
 

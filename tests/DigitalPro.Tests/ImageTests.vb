@@ -80,9 +80,11 @@ Public Class ImageTests
         img.Init(MakeJpeg())
         img.MetaLoad(DP.DPDB.dbSession, False, True, False, True)
         img.Meta.IPTC.Urgency = "3"
+        img.Meta.IPTC.Caption = "Eagle at dawn"
         Dim ctl As New ctlIPTCEditor
         ctl.LoadImageInfo(img, False, False)
         Assert.Equal(4, ctl.cmbPriority.SelectedIndex)
+        Assert.Equal("Eagle at dawn", ctl.txtIPTCCaption.Text)
     End Sub
 
 End Class
