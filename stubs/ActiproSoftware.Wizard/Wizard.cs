@@ -118,7 +118,8 @@ namespace ActiproSoftware.Wizard
         public WizardAcceptButtonDefault FormAcceptButton { get; set; }
         public WizardCancelButtonDefault FormCancelButton { get; set; }
         public FlatStyle ButtonFlatStyle { get; set; }
-        public int ButtonHeight { get => next.Height; set { foreach (var b in new[] { back, next, finish, cancel, help }) b.Height = value; } }
+        /// <summary>Mono draws no text on a Button lower than 23 pixels, so the buttons are never made lower.</summary>
+        public int ButtonHeight { get => next.Height; set { foreach (var b in new[] { back, next, finish, cancel, help }) b.Height = Math.Max(value, 23); } }
         public int BackButtonWidth { get => back.Width; set => back.Width = value; }
         public int NextButtonWidth { get => next.Width; set => next.Width = value; }
         public int FinishButtonWidth { get => finish.Width; set => finish.Width = value; }
