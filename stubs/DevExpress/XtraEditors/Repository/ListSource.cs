@@ -1,4 +1,5 @@
-// Reads the rows and field values of a data source (DataTable, DataView, IList, IListSource) for the look-up editors.
+// Stands in for the DevExpress look-up editors' data-source reader: it reads the rows and field values of a data source
+// (DataTable, DataView, IList, IListSource).
 using System;
 using System.Collections;
 using System.ComponentModel;

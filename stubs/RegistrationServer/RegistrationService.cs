@@ -3,7 +3,7 @@ using System.Net;
 
 namespace AbLiteRegistration
 {
-    internal static class RegistrationService
+    public static class RegistrationService
     {
         public static bool Confirm(string eMail, string code, string affiliate, IWebProxy proxy)
         {

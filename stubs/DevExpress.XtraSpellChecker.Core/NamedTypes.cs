@@ -1,8 +1,5 @@
 // Stands in for the rest of the DevExpress spell checker, which is not in the tree: the plainest declarations of the
-// types and namespaces that the fragments here name. Nothing calls them.
-namespace DevExpress.Utils { }
-namespace DevExpress.Data.Utils { }
-
+// types that 020's fragments name. Nothing calls them.
 namespace DevExpress.XtraSpellChecker
 {
     public interface ISpellCheckerDictionary { }
