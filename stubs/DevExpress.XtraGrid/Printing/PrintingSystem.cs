@@ -364,7 +364,8 @@ namespace DevExpress.XtraPrinting.Control
                 if (ps != null) ps.AfterChange += Changed;
             }
         }
-        void Changed(object sender, EventArgs e) { preview.Document = ps.PrintDocument(); }
+        // The preview control draws a new document's pages only once told to.
+        void Changed(object sender, EventArgs e) { preview.Document = ps.PrintDocument(); preview.InvalidatePreview(); }
     }
 }
 
