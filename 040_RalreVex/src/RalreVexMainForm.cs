@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using AbFlexTrans;
 using DevExpress.XtraBars;
 using DevExpress.XtraEditors;
+using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraTab;
 using RalreVex.BuyForms;
 using RalreVex.Environment;
@@ -54,6 +55,7 @@ namespace RalreVex
 
             tabStationery.Text = LanguageManager.Instance.GetTranslation("RalreVexMainForm.tabStationery", "Briefpapier");
             comboApplyTo.Properties.Items.AddRange(new object[] { "first page only", "each page", "first sheet only", "each sheet" });
+            comboApplyTo.Properties.TextEditStyle = TextEditStyles.DisableTextEditor;
             comboApplyTo.SelectedIndexChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1 && comboApplyTo.SelectedIndex != -1) { stationeryControl.SetApplyTo((string)comboApplyTo.SelectedItem); stationeryDocument.ApplyTo = comboApplyTo.SelectedIndex; } };
             numStartOn.ValueChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1) { stationeryControl.SetStartOn((int)numStartOn.Value); stationeryDocument.StartOnSheet = (int)numStartOn.Value; } };
             numStartNumberAt.ValueChanged += (s, e) => { if (stationeryDocument.CurrentIndex != -1) { stationeryControl.SetStartNumberAt((int)numStartNumberAt.Value); stationeryDocument.StartSheetNumber = (int)numStartNumberAt.Value; } };
