@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Drawing.Printing;
 using System.Windows.Forms;
 using AbFlexTrans;
 using DevExpress.XtraBars;
@@ -91,6 +92,8 @@ namespace RalreVex
             Controls.Add(tabs);
             Controls.Add(jobList);
 
+            BarButtonItem btnPrint = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnPrint", "Drucken"));
+            btnPrint.ItemClick += (s, e) => ChoosePrinterAndPrint();
             BarButtonItem btnStatistics = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnStatistics", "Statistik"));
             BarButtonItem btnUpgrade = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnUpgrade", "Vollversion"));
             btnStatistics.ItemClick += (s, e) => { using (Statistics.StatisticsForm form = new Statistics.StatisticsForm()) form.ShowDialog(this); };
@@ -99,7 +102,7 @@ namespace RalreVex
             itemStyle.ItemClick += (s, e) => ApplyFont(e.Item);
             itemSize.ItemClick += (s, e) => ApplyFont(e.Item);
             Bar bar = new Bar(barManager, "Tools");
-            foreach (BarItem item in new BarItem[] { btnStatistics, btnUpgrade, itemFamily, itemStyle, itemSize })
+            foreach (BarItem item in new BarItem[] { btnPrint, btnStatistics, btnUpgrade, itemFamily, itemStyle, itemSize })
                 bar.ItemLinks.Add(item);
             barManager.Form = this;
 
@@ -115,6 +118,76 @@ namespace RalreVex
         public void UpdateJob()
         {
             formFactoryControl.RepaintForm();
+        }
+
+        /// <summary>
+        /// Asks for the printer (the last one chosen is offered first) and prints the selected job on it.
+        /// </summary>
+        void ChoosePrinterAndPrint()
+        {
+            if (JobManager.SelectedJobInfo == null) return;
+            using (PrintDialog dialog = new PrintDialog { UseEXDialog = true })
+            {
+                if (RalreVexSettings.Instance.CurrentPrinterName != "")
+                    dialog.PrinterSettings.PrinterName = RalreVexSettings.Instance.CurrentPrinterName;
+                if (dialog.ShowDialog(this) != DialogResult.OK) return;
+                RalreVexSettings.Instance.CurrentPrinterName = dialog.PrinterSettings.PrinterName;
+            }
+            PrintSelectedJob();
+        }
+
+        /// <summary>
+        /// Prints the selected job's pages that are not deleted on the printer last chosen (else the default one):
+        /// each page over the chosen letterhead form, with the chosen stationery on the pages it applies to; then
+        /// the statistics count the job's pages and the pages printed.
+        /// </summary>
+        public void PrintSelectedJob()
+        {
+            JobInfo job = JobManager.SelectedJobInfo;
+            if (job == null || job.NonDeletedJobPageCount == 0) return;
+            List<JobPage> pages = job.NonDeletedJobPages;
+            FormModel form = formManager.CurrentFormModel;
+            int index = 0;
+            using (PrintDocument document = new PrintDocument { DocumentName = job.documentTitle })
+            {
+                if (RalreVexSettings.Instance.CurrentPrinterName != "")
+                    document.PrinterSettings.PrinterName = RalreVexSettings.Instance.CurrentPrinterName;
+                document.DefaultPageSettings.Landscape = job.isLandscape;
+                stationeryDocument.IsPrint = true;
+                document.PrintPage += (s, e) =>
+                {
+                    // The page's hundredths of an inch as points scaled by 0.72: the same on Windows, and under Mono
+                    // text then lands where shapes do (in the page's own unit it is placed as if in points). Mono
+                    // hands each page the Graphics of the page before, so the scale is set, not added.
+                    e.Graphics.PageUnit = GraphicsUnit.Point;
+                    e.Graphics.ResetTransform();
+                    e.Graphics.ScaleTransform(0.72f, 0.72f);
+                    if (form != null && (index == 0 || !form.FirstPageOnly))
+                        e.Graphics.DrawImage(formManager.GetFormImage(form), e.PageBounds);
+                    e.Graphics.DrawImage(EMFManager.FromFile(pages[index].FileName), e.PageBounds);
+                    DrawStationery(e.Graphics, e.MarginBounds, job.documentTitle, index, pages.Count, document.PrinterSettings.PrinterName);
+                    e.HasMorePages = ++index < pages.Count;
+                };
+                document.Print();
+            }
+            Statistics.Statistics.Instance.NewlyPrintedJob(job.JobPageCount, pages.Count);
+        }
+
+        /// <summary>
+        /// Draws the chosen stationery on the printed page at index (from 0): from page StartOnSheet on, on that page
+        /// alone for "first page/sheet only" (ApplyTo 0 and 2), else on each page; its page numbers begin at
+        /// StartSheetNumber.
+        /// </summary>
+        void DrawStationery(Graphics g, Rectangle bounds, string jobName, int index, int pageCount, string printerName)
+        {
+            int page = index + 1;
+            if (stationeryDocument.CurrentIndex == -1 || page < stationeryDocument.StartOnSheet) return;
+            if (stationeryDocument.ApplyTo % 2 == 0 && page != stationeryDocument.StartOnSheet) return;
+            StationeryModel model = (StationeryModel)stationeryDocument.sm.stationeryForms[stationeryDocument.CurrentIndex];
+            int number = stationeryDocument.StartSheetNumber + index;
+            stationeryDocument.DrawWatermark(g, StationeryControl.ComputeReallyText(model.Watermark, printerName, jobName, number, pageCount), bounds);
+            stationeryDocument.DrawHeader(g, StationeryControl.ComputeReallyText(model.Header, printerName, jobName, number, pageCount), bounds);
+            stationeryDocument.DrawFooter(g, StationeryControl.ComputeReallyText(model.Footer, printerName, jobName, number, pageCount), bounds);
         }
 
         /// <summary>
