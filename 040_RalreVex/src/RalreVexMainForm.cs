@@ -94,6 +94,8 @@ namespace RalreVex
 
             BarButtonItem btnPrint = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnPrint", "Drucken"));
             btnPrint.ItemClick += (s, e) => ChoosePrinterAndPrint();
+            BarButtonItem btnSave = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnSave", "Speichern"));
+            btnSave.ItemClick += (s, e) => SaveJobs();
             BarButtonItem btnStatistics = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnStatistics", "Statistik"));
             BarButtonItem btnUpgrade = new BarButtonItem(barManager, LanguageManager.Instance.GetTranslation("RalreVexMainForm.btnUpgrade", "Vollversion"));
             btnStatistics.ItemClick += (s, e) => { using (Statistics.StatisticsForm form = new Statistics.StatisticsForm()) form.ShowDialog(this); };
@@ -102,7 +104,7 @@ namespace RalreVex
             itemStyle.ItemClick += (s, e) => ApplyFont(e.Item);
             itemSize.ItemClick += (s, e) => ApplyFont(e.Item);
             Bar bar = new Bar(barManager, "Tools");
-            foreach (BarItem item in new BarItem[] { btnPrint, btnStatistics, btnUpgrade, itemFamily, itemStyle, itemSize })
+            foreach (BarItem item in new BarItem[] { btnPrint, btnSave, btnStatistics, btnUpgrade, itemFamily, itemStyle, itemSize })
                 bar.ItemLinks.Add(item);
             barManager.Form = this;
 
@@ -188,6 +190,17 @@ namespace RalreVex
             stationeryDocument.DrawWatermark(g, StationeryControl.ComputeReallyText(model.Watermark, printerName, jobName, number, pageCount), bounds);
             stationeryDocument.DrawHeader(g, StationeryControl.ComputeReallyText(model.Header, printerName, jobName, number, pageCount), bounds);
             stationeryDocument.DrawFooter(g, StationeryControl.ComputeReallyText(model.Footer, printerName, jobName, number, pageCount), bounds);
+        }
+
+        /// <summary>
+        /// Saves all jobs into a .clpr archive chosen in a save dialog (the last one saved or opened is offered).
+        /// </summary>
+        void SaveJobs()
+        {
+            if (!JobManager.HasJobs) return;
+            using (SaveFileDialog dialog = new SaveFileDialog { Filter = "RalreVex (*.clpr)|*.clpr", DefaultExt = "clpr", FileName = JobManager.LastSavePath })
+                if (dialog.ShowDialog(this) == DialogResult.OK)
+                    JobManager.SaveJobsToZip(dialog.FileName);
         }
 
         /// <summary>
