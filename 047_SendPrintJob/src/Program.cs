@@ -191,6 +191,7 @@ namespace SendPrintJob
 				    
 				using (MutexLock mutexLock = new MutexLock(Constants.monitorMutex))
 				{			
+					List<JobInfo> oldJobs = JobManager.ReadJobsFromFolder();
 					List<JobInfo> newJobs = JobManager.GetJobListFromZipFile(fileName);
 					foreach (JobInfo info in newJobs)
 					{
@@ -198,7 +199,9 @@ namespace SendPrintJob
 					}
 
 					// Replaces the whole job list with the archive's jobs rather than appending
-					// them.
+					// them: the jobs that were in the print job folder go, with their files.
+					JobManager.JobList = oldJobs;
+					JobManager.DeleteAllJobs();
 					JobManager.JobList = newJobs;
 					JobManager.SaveJobs();
 								
