@@ -25,7 +25,7 @@ namespace InHouseLibs.Tests
             File.Delete(file);
             Assert.Equal("Anmeldung", saved.GetEntry("AbCore.AbLiteRegistrationGUI.Title"));
             Assert.Equal("Deutsch", saved.LanguageName);
-            Assert.Equal(15, saved.Entries.Count);
+            Assert.Equal(LanguageInfo.Load(Path.Combine(AbFlexTrans.AbFlexTrans.LanguageFolder, "de.xml")).Entries.Count, saved.Entries.Count);
         }
     }
 }

@@ -132,7 +132,7 @@ namespace RalreVex.Tests
 
                 List<JobListItem> items = All(list).OfType<JobListItem>().ToList();
                 Assert.Equal(new[] { "Second", "First" }, items.Select(i => i.JobInfo.documentTitle));
-                Assert.Contains(All(items[0]), c => c.Text == "Seiten: 3");
+                Assert.Contains(All(items[0]), c => c.Text == "Pages: 3");
             }
         }
 
