@@ -3,8 +3,10 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
+using AbScheduler;
 using Commons.DataManager;
 using PluginManager.Interfaces;
+using SchedulingPlugin.Logic;
 
 #endregion
 
@@ -12,7 +14,7 @@ namespace SchedulingPlugin
 {
     /// <summary>
     /// The scheduling plug-in: its page lists the scheduling options the other plug-ins offer and
-    /// sets when they run. It offers none of its own.
+    /// sets when they run; at that time the options enabled there run. It offers none of its own.
     /// </summary>
     public class Plugin : IGenericPlugin, IComparable
     {
@@ -22,6 +24,7 @@ namespace SchedulingPlugin
         public Plugin()
         {
             rightMenu = new SchedulerMenuControl();
+            ScheduleTask.RegisterTaskMethod(TaskThreadMethodName.TENTACLEJOBWIZARD, EventManager.ExecuteScheduledOptions);
         }
 
         #region IGenericPlugin Members

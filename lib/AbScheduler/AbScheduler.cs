@@ -1,5 +1,7 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
+using System.Threading;
 using System.Windows.Forms;
 using AbFlexTrans;
 using AbSettingsKeeper;
@@ -61,6 +63,42 @@ namespace AbScheduler
                 SettingsKeeper.RemoveEntry(Key(job));
             else
                 SettingsKeeper.SetEntry(Key(job), time.Value.ToString(@"hh\:mm"));
+        }
+
+        private static readonly Dictionary<TaskThreadMethodName, ThreadStart> taskMethods = new Dictionary<TaskThreadMethodName, ThreadStart>();
+        private static System.Threading.Timer timer;
+        private static DateTime lastCheck;
+
+        /// <summary>
+        /// The method a job runs at its time, each on a thread of its own, while the program runs:
+        /// the clock is looked at every 30 seconds.
+        /// </summary>
+        public static void RegisterTaskMethod(TaskThreadMethodName job, ThreadStart method)
+        {
+            taskMethods[job] = method;
+            if (timer != null)
+                return;
+            lastCheck = DateTime.Now;
+            timer = new System.Threading.Timer(state => RunDueTasks(DateTime.Now), null, 30000, 30000);
+        }
+
+        /// <summary>
+        /// Starts the method of each job whose time of day came after the last look and by now.
+        /// </summary>
+        public static void RunDueTasks(DateTime now)
+        {
+            foreach (KeyValuePair<TaskThreadMethodName, ThreadStart> task in new List<KeyValuePair<TaskThreadMethodName, ThreadStart>>(taskMethods))
+            {
+                TimeSpan? time = ScheduledTime(task.Key);
+                if (time == null)
+                    continue;
+                DateTime due = now.Date + time.Value;
+                if (due > now)
+                    due = due.AddDays(-1);
+                if (due > lastCheck)
+                    new Thread(task.Value) { IsBackground = true, Name = task.Key.ToString() }.Start();
+            }
+            lastCheck = now;
         }
     }
 

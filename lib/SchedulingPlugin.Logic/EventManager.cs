@@ -1,5 +1,9 @@
+using System;
 using System.Collections.Generic;
 using Commons.DataManager;
+using Commons.DataManager.BrowserTypeFinder;
+using Commons.Helper;
+using SchedulingPlugin.Logic.DataManager.Timing;
 
 namespace SchedulingPlugin.Logic
 {
@@ -33,6 +37,37 @@ namespace SchedulingPlugin.Logic
             schedulingOptions.AddRange(options);
             if (OptionsListChanged != null)
                 OptionsListChanged();
+        }
+
+        /// <summary>
+        /// The scheduled job: runs each option that is enabled in its timing point, on the browsers
+        /// and profiles chosen there.
+        /// </summary>
+        public static void ExecuteScheduledOptions()
+        {
+            StaticDataManager.RunningScheduledTasks = true;
+            try
+            {
+                foreach (SchedulingOption option in SchedulingOptions)
+                {
+                    TimingPoint point = TimingPoint.LoadTimingPoint(option.Title);
+                    if (!point.ScheduleEnabled)
+                        continue;
+                    try
+                    {
+                        option.ExecuteSchedulingOption(point.ScheduleEnabled, point.BrowserTypes ?? new List<BrowserType>(), "BackupRecords",
+                                                       point.FirefoxUserProfiles, point.NetscapeUserProfiles);
+                    }
+                    catch (Exception ex)
+                    {
+                        Logger.LogException(ex);
+                    }
+                }
+            }
+            finally
+            {
+                StaticDataManager.RunningScheduledTasks = false;
+            }
         }
 
         public static void RaiseSchedulingTimeSet()

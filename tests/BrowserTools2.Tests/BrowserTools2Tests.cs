@@ -23,6 +23,7 @@ namespace BrowserTools2.Tests
     /// <summary>
     /// The browser tool's plug-ins, mask and radar on a Chrome profile made in a made home folder.
     /// </summary>
+    [Collection("Browser tool home")]
     public class BrowserTools2Tests
     {
         private static readonly string Home = Path.Combine(Path.GetTempPath(), "browsertools2-" + Guid.NewGuid().ToString("N"));

@@ -1,0 +1,99 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using AbScheduler;
+using BrowserBackupPlugin.BrowserFunktions;
+using BrowserBackupPlugin.GUI.Forms;
+using Commons.DataManager;
+using Commons.DataManager.BrowserTypeFinder;
+using DevExpress.XtraEditors;
+using DevExpress.XtraTab;
+using SchedulingPlugin.GUI.Controls;
+using SchedulingPlugin.Logic;
+using Xunit;
+
+namespace BrowserTools2.Tests
+{
+    /// <summary>
+    /// The jobs of the browser tool's plug-ins as their host joins them: the scheduler's page, the
+    /// backup screen, the StealthBrowser page and the start page's tiles, on a Chrome profile made
+    /// in a made home folder.
+    /// </summary>
+    [Collection("Browser tool home")]
+    public class PluginJobsTests
+    {
+        private static readonly string Home = Path.Combine(Path.GetTempPath(), "pluginjobs-" + Guid.NewGuid().ToString("N"));
+        private static readonly string Profile;
+
+        static PluginJobsTests()
+        {
+            Environment.SetEnvironmentVariable("HOME", Home);
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Home, ".config"));
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Home, ".local", "share"));
+            Profile = BrowserFinder.GetChromeUserProfilePath("");
+            Directory.CreateDirectory(Profile);
+        }
+
+        private static object Call(object target, string method, params object[] args)
+        {
+            return target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public)
+                         .Invoke(target, args);
+        }
+
+        private static T Field<T>(object target, string name)
+        {
+            Type type = target as Type ?? target.GetType();
+            return (T)type.GetField(name, BindingFlags.Instance | BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
+                          .GetValue(target is Type ? null : target);
+        }
+
+        private class CleanerOption : SchedulingOption
+        {
+            public readonly ManualResetEvent Ran = new ManualResetEvent(false);
+            public List<BrowserType> Browsers;
+
+            public CleanerOption() : base("Chrome cache cleaner " + Guid.NewGuid().ToString("N"))
+            {
+            }
+
+            public override List<BrowserType> ExecuteSchedulingOption(bool browserStatus, List<BrowserType> installedBrowsers, string browserDirectory,
+                                                                      List<string> firefoxProfiles, List<string> netscapeProfiles)
+            {
+                Browsers = installedBrowsers;
+                Ran.Set();
+                return installedBrowsers;
+            }
+        }
+
+        // 013: the cleaner enabled on the page for Chrome runs when the time set in the scheduler window comes.
+        [Fact]
+        public void ScheduleSetOnThePageRunsTheCleanerAtItsTime()
+        {
+            var cleaner = new CleanerOption();
+            Control page = new SchedulingPlugin.Plugin().RighMenuControl;
+            EventManager.AddSchedulingOptions(new[] { cleaner });
+            ScheduledTaskControl task = Field<List<ScheduledTaskControl>>(page, "scheduledTaskControls")
+                .Single(c => Field<SchedulingOption>(c, "schedulingOption") == cleaner);
+            Field<CheckEdit>(task, "schedulingEnabledCheck").Checked = true;
+            Field<CheckEdit>(task, "checkChrome").Checked = true;
+
+            DateTime at = DateTime.Now.AddMinutes(2);
+            Field<CheckEdit>(page, "enabledCheckEdit").Checked = true;
+            var scheduler = Field<SchedulingPlugin.GUI.Wizards.AbSchedulerForm>(page, "schedulerForm");
+            Assert.True(scheduler.Visible);
+            Field<DateTimePicker>(scheduler.schedulerControl, "timePicker").Value = at;
+            Field<SimpleButton>(scheduler.schedulerControl, "btnFinish").PerformClick();
+            Assert.False(scheduler.Visible);
+
+            ScheduleTask.RunDueTasks(DateTime.Now);
+            Assert.False(cleaner.Ran.WaitOne(500));
+            ScheduleTask.RunDueTasks(at.AddMinutes(1));
+            Assert.True(cleaner.Ran.WaitOne(10000));
+            Assert.Equal(new[] { BrowserType.CHROME }, cleaner.Browsers.ToArray());
+        }
+    }
+}
