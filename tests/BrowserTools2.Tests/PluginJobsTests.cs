@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Threading;
 using System.Windows.Forms;
 using AbScheduler;
@@ -51,6 +52,19 @@ namespace BrowserTools2.Tests
                           .GetValue(target is Type ? null : target);
         }
 
+        /// <summary>
+        /// The control as its constructor leaves it after Commons' edition check, which ends the program here
+        /// (and, in a test process, every window after it).
+        /// </summary>
+        private static Control BehindTheEditionCheck(Type type)
+        {
+            var control = (Control)FormatterServices.GetUninitializedObject(type);
+            type.BaseType.GetConstructor(Type.EmptyTypes).Invoke(control, null);
+            Call(control, "InitializeComponent");
+            Call(control, "LoadBrowserData");
+            return control;
+        }
+
         private class CleanerOption : SchedulingOption
         {
             public readonly ManualResetEvent Ran = new ManualResetEvent(false);
@@ -74,26 +88,68 @@ namespace BrowserTools2.Tests
         public void ScheduleSetOnThePageRunsTheCleanerAtItsTime()
         {
             var cleaner = new CleanerOption();
-            Control page = new SchedulingPlugin.Plugin().RighMenuControl;
-            EventManager.AddSchedulingOptions(new[] { cleaner });
-            ScheduledTaskControl task = Field<List<ScheduledTaskControl>>(page, "scheduledTaskControls")
-                .Single(c => Field<SchedulingOption>(c, "schedulingOption") == cleaner);
-            Field<CheckEdit>(task, "schedulingEnabledCheck").Checked = true;
-            Field<CheckEdit>(task, "checkChrome").Checked = true;
+            using (var host = new Form())
+            {
+                Control page = new SchedulingPlugin.Plugin().RighMenuControl;
+                host.Controls.Add(page);
+                host.Show();
+                EventManager.AddSchedulingOptions(new[] { cleaner });
+                ScheduledTaskControl task = Field<List<ScheduledTaskControl>>(page, "scheduledTaskControls")
+                    .Single(c => Field<SchedulingOption>(c, "schedulingOption") == cleaner);
+                Field<CheckEdit>(task, "schedulingEnabledCheck").Checked = true;
+                Field<CheckEdit>(task, "checkChrome").Checked = true;
 
-            DateTime at = DateTime.Now.AddMinutes(2);
-            Field<CheckEdit>(page, "enabledCheckEdit").Checked = true;
-            var scheduler = Field<SchedulingPlugin.GUI.Wizards.AbSchedulerForm>(page, "schedulerForm");
-            Assert.True(scheduler.Visible);
-            Field<DateTimePicker>(scheduler.schedulerControl, "timePicker").Value = at;
-            Field<SimpleButton>(scheduler.schedulerControl, "btnFinish").PerformClick();
-            Assert.False(scheduler.Visible);
+                DateTime at = DateTime.Now.AddMinutes(2);
+                Field<SimpleButton>(page, "actionButton").PerformClick();
+                var scheduler = Field<SchedulingPlugin.GUI.Wizards.AbSchedulerForm>(page, "schedulerForm");
+                Field<DateTimePicker>(scheduler.schedulerControl, "timePicker").Value = at;
+                Field<SimpleButton>(scheduler.schedulerControl, "btnFinish").PerformClick();
+                Assert.False(scheduler.Visible);
 
-            ScheduleTask.RunDueTasks(DateTime.Now);
-            Assert.False(cleaner.Ran.WaitOne(500));
-            ScheduleTask.RunDueTasks(at.AddMinutes(1));
-            Assert.True(cleaner.Ran.WaitOne(10000));
-            Assert.Equal(new[] { BrowserType.CHROME }, cleaner.Browsers.ToArray());
+                ScheduleTask.RunDueTasks(DateTime.Now);
+                Assert.False(cleaner.Ran.WaitOne(500));
+                ScheduleTask.RunDueTasks(at.AddMinutes(1));
+                Assert.True(cleaner.Ran.WaitOne(10000));
+                Assert.Equal(new[] { BrowserType.CHROME }, cleaner.Browsers.ToArray());
+            }
+        }
+
+        // 016: the screen backs the made profile up with a password; a wrong password is reported, the right one
+        // lets LoadBackupForm restore it.
+        [Fact]
+        public void BackupMadeOnTheScreenIsRestoredWithItsPassword()
+        {
+            File.WriteAllText(Path.Combine(Profile, "Bookmarks"), "{\"roots\":{}}");
+            Directory.CreateDirectory(Path.Combine(Profile, "Extensions", "abc"));
+            File.WriteAllText(Path.Combine(Profile, "Extensions", "abc", "manifest.json"), "{}");
+            string backups = Path.Combine(Home, "backups");
+            Type screenType = typeof(LoadBackupForm).Assembly.GetType("BrowserSelectionControl");
+            using (Control screen = BehindTheEditionCheck(screenType))
+            {
+                Field<XtraTabControl>(screen, "browserTabControl").SelectedTabPage = Field<XtraTabPage>(screen, "chromePage");
+                Field<TextEdit>(screen, "pathEdit").Text = backups;
+                Field<TextEdit>(screen, "commentEdit").Text = "before the trip";
+                Field<CheckEdit>(screen, "optionCheck").Checked = true;
+                Field<TextEdit>(screen, "passwordEdit").Text = "secret";
+                Call(screen, "Backup");
+                string zip = Path.Combine(backups, "Chrome.zip");
+                File.Delete(Path.Combine(Profile, "Bookmarks"));
+                Directory.Delete(Path.Combine(Profile, "Extensions"), true);
+
+                Field<TextEdit>(screen, "passwordEdit").Text = "wrong";
+                Assert.False((bool)Call(screen, "OpenBackup", zip));
+                Assert.Equal("Invalid password", Field<string>(screenType, "LastErrorMessage"));
+                Field<TextEdit>(screen, "passwordEdit").Text = "secret";
+                Assert.True((bool)Call(screen, "OpenBackup", zip));
+            }
+            using (var form = new LoadBackupForm())
+            {
+                Assert.Equal("before the trip", Field<LabelControl>(form, "lblCommentValue").Text);
+                Call(form, "btnSelectPath_Click", form, EventArgs.Empty);
+            }
+            Assert.Equal("Restore", Field<string>(screenType, "LastErrorMessage"));
+            Assert.Equal("{\"roots\":{}}", File.ReadAllText(Path.Combine(Profile, "Bookmarks")));
+            Assert.True(File.Exists(Path.Combine(Profile, "Extensions", "abc", "manifest.json")));
         }
     }
 }

@@ -386,9 +386,9 @@ namespace BrowserBackupPlugin
                 }
                 catch (Exception ex)
                 {
-                    // A missing password is the only case rethrown to the caller; other failures
-                    // end the loop.
-                    if (ex.Message == BrowserBackupPlugin.Resources.passwordcancled)
+                    // A missing or wrong password (an encrypted entry that does not read) is rethrown
+                    // to the caller; other failures end the loop.
+                    if (ex.Message == BrowserBackupPlugin.Resources.passwordcancled || (ex is ZipException && entry != null && entry.IsCrypted))
                     {
                         str.Close();
                         fsm.Close();

@@ -80,6 +80,8 @@ namespace DevExpress.XtraEditors
                 if (Syncing) return;
                 SetEditValue(ItemValue(c.SelectedItem), false);
                 Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
+                // Mono's drop-down list raises no TextChanged when the item chosen changes its text.
+                if (c.DropDownStyle == ComboBoxStyle.DropDownList) OnTextChanged(EventArgs.Empty);
             };
             c.TextChanged += (s, e) => { if (!Syncing && c.DropDownStyle == ComboBoxStyle.DropDown && c.SelectedIndex < 0) SetEditValue(c.Text, false); };
             c.DropDown += (s, e) => OnNativePopup();
