@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -150,6 +151,75 @@ namespace BrowserTools2.Tests
             Assert.Equal("Restore", Field<string>(screenType, "LastErrorMessage"));
             Assert.Equal("{\"roots\":{}}", File.ReadAllText(Path.Combine(Profile, "Bookmarks")));
             Assert.True(File.Exists(Path.Combine(Profile, "Extensions", "abc", "manifest.json")));
+        }
+
+        // 023: the page's links start the mask program beside the host: with -enable, and with -disable and -exit while
+        // it runs.
+        [Fact]
+        public void MaskPageStartsTheMaskWithItsSwitches()
+        {
+            Assert.Equal(new[] { "-enable" }, MaskStartsFrom("enable"));
+            Assert.Equal(new[] { "-disable", "-exit" }, MaskStartsFrom("disable"));
+        }
+
+        /// <summary>
+        /// The switches that the mask program (017) is started with while MaskPageDriver, playing the host, clicks
+        /// the page's link.
+        /// </summary>
+        private static string[] MaskStartsFrom(string link)
+        {
+            string bin = Path.GetDirectoryName(typeof(PluginJobsTests).Assembly.Location);
+            string mask = Path.Combine(bin, "AntiBrowserSpyBrowserMaske.exe");
+            var seen = new HashSet<string>();
+            var switches = new List<string>();
+            var start = new ProcessStartInfo("mono", "\"" + Path.Combine(bin, "MaskPageDriver.exe") + "\" " + link) { UseShellExecute = false };
+            using (Process driver = Process.Start(start))
+            {
+                while (!driver.WaitForExit(10))
+                {
+                    foreach (string process in Directory.GetDirectories("/proc"))
+                    {
+                        string[] command;
+                        try
+                        {
+                            command = File.ReadAllText(Path.Combine(process, "cmdline")).Split('\0');
+                        }
+                        catch (Exception ex) when (ex is IOException || ex is UnauthorizedAccessException)
+                        {
+                            continue;
+                        }
+                        int at = Array.IndexOf(command, mask);
+                        if (at >= 0 && seen.Add(process))
+                            switches.Add(command[at + 1]);
+                    }
+                }
+            }
+            return switches.ToArray();
+        }
+
+        private static string TileText<T>(Control page) where T : Control
+        {
+            T tile = page.Controls.OfType<T>().Single();
+            Assert.True(tile.Visible);
+            return tile.Controls[0].Controls.OfType<LabelControl>().Single().Text;
+        }
+
+        // 008: the start page shows the tiles of the scheduling, cleanup, anti-spy and mask plug-ins with their state.
+        [Fact]
+        public void StartPageShowsThePluginsStatusTiles()
+        {
+            new SchedulingPlugin.Plugin();
+            ScheduleTask.Schedule(TaskThreadMethodName.TENTACLEJOBWIZARD, new TimeSpan(7, 30, 0));
+            using (var host = new Form())
+            {
+                var page = new AntiBrowserSpy.GUI.WelcomePage { Dock = DockStyle.Fill };
+                host.Controls.Add(page);
+                host.Show();
+                Assert.Equal(StaticLanguageManager.language.GetEntry("Scheduling_Scheduled") + " 07:30", TileText<SchedulingStatusControl>(page));
+                Assert.Equal(StaticLanguageManager.language.GetEntry("StralthBrowserNotRunning"), TileText<BrowserMaskPlugin.GUI.BrowserMaskStatusControl>(page));
+                Assert.Equal(StaticLanguageManager.language.GetEntry("StartPage_FeatureEnabled"), TileText<CleanupPlugin.GUI.UserControls.CleanupStatusControl>(page));
+                Assert.Equal(StaticLanguageManager.language.GetEntry("StartPage_FeatureEnabled"), TileText<AntiSpyPlugin.GUI.UserControls.AntiSpyStatusControl>(page));
+            }
         }
     }
 }
