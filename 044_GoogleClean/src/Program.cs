@@ -59,11 +59,11 @@ namespace GoogleClean
 
 
 			// The loop waits up to four seconds, one second per try, for an earlier instance to
-			// release the mutex. Each probe mutex is disposed right away.
+			// release the mutex. Each probe mutex is released and disposed right away.
 			for (int i = 0; i < 4; i++)
 			{
 				bool ok;
-				using (new Mutex(true, "GoogleClean", out ok))
+				using (Mutex probe = new Mutex(true, "GoogleClean", out ok))
 				{
 					if (!ok)
 					{
@@ -71,6 +71,7 @@ namespace GoogleClean
 					}
 					else
 					{
+						probe.ReleaseMutex();
 						break;
 					}
 				}
