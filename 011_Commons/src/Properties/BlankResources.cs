@@ -15,6 +15,11 @@ namespace Commons.Properties
         {
         }
 
+        public override object GetObject(string name)
+        {
+            return GetObject(name, null);
+        }
+
         public override object GetObject(string name, CultureInfo culture)
         {
             var blank = new Bitmap(32, 32);
