@@ -42,8 +42,8 @@ namespace Commons.DataManager
                 AbFlexTrans.AbFlexTrans tmp = new AbFlexTrans.AbFlexTrans();
                 languageInfoSave = languageInfo;
                 languageInfo = null;
-                SettingEntry setting = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "Language"); // language attribute eg. "de" , "it" or "en" 
-                SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + "LanguageSubCultur");  // e.g. "AT"
+                SettingEntry setting = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture"); // language attribute eg. "de" , "it" or "en" 
+                SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + ".languageSubCulture");  // e.g. "AT"
 
                 if (setting != null)
                 {
@@ -92,8 +92,8 @@ namespace Commons.DataManager
             {
                 if (info.LanguageName.Equals(languageName))
                 {
-                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + "Language", info.LanguageCultureName);
-                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + "LanguageSubCultur", info.LanguageSubcultureName);
+                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + ".languageCulture", info.LanguageCultureName);
+                    StaticSettingsKeeper.Settings.Sk.SetEntry(applicationName + ".languageSubCulture", info.LanguageSubcultureName);
                     InitLanguage();
                     RelocalizeAllComponents();
                     return;
