@@ -100,6 +100,8 @@ namespace GoogleClean
 
 			toolStrip.Renderer = new Renderers.WindowsVistaRenderer();
 
+			UserProfileFinder.InitUserProfiles(true);
+
 			AlteRex.Plugin plugin = new AlteRex.Plugin();
 
 			Control rightMenu = plugin.RighMenuControl;

@@ -136,7 +136,7 @@ namespace Commons.DataManager
             BrowserTypeFinder.BrowserType bType = BrowserTypeFinder.BrowserType.UNKNOWN_BROWSER_TYPE;
             try
             {
-                if (profilesPath.Contains(@"\profiles"))
+                if (profilesPath.Contains(@"\Firefox\Profiles"))
                 {
                     bType = BrowserTypeFinder.BrowserType.FIREFOX_3;
                 }

@@ -1,0 +1,122 @@
+using System;
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using AbGoogleLib;
+using Commons.DataManager;
+using Commons.Enums;
+using Xunit;
+
+namespace BrowserTools.Tests
+{
+    [CollectionDefinition("Own home", DisableParallelization = true)]
+    public class OwnHomeCollection
+    {
+    }
+
+    /// <summary>
+    /// 044's language choice and 009's cookie tile on a Firefox profile, in a home folder of their own
+    /// (run apart from the other tests, which set the home folder for the whole process).
+    /// </summary>
+    [Collection("Own home")]
+    public class BrowserCleanJobsTests : IDisposable
+    {
+        private readonly string home = Path.Combine(Path.GetTempPath(), "browsercleanjobs-" + Guid.NewGuid().ToString("N"));
+        private readonly string[] saved = { Environment.GetEnvironmentVariable("HOME"), Environment.GetEnvironmentVariable("XDG_CONFIG_HOME") };
+
+        public BrowserCleanJobsTests()
+        {
+            Environment.SetEnvironmentVariable("HOME", home);
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, ".config"));
+        }
+
+        public void Dispose()
+        {
+            Environment.SetEnvironmentVariable("HOME", saved[0]);
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", saved[1]);
+        }
+
+        private static object Call(object target, string method)
+        {
+            return target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, new object[] { target, EventArgs.Empty });
+        }
+
+        private static T Field<T>(object target, string name)
+        {
+            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(target);
+        }
+
+        private static void Sql(string file, params string[] statements)
+        {
+            using (var connection = new SQLiteConnection("Data Source=" + file))
+            {
+                connection.Open();
+                foreach (string statement in statements)
+                    using (var command = new SQLiteCommand(statement, connection))
+                        command.ExecuteNonQuery();
+            }
+        }
+
+        [Fact]
+        public void ChosenLanguageIsLoadedAtTheNextStart()
+        {
+            var settings = Commons.StaticSettingsKeeper.Settings.Sk;
+            settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture");
+            settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageSubCulture");
+            using (var form = new GoogleClean.GUI.Config.SettingsForm())
+            {
+                var list = Field<DevExpress.XtraEditors.CheckedListBoxControl>(form, "checkedList");
+                list.Items.Cast<DevExpress.XtraEditors.Controls.CheckedListBoxItem>().Single(i => i.ToString() == "Deutsch").CheckState = CheckState.Checked;
+                Call(form, "btnSelectLang_Click");
+            }
+
+            // The next start reads the store anew.
+            Commons.StaticSettingsKeeper.Settings.settingsKeeper = null;
+            StaticLanguageManager.InitLanguage();
+            Assert.Equal("de", StaticLanguageManager.language.LanguageCultureName);
+        }
+        [Fact]
+        public void GoogleCookiesOfAFirefoxProfileAreDeletedByTheCookieTile()
+        {
+            // Firefox is found by its folder; the profile finder looks for its profiles in the
+            // application data folder.
+            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
+            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "x1y2z3.default");
+            Directory.CreateDirectory(profile);
+            string cookies = Path.Combine(profile, "cookies.sqlite");
+            Sql(cookies, "CREATE TABLE moz_cookies (id INTEGER PRIMARY KEY, name TEXT, host TEXT, path TEXT)",
+                "INSERT INTO moz_cookies (name, host, path) VALUES ('NID', '.google.com', '/'), ('sid', 'example.org', '/')");
+
+            var cleaned = new ManualResetEvent(false);
+            SettingChangedDelegate handler = (status, action, current, preset) =>
+            {
+                if (action == AgsActions.GOOGLE_TRACKING_COOKIES && current == AgsEnum.CleanerSetting.CLEANED)
+                    cleaned.Set();
+            };
+            AgsTaskManager.SettingChanged += handler;
+            try
+            {
+                using (var form = new GoogleClean.MainForm())
+                {
+                    var menu = Field<Control>(form, "panel").Controls.OfType<AlteRex.GUI.Menus.Menu>().Single();
+                    Call(menu, "commandLinkDeleteTrackingCookies_Click");
+                    Assert.True(cleaned.WaitOne(30000), "the cookies were not reported deleted");
+                }
+            }
+            finally
+            {
+                AgsTaskManager.SettingChanged -= handler;
+            }
+
+            using (var connection = new SQLiteConnection("Data Source=" + cookies))
+            {
+                connection.Open();
+                using (var command = new SQLiteCommand("SELECT host FROM moz_cookies", connection))
+                    Assert.Equal("example.org", command.ExecuteScalar());
+            }
+        }
+    }
+}
