@@ -270,6 +270,10 @@ namespace GoogleClean
         }
 		private void MainForm_FormClosing(object sender, FormClosingEventArgs e)
 		{
+			// Runs once: under Mono the Application.Exit of the edition check below raises
+			// FormClosing again.
+			FormClosing -= MainForm_FormClosing;
+
             // The buy form is skipped while restarting or updating, so only a user's own close of
             // a Demo shows it.
             if (Crypt.CreateLowerRoundRectangle() == LicenseTypeEnum.Demo && !Program.Restarting && !StaticUpdater.Updating)
