@@ -63,6 +63,9 @@ namespace BrowserTools.Tests
         [Fact]
         public void ChosenLanguageIsLoadedAtTheNextStart()
         {
+            // As 044 starts: the Google-only edition's settings store.
+            StaticDataManager.EnableOnlyAntiGooleSpy = true;
+            Commons.StaticSettingsKeeper.Settings.settingsKeeper = null;
             var settings = Commons.StaticSettingsKeeper.Settings.Sk;
             settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture");
             settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageSubCulture");
