@@ -81,6 +81,7 @@ namespace BrowserTools.Tests
             StaticLanguageManager.InitLanguage();
             Assert.Equal("de", StaticLanguageManager.language.LanguageCultureName);
         }
+
         [Fact]
         public void GoogleCookiesOfAFirefoxProfileAreDeletedByTheCookieTile()
         {
