@@ -37,6 +37,8 @@ namespace BrowserTools.Tests
         {
             Environment.SetEnvironmentVariable("HOME", saved[0]);
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", saved[1]);
+            if (Directory.Exists(home))
+                Directory.Delete(home, true);
         }
 
         private static object Call(object target, string method)
@@ -66,20 +68,27 @@ namespace BrowserTools.Tests
             // As 044 starts: the Google-only edition's settings store.
             StaticDataManager.EnableOnlyAntiGooleSpy = true;
             Commons.StaticSettingsKeeper.Settings.settingsKeeper = null;
-            var settings = Commons.StaticSettingsKeeper.Settings.Sk;
-            settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture");
-            settings.RemoveEntry(Commons.StaticSettingsKeeper.Settings.ApplicationName + ".languageSubCulture");
-            using (var form = new GoogleClean.GUI.Config.SettingsForm())
+            string[] keys = { Commons.StaticSettingsKeeper.Settings.Sk.AppName + ".languageCulture", Commons.StaticSettingsKeeper.Settings.Sk.AppName + ".languageSubCulture" };
+            Array.ForEach(keys, Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry);
+            try
             {
-                var list = Field<DevExpress.XtraEditors.CheckedListBoxControl>(form, "checkedList");
-                list.Items.Cast<DevExpress.XtraEditors.Controls.CheckedListBoxItem>().Single(i => i.ToString() == "Deutsch").CheckState = CheckState.Checked;
-                Call(form, "btnSelectLang_Click");
-            }
+                using (var form = new GoogleClean.GUI.Config.SettingsForm())
+                {
+                    var list = Field<DevExpress.XtraEditors.CheckedListBoxControl>(form, "checkedList");
+                    list.Items.Cast<DevExpress.XtraEditors.Controls.CheckedListBoxItem>().Single(i => i.ToString() == "Deutsch").CheckState = CheckState.Checked;
+                    Call(form, "btnSelectLang_Click");
+                }
 
-            // The next start reads the store anew.
-            Commons.StaticSettingsKeeper.Settings.settingsKeeper = null;
-            StaticLanguageManager.InitLanguage();
-            Assert.Equal("de", StaticLanguageManager.language.LanguageCultureName);
+                // The next start reads the store anew.
+                Commons.StaticSettingsKeeper.Settings.settingsKeeper = null;
+                StaticLanguageManager.InitLanguage();
+                Assert.Equal("de", StaticLanguageManager.language.LanguageCultureName);
+            }
+            finally
+            {
+                Array.ForEach(keys, Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry);
+                StaticLanguageManager.InitLanguage();
+            }
         }
 
         [Fact]
