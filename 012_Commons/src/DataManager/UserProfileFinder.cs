@@ -71,7 +71,7 @@ namespace Commons.DataManager
                     else
                     {
                         names = enabledFirefoxProfileNames;
-                        profileType = "\\profiles";
+                        profileType = "\\Profiles";
                     }
                     if (readers != null)
                     {
