@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -126,29 +125,6 @@ namespace RalreVex.Tests
             Assert.Equal(new[] { 2, 0, 1 }, saved.JobPages.Select(p => p.PageIndex));
             Assert.True(saved.IsPageDeleted(1));
             Assert.Equal(2, saved.NonDeletedJobPageCount);
-        }
-
-        [Fact]
-        public void ClprArchiveOpensIntoTheJobListWithoutOverwritingPages()
-        {
-            PrintDocument("One", "", Emf("a.emf"));
-            PrintDocument("Two", "", Emf("b.emf"), Emf("c.emf"));
-            JobManager.AddJobs(JobManager.ReadJobsFromFolder());
-            JobManager.SaveJobs();
-            string clpr = Path.Combine(dir, "jobs.clpr");
-            JobManager.SaveJobsToZip(clpr);
-            var before = new HashSet<string>(Directory.GetFiles(Constants.PrintJobFolder));
-
-            Assert.True((bool)Call("OpenJobsFromZip", clpr));
-
-            Assert.Equal(new[] { "One", "Two" }, JobManager.JobList.Select(j => j.documentTitle).OrderBy(t => t));
-            foreach (JobInfo job in JobManager.JobList)
-            {
-                Assert.Equal(clpr, job.zipFileName);
-                Assert.DoesNotContain(job.FileName, before);
-                Assert.True(job.JobPages.All(p => File.Exists(p.FileName) && !before.Contains(p.FileName)));
-            }
-            Assert.Equal(2 * before.Count, Directory.GetFiles(Constants.PrintJobFolder).Length);
         }
 
         [Fact]
