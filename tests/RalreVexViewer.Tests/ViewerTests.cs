@@ -12,6 +12,7 @@ using DevExpress.XtraBars;
 using DalsaBex.Controls.RemainingTime;
 using RalreVex.Environment;
 using RalreVex.Environment.Configuration;
+using RalreVex.Environment.Helper;
 using RalreVex.JobList;
 using RalreVex.Letterhead;
 using Xunit;
@@ -39,16 +40,16 @@ namespace RalreVex.Tests
         }
 
         /// <summary>
-        /// A job whose pages are blank one-page EMFs in the print job folder.
+        /// A job whose pages are blank one-page EMFs in the print job folder (square, or as wide as given in 0.01 mm).
         /// </summary>
-        private static JobInfo Job(string title, int pages)
+        private static JobInfo Job(string title, int pages, int width = 2645)
         {
             var data = new IniEmfData { documentTitle = title };
             for (int i = 0; i < pages; i++)
             {
                 string name = title + i + ".emf";
                 using (var w = new BinaryWriter(File.Create(Constants.PrintJobFolder + name)))
-                    foreach (int v in new[] { 1, 108, 0, 0, 99, 99, 0, 0, 2645, 2645, 0x464D4520, 0x10000, 128, 2, 1, 0, 0, 0, 1024, 768, 320, 240, 0, 0, 0, 320000, 240000, 14, 20, 0, 16, 20 })
+                    foreach (int v in new[] { 1, 108, 0, 0, 99, 99, 0, 0, width, 2645, 0x464D4520, 0x10000, 128, 2, 1, 0, 0, 0, 1024, 768, 320, 240, 0, 0, 0, 320000, 240000, 14, 20, 0, 16, 20 })
                         w.Write(v);
                 data.jobPageList.Add(new JobPage { fileName = name, pageIndex = i });
             }
@@ -94,14 +95,23 @@ namespace RalreVex.Tests
         }
 
         [Fact]
-        public void PreviewShowsTheSelectedLandscapeJobTurned()
+        public void PreviewShowsEachPageOfTheSelectedLandscapeJobTurned()
         {
-            JobInfo job = Job("Wide", 2);
+            JobInfo job = Job("Wide", 2, 1852);
             job.isLandscape = true;
             JobManager.SelectedJobInfo = job;
+            string html = Path.Combine(dir, "preview.html");
             using (FormFactoryControl preview = new FormFactoryControl(new FormManager()))
+            {
                 preview.RepaintForm();
+                All(preview).OfType<DevExpress.XtraPrinting.Control.PrintControl>().Single().PrintingSystem.ExportToHtml(html);
+            }
             JobManager.SelectedJobInfo = null;
+
+            // The pictures the preview shows: the portrait pages (60 x 86 pixels) turned.
+            var pictures = System.Text.RegularExpressions.Regex.Matches(File.ReadAllText(html), "base64,([^\"]+)").Cast<System.Text.RegularExpressions.Match>()
+                .Select(m => System.Drawing.Image.FromStream(new MemoryStream(Convert.FromBase64String(m.Groups[1].Value))).Size);
+            Assert.Equal(new[] { new System.Drawing.Size(86, 60), new System.Drawing.Size(86, 60) }, pictures);
         }
 
         [Fact]
@@ -163,20 +173,35 @@ namespace RalreVex.Tests
         }
 
         [Fact]
-        public void RalreVexExeBesideSendPrintJobStartsAndShowsItsWindow()
+        public void RalreVexExeBesideSendPrintJobTakesTheNewJobOfItsFolderIntoItsList()
         {
+            // A job as SendPrintJob leaves it, without its place in the list yet, in the folder of the viewer's user.
+            Constants.PrintJobFolder = Path.Combine(dir, "data", "RalreVex", "PrintJobs") + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(Constants.PrintJobFolder);
+            JobInfo job = Job("Letter", 1);
+            job.index = -1;
+            string cps = EnvironmentHelper.GetFullCPSFileName(EnvironmentHelper.GetNewCPSFileNameWithoutExt());
+            SerializationHelper.Serialize(job, cps);
+
             string exe = Path.Combine(Path.GetDirectoryName(Assembly.Load("SendPrintJob").Location), "RalreVex.exe");
             var start = new ProcessStartInfo("mono", "\"" + exe + "\" SendPrintJob") { UseShellExecute = false };
             start.EnvironmentVariables["HOME"] = dir;
             start.EnvironmentVariables["XDG_DATA_HOME"] = Path.Combine(dir, "data");
+            int index = -1;
             using (Process viewer = Process.Start(start))
             {
-                bool ended = viewer.WaitForExit(8000);
+                // The viewer's list gives the job the first place and stores it with the job.
+                for (int i = 0; i < 40 && index != 0 && !viewer.WaitForExit(500); i++)
+                {
+                    JobInfo stored = SerializationHelper.Deserialize(typeof(JobInfo), cps) as JobInfo;
+                    index = stored == null ? index : stored.index;
+                }
+                bool ended = viewer.HasExited;
                 if (!ended)
                     viewer.Kill();
                 Assert.False(ended);
-                Assert.True(Directory.Exists(Path.Combine(dir, "data", "RalreVex", "PrintJobs")));
             }
+            Assert.Equal(0, index);
         }
     }
 }
