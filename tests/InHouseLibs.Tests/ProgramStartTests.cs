@@ -129,11 +129,12 @@ namespace InHouseLibs.Tests
                 return true;
             });
 
-            // The refusal's message box, over the dialog that stays open.
+            // The dialog and the refusal's message box over it, and no other window (none at all while another
+            // MiveNor holds the single-instance lock).
+            Assert.Equal(new[] { "LiteRegistrationDefaultGUI", "MessageBoxForm" }, windows);
             Assert.Equal("Registration", refusal);
             Assert.True(openAfterRefusal);
-            // Nothing was stored, and the start ended before the trial began and any other window opened.
-            Assert.Equal(new[] { "LiteRegistrationDefaultGUI", "MessageBoxForm" }, windows);
+            // Nothing was stored, and the start ended before the trial began.
             Assert.Null(Config.SettingsKeeper.GetEntry(Config.SettingsKeeper.AppName + ".Registration.EMail"));
             Assert.Null(Config.Installed);
         }
