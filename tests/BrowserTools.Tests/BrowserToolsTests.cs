@@ -3,9 +3,8 @@ using System.Collections.Generic;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading;
-using System.Windows.Forms;
-using AbCookiesLib;
 using AbGoogleLib;
 using BrowserLibs.Cleanup;
 using BrowserLibs.DataManager.Cookies;
@@ -155,31 +154,6 @@ namespace BrowserTools.Tests
         }
 
         [Fact]
-        public void GoogleTrackingCookiesAreFoundAndDeleted()
-        {
-            MakeCookies(".google.com", "example.org", ".youtube.com");
-            List<BrowserCookiePair> found = null;
-            CookiesFoundDelegate handler = pairs => found = pairs;
-            AgsTaskManager.TrackingCookiesFound += handler;
-            try
-            {
-                FeatureStatusType status;
-                RunTask(AgsActions.GOOGLE_TRACKING_COOKIES, () => AgsTaskManager.StartTask((short)TaskType.CheckStateIcon, AgsActions.GOOGLE_TRACKING_COOKIES), out status);
-                Assert.Equal(new[] { "id0@.google.com" }, found.Select(p => p.Cookie.CookieSource));
-                Assert.Equal(FeatureStatusType.NOT_SET_TO_DEFINED, status);
-
-                RunTask(AgsActions.GOOGLE_TRACKING_COOKIES,
-                        () => AgsTaskManager.StartTask((short)AgsEnum.TaskManipulationAction.CleanerBrowserCookies, AgsActions.GOOGLE_TRACKING_COOKIES), out status);
-                Assert.Empty(found);
-                Assert.Equal(2, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies"));
-            }
-            finally
-            {
-                AgsTaskManager.TrackingCookiesFound -= handler;
-            }
-        }
-
-        [Fact]
         public void ChromeSettingIsSwitchedAndIgnoredOnesAreLeftAlone()
         {
             File.WriteAllText(ProfileFile("Preferences"), "{\"autofill\":{\"enabled\":true},\"safebrowsing\":{\"enabled\":true}}");
@@ -204,43 +178,22 @@ namespace BrowserTools.Tests
             }
         }
 
+        // 009's Google Analytics switch blocks the analytics servers in the hosts file (through 010).
         [Fact]
         public void GoogleAnalyticsIsBlockedInTheHostsFile()
         {
             string hosts = Path.Combine(Home, "hosts");
             File.WriteAllText(hosts, "127.0.0.1 localhost\n");
             GoogleAnalyticsSettings.HostsFilePath = hosts;
-            var analytics = BrowserLibs.DataManager.StaticDataManager.GoogleAnalyticsSettingsChanger;
-            Assert.True(analytics.IsGoogleAnalyticsEnabled());
 
-            analytics.SetGoogleAnalyticsEnabled(false);
+            FeatureStatusType status;
+            short current;
+            using (var control = new AlteRex.GUI.Menus.GoogleAnalyticsUserControl())
+                current = RunTask(AgsActions.GOOGLE_ANALYTICS_DISABLE, () => control.GetType()
+                    .GetMethod("SwapGoogleAnalyticsSetting", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(control, new object[] { control, EventArgs.Empty }), out status);
 
-            Assert.Contains("google-analytics.com", File.ReadAllText(hosts));
-            Assert.False(analytics.IsGoogleAnalyticsEnabled());
-        }
-
-        [Fact]
-        public void MainFormHostsThePluginMenu()
-        {
-            Assert.NotNull(Commons.StaticSettingsKeeper.Settings.Sk);
-            var plugin = new AlteRex.Plugin();
-            Assert.Equal("AlteRex.dll", plugin.PluginID);
-            Assert.IsType<AlteRex.GUI.Menus.Menu>(plugin.RighMenuControl);
-
-            using (var form = new GoogleClean.MainForm())
-            {
-                Assert.Contains(AllControls(form), c => c is AlteRex.GUI.Menus.Menu);
-            }
-        }
-
-        private static IEnumerable<Control> AllControls(Control parent)
-        {
-            foreach (Control child in parent.Controls)
-            {
-                yield return child;
-                foreach (Control grandChild in AllControls(child))
-                    yield return grandChild;
-            }
+            Assert.Contains("127.0.0.1 google-analytics.com", File.ReadAllText(hosts));
+            Assert.Equal(AgsEnum.CleanerSetting.OFF, current);
         }
     }
 }

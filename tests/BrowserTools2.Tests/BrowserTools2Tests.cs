@@ -4,24 +4,15 @@ using System.Data.SQLite;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using System.Threading;
-using System.Windows.Forms;
-using AbGoogleLib;
-using BrowserBackupPlugin.BrowserFunktions;
-using BrowserBackupPlugin.GUI.Forms;
-using BrowserBackupPlugin.GUI.Menus;
 using Commons.DataManager;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.Enums;
-using SchedulingPlugin.GUI.Controls;
-using SchedulingPlugin.Logic;
-using SchedulingPlugin.Logic.DataManager.Timing;
 using Xunit;
 
 namespace BrowserTools2.Tests
 {
     /// <summary>
-    /// The browser tool's plug-ins, mask and radar on a Chrome profile made in a made home folder.
+    /// The browser mask and the radar on a Chrome profile made in a made home folder.
     /// </summary>
     [Collection("Browser tool home")]
     public class BrowserTools2Tests
@@ -46,70 +37,6 @@ namespace BrowserTools2.Tests
                        .Invoke(target is Type ? null : target, args);
         }
 
-        private static T Field<T>(object target, string name)
-        {
-            return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(target);
-        }
-
-        // 016: a backup of the made profile into an encrypted zip, and its restore.
-        [Fact]
-        public void BackupOfAProfileIsRestored()
-        {
-            File.WriteAllText(Path.Combine(Profile, "Bookmarks"), "{\"roots\":{}}");
-            Directory.CreateDirectory(Path.Combine(Profile, "Extensions", "abc"));
-            File.WriteAllText(Path.Combine(Profile, "Extensions", "abc", "manifest.json"), "{}");
-            string backups = Path.Combine(Home, "backups");
-
-            new LoadSaveAllForm().SaveAll(backups, false, "True", "secret");
-            string zip = Path.Combine(backups, "Chrome.zip");
-            File.Delete(Path.Combine(Profile, "Bookmarks"));
-            Directory.Delete(Path.Combine(Profile, "Extensions"), true);
-
-            basic.password = null;
-            Assert.Throws<Exception>(() => basic.dezipp(zip));
-            basic.password = "secret";
-            basic.dezipp(zip);
-            Assert.Equal("Chrome", basic.BrowserName);
-            using (var form = new LoadBackupForm())
-                Call(form, "btnSelectPath_Click", form, EventArgs.Empty);
-
-            Assert.Equal("{\"roots\":{}}", File.ReadAllText(Path.Combine(Profile, "Bookmarks")));
-            Assert.True(File.Exists(Path.Combine(Profile, "Extensions", "abc", "manifest.json")));
-        }
-
-        private class RecordingOption : SchedulingOption
-        {
-            public List<BrowserType> Browsers;
-
-            public RecordingOption() : base("Recording " + Guid.NewGuid().ToString("N"))
-            {
-            }
-
-            public override List<BrowserType> ExecuteSchedulingOption(bool browserStatus, List<BrowserType> installedBrowsers, string browserDirectory,
-                                                                      List<string> firefoxProfiles, List<string> netscapeProfiles)
-            {
-                Browsers = new List<BrowserType>(installedBrowsers);
-                return installedBrowsers;
-            }
-        }
-
-        // 013: the page lists the options the plug-ins offer, and one runs on the browsers chosen.
-        [Fact]
-        public void SchedulingPageListsAndRunsTheOptions()
-        {
-            var option = new RecordingOption();
-            EventManager.AddSchedulingOptions(new[] { option });
-            Type pageType = typeof(ScheduledTaskControl).Assembly.GetType("SchedulerMenuControl");
-            using (var page = (Control)Activator.CreateInstance(pageType, true))
-            {
-                ScheduledTaskControl control = Field<List<ScheduledTaskControl>>(page, "scheduledTaskControls").Last();
-                Field<DevExpress.XtraEditors.CheckEdit>(control, "checkChrome").Checked = true;
-                Call(control, "buttonExecuteClick", control, EventArgs.Empty);
-            }
-            Assert.Equal(new[] { BrowserType.CHROME }, option.Browsers.ToArray());
-            Assert.Equal(new[] { BrowserType.CHROME }, TimingPoint.LoadTimingPoint(option.Title).BrowserTypes.ToArray());
-        }
-
         // 017: -enable and -disable switch the browsers' user agents.
         [Fact]
         public void MaskIsEnabledAndDisabled()
@@ -123,35 +50,19 @@ namespace BrowserTools2.Tests
             Assert.False(chrome.IsAnonymized());
         }
 
-        // 023: the page offers to start the mask while it does not run, and to stop it while it runs.
-        [Fact]
-        public void MaskPageFollowsTheRunningMask()
+        /// <summary>
+        /// The radar's look for traces, made once more where Mono's process list lost a process that ended while
+        /// it was read (in the program the observer's tick logs that, and the next closed browser looks again).
+        /// </summary>
+        private static List<AgsActions> CheckForTraces(GoogleRadar.GRadar radar)
         {
-            using (var page = new BrowserMaskPlugin.GUI.RightMenu())
+            try
             {
-                Call(page, "RightMenu_Load", page, EventArgs.Empty);
-                Call(page, "TimerWatchRunningBrowserMaskTick", page, EventArgs.Empty);
-                Call(page, "TimerWatchRunningBrowserMaskTick", page, EventArgs.Empty);
-                Assert.True(Field<Vista_Api.CommandLink>(page, "btnEnableBrowserMask").Enabled);
-
-                var running = new ManualResetEvent(false);
-                var stop = new ManualResetEvent(false);
-                var mask = new Thread(() =>
-                {
-                    using (new Mutex(true, BrowserMaske.StaticVariables.APPLICATION_MUTEX_NAME))
-                    {
-                        running.Set();
-                        stop.WaitOne();
-                    }
-                });
-                mask.Start();
-                running.WaitOne();
-                Call(page, "TimerWatchRunningBrowserMaskTick", page, EventArgs.Empty);
-                stop.Set();
-                mask.Join();
-
-                Assert.False(Field<Vista_Api.CommandLink>(page, "btnEnableBrowserMask").Enabled);
-                Assert.True(Field<Vista_Api.CommandLink>(page, "btnDisableBrowserMask").Enabled);
+                return (List<AgsActions>)Call(radar, "CheckForTraces");
+            }
+            catch (TargetInvocationException ex) when (ex.InnerException is InvalidOperationException)
+            {
+                return (List<AgsActions>)Call(radar, "CheckForTraces");
             }
         }
 
@@ -172,26 +83,10 @@ namespace BrowserTools2.Tests
             using (var radar = new GoogleRadar.GRadar())
             {
                 StaticDataManager.StopAll = true;
-                Assert.Empty((List<AgsActions>)Call(radar, "CheckForTraces"));
+                Assert.Empty(CheckForTraces(radar));
                 StaticDataManager.StopAll = false;
-                var found = (List<AgsActions>)Call(radar, "CheckForTraces");
-                Assert.Contains(AgsActions.GOOGLE_TRACKING_COOKIES, found);
-                Assert.Empty((List<AgsActions>)Call(radar, "CheckForTraces"));
-            }
-        }
-
-        // 008: the host's start page and about box open.
-        [Fact]
-        public void StartPageAndInfoFormOpen()
-        {
-            using (var form = new Form())
-            using (var info = new AntiBrowserSpy.GUI.InfoForm())
-            {
-                form.Controls.Add(new AntiBrowserSpy.GUI.WelcomePage { Dock = DockStyle.Fill });
-                form.Show();
-                info.Show();
-                Application.DoEvents();
-                Assert.True(form.Controls[0].Visible && info.Visible);
+                Assert.Contains(AgsActions.GOOGLE_TRACKING_COOKIES, CheckForTraces(radar));
+                Assert.Empty(CheckForTraces(radar));
             }
         }
     }

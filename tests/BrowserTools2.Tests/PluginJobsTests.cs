@@ -84,7 +84,8 @@ namespace BrowserTools2.Tests
             }
         }
 
-        // 013: the cleaner enabled on the page for Chrome runs when the time set in the scheduler window comes.
+        // 013: the cleaner enabled on the page for Chrome runs when the time set in the scheduler window comes, and
+        // at once from its button.
         [Fact]
         public void ScheduleSetOnThePageRunsTheCleanerAtItsTime()
         {
@@ -112,6 +113,11 @@ namespace BrowserTools2.Tests
                 ScheduleTask.RunDueTasks(at.AddMinutes(1));
                 Assert.True(cleaner.Ran.WaitOne(10000));
                 Assert.Equal(new[] { BrowserType.CHROME }, cleaner.Browsers.ToArray());
+
+                // The task's own button runs it at once.
+                cleaner.Ran.Reset();
+                Field<SimpleButton>(task, "buttonExecute").PerformClick();
+                Assert.True(cleaner.Ran.WaitOne(0));
             }
         }
 
