@@ -11,8 +11,9 @@ namespace Commons.Helper
     {
         private static readonly object locker = new object();
 
-        public static string LogfileFolder = "Anti-Browser-Spy";
-        public static string LogfileName = "Anti-Browser-Spy.log";
+        // Where the browser tool's info window (008's InfoForm) opens the log: LocalApplicationData\AbGoogleLogFile.txt.
+        public static string LogfileFolder = "";
+        public static string LogfileName = "AbGoogleLogFile.txt";
 
         public static string LogfilePath
         {

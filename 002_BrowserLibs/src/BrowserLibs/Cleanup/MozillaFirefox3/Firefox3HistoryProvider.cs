@@ -188,9 +188,13 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                         // Only the first row matters, so the loop returns on its first pass.
                         while (dataReader.Read())
                         {
+                            // The reader is closed first: an open reader keeps its read lock on the file after the
+                            // connection is closed, and the history delete that follows would wait for it.
+                            dataReader.Close();
                             dbcon.Close();
                             return true;
                         }
+                        dataReader.Close();
                         dbcon.Close();
                     }
                 }
