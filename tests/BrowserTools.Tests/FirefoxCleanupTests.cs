@@ -69,6 +69,7 @@ namespace BrowserTools.Tests
 
             // As 044's main window does at its start: the only profile is the one cleaned.
             UserProfileFinder.InitUserProfiles(false);
+            Assert.True(HistroyDataManager.isCleanupNeeded(BrowserType.FIREFOX_3));
             HistroyDataManager.DeleteHistroy(BrowserType.FIREFOX_3);
             CookieDataManager.GetCookieProvider(BrowserType.FIREFOX_3).DeleteCookiesList(null);
 
