@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Reflection;
+using System.Runtime.ExceptionServices;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
 using DevExpress.XtraEditors;
@@ -128,7 +129,8 @@ namespace Obrotia.MoneyManager
                 }
                 catch (TargetInvocationException e)
                 {
-                    throw e.InnerException;
+                    // Rethrown with its own stack, so that bug reports keep the inner frames.
+                    ExceptionDispatchInfo.Capture(e.InnerException).Throw();
                 }
             }
         }

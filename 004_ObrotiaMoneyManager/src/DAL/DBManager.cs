@@ -56,6 +56,8 @@ namespace Obrotia.MoneyManager.DAL
                 String language = FillSQL.CreateDB(prof.DataLocationPath, password);
                 if (language != null)
                     prof.CategoryLanguage = language;
+                // The profile's bank-contact folder, which the online-banking screens list.
+                Directory.CreateDirectory(Config.getBankFolder(prof.Name));
             }
             else
             {
