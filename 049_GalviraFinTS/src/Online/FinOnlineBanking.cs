@@ -1054,7 +1054,8 @@ namespace Galvira.FinTS.Online
 
 					// The sync flag takes effect on the first pass only. A contact with
 					// CustSysStat 0 needs no customer system ID and can go straight to Standard;
-					// otherwise the first pass is Anonymous to collect parameters.
+					// otherwise the first pass is Anonymous to collect parameters. A contact
+					// without a customer system ID gets one in a SyncCustSysID pass.
 					if (fSyncDialog)
 					{
 						// With a sync dialog, we don't yet know which security
@@ -1067,7 +1068,7 @@ namespace Galvira.FinTS.Online
 					else
 					{
 						nDialogType = aContact.NeedCustSysID ?
-							FinDialogType.Anonymous : FinDialogType.Standard;
+							FinDialogType.SyncCustSysID : FinDialogType.Standard;
 					}
 
                     FinMessageResult nInitMsgResult;
@@ -1103,9 +1104,9 @@ namespace Galvira.FinTS.Online
                     {
                     case FinMessageResult.Success:
                         // The bank still has no customer system ID for this contact even after the
-                        // anonymous pass, so another pass would get the same answer and the loop
+                        // SyncCustSysID pass, so another pass would get the same answer and the loop
                         // stops.
-                        if (aContact.NeedCustSysID)
+                        if (aContact.NeedCustSysID && (nDialogType != FinDialogType.Anonymous))
                         {
                             nRetryCount = 0;
                             break;
