@@ -196,6 +196,16 @@ namespace Galvira.FinTS.Admin
 		{
 			PanelFinish = true;
 		}
+
+		/// <summary>
+		/// Ein Bankzugang ohne Bezeichnung erhält einen freien Namen nach der Bank (oder der BLZ).
+		/// </summary>
+		internal override bool OnPanelNext(FinWizardForm aWiz)
+		{
+			if (aWiz.Contact.ContactName == null)
+				aWiz.Contact.ContactName = aWiz.Admin.SuggestNewContactName(aWiz.BankInfo != null ? aWiz.BankInfo.BankName : aWiz.Contact.BankCode);
+			return true;
+		}
 	}
 
 	/// <summary>
