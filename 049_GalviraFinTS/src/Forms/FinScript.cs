@@ -60,7 +60,11 @@ namespace Galvira.FinTS.Forms
 			// Skriptobjekte laden...
 
 			m_aDocket = new FinDocketForm();
-			FinCredentialForm  aCredentialForm = new FinCredentialForm(aParentWindow);
+			// The docket stays above the parent, which is disabled while the script runs, and the
+			// PIN prompt above the docket: a closing prompt activates the parent, which otherwise
+			// (under Mono) covers the docket.
+			m_aDocket.TopMost = true;
+			FinCredentialForm  aCredentialForm = new FinCredentialForm(m_aDocket);
 			FinTanProcForm aTanProcFrom = new FinTanProcForm();
 			// One FinTanProcForm instance is passed for both TAN-related arguments.
 			m_aBanking = new FinOnlineBanking(m_aDocket, aCredentialForm, aTanProcFrom, aTanProcFrom);
