@@ -75,16 +75,18 @@ namespace DevExpress.XtraEditors
         protected override Control CreateInner()
         {
             var c = new ComboBox { IntegralHeight = false };
-            c.SelectedIndexChanged += (s, e) =>
-            {
-                if (Syncing) return;
-                SetEditValue(ItemValue(c.SelectedItem), false);
-                Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
-            };
+            c.SelectedIndexChanged += (s, e) => { if (!Syncing) SetEditValue(ItemValue(c.SelectedItem), false); };
             c.TextChanged += (s, e) => { if (!Syncing && c.DropDownStyle == ComboBoxStyle.DropDown && c.SelectedIndex < 0) SetEditValue(c.Text, false); };
             c.DropDown += (s, e) => OnNativePopup();
             c.DropDownClosed += (s, e) => OnNativeCloseUp();
             return c;
+        }
+
+        // An item chosen by the user or by code (SelectedIndex, SelectedItem, EditValue) raises SelectedIndexChanged.
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            if (SelectedIndex >= 0) Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
         }
 
         protected virtual IList SourceItems => Properties.Items;
