@@ -1,3 +1,4 @@
+using System;
 using System.Diagnostics;
 using System.Net.NetworkInformation;
 
@@ -10,7 +11,11 @@ namespace AbCommons.Internet
         /// </summary>
         public static void OpenURL(string url)
         {
-            Process.Start(url);
+            // Mono hands an address to no desktop opener; on Linux xdg-open (Debian's xdg-utils) plays that part.
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+                Process.Start("xdg-open", "\"" + url + "\"");
+            else
+                Process.Start(url);
         }
 
         /// <summary>
