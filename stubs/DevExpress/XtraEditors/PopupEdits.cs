@@ -79,7 +79,6 @@ namespace DevExpress.XtraEditors
             {
                 if (Syncing) return;
                 SetEditValue(ItemValue(c.SelectedItem), false);
-                Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
                 // Mono's drop-down list raises no TextChanged when the item chosen changes its text.
                 if (c.DropDownStyle == ComboBoxStyle.DropDownList) OnTextChanged(EventArgs.Empty);
             };
@@ -87,6 +86,13 @@ namespace DevExpress.XtraEditors
             c.DropDown += (s, e) => OnNativePopup();
             c.DropDownClosed += (s, e) => OnNativeCloseUp();
             return c;
+        }
+
+        // An item chosen by the user or by code (SelectedIndex, SelectedItem, EditValue) raises SelectedIndexChanged.
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            if (SelectedIndex >= 0) Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
         }
 
         protected virtual IList SourceItems => Properties.Items;
