@@ -69,7 +69,8 @@ namespace RalreVex.Tests
         {
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"SOFTWARE\Obrotia\CPS").DeleteSubKeyTree("Stationery", false);
             StationeryDocument document = new StationeryDocument { CurrentIndex = 0 };
-            using (StationeryControl editor = new StationeryControl(document, null))
+            using (RalreVexMainForm viewer = new RalreVexMainForm())
+            using (StationeryControl editor = new StationeryControl(document, viewer))
             {
                 editor.m_ctrlFamily = new BarEditItem();
                 editor.m_ctrlStyle = new BarEditItem();
