@@ -10,11 +10,13 @@ namespace DevExpress.LookAndFeel
     public class UserLookAndFeel
     {
         string skinName = "DevExpress Style";
+        UserLookAndFeel parent;
         public UserLookAndFeel() { }
         public UserLookAndFeel(object owner) { }
 
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
-        public UserLookAndFeel ParentLookAndFeel { get; set; }
+        // A control's look follows the default look unless a parent is set.
+        public UserLookAndFeel ParentLookAndFeel { get { return parent ?? (this == Default ? null : Default); } set { parent = value; } }
         public bool UseDefaultLookAndFeel { get; set; } = true;
         public bool UseWindowsXPTheme { get; set; }
         public LookAndFeelStyle Style { get; set; } = LookAndFeelStyle.Skin;
