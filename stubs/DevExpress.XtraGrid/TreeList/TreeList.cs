@@ -1,6 +1,6 @@
 // Stands in for DevExpress.XtraTreeList: a TreeList over a Windows Forms TreeView. Nodes carry one value per column
 // (AppendNode) or the record they were made from (DataSource with KeyFieldName/ParentFieldName); a node shows the
-// text of the first visible column. Prints and exports its nodes as a table.
+// texts of the visible columns side by side. Prints and exports its nodes as a table.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -109,6 +109,7 @@ namespace DevExpress.XtraTreeList
             View.GotFocus += (s, e) => OnGotFocus(e);
             View.LostFocus += (s, e) => OnLostFocus(e);
             View.ItemDrag += (s, e) => { if (OptionsBehavior.DragNodes) View.DoDragDrop(e.Item, DragDropEffects.Move); };
+            View.DrawNode += (s, e) => DrawNode(e);
         }
 
         public TreeListColumnCollection Columns { get; private set; }
@@ -227,7 +228,41 @@ namespace DevExpress.XtraTreeList
             get { return Columns.Cast<TreeListColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex); }
         }
 
-        internal void ColumnsChanged() { foreach (var n in AllNodes()) n.UpdateText(); }
+        internal void ColumnsChanged()
+        {
+            View.DrawMode = VisibleColumns.Skip(1).Any() ? TreeViewDrawMode.OwnerDrawText : TreeViewDrawMode.Normal;
+            foreach (var n in AllNodes()) n.UpdateText();
+        }
+
+        // Columns sit side by side from the node's left edge; with AutoWidth they share the room left of the tree.
+        internal List<Tuple<TreeListColumn, int, int>> ColumnBounds(int left)
+        {
+            var cols = VisibleColumns.ToList();
+            int total = cols.Sum(c => c.Width), room = View.ClientSize.Width - left, x = left;
+            var bounds = new List<Tuple<TreeListColumn, int, int>>();
+            foreach (var c in cols)
+            {
+                int w = OptionsView.AutoWidth && total > 0 && room > total ? c.Width * room / total : c.Width;
+                bounds.Add(Tuple.Create(c, x, w));
+                x += w;
+            }
+            return bounds;
+        }
+
+        void DrawNode(DrawTreeNodeEventArgs e)
+        {
+            var n = e.Node.Tag as TreeListNode;
+            if (n == null || e.Bounds.IsEmpty) { e.DrawDefault = true; return; }
+            bool selected = (e.State & TreeNodeStates.Selected) != 0 && OptionsSelection.EnableAppearanceFocusedRow;
+            var row = new Rectangle(e.Bounds.Left, e.Bounds.Top, Math.Max(e.Bounds.Width, View.ClientSize.Width - e.Bounds.Left), e.Bounds.Height);
+            using (var back = new SolidBrush(selected ? SystemColors.Highlight : View.BackColor)) e.Graphics.FillRectangle(back, row);
+            foreach (var b in ColumnBounds(e.Bounds.Left))
+            {
+                var fore = selected ? SystemColors.HighlightText : b.Item1.ColumnEdit is RepositoryItemHyperLinkEdit ? Color.Blue : View.ForeColor;
+                TextRenderer.DrawText(e.Graphics, n.GetDisplayText(b.Item1), e.Node.NodeFont ?? View.Font, new Rectangle(b.Item2, e.Bounds.Top, b.Item3, e.Bounds.Height),
+                    fore, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
+            }
+        }
         internal void RaiseCellValueChanged(TreeListNode node, TreeListColumn column, object value) { CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(node, column, value)); }
 
         internal static object Field(object record, string field)
@@ -292,11 +327,8 @@ namespace DevExpress.XtraTreeList
             }
             if (info.Node != null)
             {
-                // Columns sit side by side in the node's text, the first one from the node's left edge.
-                var cols = VisibleColumns.ToList();
-                int x = h.Node.Bounds.Left;
-                info.Column = cols.FirstOrDefault();
-                foreach (var c in cols) { if (pt.X >= x) info.Column = c; x += c.Width; }
+                info.Column = VisibleColumns.FirstOrDefault();
+                foreach (var b in ColumnBounds(h.Node.Bounds.Left)) if (pt.X >= b.Item2) info.Column = b.Item1;
             }
             return info;
         }
