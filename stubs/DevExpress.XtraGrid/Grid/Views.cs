@@ -120,7 +120,9 @@ namespace DevExpress.XtraGrid.Views.Base
         public string Name { get; set; }
         public object Tag { get; set; }
         public virtual GridControl GridControl { get { return grid; } set { if (grid == value) return; grid = value; OnGridChanged(); } }
-        public string ActiveFilterString { get; set; } = "";
+        string filter = "";
+        public string ActiveFilterString { get { return filter; } set { filter = value ?? ""; OnFilterChanged(); } }
+        protected virtual void OnFilterChanged() { }
         public bool IsLoading { get; private set; }
         public DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions OptionsPrint { get; } = new DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions();
         public OptionsLayoutGrid OptionsLayout { get; } = new OptionsLayoutGrid();
@@ -402,6 +404,7 @@ namespace DevExpress.XtraGrid.Views.Base
                     CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(e.RowIndex, g.Columns[e.ColumnIndex].Tag as GridColumn, g.Rows[e.RowIndex].Cells[e.ColumnIndex].Value));
             };
             g.CurrentCellDirtyStateChanged += (s, e) => { if (g.CurrentCell is DataGridViewCheckBoxCell) g.CommitEdit(DataGridViewDataErrorContexts.Commit); };
+            g.DataBindingComplete += (s, e) => { if (GridControl.MainView == this && ActiveFilterString.Length > 0) ApplyFilter(); };
             g.CurrentCellChanged += (s, e) =>
             {
                 if (GridControl.MainView != this) return;
@@ -433,11 +436,57 @@ namespace DevExpress.XtraGrid.Views.Base
             RefreshData();
         }
 
+        // The view shows only the rows that its filter lets through; the criteria are read as a DataView row filter
+        // over the rows' fields.
+        protected override void OnFilterChanged() { ApplyFilter(); }
+
+        void ApplyFilter()
+        {
+            var g = Dgv;
+            var l = DataSource;
+            if (g == null || l == null) return;
+            // A grid that a filter left empty is bound again, and the binding applies the filter anew.
+            if (g.DataSource == null) { GridControl.Bind(); return; }
+            if (g.Rows.Count != l.Count) return;
+            var pass = new bool[l.Count];
+            if (string.IsNullOrWhiteSpace(ActiveFilterString)) for (int i = 0; i < pass.Length; i++) pass[i] = true;
+            else
+            {
+                var table = new System.Data.DataTable();
+                var props = GridControl.ItemProperties().Cast<PropertyDescriptor>().Where(p => !table.Columns.Contains(p.Name)).ToList();
+                foreach (var p in props) table.Columns.Add(p.Name, Plain(p.PropertyType));
+                var unbound = Columns.Cast<GridColumn>().Where(c => !string.IsNullOrEmpty(c.FieldName) && !table.Columns.Contains(c.FieldName)).ToList();
+                foreach (var c in unbound) table.Columns.Add(c.FieldName, typeof(string));
+                var index = new Dictionary<System.Data.DataRow, int>();
+                for (int i = 0; i < l.Count; i++)
+                {
+                    var values = props.Select(p => p.GetValue(l[i])).Select((v, k) => v == null ? DBNull.Value : table.Columns[k].DataType == typeof(string) ? Convert.ToString(v) : v)
+                        .Concat(unbound.Select(c => (object)Convert.ToString(ValueOf(l[i], i, c)))).ToArray();
+                    index[table.Rows.Add(values)] = i;
+                }
+                foreach (var row in table.Select(ActiveFilterString)) pass[index[row]] = true;
+            }
+            // The row at the binding's position can't be hidden: the position moves to the first row shown, and a
+            // filter that lets no row through empties the grid.
+            int first = Array.IndexOf(pass, true);
+            if (first < 0) { g.DataSource = null; return; }
+            var position = g.BindingContext?[g.DataSource, g.DataMember ?? ""];
+            if (position != null && position.Position >= 0 && position.Position < pass.Length && !pass[position.Position]) position.Position = first;
+            for (int i = 0; i < pass.Length; i++) if (g.Rows[i].Visible != pass[i]) g.Rows[i].Visible = pass[i];
+        }
+
+        static Type Plain(Type type)
+        {
+            var t = Nullable.GetUnderlyingType(type) ?? type;
+            return t.IsPrimitive || t == typeof(decimal) || t == typeof(DateTime) || t == typeof(string) ? t : typeof(string);
+        }
+
         internal void AddTo(PrintDoc doc)
         {
             var cols = VisibleColumns.ToList();
             var t = new PrintTable { Title = ViewCaption, Headers = cols.Select(c => c.GetTextCaption()).ToArray() };
-            for (int r = 0; r < RowCount; r++) t.Rows.Add(cols.Select(c => GetRowCellDisplayText(r, c)).ToArray());
+            var g = Dgv;
+            for (int r = 0; r < RowCount; r++) if (g == null || r >= g.Rows.Count || g.Rows[r].Visible) t.Rows.Add(cols.Select(c => GetRowCellDisplayText(r, c)).ToArray());
             doc.AddTable(t);
         }
 
@@ -547,7 +596,27 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void ShowCustomizationForm() { }
         public void HideCustomizationForm() { }
         public void DestroyCustomization() { }
-        public void ShowFilterEditor(GridColumn column) { }
+        // The filter editor shows the view's criteria as text, a new one for the column given, to edit and apply.
+        public void ShowFilterEditor(GridColumn column)
+        {
+            using (var f = new Form { Text = "Filter", Width = 560, Height = 170, StartPosition = FormStartPosition.CenterParent, MinimizeBox = false, MaximizeBox = false })
+            {
+                var fields = new Label { Dock = DockStyle.Top, Height = 36, Padding = new Padding(6), Text = string.Join(" ", VisibleColumns.Where(c => !string.IsNullOrEmpty(c.FieldName)).Select(c => "[" + c.FieldName + "]")) };
+                var text = new TextBox { Dock = DockStyle.Top, Text = ActiveFilterString.Length > 0 || column == null ? ActiveFilterString : "[" + column.FieldName + "] Like '%%'" };
+                var ok = new Button { Text = "OK", Width = 80, Height = 26, Top = 80, Left = 360 };
+                var cancel = new Button { Text = "Cancel", Width = 80, Height = 26, Top = 80, Left = 450, DialogResult = DialogResult.Cancel };
+                ok.Click += (s, e) =>
+                {
+                    string before = ActiveFilterString;
+                    try { ActiveFilterString = text.Text; f.DialogResult = DialogResult.OK; }
+                    catch (Exception ex) { ActiveFilterString = before; MessageBox.Show(f, ex.Message, f.Text); }
+                };
+                f.Controls.AddRange(new Control[] { ok, cancel, text, fields });
+                f.AcceptButton = ok;
+                f.CancelButton = cancel;
+                f.ShowDialog(GridControl?.FindForm());
+            }
+        }
 
         public ViewInfo.GridHitInfo CalcHitInfo(Point pt)
         {
