@@ -21,7 +21,17 @@ namespace DevExpress.XtraGrid.Columns
 
         public string Name { get; set; }
         public string FieldName { get; set; } = "";
-        public string Caption { get { return caption; } set { caption = value; Changed(); } }
+        // A caption change sets the header only.
+        public string Caption
+        {
+            get { return caption; }
+            set
+            {
+                caption = value;
+                var g = View?.GridControl?.Grid;
+                if (g != null) foreach (System.Windows.Forms.DataGridViewColumn c in g.Columns) if (c.Tag == this) c.HeaderText = GetTextCaption();
+            }
+        }
         public string ToolTip { get; set; }
         public object Tag { get; set; }
         public bool Visible

@@ -88,6 +88,11 @@ namespace DevExpress.XtraGrid
         {
             var ds = dataSource;
             Grid.DataSource = null;
+            // Under Mono a list that lost rows leaves its binding's position past its end, and moving it from there
+            // fails: the position is set back to the last row.
+            var position = ds == null ? null : Grid.BindingContext?[ds, dataMember] as CurrencyManager;
+            if (position != null && position.Position >= position.Count)
+                typeof(CurrencyManager).GetField("listposition", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.SetValue(position, position.Count - 1);
             Grid.DataSource = ds;
             Grid.Refresh();
         }
