@@ -266,7 +266,8 @@ namespace DevExpress.XtraGrid.Views.Base
         internal string DisplayText(int rowHandle, GridColumn column, object value)
         {
             if (column == null) return "";
-            string text = column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(value) : column.DisplayFormat.GetDisplayText(value);
+            // An image has no text.
+            string text = value is Image ? "" : column.ColumnEdit != null ? column.ColumnEdit.GetDisplayText(value) : column.DisplayFormat.GetDisplayText(value);
             if (CustomColumnDisplayText != null)
             {
                 var e = new CustomColumnDisplayTextEventArgs(rowHandle, column, value, text);

@@ -100,18 +100,22 @@ namespace DevExpress.XtraPrinting
             Y = (Pages.Count - 1) * Usable + Pages[Pages.Count - 1].Items.Last().Rect.Bottom - Margins.Top + 10;
         }
 
-        public void Draw(Graphics g, int index)
+        // A printer page is drawn in points: Mono's printer graphics place text in points where the display unit
+        // is a hundredth of an inch, and clip text away (whole lines are laid out in the item, unclipped).
+        public void Draw(Graphics g, int index, bool printer = false)
         {
             if (index >= Pages.Count) return;
-            g.PageUnit = GraphicsUnit.Display;
+            g.PageUnit = printer ? GraphicsUnit.Point : GraphicsUnit.Display;
+            float k = printer ? 0.72f : 1f;
             foreach (var it in Pages[index].Items)
             {
-                if (it.Image != null) g.DrawImage(it.Image, it.Rect);
-                else if (it.Line) using (var p = new Pen(it.Color)) g.DrawLine(p, it.Rect.Left, it.Rect.Top, it.Rect.Right, it.Rect.Bottom);
+                var r = new RectangleF(it.Rect.X * k, it.Rect.Y * k, it.Rect.Width * k, it.Rect.Height * k);
+                if (it.Image != null) g.DrawImage(it.Image, r);
+                else if (it.Line) using (var p = new Pen(it.Color)) g.DrawLine(p, r.Left, r.Top, r.Right, r.Bottom);
                 else if (it.Text != null)
                     using (var b = new SolidBrush(it.Color))
-                    using (var f = new StringFormat { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter })
-                        g.DrawString(it.Text, it.Font ?? BodyFont, b, it.Rect, f);
+                    using (var f = new StringFormat(StringFormatFlags.NoClip | StringFormatFlags.LineLimit) { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter })
+                        g.DrawString(it.Text, it.Font ?? BodyFont, b, r, f);
             }
         }
 
@@ -120,7 +124,7 @@ namespace DevExpress.XtraPrinting
             var pd = new PrintDocument();
             int page = 0;
             pd.BeginPrint += (s, e) => page = 0;
-            pd.PrintPage += (s, e) => { Draw(e.Graphics, page++); e.HasMorePages = page < Pages.Count; };
+            pd.PrintPage += (s, e) => { Draw(e.Graphics, page++, pd.PrintController?.IsPreview != true); e.HasMorePages = page < Pages.Count; };
             return pd;
         }
 
@@ -204,7 +208,7 @@ namespace DevExpress.XtraPrinting
         public void ExportPdf(string path)
         {
             var objs = new List<byte[]>();
-            var latin = Encoding.GetEncoding("iso-8859-1");
+            var latin = Encoding.GetEncoding(1252); // the WinAnsi encoding of the font, with €
             Func<string, int> add = s => { objs.Add(latin.GetBytes(s)); return objs.Count; };
             add("<</Type/Catalog/Pages 2 0 R>>");
             add("");
