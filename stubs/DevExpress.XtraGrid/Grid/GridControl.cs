@@ -84,17 +84,33 @@ namespace DevExpress.XtraGrid
             catch (ArgumentException) { Grid.DataSource = null; }
         }
 
+        bool refreshing;
         public void RefreshDataSource()
         {
-            var ds = dataSource;
-            Grid.DataSource = null;
-            // Under Mono a list that lost rows leaves its binding's position past its end, and moving it from there
-            // fails: the position is set back to the last row.
-            var position = ds == null ? null : Grid.BindingContext?[ds, dataMember] as CurrencyManager;
-            if (position != null && position.Position >= position.Count)
-                typeof(CurrencyManager).GetField("listposition", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.SetValue(position, position.Count - 1);
-            Grid.DataSource = ds;
-            Grid.Refresh();
+            // The open cell edit is ended first, once the commit under way is done if the grid is committing it; a
+            // refresh that the committed value asks for is this one.
+            if (refreshing) return;
+            refreshing = true;
+            if (Grid.IsCurrentCellInEditMode && Grid.IsHandleCreated) Grid.BeginInvoke(new Action(Rebind));
+            else Rebind();
+        }
+
+        void Rebind()
+        {
+            try
+            {
+                Grid.EndEdit();
+                var ds = dataSource;
+                Grid.DataSource = null;
+                // Under Mono a list that lost rows leaves its binding's position past its end, and moving it from
+                // there fails: the position is set back to the last row.
+                var position = ds == null ? null : Grid.BindingContext?[ds, dataMember] as CurrencyManager;
+                if (position != null && position.Position >= position.Count)
+                    typeof(CurrencyManager).GetField("listposition", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)?.SetValue(position, position.Count - 1);
+                Grid.DataSource = ds;
+                Grid.Refresh();
+            }
+            finally { refreshing = false; }
         }
 
         public void ForceInitialize() { Bind(); }

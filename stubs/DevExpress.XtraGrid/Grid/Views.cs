@@ -640,7 +640,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             g.CellBorderStyle = OptionsView.ShowHorzLines && OptionsView.ShowVertLines ? DataGridViewCellBorderStyle.Single
                 : OptionsView.ShowHorzLines ? DataGridViewCellBorderStyle.SingleHorizontal
                 : OptionsView.ShowVertLines ? DataGridViewCellBorderStyle.SingleVertical : DataGridViewCellBorderStyle.None;
-            if (RowHeight > 0) g.RowTemplate.Height = RowHeight;
+            if (RowHeight > 0 && !OptionsView.RowAutoHeight) g.RowTemplate.Height = RowHeight;
             if (OptionsView.EnableAppearanceEvenRow && Appearance.EvenRow.Options.UseBackColor) g.AlternatingRowsDefaultCellStyle.BackColor = Appearance.EvenRow.BackColor;
             if (OptionsView.RowAutoHeight) g.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells;
             if (OptionsView.ColumnAutoWidth) g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;

@@ -114,6 +114,7 @@ namespace DevExpress.XtraWizard
         {
             base.OnControlAdded(e);
             if (e.Control is BaseWizardPage p) { p.Visible = p == selected; if (!Pages.Contains(p)) Pages.Add(p); }
+            else e.Control.BringToFront();
         }
 
         void ShowPage(BaseWizardPage page)
@@ -187,6 +188,9 @@ namespace DevExpress.XtraWizard
             title.SetBounds(m, m, w - 2 * m, 22);
             description.SetBounds(m + 8, m + 24, w - 2 * m - 8, 30);
             int top = m + 58, bottom = h - bh - 2 * m;
+            // What the wizard itself shows beside the title (a legend) stays in the header, above the pages.
+            foreach (Control c in Controls)
+                if (c.Visible && !(c is BaseWizardPage) && c != title && c != description && c != back && c != next && c != cancel) top = Math.Max(top, c.Bottom + m);
             foreach (BaseWizardPage p in Pages) p.SetBounds(m, top, Math.Max(0, w - 2 * m), Math.Max(0, bottom - top));
             int x = w - m;
             foreach (var b in new[] { cancel, next, back })
