@@ -418,7 +418,12 @@ namespace DevExpress.XtraTreeList.Nodes
             Target.Add(node.TreeNode);
             node.UpdateText();
         }
-        public void Remove(TreeListNode node) { if (items.Remove(node)) node.TreeNode.Remove(); }
+        // A node of a child collection is removed from there.
+        public void Remove(TreeListNode node)
+        {
+            if (items.Remove(node)) node.TreeNode.Remove();
+            else if (node?.Owner != null && node.Owner != this) node.Owner.Remove(node);
+        }
         public void Clear() { items.Clear(); Target.Clear(); }
         internal void Move(TreeListNode node, int index)
         {
