@@ -28,6 +28,21 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public XtraUserControl() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
+
+        // Mono moves a user control that its auto-scaling parent scales, but keeps its size (and size limits):
+        // they are scaled with it here.
+        protected override void ScaleControl(SizeF factor, BoundsSpecified specified)
+        {
+            base.ScaleControl(factor, specified);
+            if ((specified & BoundsSpecified.Size) != 0) return;
+            Func<Size, Size> scaled = z => z.IsEmpty ? z : new Size((int)Math.Round(z.Width * factor.Width), (int)Math.Round(z.Height * factor.Height));
+            Size min = scaled(MinimumSize), max = scaled(MaximumSize);
+            MinimumSize = Size.Empty;
+            MaximumSize = Size.Empty;
+            Size = scaled(Size);
+            MaximumSize = max;
+            MinimumSize = min;
+        }
     }
 
     public class LabelControl : Label
