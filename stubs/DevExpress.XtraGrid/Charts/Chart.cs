@@ -318,7 +318,19 @@ namespace DevExpress.XtraCharts
         public Series[] SeriesSerializable { get { return Series.ToArray(); } set { Series.Clear(); Series.AddRange(value); Invalidate(); } }
         public Series SeriesTemplate { get; } = new Series();
         public string SeriesDataMember { get; set; }
-        public object DataSource { get; set; }
+        object dataSource;
+        public object DataSource
+        {
+            get { return dataSource; }
+            set
+            {
+                if (dataSource is DevExpress.XtraPivotGrid.PivotGridControl old) old.Refreshed -= Redraw;
+                dataSource = value;
+                if (value is DevExpress.XtraPivotGrid.PivotGridControl pivot) pivot.Refreshed += Redraw;
+                Invalidate();
+            }
+        }
+        void Redraw(object sender, EventArgs e) { Invalidate(); }
         public ChartTitleCollection Titles { get; } = new ChartTitleCollection();
         public Legend Legend { get; } = new Legend();
         public Diagram Diagram { get; set; } = new XYDiagram();
@@ -356,6 +368,9 @@ namespace DevExpress.XtraCharts
             var area = new RectangleF(r.Left + 10, top + 5, r.Width - 20, r.Bottom - top - 15);
             if (area.Width < 10 || area.Height < 10) return;
             var shown = Series.Where(s => s.Visible).Concat(FromTemplate()).ToList();
+            // One diagram: series whose view does not fit the first one's (bars beside a pie) are not drawn.
+            bool pies = shown.FirstOrDefault()?.View is PieSeriesView;
+            shown = shown.Where(s => s.View is PieSeriesView == pies).ToList();
             slices.Clear();
             foreach (var s in shown)
             {
@@ -389,7 +404,10 @@ namespace DevExpress.XtraCharts
             for (int i = 0; i < pts.Count; i++)
             {
                 float sweep = total == 0 ? 0 : (float)(360 * Math.Abs(pts[i].Value) / total);
-                using (var b = new SolidBrush(Palette[i % Palette.Length])) if (sweep > 0) g.FillPie(b, pie.X, pie.Y, pie.Width, pie.Height, start, sweep);
+                // A whole circle is drawn as one (libgdiplus draws a full sweep wrongly).
+                using (var b = new SolidBrush(Palette[i % Palette.Length]))
+                    if (sweep >= 360) g.FillEllipse(b, pie);
+                    else if (sweep > 0) g.FillPie(b, pie.X, pie.Y, pie.Width, pie.Height, start, sweep);
                 slices.Add(Tuple.Create(s, pts[i], start, sweep));
                 if (Legend.Visible)
                 {
@@ -454,6 +472,8 @@ namespace DevExpress.XtraCharts
             ObjectHotTracked?.Invoke(this, args);
             ObjectSelected?.Invoke(this, args);
             if (!args.Cancel) SelectedObject = obj;
+            // The handlers may have shown other series or filtered them anew.
+            Invalidate();
         }
 
         internal Bitmap Picture()

@@ -227,7 +227,11 @@ namespace DevExpress.XtraPivotGrid
             foreach (var h in t.Headers) dt.Columns.Add(dt.Columns.Contains(h) ? h + " " : h);
             foreach (var r in t.Rows) dt.Rows.Add(r);
             grid.DataSource = dt;
+            Refreshed?.Invoke(this, EventArgs.Empty);
         }
+
+        // A chart bound to the pivot grid draws again when the grid's data change.
+        internal event EventHandler Refreshed;
 
         bool IListSource.ContainsListCollection { get { return false; } }
         IList IListSource.GetList()
