@@ -75,20 +75,16 @@ namespace DevExpress.XtraEditors
         protected override Control CreateInner()
         {
             var c = new ComboBox { IntegralHeight = false };
-            c.SelectedIndexChanged += (s, e) => { if (!Syncing) SetEditValue(ItemValue(c.SelectedItem), false); };
+            c.SelectedIndexChanged += (s, e) =>
+            {
+                if (Syncing) return;
+                SetEditValue(ItemValue(c.SelectedItem), false);
+                Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
+            };
             c.TextChanged += (s, e) => { if (!Syncing && c.DropDownStyle == ComboBoxStyle.DropDown && c.SelectedIndex < 0) SetEditValue(c.Text, false); };
             c.DropDown += (s, e) => OnNativePopup();
             c.DropDownClosed += (s, e) => OnNativeCloseUp();
             return c;
-        }
-
-        // SelectedIndexChanged follows every change of the selected item, the program's as well as the user's.
-        int lastIndex = -1;
-        protected override void OnEditValueChanged()
-        {
-            base.OnEditValueChanged();
-            int i = SelectedIndex;
-            if (i != lastIndex) { lastIndex = i; Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty); }
         }
 
         protected virtual IList SourceItems => Properties.Items;
