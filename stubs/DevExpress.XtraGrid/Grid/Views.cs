@@ -589,9 +589,11 @@ namespace DevExpress.XtraGrid.Views.Grid
         public event EventHandler ShowingEditor;
         public event EventHandler EndGrouping;
 
-        public void ExpandAllGroups() { }
-        public void CollapseAllGroups() { }
-        public bool GetRowExpanded(int rowHandle) { return true; }
+        // The view shows its rows ungrouped; group rows (negative handles) keep the state the program last set for all.
+        private bool groupsCollapsed;
+        public void ExpandAllGroups() { groupsCollapsed = false; }
+        public void CollapseAllGroups() { groupsCollapsed = true; }
+        public bool GetRowExpanded(int rowHandle) { return rowHandle < 0 && !groupsCollapsed; }
         public string GetGroupRowDisplayText(int rowHandle) { return ""; }
         public void BestFitColumns() { Dgv?.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
         public void ShowCustomizationForm() { }
