@@ -182,17 +182,21 @@ namespace DevExpress.Xpo
         {
             IEnumerable<string> paths;
             if (!string.IsNullOrEmpty(DisplayableProperties)) paths = DisplayableProperties.Split(';').Where(p => p != "");
-            else if (classInfo != null)
-                paths = classInfo.Members.Where(m => !m.IsCollection && !m.Name.Contains("."))
-                    .SelectMany(m => new[] { m.Name }.Concat(m.ReferenceType == null ? m.SubMembers.Select(s => m.Name + "." + s.Name) : new string[0]));
+            else if (classInfo != null) paths = MemberPaths(classInfo);
             else paths = new string[0];
             var type = classInfo?.ClassType ?? typeof(object);
             return new PropertyDescriptorCollection(paths.Select(p => (PropertyDescriptor)new PathDescriptor(type, p)).ToArray());
         }
 
+        internal static IEnumerable<string> MemberPaths(XPClassInfo ci)
+        {
+            return ci.Members.Where(m => !m.IsCollection && !m.Name.Contains("."))
+                .SelectMany(m => new[] { m.Name }.Concat(m.ReferenceType == null ? m.SubMembers.Select(s => m.Name + "." + s.Name) : new string[0]));
+        }
+
         protected override void Dispose(bool disposing) { base.Dispose(disposing); }
 
-        sealed class PathDescriptor : PropertyDescriptor
+        internal sealed class PathDescriptor : PropertyDescriptor
         {
             readonly Type component, type;
 
@@ -212,7 +216,12 @@ namespace DevExpress.Xpo
 
             public override Type ComponentType { get { return component; } }
             public override Type PropertyType { get { return type; } }
-            public override bool IsReadOnly { get { return Name.Contains("."); } }
+            // A dotted path is written where it is a stored column: a field of a struct member.
+            public override bool IsReadOnly { get { return Name.Contains(".") && StructColumn == null; } }
+            ColumnInfo StructColumn
+            {
+                get { var c = typeof(XPBaseObject).IsAssignableFrom(component) ? XPClassInfo.Get(component).FindColumn(Name) : null; return c?.RefClass == null ? c : null; }
+            }
             public override bool CanResetValue(object c) { return false; }
             public override void ResetValue(object c) { }
             public override bool ShouldSerializeValue(object c) { return false; }
@@ -224,8 +233,8 @@ namespace DevExpress.Xpo
 
             public override void SetValue(object c, object value)
             {
-                var m = (c as XPBaseObject)?.ClassInfo.FindMember(Name);
-                m?.SetValue(c, value);
+                if (Name.Contains(".")) StructColumn?.Set(c, value);
+                else (c as XPBaseObject)?.ClassInfo.FindMember(Name)?.SetValue(c, value);
                 OnValueChanged(c, EventArgs.Empty);
             }
         }

@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq;
 using DevExpress.Xpo.Helpers;
 using DevExpress.Xpo.Metadata;
 
@@ -11,8 +12,35 @@ namespace DevExpress.Xpo
 {
     public interface IXPSimpleObject : IXPClassInfoProvider, ISessionProvider { }
 
-    public abstract class XPBaseObject : IXPSimpleObject
+    // Binding, grids and reports see the persistent fields (and the fields of struct members, as "IPTC.Caption")
+    // as properties, beside the class's own properties.
+    public abstract class XPBaseObject : IXPSimpleObject, ICustomTypeDescriptor
     {
+        static readonly Dictionary<Type, PropertyDescriptorCollection> descriptors = new Dictionary<Type, PropertyDescriptorCollection>();
+
+        PropertyDescriptorCollection ICustomTypeDescriptor.GetProperties() { return ((ICustomTypeDescriptor)this).GetProperties(null); }
+        PropertyDescriptorCollection ICustomTypeDescriptor.GetProperties(Attribute[] attributes)
+        {
+            lock (descriptors)
+            {
+                if (descriptors.TryGetValue(GetType(), out var list)) return list;
+                var own = TypeDescriptor.GetProperties(this, attributes, true).Cast<PropertyDescriptor>().ToList();
+                own.AddRange(XPBaseCollection.MemberPaths(ClassInfo).Where(p => own.All(d => d.Name != p))
+                    .Select(p => new XPBaseCollection.PathDescriptor(GetType(), p)));
+                return descriptors[GetType()] = new PropertyDescriptorCollection(own.ToArray(), true);
+            }
+        }
+        AttributeCollection ICustomTypeDescriptor.GetAttributes() { return TypeDescriptor.GetAttributes(this, true); }
+        string ICustomTypeDescriptor.GetClassName() { return TypeDescriptor.GetClassName(this, true); }
+        string ICustomTypeDescriptor.GetComponentName() { return TypeDescriptor.GetComponentName(this, true); }
+        TypeConverter ICustomTypeDescriptor.GetConverter() { return TypeDescriptor.GetConverter(this, true); }
+        EventDescriptor ICustomTypeDescriptor.GetDefaultEvent() { return TypeDescriptor.GetDefaultEvent(this, true); }
+        PropertyDescriptor ICustomTypeDescriptor.GetDefaultProperty() { return TypeDescriptor.GetDefaultProperty(this, true); }
+        object ICustomTypeDescriptor.GetEditor(Type editorBaseType) { return TypeDescriptor.GetEditor(this, editorBaseType, true); }
+        EventDescriptorCollection ICustomTypeDescriptor.GetEvents() { return TypeDescriptor.GetEvents(this, true); }
+        EventDescriptorCollection ICustomTypeDescriptor.GetEvents(Attribute[] attributes) { return TypeDescriptor.GetEvents(this, attributes, true); }
+        object ICustomTypeDescriptor.GetPropertyOwner(PropertyDescriptor pd) { return this; }
+
         readonly Session session;
         readonly Dictionary<string, object> values = new Dictionary<string, object>();
         // Kept beside the object, not in a field, so a MemberwiseClone copy starts with collections of its own.

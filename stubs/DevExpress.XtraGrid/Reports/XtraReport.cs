@@ -191,9 +191,12 @@ namespace DevExpress.XtraReports.UI
         public void EndInit() { }
 
         public object GetCurrentRow() { return current; }
+        // A dotted path that the row lists whole ("IPTC.Caption") is read at once, else part by part ("ImageUsed.OID").
         public object GetCurrentColumnValue(string columnName)
         {
             object v = current;
+            var whole = v == null ? null : TypeDescriptor.GetProperties(v).Find(columnName ?? "", true);
+            if (whole != null) return whole.GetValue(v);
             foreach (var part in (columnName ?? "").Split('.'))
             {
                 if (v == null) return null;

@@ -1,0 +1,53 @@
+Imports DigitalPro
+Imports System.Drawing
+Imports DevExpress.Xpo
+
+' The catalog's jobs that run through 021's forms and modules: events and their report, delivery memos, upkeep,
+' the finder's exports, card loads, XML export/import and the travel return.
+<Collection("Catalog")>
+Public Class CatalogJobTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    ' A plain JPEG under the given name in a new folder.
+    Private Shared Function NewJpeg(ByVal sFolder As String, ByVal sName As String) As String
+        Directory.CreateDirectory(sFolder)
+        Dim sPath As String = Path.Combine(sFolder, sName)
+        Using bmp As New Bitmap(64, 48)
+            bmp.Save(sPath, Imaging.ImageFormat.Jpeg)
+        End Using
+        Return sPath
+    End Function
+
+    Private Shared Function NewFolder() As String
+        Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
+    End Function
+
+    ' The finder's report export (frmReport over the images found) carries each image's title and capture date, and a
+    ' caption edited in the finder's grid is stored.
+    <Fact>
+    Public Sub FinderExportCarriesTitlesAndDates()
+        DP.dpAppSettings.sPreviewDir = Directory.CreateDirectory(Path.Combine(NewFolder(), "Previews")).FullName
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = "/finder/kestrel.jpg"
+        meta.FileTitle = "kestrel.jpg"
+        meta.CaptureDate = #6/2/2011 8:15:00 AM#
+        meta.Save()
+        Dim finder As New frmFindImage
+        finder.init()
+        finder.Show()
+        finder.txtInFileName.Text = "kestrel"
+        finder.btnFind.PerformClick()
+        finder.gridImages.SetRowCellValue(0, "IPTC.Caption", "Kestrel hovering")
+        Dim found As XPCollection = finder.gridImagesControl.DataSource
+        Dim rpt As New frmReport
+        rpt.init(found, "Image Report")
+        Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
+        rpt.ExportToText(sText)
+        finder.Close()
+        Assert.Contains("kestrel.jpg" & vbTab & #6/2/2011 8:15:00 AM#.ToString, File.ReadAllText(sText))
+        DP.DPDB.dbSession.Reload(meta)
+        Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
+    End Sub
+End Class
