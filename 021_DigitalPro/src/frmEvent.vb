@@ -61,7 +61,8 @@ Partial Friend Class frmEvent
 
     Private Sub lookOrganizationDB_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lookOrganizationDB.EditValueChanged
         Dim cbTmp = DirectCast(sender, DevExpress.XtraEditors.LookUpEdit)
-
+        ' The picked organization's customer is the one btnCreate records with.
+        curCust = TryCast(cbTmp.Properties.GetDataSourceRowByDisplayValue(cbTmp.EditValue), imageDB.Customer)
     End Sub
 
     Private Sub btnCustomer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCustomer.Click

@@ -24,6 +24,36 @@ Public Class CatalogJobTests
         Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
     End Function
 
+    ' frmEvent records a sale for each image with the customer picked; rptEventList lists them with dates and names.
+    <Fact>
+    Public Sub SaleIsRecordedAndListedInTheEventReport()
+        Dim cust As New imageDB.Customer(DP.DPDB.dbSession)
+        cust.OrganizationName = "Harbor Press"
+        cust.Save()
+        Dim sFolder As String = NewFolder()
+        Dim images As New DP.dpImages
+        For Each sName As String In {"Heron.jpg", "Egret.jpg"}
+            Dim img As New clImage
+            img.Init(NewJpeg(sFolder, sName))
+            images.Add(img)
+        Next
+        Dim dlg As New frmEvent
+        dlg.Images = images
+        dlg.init()
+        dlg.Show()
+        dlg.lookOrganizationDB.EditValue = "Harbor Press"
+        dlg.txtEventName.Text = "Spring sale"
+        dlg.cmbEventType.Text = "Sale"
+        dlg.btnCreate.PerformClick()
+        dlg.Close()
+
+        Dim rpt As New rptEventList
+        Dim sText As String = Path.Combine(sFolder, "events.txt")
+        rpt.ExportToText(sText)
+        Dim lines As String() = File.ReadAllLines(sText).Where(Function(l) l.Contains("Spring sale")).ToArray
+        Assert.Equal(2, lines.Length)
+        Assert.All(lines, Sub(l) Assert.Contains(Today.ToShortDateString & vbTab & "Spring sale" & vbTab & "Sale" & vbTab & "Harbor Press", l))
+    End Sub
     ' The finder's report export (frmReport over the images found) carries each image's title and capture date, and a
     ' caption edited in the finder's grid is stored.
     <Fact>
