@@ -357,6 +357,9 @@ HasEXIF:
             cCopy.IPTC = IPTC.Copy
             cCopy.GPS = GPS.Copy
             cCopy.XMP = XMP.Copy
+            ' The clone's association lists start empty: it is linked to the source's keywords and categories.
+            cCopy.PopulateKeywords(Keywords)
+            cCopy.PopulateCategories(Categories)
             ' OID -1 keeps the clone from carrying the source record's key. Without a destination,
             ' the clone keeps the source FullPath, which is under a unique index.
             cCopy.OID = -1

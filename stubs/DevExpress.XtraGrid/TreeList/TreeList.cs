@@ -76,7 +76,7 @@ namespace DevExpress.XtraTreeList
         object dataSource;
         TreeListNode lastFocused;
         int nextId;
-        bool loading;
+        internal bool loading;
 
         public TreeList()
         {
@@ -85,7 +85,13 @@ namespace DevExpress.XtraTreeList
             Nodes = new TreeListNodes(this, null);
             Selection = new TreeListMultiSelection(this);
             View.AfterSelect += (s, e) => OnFocusChanged();
-            View.AfterCheck += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null && !loading) AfterCheckNode?.Invoke(this, new NodeEventArgs(n)); };
+            View.AfterCheck += (s, e) =>
+            {
+                var n = e.Node.Tag as TreeListNode;
+                if (n == null || loading) return;
+                if (CheckColumn != null) n.SetValue(CheckColumn, e.Node.Checked);
+                AfterCheckNode?.Invoke(this, new NodeEventArgs(n));
+            };
             View.BeforeExpand += (s, e) =>
             {
                 var n = e.Node.Tag as TreeListNode;
@@ -226,6 +232,9 @@ namespace DevExpress.XtraTreeList
         {
             get { return Columns.Cast<TreeListColumn>().Where(c => c.Visible).OrderBy(c => c.VisibleIndex); }
         }
+
+        // A check-edit column shows as the nodes' check boxes, the next visible column as their text.
+        internal TreeListColumn CheckColumn { get { return VisibleColumns.FirstOrDefault(c => c.ColumnEdit is RepositoryItemCheckEdit); } }
 
         internal void ColumnsChanged() { foreach (var n in AllNodes()) n.UpdateText(); }
         internal void RaiseCellValueChanged(TreeListNode node, TreeListColumn column, object value) { CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(node, column, value)); }
@@ -480,8 +489,15 @@ namespace DevExpress.XtraTreeList.Nodes
 
         internal void UpdateText()
         {
-            var c = TreeList.VisibleColumns.FirstOrDefault() ?? (TreeList.Columns.Count > 0 ? TreeList.Columns[0] : null);
+            var check = TreeList.CheckColumn;
+            var c = TreeList.VisibleColumns.FirstOrDefault(x => x != check) ?? (TreeList.Columns.Count > 0 ? TreeList.Columns[0] : null);
             TreeNode.Text = c != null ? GetDisplayText(c) : Record != null ? Record.ToString() : Convert.ToString(Values.FirstOrDefault());
+            if (check != null)
+            {
+                TreeList.View.CheckBoxes = TreeList.loading = true;
+                TreeNode.Checked = GetValue(check) is bool b && b;
+                TreeList.loading = false;
+            }
             foreach (TreeListNode n in Nodes) n.UpdateText();
         }
     }
