@@ -754,7 +754,23 @@ Class clDB
 
     End Sub
 
+    ''' <summary>
+    ''' Compacts the catalog file: the sessions are disconnected, as dbBackup does around its copy, and SQLite's
+    ''' VACUUM rewrites the file without the space of deleted rows; the sessions reconnect on their next use.
+    ''' </summary>
     Friend Shared Sub CompactAndRepair()
+        Try
+            Cursor.Current = Cursors.WaitCursor
+            DP.DPDB.dbClose()
+            Using compactSession As New DevExpress.Xpo.Session
+                compactSession.ConnectionString = DevExpress.Xpo.DB.SQLiteConnectionProvider.GetConnectionString(dbFilePath(""))
+                compactSession.ExecuteNonQuery("VACUUM")
+            End Using
+        Catch ex As Exception
+            DP.dpEx(ex, String.Format("Failure compacting catalog: {0}", dbFilePath("")), True)
+        Finally
+            Cursor.Current = Cursors.Default
+        End Try
     End Sub
 
     ' Close and reopen the database session.

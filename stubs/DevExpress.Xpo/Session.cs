@@ -220,6 +220,8 @@ namespace DevExpress.Xpo
 
         public void Dispose() { Disconnect(); }
 
+        public int ExecuteNonQuery(string sql) { return Store.ExecuteSql(sql); }
+
         internal BaseDataLayer Layer { get { Connect(); return (BaseDataLayer)dataLayer; } }
         DataStoreBase Store { get { return Layer.Store; } }
 

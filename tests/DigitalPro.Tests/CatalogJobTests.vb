@@ -80,4 +80,23 @@ Public Class CatalogJobTests
         DP.DPDB.dbSession.Reload(meta)
         Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
     End Sub
+    ' Catalog > Compact: after rows are deleted, the catalog file is smaller and still opens.
+    <Fact>
+    Public Sub CompactShrinksTheCatalogAfterDeletes()
+        Dim rows As New List(Of imageDB.ImageMetaData)
+        For i As Integer = 1 To 300
+            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+            meta.FullPath = "/compact/" & i & ".jpg"
+            meta.IPTC.Caption = New String("x"c, 200)
+            meta.Save()
+            rows.Add(meta)
+        Next
+        DP.DPDB.dbSession.Delete(rows)
+        Dim catalog As New FileInfo(Path.Combine(clDB.dbFolder, "DigitalPro_Catalog.db"))
+        Dim before As Long = catalog.Length
+        clDB.CompactAndRepair()
+        catalog.Refresh()
+        Assert.True(catalog.Length < before)
+        Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
+    End Sub
 End Class

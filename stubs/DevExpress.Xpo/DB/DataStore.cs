@@ -96,6 +96,9 @@ namespace DevExpress.Xpo.DB
         internal void Delete(TableMap t, ColumnInfo column, object value) { lock (SyncRoot) DoDelete(t, column, value); }
         internal void InsertLink(TableMap link, object[] values) { lock (SyncRoot) DoInsertLink(link, values); }
         internal void DeleteLink(TableMap link, object[] values) { lock (SyncRoot) DoDeleteLink(link, values); }
+        internal int ExecuteSql(string sql) { lock (SyncRoot) return DoExecuteSql(sql); }
+        // SQL text as the caller wrote it; a store that holds no SQL database has none to run.
+        internal virtual int DoExecuteSql(string sql) { throw new NotSupportedException("This store runs no SQL: " + sql); }
 
         internal abstract void CreateOrUpdate(TableMap t);
         // Rows hold, per table of the query, its key, its type column if any, then its columns. complete is false when

@@ -65,6 +65,8 @@ namespace DevExpress.Xpo.DB
             using (var cmd = Command(sql, parameters)) return cmd.ExecuteNonQuery();
         }
 
+        internal override int DoExecuteSql(string sql) { return Execute(sql); }
+
         static string SqlType(ColumnInfo c)
         {
             if (c.DbTypeName != null) return c.DbTypeName;
