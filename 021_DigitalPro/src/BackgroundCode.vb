@@ -989,9 +989,9 @@ LeaveLoop:
             'Skip it
         Else
             sBackingUp = True
-            ' Only the first call creates the thread, bound to that call's cLoadCard. An existing
-            ' thread is interrupted instead of replaced.
-            If backLoadCardThread Is Nothing Then
+            ' A call with no load running creates the thread, bound to that call's cLoadCard; a
+            ' load that is still running is interrupted instead of replaced.
+            If backLoadCardThread Is Nothing OrElse Not backLoadCardThread.IsAlive Then
 
                 backLoadCardThread = New Thread(AddressOf cLoadCard.LoadCard)
                 backLoadCardThread.Name = "LoadCardThread"

@@ -46,8 +46,8 @@ Partial Friend Class frmLoadCard
     Private Function GetPath() As String
         Try
             Dim pathRoot As String = SystemDrives.SelectedItem.Path
-            ' A bare drive letter such as "E" becomes "E:\".
-            If Len(pathRoot) = 1 Then pathRoot = pathRoot & ":\"
+            ' A bare drive letter such as "E" becomes "E:\"; a root such as "/" stays as it is.
+            If Len(pathRoot) = 1 AndAlso Char.IsLetter(pathRoot, 0) Then pathRoot = pathRoot & ":\"
             ' Only the first character, the drive letter, is stored.
             SetDrive(pathRoot.Substring(0, 1), True)
             GetPath = pathRoot
@@ -66,7 +66,7 @@ Partial Friend Class frmLoadCard
         Try
             Me.Cursor = Cursors.WaitCursor
             If SourceDir Is Nothing OrElse SourceDir = "" Then SourceDir = GetPath()
-            If Len(SourceDir) = 1 Then SourceDir = SourceDir & ":\"
+            If Len(SourceDir) = 1 AndAlso Char.IsLetter(SourceDir, 0) Then SourceDir = SourceDir & ":\"
 
             If Not IO.Directory.Exists(SourceDir) Then
                 DevExpress.XtraEditors.XtraMessageBox.Show("The digital film location you have selected, " & SourceDir & " does not exist. Please re-specify and try again.", "", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)

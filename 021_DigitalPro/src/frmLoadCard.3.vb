@@ -452,7 +452,8 @@ Partial Friend Class frmLoadCard
             SetDeviceFolders(True)
             bSelectFolders = True
             DeviceFolders.Visible = True
-            Me.DeviceFolders.RootFolder = SystemDrives.SelectedItem.Path
+            ' The readers entry has no path: SetDeviceFolders has rooted the tree at My Computer.
+            If SystemDrives.SelectedItem.Path <> "" Then Me.DeviceFolders.RootFolder = SystemDrives.SelectedItem.Path
             btnSelectFolders.Text = TEXT_ENTIRE_CARD
             optUseFolderNames.Visible = True
         Else

@@ -99,4 +99,27 @@ Public Class CatalogJobTests
         Assert.True(catalog.Length < before)
         Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
     End Sub
+    ' The card loader that the Load Card wizard starts copies a card's DCIM folder into a shoot, and does so again
+    ' for a second card in the same session.
+    <Fact>
+    Public Sub CardFolderLoadsIntoNewShootsTwice()
+        If resCode.fMain Is Nothing Then resCode.fMain = New frmMain
+        If resCode.gStats Is Nothing Then resCode.gStats = New Stats
+        For Each sShoot As String In {"Shoot A", "Shoot B"}
+            Dim sCard As String = NewFolder()
+            NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
+            Dim files As New SortedList
+            fileCode.AddFiles(files, New DirectoryInfo(sCard), True)
+            Dim sShootDir As String = Directory.CreateDirectory(Path.Combine(NewFolder(), sShoot)).FullName
+            Dim finished As New Threading.ManualResetEvent(False)
+            Dim loader As New BackgroundCode.BackgroundLoadCard
+            loader.cfFileList = files
+            loader.TargetDirectory = sShootDir
+            loader.CopyImages = True
+            loader.LCCallback = Sub(sText, iPercent, stats) If iPercent = frmLoadCard.DP_LOADCARD_FINISHED Then finished.Set()
+            BackgroundCode.backgroundCreateLoadCardThread(loader)
+            Assert.True(finished.WaitOne(60000))
+            Assert.True(File.Exists(Path.Combine(sShootDir, "IMG_0001.JPG")))
+        Next
+    End Sub
 End Class
