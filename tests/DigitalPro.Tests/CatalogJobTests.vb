@@ -122,4 +122,20 @@ Public Class CatalogJobTests
             Assert.True(File.Exists(Path.Combine(sShootDir, "IMG_0001.JPG")))
         Next
     End Sub
+    ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.
+    <Fact>
+    Public Sub DeliveryMemoHoldsTheCustomerAndTheImages()
+        Dim cust As New imageDB.Customer(DP.DPDB.dbSession)
+        cust.OrganizationName = "Tern Editions " & Guid.NewGuid.ToString("N")
+        cust.City = "Bath"
+        Dim images As New DP.dpImages
+        Dim img As New clImage
+        img.Init(NewJpeg(NewFolder(), "Tern.jpg"))
+        images.Add(img)
+        dpOffice.officeWordDoc("", cust, images)
+        Dim memo As String = Directory.GetFiles(Path.GetTempPath(), "Document*.txt").Select(Function(f) File.ReadAllText(f)) _
+                                      .Single(Function(t) t.Contains(cust.OrganizationName))
+        Assert.Contains("Bath", memo)
+        Assert.Contains("1" & vbTab & "Tern.jpg", memo)
+    End Sub
 End Class

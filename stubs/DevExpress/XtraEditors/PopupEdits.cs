@@ -165,7 +165,8 @@ namespace DevExpress.XtraEditors
             c.SelectedIndexChanged += (s, e) => { if (!Syncing) SetEditValue(c.SelectedItem is Row r ? Properties.GetKeyValue(r.Data) : null, false); };
             c.Validating += (s, e) => AcceptTypedText();
             c.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) AcceptTypedText(); };
-            c.DropDown += (s, e) => OnNativePopup();
+            // The list shows the data source's rows as they are when it opens (rows added since are listed).
+            c.DropDown += (s, e) => { if (c.Items.Count != Properties.GetRows().Count) OnPropertiesChanged(); OnNativePopup(); };
             c.DropDownClosed += (s, e) => OnNativeCloseUp();
             return c;
         }
