@@ -100,7 +100,10 @@ namespace DevExpress.XtraPrinting
             Y = (Pages.Count - 1) * Usable + Pages[Pages.Count - 1].Items.Last().Rect.Bottom - Margins.Top + 10;
         }
 
-        public void Draw(Graphics g, int index)
+        public void Draw(Graphics g, int index) { Draw(g, index, false); }
+
+        // On a printer's page libgdiplus places text in points whatever the page unit, so text goes there in points.
+        public void Draw(Graphics g, int index, bool onPrinter)
         {
             if (index >= Pages.Count) return;
             g.PageUnit = GraphicsUnit.Display;
@@ -110,8 +113,17 @@ namespace DevExpress.XtraPrinting
                 else if (it.Line) using (var p = new Pen(it.Color)) g.DrawLine(p, it.Rect.Left, it.Rect.Top, it.Rect.Right, it.Rect.Bottom);
                 else if (it.Text != null)
                     using (var b = new SolidBrush(it.Color))
-                    using (var f = new StringFormat { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter })
-                        g.DrawString(it.Text, it.Font ?? BodyFont, b, it.Rect, f);
+                    using (var f = new StringFormat { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter, FormatFlags = StringFormatFlags.NoClip })
+                    {
+                        // A box shows at least one whole line of its font, and no clip is set (on a printer's page
+                        // libgdiplus clips a text box away whole).
+                        var font = it.Font ?? BodyFont;
+                        var r = it.Rect;
+                        if (onPrinter) { g.PageUnit = GraphicsUnit.Point; r = new RectangleF(r.X * 0.72f, r.Y * 0.72f, r.Width * 0.72f, r.Height * 0.72f); }
+                        r.Height = Math.Max(r.Height, font.GetHeight(g));
+                        g.DrawString(it.Text, font, b, r, f);
+                        g.PageUnit = GraphicsUnit.Display;
+                    }
             }
         }
 
@@ -120,7 +132,7 @@ namespace DevExpress.XtraPrinting
             var pd = new PrintDocument();
             int page = 0;
             pd.BeginPrint += (s, e) => page = 0;
-            pd.PrintPage += (s, e) => { Draw(e.Graphics, page++); e.HasMorePages = page < Pages.Count; };
+            pd.PrintPage += (s, e) => { Draw(e.Graphics, page++, !pd.PrintController.IsPreview); e.HasMorePages = page < Pages.Count; };
             return pd;
         }
 

@@ -110,8 +110,10 @@ namespace DevExpress.XtraPrinting
             using (var bmp = new Bitmap(1, 1))
             using (var g = Graphics.FromImage(bmp))
             {
-                g.PageUnit = unit;
-                return g.MeasureString(text ?? "", font, new SizeF(width, float.MaxValue), format);
+                // Measured in the bitmap's pixels (libgdiplus measures in pixels whatever the page unit), then put in the unit asked.
+                float k = PerUnit(GraphicsUnit.Pixel) / PerUnit(unit);
+                var s = g.MeasureString(text ?? "", font, new SizeF(width / k, float.MaxValue), format);
+                return new SizeF(s.Width * k, s.Height * k);
             }
         }
         public SizeF MeasureString(string text) { return MeasureString(text, Font, float.MaxValue, null, PageUnit); }
