@@ -130,7 +130,17 @@ Partial Class frmMain
         End Try
     End Sub
 
-    Private Sub btnPrintProofSheets_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProofSheets.ItemClick, btnPrintProofSheetLarge.ItemClick, btnPageSetup.ItemClick
+    ' File > Page Setup: the page setup of the printing system that proof sheets print with.
+    Private Sub btnPageSetup_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPageSetup.ItemClick
+        Try
+            If fPrintDialog Is Nothing OrElse fPrintDialog.IsDisposed Then fPrintDialog = New frmPrintDialog()
+            fPrintDialog.ps.PageSetup()
+        Catch ex As System.Exception
+            dpEx(ex, "Unable to show the page setup.", True)
+        End Try
+    End Sub
+
+    Private Sub btnPrintProofSheets_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProofSheets.ItemClick, btnPrintProofSheetLarge.ItemClick
         Try
             dpLog("Checking existence of print dialog", "", True)
             ' A disposed form cannot be shown again, so a new dialog is built in that case.

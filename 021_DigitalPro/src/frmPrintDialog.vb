@@ -9,7 +9,7 @@ Imports DevExpress.XtraPrinting
 Friend Class frmPrintDialog
 	Inherits DevExpress.XtraEditors.XtraForm
     ' Dialog for printing a proof sheet.
-    Private WithEvents ps As New PrintingSystem()
+    Friend WithEvents ps As New PrintingSystem()
 
     Private pPrintCollection As New DP.dpImages
     Private bPTest As Boolean

@@ -248,6 +248,18 @@ namespace DevExpress.XtraPrinting
             using (var dlg = new PrintDialog { Document = pd, UseEXDialog = true })
                 if (dlg.ShowDialog() == DialogResult.OK) pd.Print();
         }
+        // The page setup dialog over these page settings: paper, orientation and margins.
+        public void PageSetup()
+        {
+            var page = new PageSettings { Landscape = PageSettings.Landscape, Margins = (Margins)margins.Clone() };
+            using (var dlg = new PageSetupDialog { PageSettings = page })
+            {
+                if (dlg.ShowDialog() != DialogResult.OK) return;
+                PageSettings.Landscape = page.Landscape;
+                PageSettings.Margins = page.Margins;
+                if (page.PaperSize.Kind != PaperKind.Custom) PageSettings.PaperKind = page.PaperSize.Kind;
+            }
+        }
         public Form PreviewFormEx { get { return new Preview.PrintPreviewFormExBase(this); } }
         public void ShowPreview() { PreviewFormEx.Show(); }
         public void ShowPreviewDialog() { PreviewFormEx.ShowDialog(); }
