@@ -209,13 +209,13 @@ namespace DevExpress.Xpo
             else dataLayer = XpoDefault.DataLayer ?? throw new InvalidOperationException("The session has no data layer: set its connection string or XpoDefault.DataLayer.");
         }
 
+        // The session keeps the objects it has loaded, so they are updated, not inserted again, once it reconnects.
         public void Disconnect()
         {
             if (ownsLayer) (dataLayer as IDisposable)?.Dispose();
             ownsLayer = false;
             dataLayer = null;
             lock (ensured) ensured.Clear();
-            lock (identity) identity.Clear();
         }
 
         public void Dispose() { Disconnect(); }
