@@ -111,12 +111,12 @@ Public Class DataExport
         ''' </summary>
         Friend Shared Function GetUnique(ByVal esession As DevExpress.Xpo.Session, ByVal path As String) As eImage
             Dim pic As eImage = Nothing
-            pic = esession.GetObjectByKey(Of eImage)(LCase(path))
+            pic = esession.GetObjectByKey(Of eImage)(DP.LPath.GetFullPath(path))
 
             If Not pic Is Nothing Then Return pic
-            If alreadyCreated.Contains(LCase(path)) Then
+            If alreadyCreated.Contains(DP.LPath.GetFullPath(path)) Then
                 CType(esession, DevExpress.Xpo.UnitOfWork).CommitChanges()
-                pic = esession.GetObjectByKey(Of eImage)(LCase(path))
+                pic = esession.GetObjectByKey(Of eImage)(DP.LPath.GetFullPath(path))
                 Return pic
             End If
             Return Nothing
@@ -126,12 +126,12 @@ Public Class DataExport
         End Sub
         Public Sub New(ByVal dbSession As DevExpress.Xpo.Session, ByVal path As String)
             MyBase.New(dbSession)
-            FullPath = LCase(path)
+            FullPath = DP.LPath.GetFullPath(path)
         End Sub
 
         ''' <summary>
-        ''' The key is the lowercased path, so every lookup must lowercase too. For example,
-        ''' "C:\Pics\A.jpg" and "c:\pics\a.jpg" are one record.
+        ''' The key is the path as DP.LPath.GetFullPath gives it, lowercased where file names ignore case, so every
+        ''' lookup goes through it too. For example, on Windows "C:\Pics\A.jpg" and "c:\pics\a.jpg" are one record.
         ''' </summary>
         <DevExpress.Xpo.Key(), DevExpress.Xpo.Size(255)> _
         Public Property FullPath() As String
@@ -139,8 +139,8 @@ Public Class DataExport
                 Return GetPropertyValue("FullPath").ToString
             End Get
             Set(ByVal Value As String)
-                SetPropertyValue(Of String)("FullPath", LCase(Value))
-                alreadyCreated.Add(LCase(Value))
+                SetPropertyValue(Of String)("FullPath", DP.LPath.GetFullPath(Value))
+                alreadyCreated.Add(DP.LPath.GetFullPath(Value))
             End Set
         End Property
         <DevExpress.Xpo.Association("ImageKeywords", GetType(DataExport.eKeyword))> _
@@ -567,7 +567,7 @@ Public Class DataExport
                         For Each currImage As imageDB.ImageMetaData In currKey.Images
                             Dim eImg As eImage = eImage.GetUnique(eSession, currImage.FullPath)
                             If eImg Is Nothing Then
-                                eImg = New eImage(eSession, LCase(currImage.FullPath))
+                                eImg = New eImage(eSession, DP.LPath.GetFullPath(currImage.FullPath))
                                 eImg.Rating = currImage.Rating
                                 eImg.Urgency = currImage.IPTC.Urgency
                             Else
@@ -603,7 +603,7 @@ Public Class DataExport
                         For Each currImage As imageDB.ImageMetaData In currCat.Images
                             Dim eImg As eImage = eImage.GetUnique(eSession, currImage.FullPath)
                             If eImg Is Nothing Then
-                                eImg = New eImage(eSession, LCase(currImage.FullPath))
+                                eImg = New eImage(eSession, DP.LPath.GetFullPath(currImage.FullPath))
                                 eImg.Rating = currImage.Rating
                                 eImg.Urgency = currImage.IPTC.Urgency
                             End If

@@ -24,6 +24,13 @@ Public Class CatalogJobTests
         Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
     End Function
 
+    ' The main window that the background jobs report to (and whose closing stops an export).
+    Private Shared Sub ShowMain()
+        If resCode.fMain Is Nothing Then resCode.fMain = New frmMain
+        If resCode.gStats Is Nothing Then resCode.gStats = New Stats
+        resCode.fMain.Show()
+    End Sub
+
     ' frmEvent records a sale for each image with the customer picked; rptEventList lists them with dates and names.
     <Fact>
     Public Sub SaleIsRecordedAndListedInTheEventReport()
@@ -103,8 +110,7 @@ Public Class CatalogJobTests
     ' for a second card in the same session.
     <Fact>
     Public Sub CardFolderLoadsIntoNewShootsTwice()
-        If resCode.fMain Is Nothing Then resCode.fMain = New frmMain
-        If resCode.gStats Is Nothing Then resCode.gStats = New Stats
+        ShowMain()
         For Each sShoot As String In {"Shoot A", "Shoot B"}
             Dim sCard As String = NewFolder()
             NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
@@ -137,5 +143,25 @@ Public Class CatalogJobTests
                                       .Single(Function(t) t.Contains(cust.OrganizationName))
         Assert.Contains("Bath", memo)
         Assert.Contains("1" & vbTab & "Tern.jpg", memo)
+    End Sub
+    ' Catalog > Export writes the catalog as XML; its import puts the images back into a catalog that has lost them,
+    ' with their keywords, also where a path has capitals.
+    <Fact>
+    Public Sub CatalogXmlExportImportsItsImagesAgain()
+        ShowMain()
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = NewJpeg(Path.Combine(NewFolder(), "Shoot A"), "Eagle.JPG")
+        meta.FileTitle = "Eagle.JPG"
+        meta.AddKeyword(DP.DPDB.CreateKeyword("Sea Eagle", "Sea Eagle", Nothing), False, True)
+        meta.Save()
+        DataExport.ExportClassToXML("Catalog")
+        DP.DPDB.dbSession.Delete(meta)
+
+        Dim exported As New Data.DataSet
+        exported.ReadXml(DataExport.ExportPath("Catalog"), Data.XmlReadMode.Auto)
+        DataExport.ImportImagesFromSession(New Session(New SimpleDataLayer(New DB.DataSetDataStore(exported))))
+        Dim back As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
+                                                             New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
+        Assert.Equal("Sea Eagle", back.Keywords.Cast(Of imageDB.Keyword).Single.KeywordName)
     End Sub
 End Class
