@@ -403,7 +403,7 @@ Partial Friend Class frmOptions
         End If
     End Sub
 
-    Private Sub btnValidateAdvancedOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnValidateAdvancedOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnValidateAdvancedOptions.Click
         Dim fo As New frmFilingOptions
         fo.init()
         fo.ShowDialog()

@@ -324,17 +324,31 @@ Friend Class frmTravel
             " you have created on your trip will also be created on the server automatically."
     End Sub
 
-    ' Counts each step the sync control reports: folders entered and created, files copied or moved.
+    ' Counts each step the sync control reports: folders entered and created, files copied or moved; a file that
+    ' is in the target already is overwritten or, once the user has chosen so, renamed.
     Private Sub ctlSync_Notify(ByVal sender As Object, ByVal e As AxDPSYNCLib._DDPSyncEvents_NotifyEvent)
         Select Case e.type
             Case 0 ' folder entered
                 pFolderTotal += 1
             Case 2 ' folder created
                 pFolderCounter += 1
-            Case 3, 4 ' file moved or copied
+            Case 3, 4 ' file about to be moved or copied
                 pFileCount += 1
-                Dim sFile As String = If(IO.File.Exists(e.pDest), e.pDest, e.pSrc)
-                If IO.File.Exists(sFile) Then pFileKBytes += New IO.FileInfo(sFile).Length \ 1024
+                If IO.File.Exists(e.pSrc) Then pFileKBytes += New IO.FileInfo(e.pSrc).Length \ 1024
+            Case 5 ' file conflict: asked once per return
+                If Not bAsked Then
+                    bRenameOnConflict = XtraMessageBox.Show("Some images from your trip are already in: " & readFolder("Server") & ". Do you want to overwrite them? Choose No to keep both: the images from your trip are then renamed.", DP.SPLicense.AppName & " Dialog", MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.No
+                    bAsked = True
+                End If
+                If bRenameOnConflict Then
+                    Dim n As Integer = 1
+                    Dim sNew As String
+                    Do
+                        sNew = IO.Path.Combine(IO.Path.GetDirectoryName(e.pDest), IO.Path.GetFileNameWithoutExtension(e.pDest) & "_" & n & IO.Path.GetExtension(e.pDest))
+                        n += 1
+                    Loop While IO.File.Exists(sNew)
+                    ctlSync.ChangeDestination(sNew)
+                End If
         End Select
     End Sub
 

@@ -24,6 +24,20 @@ Public Class CatalogJobTests
         Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
     End Function
 
+    ' Answers the message boxes that come up next, in turn, with the buttons named.
+    Private Shared Sub Answer(ByVal ParamArray buttons As String())
+        Dim pending As New Queue(Of String)(buttons)
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                   Dim b = f.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) pending.Count > 0 AndAlso x.Text.Replace("&", "") = pending.Peek)
+                                   If b IsNot Nothing Then pending.Dequeue() : b.PerformClick() : Exit For
+                               Next
+                               If pending.Count = 0 Then t.Stop()
+                           End Sub
+        t.Start()
+    End Sub
+
     ' The main window that the background jobs report to (and whose closing stops an export).
     Private Shared Sub ShowMain()
         If resCode.fMain Is Nothing Then resCode.fMain = New frmMain
@@ -163,5 +177,25 @@ Public Class CatalogJobTests
         Dim back As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
                                                              New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
         Assert.Equal("Sea Eagle", back.Keywords.Cast(Of imageDB.Keyword).Single.KeywordName)
+    End Sub
+    ' Tools > Travel & Return (a Pro job, tried behind its check): a file changed on both sides is not copied over
+    ' the other without asking; answered No, the trip's copy is kept beside it under a new name.
+    <Fact>
+    Public Sub ReturnAsksBeforeOverwritingAConflict()
+        ShowMain()
+        Dim sServer As String = Directory.CreateDirectory(Path.Combine(NewFolder(), "Birds")).Parent.FullName
+        Dim sTrip As String = Directory.CreateDirectory(Path.Combine(NewFolder(), "Birds")).Parent.FullName
+        File.WriteAllText(Path.Combine(sServer, "Birds", "Owl.jpg"), "server")
+        File.WriteAllText(Path.Combine(sTrip, "Birds", "Owl.jpg"), "trip")
+        Dim travel As New frmTravel
+        travel.Show()
+        travel.txtServerFolder.Text = sServer
+        travel.txtNotebookFolder.Text = sTrip
+        travel.chkCopyReturn.Checked = True
+        Answer("Yes", "No", "No") ' copy the files; keep both of a conflict; keep the filing location
+        travel.btnSync.PerformClick()
+        travel.Dispose()
+        Assert.Equal("server", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl.jpg")))
+        Assert.Equal("trip", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl_1.jpg")))
     End Sub
 End Class
