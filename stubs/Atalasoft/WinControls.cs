@@ -207,10 +207,42 @@ namespace Atalasoft.Imaging.WinControls
             using (img) return new ResampleCommand(new Size(Math.Max(1, (int)(img.Width * z)), Math.Max(1, (int)(img.Height * z)))).Apply(img).Image;
         }
 
+        Size CellSize { get { return new Size(thumbSize.Width + Margins.Left + Margins.Right, thumbSize.Height + Margins.Top + Margins.Bottom + Font.Height); } }
+
+        // The item whose cell is at a point of the view (the last item past the end), or -1.
+        int IndexAt(Point p)
+        {
+            var cell = CellSize;
+            int cols = Math.Max(1, ClientSize.Width / cell.Width);
+            int col = (p.X - AutoScrollPosition.X) / cell.Width, row = (p.Y - AutoScrollPosition.Y) / cell.Height;
+            if (col < 0 || row < 0 || Items.Count == 0) return -1;
+            return Math.Min(row * cols + Math.Min(col, cols - 1), Items.Count - 1);
+        }
+
+        // With AutoDragDrop, an item dragged onto another item's cell moves to that place.
+        int dragFrom = -1;
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            dragFrom = AutoDragDrop && e.Button == MouseButtons.Left ? IndexAt(e.Location) : -1;
+        }
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            base.OnMouseUp(e);
+            int to = dragFrom < 0 ? -1 : IndexAt(e.Location);
+            if (to >= 0 && to != dragFrom)
+            {
+                var t = Items[dragFrom];
+                Items.RemoveAt(dragFrom);
+                Items.Insert(to, t);
+            }
+            dragFrom = -1;
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
-            int cellW = thumbSize.Width + Margins.Left + Margins.Right, cellH = thumbSize.Height + Margins.Top + Margins.Bottom + Font.Height;
+            int cellW = CellSize.Width, cellH = CellSize.Height;
             int cols = Math.Max(1, ClientSize.Width / cellW);
             AutoScrollMinSize = new Size(0, (Items.Count + cols - 1) / cols * cellH);
             for (int i = 0; i < Items.Count; i++)

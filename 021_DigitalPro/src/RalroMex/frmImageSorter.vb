@@ -134,6 +134,8 @@ Partial Public Class frmImageSorter
 
                 Case Else
                     ' dont use stack
+                    ' Apply Arrangement finds each thumbnail's image here.
+                    mvar_ImageCollection = ImageCollection
                     Me.LightTableView.Visible = True
                     Me.LightTableView.Dock = DockStyle.Fill
                     btnApplySort.Visible = True
@@ -229,7 +231,12 @@ Partial Public Class frmImageSorter
             Try
                 For Each thmb As Atalasoft.Imaging.WinControls.Thumbnail In Me.LightTableView.ImageThumbView.Items
                     Dim clImg As New clImage
-                    clImg.Init(thmb.FilePath, IO.Path.GetFileName(thmb.FilePath), True)
+                    ' A thumbnail shows the image's preview where one exists: the image is the one it was made for.
+                    Dim sSource As String = thmb.FilePath
+                    For Each src As clImage In mvar_ImageCollection.Values
+                        If dpImaging.PreviewPath(src.sFullPath) = thmb.FilePath Then sSource = src.sFullPath
+                    Next
+                    clImg.Init(sSource, IO.Path.GetFileName(sSource), True)
                     ' lIndex is 1-based and follows display position, e.g. the third thumbnail
                     ' gets lIndex 3.
                     clImg.lIndex = iIndex
