@@ -1701,8 +1701,9 @@ Partial Public Class dpImaging
                 If fImage Is Nothing Then fImage = New FileInfo(sFileName)
                 fDraft = New FileInfo(sPrevPath)
                 ' A preview with the same timestamp as the image counts as current. Only a newer
-                ' image forces regeneration.
-                If fImage.LastWriteTime > fDraft.LastWriteTime Then
+                ' image forces regeneration; a stamp copied onto the preview may lose a fraction of a
+                ' millisecond, which is still the same time.
+                If (fImage.LastWriteTime - fDraft.LastWriteTime).TotalMilliseconds >= 1 Then
                     Return False
                 Else
                     Return True
