@@ -88,6 +88,7 @@ Public Class CatalogJobTests
         Dim finder As New frmFindImage
         finder.init()
         finder.Show()
+        finder.btnClear.PerformClick()
         finder.txtInFileName.Text = "kestrel"
         finder.btnFind.PerformClick()
         finder.gridImages.SetRowCellValue(0, "IPTC.Caption", "Kestrel hovering")
