@@ -75,6 +75,7 @@ Public Class CatalogJobTests
         Assert.Equal(2, lines.Length)
         Assert.All(lines, Sub(l) Assert.Contains(Today.ToShortDateString & vbTab & "Spring sale" & vbTab & "Sale" & vbTab & "Harbor Press", l))
     End Sub
+
     ' The finder's report export (frmReport over the images found) carries each image's title and capture date, and a
     ' caption edited in the finder's grid is stored.
     <Fact>
@@ -102,6 +103,7 @@ Public Class CatalogJobTests
         DP.DPDB.dbSession.Reload(meta)
         Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
     End Sub
+
     ' Catalog > Compact: after rows are deleted, the catalog file is smaller and still opens.
     <Fact>
     Public Sub CompactShrinksTheCatalogAfterDeletes()
@@ -121,6 +123,7 @@ Public Class CatalogJobTests
         Assert.True(catalog.Length < before)
         Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
     End Sub
+
     ' The card loader that the Load Card wizard starts copies a card's DCIM folder into a shoot, and does so again
     ' for a second card in the same session.
     <Fact>
@@ -143,6 +146,7 @@ Public Class CatalogJobTests
             Assert.True(File.Exists(Path.Combine(sShootDir, "IMG_0001.JPG")))
         Next
     End Sub
+
     ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.
     <Fact>
     Public Sub DeliveryMemoHoldsTheCustomerAndTheImages()
@@ -159,6 +163,7 @@ Public Class CatalogJobTests
         Assert.Contains("Bath", memo)
         Assert.Contains("1" & vbTab & "Tern.jpg", memo)
     End Sub
+
     ' Catalog > Export writes the catalog as XML; its import puts the images back into a catalog that has lost them,
     ' with their keywords, also where a path has capitals.
     <Fact>
@@ -179,6 +184,7 @@ Public Class CatalogJobTests
                                                              New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
         Assert.Equal("Sea Eagle", back.Keywords.Cast(Of imageDB.Keyword).Single.KeywordName)
     End Sub
+
     ' Tools > Travel & Return (a Pro job, tried behind its check): a file changed on both sides is not copied over
     ' the other without asking; answered No, the trip's copy is kept beside it under a new name.
     <Fact>
