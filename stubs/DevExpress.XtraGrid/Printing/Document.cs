@@ -115,7 +115,12 @@ namespace DevExpress.XtraPrinting
                 else if (it.Text != null)
                     using (var b = new SolidBrush(it.Color))
                     using (var f = new StringFormat(StringFormatFlags.NoClip | StringFormatFlags.LineLimit) { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter })
-                        g.DrawString(it.Text, it.Font ?? BodyFont, b, r, f);
+                    {
+                        // A box shows at least one whole line of its font.
+                        var font = it.Font ?? BodyFont;
+                        r.Height = Math.Max(r.Height, font.GetHeight(g));
+                        g.DrawString(it.Text, font, b, r, f);
+                    }
             }
         }
 

@@ -110,8 +110,10 @@ namespace DevExpress.XtraPrinting
             using (var bmp = new Bitmap(1, 1))
             using (var g = Graphics.FromImage(bmp))
             {
-                g.PageUnit = unit;
-                return g.MeasureString(text ?? "", font, new SizeF(width, float.MaxValue), format);
+                // Measured in the bitmap's pixels (libgdiplus measures in pixels whatever the page unit), then put in the unit asked.
+                float k = PerUnit(GraphicsUnit.Pixel) / PerUnit(unit);
+                var s = g.MeasureString(text ?? "", font, new SizeF(width / k, float.MaxValue), format);
+                return new SizeF(s.Width * k, s.Height * k);
             }
         }
         public SizeF MeasureString(string text) { return MeasureString(text, Font, float.MaxValue, null, PageUnit); }
@@ -245,6 +247,18 @@ namespace DevExpress.XtraPrinting
             var pd = PrintDocument();
             using (var dlg = new PrintDialog { Document = pd, UseEXDialog = true })
                 if (dlg.ShowDialog() == DialogResult.OK) pd.Print();
+        }
+        // The page setup dialog over these page settings: paper, orientation and margins.
+        public void PageSetup()
+        {
+            var page = new PageSettings { Landscape = PageSettings.Landscape, Margins = (Margins)margins.Clone() };
+            using (var dlg = new PageSetupDialog { PageSettings = page })
+            {
+                if (dlg.ShowDialog() != DialogResult.OK) return;
+                PageSettings.Landscape = page.Landscape;
+                PageSettings.Margins = page.Margins;
+                if (page.PaperSize.Kind != PaperKind.Custom) PageSettings.PaperKind = page.PaperSize.Kind;
+            }
         }
         public Form PreviewFormEx { get { return new Preview.PrintPreviewFormExBase(this); } }
         public void ShowPreview() { PreviewFormEx.Show(); }

@@ -1,0 +1,208 @@
+Imports DigitalPro
+Imports System.Drawing
+Imports DevExpress.Xpo
+
+' The catalog's jobs that run through 021's forms and modules: events and their report, delivery memos, upkeep,
+' the finder's exports, card loads, XML export/import and the travel return.
+<Collection("Catalog")>
+Public Class CatalogJobTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    ' A plain JPEG under the given name in a new folder.
+    Private Shared Function NewJpeg(ByVal sFolder As String, ByVal sName As String) As String
+        Directory.CreateDirectory(sFolder)
+        Dim sPath As String = Path.Combine(sFolder, sName)
+        Using bmp As New Bitmap(64, 48)
+            bmp.Save(sPath, Imaging.ImageFormat.Jpeg)
+        End Using
+        Return sPath
+    End Function
+
+    Private Shared Function NewFolder() As String
+        Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
+    End Function
+
+    ' Answers the message boxes that come up next, in turn, with the buttons named.
+    Private Shared Sub Answer(ByVal ParamArray buttons As String())
+        Dim pending As New Queue(Of String)(buttons)
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                   Dim b = f.Controls.OfType(Of Windows.Forms.Button).FirstOrDefault(Function(x) pending.Count > 0 AndAlso x.Text.Replace("&", "") = pending.Peek)
+                                   If b IsNot Nothing Then pending.Dequeue() : b.PerformClick() : Exit For
+                               Next
+                               If pending.Count = 0 Then t.Stop()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ' The main window that the background jobs report to (and whose closing stops an export).
+    Private Shared Sub ShowMain()
+        If resCode.fMain Is Nothing Then resCode.fMain = New frmMain
+        If resCode.gStats Is Nothing Then resCode.gStats = New Stats
+        resCode.fMain.Show()
+    End Sub
+
+    ' frmEvent records a sale for each image with the customer picked; rptEventList lists them with dates and names.
+    <Fact>
+    Public Sub SaleIsRecordedAndListedInTheEventReport()
+        Dim cust As New imageDB.Customer(DP.DPDB.dbSession)
+        cust.OrganizationName = "Harbor Press"
+        cust.Save()
+        Dim sFolder As String = NewFolder()
+        Dim images As New DP.dpImages
+        For Each sName As String In {"Heron.jpg", "Egret.jpg"}
+            Dim img As New clImage
+            img.Init(NewJpeg(sFolder, sName))
+            images.Add(img)
+        Next
+        Dim dlg As New frmEvent
+        dlg.Images = images
+        dlg.init()
+        dlg.Show()
+        dlg.lookOrganizationDB.EditValue = "Harbor Press"
+        dlg.txtEventName.Text = "Spring sale"
+        dlg.cmbEventType.Text = "Sale"
+        dlg.btnCreate.PerformClick()
+        dlg.Close()
+
+        Dim rpt As New rptEventList
+        Dim sText As String = Path.Combine(sFolder, "events.txt")
+        rpt.ExportToText(sText)
+        Dim lines As String() = File.ReadAllLines(sText).Where(Function(l) l.Contains("Spring sale")).ToArray
+        Assert.Equal(2, lines.Length)
+        Assert.All(lines, Sub(l) Assert.Contains(Today.ToShortDateString & vbTab & "Spring sale" & vbTab & "Sale" & vbTab & "Harbor Press", l))
+    End Sub
+
+    ' The finder's report export (frmReport over the images found) carries each image's title and capture date, and a
+    ' caption edited in the finder's grid is stored.
+    <Fact>
+    Public Sub FinderExportCarriesTitlesAndDates()
+        DP.dpAppSettings.sPreviewDir = Directory.CreateDirectory(Path.Combine(NewFolder(), "Previews")).FullName
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = "/finder/kestrel.jpg"
+        meta.FileTitle = "kestrel.jpg"
+        meta.CaptureDate = #6/2/2011 8:15:00 AM#
+        meta.Save()
+        Dim finder As New frmFindImage
+        finder.init()
+        finder.Show()
+        finder.btnClear.PerformClick()
+        finder.txtInFileName.Text = "kestrel"
+        finder.btnFind.PerformClick()
+        finder.gridImages.SetRowCellValue(0, "IPTC.Caption", "Kestrel hovering")
+        Dim found As XPCollection = finder.gridImagesControl.DataSource
+        Dim rpt As New frmReport
+        rpt.init(found, "Image Report")
+        Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
+        rpt.ExportToText(sText)
+        finder.Close()
+        Assert.Contains("kestrel.jpg" & vbTab & #6/2/2011 8:15:00 AM#.ToString, File.ReadAllText(sText))
+        DP.DPDB.dbSession.Reload(meta)
+        Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
+    End Sub
+
+    ' Catalog > Compact: after rows are deleted, the catalog file is smaller and still opens.
+    <Fact>
+    Public Sub CompactShrinksTheCatalogAfterDeletes()
+        Dim rows As New List(Of imageDB.ImageMetaData)
+        For i As Integer = 1 To 300
+            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+            meta.FullPath = "/compact/" & i & ".jpg"
+            meta.IPTC.Caption = New String("x"c, 200)
+            meta.Save()
+            rows.Add(meta)
+        Next
+        DP.DPDB.dbSession.Delete(rows)
+        Dim catalog As New FileInfo(Path.Combine(clDB.dbFolder, "DigitalPro_Catalog.db"))
+        Dim before As Long = catalog.Length
+        clDB.CompactAndRepair()
+        catalog.Refresh()
+        Assert.True(catalog.Length < before)
+        Assert.Equal(10, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.Priority)).Count)
+    End Sub
+
+    ' The card loader that the Load Card wizard starts copies a card's DCIM folder into a shoot, and does so again
+    ' for a second card in the same session.
+    <Fact>
+    Public Sub CardFolderLoadsIntoNewShootsTwice()
+        ShowMain()
+        For Each sShoot As String In {"Shoot A", "Shoot B"}
+            Dim sCard As String = NewFolder()
+            NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
+            Dim files As New SortedList
+            fileCode.AddFiles(files, New DirectoryInfo(sCard), True)
+            Dim sShootDir As String = Directory.CreateDirectory(Path.Combine(NewFolder(), sShoot)).FullName
+            Dim finished As New Threading.ManualResetEvent(False)
+            Dim loader As New BackgroundCode.BackgroundLoadCard
+            loader.cfFileList = files
+            loader.TargetDirectory = sShootDir
+            loader.CopyImages = True
+            loader.LCCallback = Sub(sText, iPercent, stats) If iPercent = frmLoadCard.DP_LOADCARD_FINISHED Then finished.Set()
+            BackgroundCode.backgroundCreateLoadCardThread(loader)
+            Assert.True(finished.WaitOne(60000))
+            Assert.True(File.Exists(Path.Combine(sShootDir, "IMG_0001.JPG")))
+        Next
+    End Sub
+
+    ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.
+    <Fact>
+    Public Sub DeliveryMemoHoldsTheCustomerAndTheImages()
+        Dim cust As New imageDB.Customer(DP.DPDB.dbSession)
+        cust.OrganizationName = "Tern Editions " & Guid.NewGuid.ToString("N")
+        cust.City = "Bath"
+        Dim images As New DP.dpImages
+        Dim img As New clImage
+        img.Init(NewJpeg(NewFolder(), "Tern.jpg"))
+        images.Add(img)
+        dpOffice.officeWordDoc("", cust, images)
+        Dim memo As String = Directory.GetFiles(Path.GetTempPath(), "Document*.txt").Select(Function(f) File.ReadAllText(f)) _
+                                      .Single(Function(t) t.Contains(cust.OrganizationName))
+        Assert.Contains("Bath", memo)
+        Assert.Contains("1" & vbTab & "Tern.jpg", memo)
+    End Sub
+
+    ' Catalog > Export writes the catalog as XML; its import puts the images back into a catalog that has lost them,
+    ' with their keywords, also where a path has capitals.
+    <Fact>
+    Public Sub CatalogXmlExportImportsItsImagesAgain()
+        ShowMain()
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = NewJpeg(Path.Combine(NewFolder(), "Shoot A"), "Eagle.JPG")
+        meta.FileTitle = "Eagle.JPG"
+        meta.AddKeyword(DP.DPDB.CreateKeyword("Sea Eagle", "Sea Eagle", Nothing), False, True)
+        meta.Save()
+        DataExport.ExportClassToXML("Catalog")
+        DP.DPDB.dbSession.Delete(meta)
+
+        Dim exported As New Data.DataSet
+        exported.ReadXml(DataExport.ExportPath("Catalog"), Data.XmlReadMode.Auto)
+        DataExport.ImportImagesFromSession(New Session(New SimpleDataLayer(New DB.DataSetDataStore(exported))))
+        Dim back As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
+                                                             New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
+        Assert.Equal("Sea Eagle", back.Keywords.Cast(Of imageDB.Keyword).Single.KeywordName)
+    End Sub
+
+    ' Tools > Travel & Return (a Pro job, tried behind its check): a file changed on both sides is not copied over
+    ' the other without asking; answered No, the trip's copy is kept beside it under a new name.
+    <Fact>
+    Public Sub ReturnAsksBeforeOverwritingAConflict()
+        ShowMain()
+        Dim sServer As String = Directory.CreateDirectory(Path.Combine(NewFolder(), "Birds")).Parent.FullName
+        Dim sTrip As String = Directory.CreateDirectory(Path.Combine(NewFolder(), "Birds")).Parent.FullName
+        File.WriteAllText(Path.Combine(sServer, "Birds", "Owl.jpg"), "server")
+        File.WriteAllText(Path.Combine(sTrip, "Birds", "Owl.jpg"), "trip")
+        Dim travel As New frmTravel
+        travel.Show()
+        travel.txtServerFolder.Text = sServer
+        travel.txtNotebookFolder.Text = sTrip
+        travel.chkCopyReturn.Checked = True
+        Answer("Yes", "No", "No") ' copy the files; keep both of a conflict; keep the filing location
+        travel.btnSync.PerformClick()
+        travel.Dispose()
+        Assert.Equal("server", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl.jpg")))
+        Assert.Equal("trip", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl_1.jpg")))
+    End Sub
+End Class
