@@ -389,7 +389,7 @@ Partial Friend Class frmOptions
 
     End Sub
 
-    Private Sub btnBrowseWorkingDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowseWorkingDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseWorkingDirectory.Click
         Me.fldBrowser.RootFolder = Environment.SpecialFolder.Desktop
         Me.fldBrowser.Description = "Set working directory to optionally copy edited images"
         ' The browser opens at the current working directory only if that path passes
