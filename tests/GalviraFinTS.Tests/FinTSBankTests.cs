@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using FinTSBank;
@@ -11,7 +12,9 @@ using Xunit;
 namespace GalviraFinTS.Tests
 {
     /// <summary>
-    /// Online banking against the stand-in bank (stubs/FinTSBank) on a free port of 127.0.0.1,
+    /// The rules of online banking that the money manager's statement download (tested through 007 in
+    /// MoneyManagerApp.Tests) rests on and doesn't show itself: a statement of the period chosen, a bank
+    /// contact kept in its folder. Against the stand-in bank (stubs/FinTSBank) on a free port of 127.0.0.1,
     /// with the bank's data in bank.xml: user "testuser", PIN "12345", account 1234567890.
     /// </summary>
     public class FinTSBankTests : IDisposable
@@ -42,30 +45,7 @@ namespace GalviraFinTS.Tests
         }
 
         [Fact]
-        public void SynchronisedContactGetsItsAccountsAndASystemID()
-        {
-            Assert.True(_Synchronize("12345"));
-
-            Assert.True(m_aContact.IsSynchronised);
-            Assert.NotNull(m_aContact.CustSysID);
-            FinAcctInfo aAcctInfo = m_aContact.UPD.FindAccount("1234567890");
-            Assert.Equal("DE89123456781234567890", aAcctInfo.Acct.IBAN);
-            Assert.Equal("testuser", aAcctInfo.CustID);
-        }
-
-        [Fact]
-        public void WrongPinIsRefusedWithTheBanksMessage()
-        {
-            using (FinService aService = new FinService(m_aContact, null, null, null))
-            {
-                Assert.False(aService.Synchronize("11111"));
-                Assert.Contains("PIN falsch", aService.Docket);
-            }
-            Assert.False(m_aContact.IsSynchronised);
-        }
-
-        [Fact]
-        public void StatementOfAPeriodHoldsTheBookingsOfThatPeriod()
+        public void StatementOfAPeriodHoldsOnlyTheBookingsOfThatPeriod()
         {
             Assert.True(_Synchronize("12345"));
             using (FinService aService = new FinService(m_aContact, "12345678", "1234567890", "EUR"))
@@ -77,14 +57,7 @@ namespace GalviraFinTS.Tests
                 aService.LogOff();
 
                 SwiftStatement aStmt = SwiftStatement.ReadMT940(aOrder.BookedTrans, true);
-                Assert.Equal(2, aStmt.StatementLines.Length);
-                SwiftStatementLine aRent = aStmt.StatementLines[0];
-                Assert.Equal(-450.00m, aRent.DecValue);
-                Assert.Equal(new DateTime(2026, 1, 5), aRent.EntryDate.ToDateTime());
-                Assert.Equal("Hausverwaltung Schmidt", aRent.PayeePayerName);
-                Assert.Equal(new[] { "Miete Januar" }, aRent.PaymtPurpose);
-                Assert.Equal(1000.00m, aStmt.OpeningBalance.Amount);
-                Assert.Equal(3050.00m, aStmt.ClosingBalance.Amount);
+                Assert.Equal(new[] { new DateTime(2026, 1, 5), new DateTime(2026, 1, 15) }, aStmt.StatementLines.Select(l => l.EntryDate.ToDateTime()));
             }
         }
 
