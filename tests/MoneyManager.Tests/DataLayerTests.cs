@@ -58,20 +58,6 @@ namespace MoneyManager.Tests
         }
 
         [Fact]
-        public void NewProfileCreatesItsDatabaseWithTheTablesAndDefaultCategories()
-        {
-            Profile profile = Load("Fresh");
-
-            Assert.True(File.Exists(Path.Combine(Config.ProfileFolder, "Fresh", "Fresh.profile")));
-            Assert.Equal("en", profile.CategoryLanguage);
-            Assert.Empty(DALManager.GetAllOnlineTemplates());
-            Category account = DALManager.GetAllCategories().Single(c => c.Name == CategoryTranslation.getAccountTranslation());
-            Assert.Equal(ExpenseType.Income, account.ExpenseType);
-            Assert.Equal(new[] { "Chargeback", "New year", "Opening", "Transfer" },
-                DALManager.GetAllSubCategories().Where(s => s.CategoryID == account.ID).Select(s => s.Name));
-        }
-
-        [Fact]
         public void AccountPayeeAndTransactionAreReadBackAfterReloadingTheProfile()
         {
             Profile profile = Load("Reload");
@@ -146,26 +132,6 @@ namespace MoneyManager.Tests
                 Thread.CurrentThread.CurrentCulture = culture;
                 File.Delete(Config.RatingsFile);
             }
-        }
-
-        [Fact]
-        public void ProfileExportedToZipAndImportedUnderANewNameLoadsWithItsData()
-        {
-            Load("Export");
-            NewAccount("Giro");
-            Directory.CreateDirectory(Config.getBankFolder("Export"));
-            File.WriteAllText(Path.Combine(Config.getBankFolder("Export"), "bank.xml"), "<FinContact />");
-            string zip = Path.Combine(Config.SettingFolderPath, "export.zip");
-            Assert.True(Db.exportProfile("Export", zip));
-
-            List<Profile> found = Db.importProfile(zip);
-            found[0].NewName = "Imported";
-            Assert.True(Db.import(found, zip));
-
-            Profile imported = Db.Profiles.Single(p => p.Name == "Imported");
-            Reload(imported);
-            Assert.Equal("Giro", Assert.Single(DALManager.GetAllAccounts()).Name);
-            Assert.True(File.Exists(Path.Combine(Config.getBankFolder("Imported"), "bank.xml")));
         }
 
         [Fact]

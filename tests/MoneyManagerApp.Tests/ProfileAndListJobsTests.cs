@@ -143,6 +143,10 @@ namespace MoneyManagerApp.Tests
 
                 Assert.True(setupShown);
                 Assert.Equal("Family", DBManager.Instance.Profile.Name);
+                // Its database holds the default categories, among them the one under which accounts book their openings and transfers.
+                Category accounts = DALManager.GetAllCategories().Single(c => c.Name == CategoryTranslation.getAccountTranslation());
+                Assert.Equal(new[] { "Chargeback", "New year", "Opening", "Transfer" },
+                    DALManager.GetAllSubCategories().Where(c => c.CategoryID == accounts.ID).Select(c => c.Name));
                 DBManager.Instance.LoadProfileList();
                 Profile made = DBManager.Instance.Profiles.Single(p => p.Name == "Family");
                 Assert.Equal("EUR", made.DefaultCurrencyCode);
@@ -156,29 +160,50 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
-        public void ProfileFileImportedUnderANewNameJoinsTheProfiles()
+        public void ProfileExportedToAFileAndImportedUnderANewNameHoldsItsAccountsAndBankContacts()
         {
             string zip = Path.Combine(Config.SettingFolderPath, "Profile-Test.zip");
-            Assert.True(DBManager.Instance.exportProfile("Test", zip));
-
+            string contact = Path.Combine(Config.getBankFolder("Test"), "12345678.xml");
+            File.WriteAllText(contact, "<FinContact />");
             ImpExp wizard = new ImpExp();
-            using (Show(wizard))
+            try
             {
-                AnswerFileDialog(zip, 0);
-                Call(wizard, "commandLink_Import_Click");
-                // The file's profile is offered under its own name, the one loaded here: the user ticks it and renames it.
-                GridView entries = Field<GridView>(wizard, "gridView1");
-                Assert.Equal("Test", entries.GetRowCellValue(0, "Name"));
-                entries.SetRowCellValue(0, "Selected", true);
-                entries.SetRowCellValue(0, "Name", "Holiday");
-                Call(wizard, "wizardControl1_NextClick", null, new WizardCommandButtonClickEventArgs(null));
-                Call(wizard, "wizardControl1_FinishClick", null, new CancelEventArgs());
-                WaitFor(() => Field<XtraTabControl>(wizard, "xtraTabControl1").SelectedTabPage == Field<XtraTabPage>(wizard, "xtraTabPage3"));
-                Assert.Equal("Operation succesfully completed!", Field<LabelControl>(wizard, "labelControl_Completed").Text);
-            }
+                using (Show(wizard))
+                {
+                    XtraTabControl state = Field<XtraTabControl>(wizard, "xtraTabControl1");
+                    XtraTabPage done = Field<XtraTabPage>(wizard, "xtraTabPage3");
+                    // Export one profile: the user picks it, then the file.
+                    Call(wizard, "commandLink_ExportOne_Click");
+                    ImageListBoxControl profiles = Field<ImageListBoxControl>(wizard, "lstProfiles");
+                    profiles.SelectedIndex = Enumerable.Range(0, profiles.Items.Count).Single(i => profiles.Items[i].ToString() == "Test");
+                    AnswerFileDialog(zip, 0);
+                    Call(wizard, "wizardControl1_NextClick", null, new WizardCommandButtonClickEventArgs(null));
+                    Call(wizard, "wizardControl1_FinishClick", null, new CancelEventArgs());
+                    WaitFor(() => state.SelectedTabPage == done);
 
-            Profile imported = DBManager.Instance.Profiles.Single(p => p.Name == "Holiday");
-            Assert.True(File.Exists(imported.DataLocationPath));
+                    // Import it: the file's profile is offered under its own name, the one loaded here; the user ticks it and renames it.
+                    AnswerFileDialog(zip, 0);
+                    Call(wizard, "commandLink_Import_Click");
+                    GridView entries = Field<GridView>(wizard, "gridView1");
+                    Assert.Equal("Test", entries.GetRowCellValue(0, "Name"));
+                    entries.SetRowCellValue(0, "Selected", true);
+                    entries.SetRowCellValue(0, "Name", "Holiday");
+                    Call(wizard, "wizardControl1_NextClick", null, new WizardCommandButtonClickEventArgs(null));
+                    Call(wizard, "wizardControl1_FinishClick", null, new CancelEventArgs());
+                    WaitFor(() => state.SelectedTabPage == done);
+                    Assert.Equal("Operation succesfully completed!", Field<LabelControl>(wizard, "labelControl_Completed").Text);
+                }
+
+                DBManager.Instance.UnloadProfile();
+                DBManager.Instance.LoadProfile(DBManager.Instance.Profiles.Single(p => p.Name == "Holiday"), null);
+                Assert.Contains(DALManager.GetAllAccounts(), a => a.Name == "Checking");
+                Assert.True(File.Exists(Path.Combine(Config.getBankFolder("Holiday"), "12345678.xml")));
+            }
+            finally
+            {
+                File.Delete(contact);
+                LoadTestProfile();
+            }
         }
 
         private static TreeListNode Node(TreeListNodes nodes, Func<TreeListNode, bool> which)
