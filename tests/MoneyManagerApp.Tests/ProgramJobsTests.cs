@@ -5,6 +5,7 @@ using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
 using DevExpress.XtraPivotGrid;
+using Obrotia.Configuration;
 using Obrotia.MoneyManager;
 using Obrotia.MoneyManager.BO;
 using Obrotia.MoneyManager.DAL;
@@ -91,19 +92,38 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
-        public void RateUpdaterReadsTheRatesOfTheCurrenciesAsked()
+        public void RatesDownloadedAtTheStartAreStoredForTheCurrenciesListed()
         {
             string file = Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests", "rates.json");
-            File.WriteAllText(file, "{\"base\":\"USD\",\"date\":\"2024-01-02\",\"rates\":{\"EUR\":0.91,\"GBP\":0.79,\"JPY\":141.5}}");
+            // Eleven listed currencies (a download of fewer keeps the stored rates) and gold, which the program doesn't list.
+            File.WriteAllText(file, "{\"base\":\"USD\",\"date\":\"2024-01-02\",\"rates\":{\"AUD\":1.47,\"BGN\":1.78,\"BRL\":4.9,\"CAD\":1.33," +
+                "\"CHF\":0.85,\"CNY\":7.1,\"CZK\":22.4,\"DKK\":6.8,\"EUR\":0.91,\"GBP\":0.79,\"JPY\":141.5,\"XAU\":0.0005}}");
             RateUpdater.updateUrl = new Uri(file).AbsoluteUri;
+            try
+            {
+                // As the program does at its start.
+                new RateUpdater().downloadRatesInBackground();
+                Dictionary<string, double> rates = DBManager.Instance.GetRates();
+                for (DateTime end = DateTime.Now.AddSeconds(30); rates.Count < 12 && DateTime.Now < end; )
+                {
+                    System.Threading.Thread.Sleep(100);
+                    try
+                    {
+                        rates = DBManager.Instance.GetRates();
+                    }
+                    catch (System.Xml.XmlException)
+                    {
+                        // Read while being written.
+                    }
+                }
 
-            Dictionary<string, double> rates = RateUpdater.DownloadRates("USD", new List<string> { "EUR", "GBP", "CHF" });
-
-            Assert.Equal(0.91, rates["EUR"]);
-            Assert.Equal(0.79, rates["GBP"]);
-            Assert.Equal(1, rates["USD"]);
-            Assert.False(rates.ContainsKey("CHF"));
-            Assert.False(rates.ContainsKey("JPY"));
+                Assert.Equal(new[] { 0.91, 0.79, 1 }, new[] { rates["EUR"], rates["GBP"], rates["USD"] });
+                Assert.False(rates.ContainsKey("XAU"));
+            }
+            finally
+            {
+                File.Delete(Config.RatingsFile);
+            }
         }
 
         [Fact]
