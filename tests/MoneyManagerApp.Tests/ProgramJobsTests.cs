@@ -1,9 +1,11 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
+using DevExpress.XtraGrid.Views.Grid;
 using DevExpress.XtraPivotGrid;
 using Obrotia.Configuration;
 using Obrotia.MoneyManager;
@@ -80,14 +82,15 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
-        public void MainWindowOpensTheProfileWithOneTabPerView()
+        public void MainWindowOpensTheProfileWithItsDataInTheViews()
         {
             using (Mainform form = new Mainform())
             {
                 MethodInfo open = typeof(Mainform).GetMethod("OpenProfile", BindingFlags.NonPublic | BindingFlags.Instance);
                 Assert.True((bool)open.Invoke(form, new object[] { DBManager.Instance.Profiles[0] }));
-                Assert.Equal(14, Field<DevExpress.XtraTab.XtraTabControl>(form, "tabs").TabPages.Count);
                 Assert.Contains("Test", form.Text);
+                GridView accounts = Field<GridView>(Field<AccountsViewer>(form, "accountsViewer"), "gvAccounts");
+                Assert.Contains(Enumerable.Range(0, accounts.RowCount), r => ((Account)accounts.GetRow(r)).Name == "Checking");
             }
         }
 
