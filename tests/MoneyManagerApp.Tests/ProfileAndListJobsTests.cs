@@ -125,15 +125,16 @@ namespace MoneyManagerApp.Tests
                     // The second part of the wizard (accounts, payees, categories) opens on the new profile; the user closes it.
                     Answer(form =>
                     {
-                        if (form is MyMessageBox)
+                        if (form is Wizard2 && !setupShown)
                         {
-                            form.DialogResult = DialogResult.OK;
-                        }
-                        else if (form is Wizard2 && !setupShown)
-                        {
-                            // Closed after this answer, as closing asks first (no account yet).
+                            // Closed after this answer, as closing asks first (no account yet): yes.
                             setupShown = true;
                             form.BeginInvoke(new Action(form.Close));
+                        }
+                        else if (form is MyMessageBox && setupShown)
+                        {
+                            form.DialogResult = DialogResult.OK;
+                            return true;
                         }
                         return false;
                     });
