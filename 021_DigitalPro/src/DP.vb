@@ -627,7 +627,8 @@ ByVal lpFileName As String) As Integer
 
     End Sub
     Private Function Squeeze(ByVal Input As String) As String
-        Return Replace(Input, " ", "")
+        ' Replace gives Nothing for "", which Mono can't pass to a Declare (the licence check would count it valid).
+        Return If(Replace(Input, " ", ""), "")
     End Function
 
 

@@ -28,16 +28,17 @@ Friend Class frmLicense
 	End Sub
 	
 	Private Sub btnOkay_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnOkay.Click
-		SPLicense.UserName = Trim(txtUSerName.Text)
+		' The name and serial are kept apart until they validate: LicenseInfo sets SPLicense.UserName and SN only then.
+		Dim sUser As String = Trim(txtUSerName.Text)
 		' The serial is trimmed and uppercased before validation, so the saved value is always
 		' uppercase.
-		SPLicense.SN = UCase(Trim(txtSN(0).Text))
+		Dim sSN As String = UCase(Trim(txtSN(0).Text))
 		
 		If Len(txtUserName.Text) > 0 Then
-			SPLicense.UserName = txtUserName.Text
+			sUser = txtUserName.Text
 		End If
 		
-		Dim bValidated As Boolean = SPLicense.LicenseInfo(SPLicense.SN, SPLicense.UserName)
+		Dim bValidated As Boolean = SPLicense.LicenseInfo(sSN, sUser)
 		
 		If bValidated Then
 			' The serial is saved under the key zoom_string_3; code that reads it back must use

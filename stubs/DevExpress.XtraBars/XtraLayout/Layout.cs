@@ -163,6 +163,9 @@ namespace DevExpress.XtraLayout
         readonly List<Tuple<Rectangle, string, bool>> captions = new List<Tuple<Rectangle, string, bool>>();
         readonly List<Tuple<Rectangle, TabbedControlGroup, int>> tabHeaders = new List<Tuple<Rectangle, TabbedControlGroup, int>>();
         bool initializing, relayouting;
+        // Controls that the layout itself hid (their item is not shown); only these are shown again, so a control that the
+        // code hides stays hidden.
+        readonly HashSet<Control> hiddenByLayout = new HashSet<Control>();
 
         public LayoutControl() { Root = new LayoutControlGroup { GroupBordersVisible = false, TextVisible = false }; DoubleBuffered = true; }
 
@@ -209,7 +212,7 @@ namespace DevExpress.XtraLayout
             {
                 Place(root, Point.Empty, true, shown);
                 foreach (var item in AllItems(root).OfType<LayoutControlItem>())
-                    if (item.Control != null && !shown.Contains(item.Control)) item.Control.Visible = false;
+                    if (item.Control != null && !shown.Contains(item.Control) && hiddenByLayout.Add(item.Control)) item.Control.Visible = false;
             }
             finally { relayouting = false; }
             Invalidate();
@@ -241,8 +244,7 @@ namespace DevExpress.XtraLayout
                     }
                     if (ci.Control.Parent != this) Controls.Add(ci.Control);
                     ci.Control.Bounds = cb;
-                    ci.Control.Visible = show;
-                    if (show) shown.Add(ci.Control);
+                    if (show && shown.Add(ci.Control) && hiddenByLayout.Remove(ci.Control)) ci.Control.Visible = true;
                 }
                 else if (item is LayoutControlGroup g)
                 {
