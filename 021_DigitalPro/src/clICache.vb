@@ -497,7 +497,7 @@ Friend Class clICache
             ' Escapes the source path into a flat file name, e.g. "C:\Pics\a.jpg" becomes
             ' "C-++--+-Pics-+-a-+++-jpg.cmp". cacheTargetExists relies on these exact tokens to
             ' map a cache file back to its source.
-            sPath = Replace(sImagePath, "\", "-+-", , Len(sImagePath), CompareMethod.Text)
+            sPath = Replace(sImagePath, IO.Path.DirectorySeparatorChar, "-+-", , Len(sImagePath), CompareMethod.Text)
             sPath = Replace(sPath, ":", "-++-", , Len(sPath), CompareMethod.Text)
             sPath = Replace(sPath, ".", "-+++-", , Len(sPath), CompareMethod.Text)
 
@@ -653,7 +653,7 @@ Friend Class clICache
             ' restored before the shorter tokens are matched.
             sTarget = Replace(sTarget, "-+++-", ".", 1, Len(sTarget), CompareMethod.Text)
             sTarget = Replace(sTarget, "-++-", ":", 1, Len(sTarget), CompareMethod.Text)
-            sTarget = Replace(sTarget, "-+-", "\", 1, Len(sTarget), CompareMethod.Text)
+            sTarget = Replace(sTarget, "-+-", IO.Path.DirectorySeparatorChar, 1, Len(sTarget), CompareMethod.Text)
 
             If System.IO.File.Exists(sTarget) Then
                 Return True

@@ -406,6 +406,12 @@ HandleIt:
                 Else
 
                     initialEStruct = pImage.Meta.CopyData
+                    ' CopyData copies the fields; the keyword and category links are copied as the
+                    ' program copies them elsewhere, so the lists below show them.
+                    If Not initialEStruct Is Nothing Then
+                        initialEStruct.PopulateKeywords(pImage.Meta.Keywords)
+                        initialEStruct.PopulateCategories(pImage.Meta.Categories)
+                    End If
 
                 End If
 

@@ -199,7 +199,9 @@ namespace Atalasoft.Imaging
 
         public void Save(string fileName, ImageEncoder encoder, ProgressEventHandler progress)
         {
-            using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write)) encoder.Save(fs, this, progress);
+            // Readers may open the file meanwhile, as Windows lets them (021's paint thread reads the preview cache while it is
+            // written); Mono refuses every reader of a write-only handle that shares reading alone.
+            using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)) encoder.Save(fs, this, progress);
         }
 
         public void Save(Stream stream, ImageEncoder encoder, ProgressEventHandler progress) => encoder.Save(stream, this, progress);

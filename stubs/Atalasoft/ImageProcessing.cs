@@ -1,6 +1,7 @@
 // Stands in for Atalasoft dotImage's image-processing commands, written from what 021_DigitalPro calls. Each
 // command returns a new image with the pixels changed (resample, rotate, flip, crop, overlay, canvas, alpha,
-// look-up tables, channels, saturation, gamma, sharpening, drop shadow) using System.Drawing.
+// look-up tables, channels, saturation, gamma, sharpening, drop shadow) using System.Drawing; the lossless JPEG turn
+// runs jpegtran.
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
@@ -217,15 +218,19 @@ namespace Atalasoft.Imaging.ImageProcessing
             return false;
         }
 
-        /// <summary>Re-encodes the JPEG turned or flipped (at quality 95).</summary>
+        /// <summary>Turns or flips the JPEG without decoding it, keeping all its markers (EXIF, IPTC, XMP, ICC): the
+        /// work is handed to jpegtran (Debian's libjpeg-turbo-progs), which must be on the PATH.</summary>
         public static void Transform(string source, string destination, JpegTransformType type)
         {
-            AtalaImage a;
-            using (var fs = System.IO.File.OpenRead(source)) a = new AtalaImage(fs);
-            var flip = new[] { RotateFlipType.RotateNoneFlipNone, RotateFlipType.Rotate90FlipNone, RotateFlipType.Rotate270FlipNone, RotateFlipType.Rotate180FlipNone, RotateFlipType.RotateNoneFlipX, RotateFlipType.RotateNoneFlipY };
-            a.Bitmap.RotateFlip(flip[(int)type]);
-            a.Save(destination, new Codec.JpegEncoder(95), null);
-            a.Dispose();
+            var op = new[] { "", "-rotate 90", "-rotate 270", "-rotate 180", "-flip horizontal", "-flip vertical" };
+            var si = new System.Diagnostics.ProcessStartInfo("jpegtran", "-copy all " + op[(int)type] + " -outfile \"" + destination + "\" \"" + source + "\"")
+            { UseShellExecute = false, RedirectStandardError = true, CreateNoWindow = true };
+            using (var p = System.Diagnostics.Process.Start(si))
+            {
+                string error = p.StandardError.ReadToEnd();
+                p.WaitForExit();
+                if (p.ExitCode != 0) throw new InvalidOperationException("jpegtran failed on " + source + ": " + error);
+            }
         }
     }
 }

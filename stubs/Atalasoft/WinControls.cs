@@ -43,7 +43,8 @@ namespace Atalasoft.Imaging.WinControls
         public Rectangle Rectangle { get; set; }
     }
 
-    /// <summary>Shows a Workspace's image, zoomed to fit (AutoZoom) or at Zoom, centred or at the top left.</summary>
+    /// <summary>Shows a Workspace's image, zoomed to fit (AutoZoom) or at Zoom, centred or at the top left; with the
+    /// Magnifier mouse tool, a loupe under the mouse while its button is held.</summary>
     public class WorkspaceViewer : Control, ISupportInitialize
     {
         readonly Workspace workspace = new Workspace();
@@ -112,12 +113,39 @@ namespace Atalasoft.Imaging.WinControls
             var img = Image;
             if (img == null || !img.IsValid) return;
             e.Graphics.InterpolationMode = AntialiasDisplay == AntialiasDisplayMode.None ? System.Drawing.Drawing2D.InterpolationMode.NearestNeighbor : System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic;
-            e.Graphics.DrawImage(img.Bitmap, ImageBounds);
+            var bounds = ImageBounds;
+            e.Graphics.DrawImage(img.Bitmap, bounds);
+            if (loupe == null) return;
+            // The magnifier: the image around the mouse, Magnifier.Zoom times its shown size, in a framed box.
+            double z = (double)bounds.Width / img.Width * Magnifier.Zoom;
+            var size = Magnifier.Size;
+            var box = new Rectangle(loupe.Value.X - size.Width / 2, loupe.Value.Y - size.Height / 2, size.Width, size.Height);
+            double cx = (loupe.Value.X - bounds.X) * img.Width / (double)bounds.Width, cy = (loupe.Value.Y - bounds.Y) * img.Height / (double)bounds.Height;
+            var source = new RectangleF((float)(cx - size.Width / z / 2), (float)(cy - size.Height / z / 2), (float)(size.Width / z), (float)(size.Height / z));
+            using (var back = new SolidBrush(Magnifier.BackColor)) e.Graphics.FillRectangle(back, box);
+            e.Graphics.DrawImage(img.Bitmap, box, source, GraphicsUnit.Pixel);
+            using (var pen = new Pen(Magnifier.BorderColor)) e.Graphics.DrawRectangle(pen, box.X, box.Y, box.Width - 1, box.Height - 1);
+        }
+
+        // Where the magnifier shows while its mouse button is held (MouseTool Magnifier), or null.
+        Point? loupe;
+
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            base.OnMouseDown(e);
+            if (MouseTool == MouseToolType.Magnifier && e.Button == Magnifier.ActiveMouseButton && Image != null && Image.IsValid) { loupe = e.Location; Invalidate(); }
+        }
+
+        protected override void OnMouseUp(MouseEventArgs e)
+        {
+            base.OnMouseUp(e);
+            if (loupe != null) { loupe = null; Invalidate(); }
         }
 
         protected override void OnMouseMove(MouseEventArgs e)
         {
             base.OnMouseMove(e);
+            if (loupe != null) { loupe = e.Location; Invalidate(); }
             var bounds = ImageBounds;
             if (MouseMovePixel == null || !bounds.Contains(e.Location)) return;
             var img = Image;

@@ -67,6 +67,8 @@ namespace DevExpress.Xpo
 
         internal void AddLink(XPBaseObject owner, XPMemberInfo member, XPBaseObject element, bool add)
         {
+            // The lists of a non-persistent object (021's editing copy of an image) are kept in memory only.
+            if (!owner.ClassInfo.IsPersistent || !element.ClassInfo.IsPersistent) return;
             lock (links)
             {
                 links.RemoveAll(p => p.Owner == owner && p.Member == member && p.Element == element);

@@ -1,26 +1,61 @@
 Imports DigitalPro
 Imports System.Windows.Forms
+Imports DevExpress.Xpo
+Imports DevExpress.Data.Filtering
 
-' The licence and edition checks (dpcode.dll's stand-in refuses), and the image jobs that rest on them.
+' The licence and edition checks (dpcode.dll's stand-in refuses), and the image jobs of the main window that rest on them.
 <Collection("Catalog")>
 Public Class LicenceAndImageTests
     Public Sub New()
         CatalogTests.Open()
     End Sub
 
-    ' Closes each message box that the code shows while a click runs, and keeps its caption.
-    Private Shared Function ClickAnswering(ByVal button As Control) As List(Of String)
+    ' Runs the action, closing each message box that the code shows meanwhile (the first start's missing layouts, a
+    ' refused serial); returns their captions.
+    Private Shared Function Answering(ByVal action As Action) As List(Of String)
         Dim captions As New List(Of String)
-        Dim t As New Timer With {.Interval = 300}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If f.GetType.Name = "MessageBoxForm" Then captions.Add(f.Text) : f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        CType(button, Button).PerformClick()
-        t.Stop()
+        Using t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                       If f.GetType.Name = "MessageBoxForm" Then captions.Add(f.Text) : f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
         Return captions
+    End Function
+
+    ' The main window as Main starts it (cache, imaging, Init), showing a new folder that holds one camera JPEG with
+    ' EXIF and IPTC (made with exiftool), its cell selected.
+    Private Shared Function ShowCameraJpeg() As String
+        If dpImaging.pubCache Is Nothing Then
+            DP.dpAppSettings.sPreviewDir = Path.Combine(Path.GetTempPath(), "DigitalPro.Tests.previews")
+            dpImaging.pubCache = New clICache
+        End If
+        If resCode.fMain Is Nothing Then
+            resCode.fMain = New frmMain
+            dpImaging.Init()
+            Answering(AddressOf resCode.fMain.Init)
+        End If
+        Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
+        Dim sFile As String = Path.Combine(sDir, "beach.jpg")
+        Using bmp As New Drawing.Bitmap(640, 480)
+            Drawing.Graphics.FromImage(bmp).FillRectangle(Drawing.Brushes.SteelBlue, 0, 0, 320, 480)
+            bmp.Save(sFile, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        ExifTool("-overwrite_original -Make=NIKON -DateTimeOriginal=""2012:06:01 10:00:00"" -Keywords=sea -Caption-Abstract=Beach", sFile)
+        resCode.fMain.pubImages.DisplayFolder(sDir, True, True, True)
+        For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        Return sFile
+    End Function
+
+    Private Shared Function ExifTool(ByVal sArgs As String, ByVal sFile As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("exiftool", sArgs & " """ & sFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim s As String = p.StandardOutput.ReadToEnd
+        p.WaitForExit()
+        Return s.Trim
     End Function
 
     ' A made-up serial, and one left empty, are refused: the dialog says so and stays open, and no licensee is kept.
@@ -31,7 +66,7 @@ Public Class LicenceAndImageTests
             dlg.Show()
             dlg.txtUserName.Text = "Test User"
             dlg.txtSN(0).Text = sSerial
-            Assert.Contains("Invalid License", ClickAnswering(dlg.btnOkay))
+            Assert.Contains("Invalid License", Answering(AddressOf dlg.btnOkay.PerformClick))
             Assert.True(dlg.Visible)
             Assert.NotEqual("Test User", DP.SPLicense.UserName)
             dlg.Close()
@@ -49,6 +84,40 @@ Public Class LicenceAndImageTests
         Assert.False(finder.btnViewSQL.Visible)
         Assert.False(finder.btnSaveQuery.Visible)
         finder.Close()
+    End Sub
+
+    ' A caption typed in Image Properties and saved with OK is in the file and the catalog; the image keeps its keyword.
+    <Fact>
+    Public Sub CaptionIsSavedFromImageProperties()
+        Dim sFile As String = ShowCameraJpeg()
+        Dim props As New frmImageProperties
+        ' Without Main's STA thread, loading asks for it in a message box.
+        Answering(AddressOf props.Init)
+        props.Show()
+        props.SetTab(1)
+        Application.DoEvents()
+        ' Behind the edition check: without a Pro licence the IPTC editor is shown disabled.
+        props.CtlIPTCEdit.Enabled = True
+        Assert.Contains("sea", props.CtlIPTCEdit.lstIPTCKeywords.Items.Cast(Of String))
+        props.CtlIPTCEdit.txtIPTCCaption.Focus()
+        props.CtlIPTCEdit.txtIPTCCaption.Text = "Sunset over the bay"
+        Answering(AddressOf props.OKButton.PerformClick)
+
+        Assert.Equal("Sunset over the bay", ExifTool("-s3 -Caption-Abstract", sFile))
+        Assert.Equal("sea", ExifTool("-s3 -Keywords", sFile))
+        Dim image = New XPCollection(New Session(DP.DPDB.dbSession.DataLayer), GetType(imageDB.ImageMetaData),
+                                     New BinaryOperator("FullPath", sFile)).Cast(Of imageDB.ImageMetaData).Single
+        Assert.Equal("Sunset over the bay", image.IPTC.Caption)
+        Assert.Equal("sea", CType(image.Keywords(0), imageDB.Keyword).KeywordName)
+    End Sub
+
+    ' Image > Lossless JPEG transforms > Clockwise turns the picture and keeps its EXIF and IPTC.
+    <Fact>
+    Public Sub LosslessRotateKeepsMetadata()
+        Dim sFile As String = ShowCameraJpeg()
+        Answering(AddressOf resCode.fMain.btnJPEGClockwise.PerformClick)
+        Assert.Equal("480x640", ExifTool("-s3 -ImageSize", sFile))
+        Assert.Equal("NIKON" & vbLf & "2012:06:01 10:00:00" & vbLf & "sea", ExifTool("-s3 -Make -DateTimeOriginal -Keywords", sFile))
     End Sub
 
 End Class

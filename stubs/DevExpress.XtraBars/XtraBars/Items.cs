@@ -260,7 +260,8 @@ namespace DevExpress.XtraBars
                     foreach (var other in Manager.Items)
                         if (other != this && other is BarBaseButtonItem b && b.GroupIndex == GroupIndex) b.Down = false;
                 UpdateViews();
-                DownChanged?.Invoke(Manager ?? (object)this, new ItemClickEventArgs(this, null));
+                // The item itself is the sender: 021's preview casts it to its button.
+                DownChanged?.Invoke(this, new ItemClickEventArgs(this, null));
             }
         }
 
@@ -287,7 +288,8 @@ namespace DevExpress.XtraBars
         public BarButtonItem(BarManager manager, string caption, int imageIndex) : this(manager, caption) { ImageIndex = imageIndex; }
     }
 
-    public class BarLargeButtonItem : BarBaseButtonItem
+    // A large button is a button item: 021's preview takes its Compare button as a BarButtonItem.
+    public class BarLargeButtonItem : BarButtonItem
     {
         public BarLargeButtonItem() { }
         public BarLargeButtonItem(BarManager manager, string caption) { Caption = caption; manager?.Items.Add(this); }

@@ -163,8 +163,8 @@ namespace DevExpress.XtraLayout
         readonly List<Tuple<Rectangle, string, bool>> captions = new List<Tuple<Rectangle, string, bool>>();
         readonly List<Tuple<Rectangle, TabbedControlGroup, int>> tabHeaders = new List<Tuple<Rectangle, TabbedControlGroup, int>>();
         bool initializing, relayouting;
-        // Controls that the layout itself hid (their item is not shown); only these are shown again, so a control that the
-        // code hides stays hidden.
+        // Controls that the layout itself hid (their item is not shown, or is one of the HiddenItems); only these are shown
+        // again, so a control that the code hides stays hidden.
         readonly HashSet<Control> hiddenByLayout = new HashSet<Control>();
 
         public LayoutControl() { Root = new LayoutControlGroup { GroupBordersVisible = false, TextVisible = false }; DoubleBuffered = true; }
@@ -211,7 +211,7 @@ namespace DevExpress.XtraLayout
             try
             {
                 Place(root, Point.Empty, true, shown);
-                foreach (var item in AllItems(root).OfType<LayoutControlItem>())
+                foreach (var item in AllItems(root).Concat(HiddenItems).OfType<LayoutControlItem>())
                     if (item.Control != null && !shown.Contains(item.Control) && hiddenByLayout.Add(item.Control)) item.Control.Visible = false;
             }
             finally { relayouting = false; }
