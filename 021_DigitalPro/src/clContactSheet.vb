@@ -216,7 +216,8 @@ Friend Class clContactSheet
                         ' A failed load is reported and its cell is left blank; the loop then
                         ' carries on with the next image.
                         If ferror <> 0 OrElse dh.Image.Width <= 0 OrElse dh.Image.Height <= 0 Then
-                            dpError("Unable to print: " & tImage.sFullPath & " with width: " & dh.Image.Width.ToString & ", height: " & dh.Image.Height.ToString)
+                            ' A file that didn't load (not an image) has no size to report.
+                            dpError("Unable to print: " & tImage.sFullPath & If(dh.Image Is Nothing, "", " with width: " & dh.Image.Width.ToString & ", height: " & dh.Image.Height.ToString))
                         Else
                             dpImaging.BitmapSizeToFit(dh, c, r, True, False, dpImaging.imageType.dp_image_full)
 

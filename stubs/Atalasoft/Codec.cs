@@ -230,7 +230,7 @@ namespace Atalasoft.Imaging.Codec
         }
     }
 
-    /// <summary>Writes an uncompressed RGB TIFF (whatever compression is asked) with IPTC, XMP and resource tags.</summary>
+    /// <summary>Writes an RGB TIFF (Deflate-compressed when asked, else uncompressed) with IPTC, XMP and resource tags.</summary>
     public class TiffEncoder : ImageEncoder
     {
         public TiffEncoder() : this(TiffCompression.Default) { }
@@ -288,7 +288,12 @@ namespace Atalasoft.Imaging.Codec.Tiff
     /// <summary>One image of a TIFF file with its tags.</summary>
     public class TiffDirectory : IDisposable
     {
-        public TiffDirectory(AtalaImage image, TiffCompression compression) { Image = image; Compression = compression; }
+        // A new directory names its writer in a Software tag, as the program expects (it renames it).
+        public TiffDirectory(AtalaImage image, TiffCompression compression)
+        {
+            Image = image; Compression = compression;
+            Tags.Add(new TiffTag(TiffTagID.Software, "Atalasoft dotImage", TiffTagDataType.ASCII));
+        }
         internal TiffDirectory() { }
         public AtalaImage Image { get; set; }
         public TiffCompression Compression { get; set; }
@@ -329,7 +334,8 @@ namespace Atalasoft.Imaging.Codec.Tiff
 
         public void Save(string fileName) { using (var fs = new FileStream(fileName, FileMode.Create)) Save(fs); }
 
-        /// <summary>Writes each image as uncompressed 8-bit RGB strips with its tags and Exif directory.</summary>
+        /// <summary>Writes each image as one 8-bit RGB strip (zlib Deflate for TiffCompression.Deflate, else uncompressed)
+        /// with its tags and Exif directory.</summary>
         public void Save(Stream stream)
         {
             var ms = new MemoryStream();
@@ -341,27 +347,44 @@ namespace Atalasoft.Imaging.Codec.Tiff
                 var px = ImageProcessing.Pixels.Get(img.Bitmap);
                 var rgb = new byte[px.Length * 3];
                 for (int k = 0; k < px.Length; k++) { rgb[3 * k] = (byte)(px[k] >> 16); rgb[3 * k + 1] = (byte)(px[k] >> 8); rgb[3 * k + 2] = (byte)px[k]; }
+                bool deflate = d.Compression == TiffCompression.Deflate;
+                var strip = deflate ? Zlib(rgb) : rgb;
                 if (ms.Position % 2 == 1) ms.WriteByte(0);
                 uint stripAt = (uint)ms.Position;
-                ms.Write(rgb, 0, rgb.Length);
+                ms.Write(strip, 0, strip.Length);
                 var tags = d.Tags.Where(t => !ImageTags.Contains(t.ID)).ToList();
                 tags.Add(new TiffTag(256, (uint)img.Width, TiffTagDataType.Long));
                 tags.Add(new TiffTag(257, (uint)img.Height, TiffTagDataType.Long));
                 tags.Add(new TiffTag(258, new ushort[] { 8, 8, 8 }, TiffTagDataType.UInt16));
-                tags.Add(new TiffTag(259, (ushort)1, TiffTagDataType.UInt16));
+                tags.Add(new TiffTag(259, (ushort)(deflate ? 8 : 1), TiffTagDataType.UInt16));
                 tags.Add(new TiffTag(262, (ushort)2, TiffTagDataType.UInt16));
                 tags.Add(new TiffTag(273, stripAt, TiffTagDataType.Long));
                 tags.Add(new TiffTag(277, (ushort)3, TiffTagDataType.UInt16));
                 tags.Add(new TiffTag(278, (uint)img.Height, TiffTagDataType.Long));
-                tags.Add(new TiffTag(279, (uint)rgb.Length, TiffTagDataType.Long));
+                tags.Add(new TiffTag(279, (uint)strip.Length, TiffTagDataType.Long));
                 if (ms.Position % 2 == 1) ms.WriteByte(0);
                 var here = ms.Position;
                 ms.Position = link; ms.Write(BitConverter.GetBytes((uint)here), 0, 4); ms.Position = here;
-                link = Ifd.WriteDirs(ms, tags, d.ExifTags?.Cast<TiffTag>().ToList() ?? new List<TiffTag>(), new List<TiffTag>(), new List<TiffTag>());
+                // The Exif tags go to their directories: IFD0's (Make, Model...) beside the image's own tags, unless these hold them.
+                var exif = d.ExifTags?.Cast<ExifTag>().ToList() ?? new List<ExifTag>();
+                tags.AddRange(exif.Where(t => t.Ifd == ExifTagIfd.Standard && !ImageTags.Contains(t.ID) && tags.All(x => x.ID != t.ID)));
+                link = Ifd.WriteDirs(ms, tags, exif.Where(t => t.Ifd == ExifTagIfd.Exif).Cast<TiffTag>().ToList(), exif.Where(t => t.Ifd == ExifTagIfd.Gps).Cast<TiffTag>().ToList(), new List<TiffTag>());
                 if (d.Image == null) img.Dispose();
             }
             ms.Position = 0;
             ms.CopyTo(stream);
+        }
+
+        // The zlib stream TIFF's Deflate compression holds: header, Deflate data, Adler-32 of the data.
+        static byte[] Zlib(byte[] data)
+        {
+            var ms = new MemoryStream();
+            ms.WriteByte(0x78); ms.WriteByte(0x9C);
+            using (var z = new System.IO.Compression.DeflateStream(ms, System.IO.Compression.CompressionLevel.Optimal, true)) z.Write(data, 0, data.Length);
+            uint a = 1, b = 0;
+            foreach (var x in data) { a = (a + x) % 65521; b = (b + a) % 65521; }
+            ms.Write(new[] { (byte)(b >> 8), (byte)b, (byte)(a >> 8), (byte)a }, 0, 4);
+            return ms.ToArray();
         }
     }
 }

@@ -35,13 +35,14 @@ Public Class LicenceAndImageTests
         End If
         If resCode.fMain Is Nothing Then
             resCode.fMain = New frmMain
+            resCode.gStats = New Stats()
             dpImaging.Init()
             Answering(AddressOf resCode.fMain.Init)
         End If
         Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
         Dim sFile As String = Path.Combine(sDir, "beach.jpg")
-        Using bmp As New Drawing.Bitmap(640, 480)
-            Drawing.Graphics.FromImage(bmp).FillRectangle(Drawing.Brushes.SteelBlue, 0, 0, 320, 480)
+        Using bmp As New Drawing.Bitmap(1600, 1200)
+            Drawing.Graphics.FromImage(bmp).FillRectangle(Drawing.Brushes.SteelBlue, 0, 0, 800, 1200)
             bmp.Save(sFile, Drawing.Imaging.ImageFormat.Jpeg)
         End Using
         ExifTool("-overwrite_original -Make=NIKON -DateTimeOriginal=""2012:06:01 10:00:00"" -Keywords=sea -Caption-Abstract=Beach", sFile)
@@ -50,6 +51,15 @@ Public Class LicenceAndImageTests
         resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
         Return sFile
     End Function
+
+    ' The submission templates in the working folder, as the README's start line copies them there.
+    Private Shared Sub CopyTemplates()
+        Dim sDir As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", "submissions")
+        Directory.CreateDirectory(sDir)
+        For Each f As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templates", "submissions"))
+            File.Copy(f, Path.Combine(sDir, Path.GetFileName(f)), True)
+        Next
+    End Sub
 
     Private Shared Function ExifTool(ByVal sArgs As String, ByVal sFile As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo("exiftool", sArgs & " """ & sFile & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -116,8 +126,57 @@ Public Class LicenceAndImageTests
     Public Sub LosslessRotateKeepsMetadata()
         Dim sFile As String = ShowCameraJpeg()
         Answering(AddressOf resCode.fMain.btnJPEGClockwise.PerformClick)
-        Assert.Equal("480x640", ExifTool("-s3 -ImageSize", sFile))
+        Assert.Equal("1200x1600", ExifTool("-s3 -ImageSize", sFile))
         Assert.Equal("NIKON" & vbLf & "2012:06:01 10:00:00" & vbLf & "sea", ExifTool("-s3 -Make -DateTimeOriginal -Keywords", sFile))
+    End Sub
+
+    ' File > Submit Images with the default template: the image is resized, keeps its metadata, carries a visible
+    ' watermark and is zipped.
+    <Fact>
+    Public Sub SubmissionResizesWatermarksAndZips()
+        CopyTemplates()
+        Dim sFile As String = ShowCameraJpeg()
+        Answering(AddressOf resCode.fMain.btnSubmitImages.PerformClick)
+        Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
+        form.txtWatermark.Text = "(c) Pat"
+        form.chkZIPFile.Checked = True
+        form.cConvertLocations.radioDestination.EditValue = "Sub-Folder"
+        form.cConvertLocations.txtSubFolder.Text = "Submitted"
+        Answering(AddressOf form.OKButton.PerformClick)
+
+        Dim sDir As String = Path.Combine(Path.GetDirectoryName(sFile), "Submitted")
+        Dim sOut As String = Path.Combine(sDir, "beach.jpg")
+        Assert.Equal("1024x768", ExifTool("-s3 -ImageSize", sOut))
+        Assert.Equal("NIKON" & vbLf & "sea", ExifTool("-s3 -Make -Keywords", sOut))
+        ' White text in the black lower right corner.
+        Using bmp As New Drawing.Bitmap(sOut)
+            Assert.True(Enumerable.Range(700, 300).Any(Function(x) bmp.GetPixel(x, 720).GetBrightness > 0.9))
+        End Using
+        Using zip As New ICSharpCode.SharpZipLib.Zip.ZipFile(Directory.GetFiles(sDir).Single(Function(f) f.EndsWith(".zip")))
+            Assert.NotNull(zip.GetEntry("beach.jpg"))
+        End Using
+    End Sub
+
+    ' File > Convert wizard: its formats are listed, and a run to TIFF fills its default sub-folder with compressed TIFFs
+    ' that keep the metadata.
+    <Fact>
+    Public Sub ConvertWizardWritesTiffsIntoItsSubFolder()
+        CopyTemplates()
+        Dim sFile As String = ShowCameraJpeg()
+        Answering(AddressOf resCode.fMain.btnSubmitWizard.PerformClick)
+        Dim wizard As frmConvertRaw = Application.OpenForms.OfType(Of frmConvertRaw).Single
+        Assert.Equal({"JPEG", "TIFF"}, wizard.lstFileFormats.Items.Cast(Of Object).Select(Function(i) i.ToString))
+        wizard.lstFileFormats.SelectedIndex = Submissions.DP_Image_Format.DP_TIFF_RGB
+        Dim nextButton As Button = wizard.wizConvertRaw.Controls.OfType(Of Button).Single(Function(b) b.Text = "Next >")
+        While wizard.wizConvertRaw.SelectedPage IsNot wizard.pgEnd
+            If wizard.wizConvertRaw.SelectedPage Is wizard.pgGo Then wizard.cConvertLocations.radioDestination.EditValue = "Sub-Folder"
+            Answering(AddressOf nextButton.PerformClick)
+        End While
+        wizard.Close()
+
+        Dim sOut As String = Path.Combine(Path.GetDirectoryName(sFile), "Converted", "beach.tif")
+        Assert.Equal("Adobe Deflate" & vbLf & "NIKON" & vbLf & "2012:06:01 10:00:00" & vbLf & "sea",
+                     ExifTool("-s3 -Compression -Make -DateTimeOriginal -Keywords", sOut))
     End Sub
 
 End Class

@@ -409,6 +409,10 @@ Partial Public Class clImage
                 Try
                     aTiffFile = New TiffFile
                     aTiffFile.Images.Add(New TiffDirectory(newImage.Image, TiffCompression.Deflate))
+                    ' PreserveMetaData released its copy of the tags; they are read again for the TIFF written here.
+                    ImageMetaData = New dpMeta(Me)
+                    ImageMetaData.GetStandardTags()
+                    ImageMetaData.Close()
                     Dim imageTIFF = aTiffFile.Images(0)
 
                     ' add EXIF tags from the original image if they exist ...

@@ -74,6 +74,8 @@ Partial Friend Class frmConvertRaw
 
         ' No destination means nothing is converted, and the function returns 0.
         If pConvert.sDestinationFolder = "" Then Exit Function
+        ' The destination is made here, as the submission form makes its own (GetDest makes no sub-folder).
+        If Not Directory.Exists(pConvert.sDestinationFolder) Then Directory.CreateDirectory(pConvert.sDestinationFolder)
 
         ' This check comes after the destination lookup. With no images, the base folder falls
         ' back to sSubmissionDir.
@@ -187,7 +189,7 @@ Partial Friend Class frmConvertRaw
         SaveState()
         Me.Close()
     End Sub
-    Private Sub frmConvertRaw_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmConvertRaw_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim Path As String
 
         Try

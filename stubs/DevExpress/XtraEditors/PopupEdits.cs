@@ -120,7 +120,14 @@ namespace DevExpress.XtraEditors
         public int SelectedIndex
         {
             get { return IndexOfValue(EditValue); }
-            set { var items = SourceItems; EditValue = value >= 0 && value < items.Count ? ItemValue(items[value]) : null; }
+            set
+            {
+                // Setting the index in code raises SelectedIndexChanged too (021's submission form loads its first template so).
+                int old = SelectedIndex;
+                var items = SourceItems;
+                EditValue = value >= 0 && value < items.Count ? ItemValue(items[value]) : null;
+                if (SelectedIndex != old) Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
+            }
         }
         public object SelectedItem
         {
