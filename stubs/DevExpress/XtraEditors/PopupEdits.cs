@@ -128,14 +128,7 @@ namespace DevExpress.XtraEditors
         public int SelectedIndex
         {
             get { return IndexOfValue(EditValue); }
-            set
-            {
-                // Setting the index in code raises SelectedIndexChanged too (021's submission form loads its first template so).
-                int old = SelectedIndex;
-                var items = SourceItems;
-                EditValue = value >= 0 && value < items.Count ? ItemValue(items[value]) : null;
-                if (SelectedIndex != old) Properties.RaiseSelectedIndexChanged(this, EventArgs.Empty);
-            }
+            set { var items = SourceItems; EditValue = value >= 0 && value < items.Count ? ItemValue(items[value]) : null; }
         }
         public object SelectedItem
         {
