@@ -26,11 +26,9 @@ namespace DevExpress.XtraCharts
     public enum ResolveOverlappingMode { None, Default, HideOverlapped, JustifyAroundPoint, JustifyAllAroundPoint }
     public enum LegendAlignmentHorizontal { Left, LeftOutside, Center, Right, RightOutside }
     public enum LegendAlignmentVertical { Top, TopOutside, Center, Bottom, BottomOutside }
-    public enum ChartTitleDockStyle { Top, Bottom, Left, Right }
 
     public class DataFilter
     {
-        public DataFilter() { }
         public DataFilter(string columnName, string dataType, DataFilterCondition condition, object value) { ColumnName = columnName; DataType = dataType; Condition = condition; Value = value; }
         public string ColumnName { get; set; }
         public string DataType { get; set; }
@@ -62,7 +60,6 @@ namespace DevExpress.XtraCharts
 
     public class SeriesPoint
     {
-        public SeriesPoint() { }
         public SeriesPoint(object argument, params double[] values) { Argument = Convert.ToString(argument); Values = values; }
         public string Argument { get; set; }
         public double[] Values { get; set; } = new double[1];
@@ -80,7 +77,6 @@ namespace DevExpress.XtraCharts
     {
         public PointView PointView { get; set; }
         public NumericOptions ValueNumericOptions { get; } = new NumericOptions();
-        public string Pattern { get; set; }
     }
     public class PiePointOptions : PointOptions
     {
@@ -88,14 +84,8 @@ namespace DevExpress.XtraCharts
 
     public class SeriesLabelBase : ISupportInitialize
     {
-        public bool Visible { get; set; } = true;
         public bool LineVisible { get; set; }
-        public Color TextColor { get; set; }
-        public Color BackColor { get; set; }
-        public Font Font { get; set; }
-        public bool Antialiasing { get; set; }
         public ResolveOverlappingMode ResolveOverlappingMode { get; set; }
-        public BorderOptions Border { get; } = new BorderOptions();
         public void BeginInit() { }
         public void EndInit() { }
     }
@@ -112,7 +102,6 @@ namespace DevExpress.XtraCharts
 
     public class SeriesViewBase : ISupportInitialize
     {
-        public Color Color { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
     }
@@ -128,7 +117,6 @@ namespace DevExpress.XtraCharts
     }
     public class LineSeriesView : XYDiagramSeriesViewBase
     {
-        public LineStyle LineStyle { get; } = new LineStyle();
     }
     public class StepLineSeriesView : LineSeriesView
     {
@@ -137,9 +125,7 @@ namespace DevExpress.XtraCharts
     {
         public bool ColorEach { get; set; }
     }
-    public class LineStyle { public int Thickness { get; set; } = 2; }
-    public class Marker { public bool Visible { get; set; } = true; public int Size { get; set; } = 6; }
-    public class BorderOptions { public bool Visible { get; set; } = true; public Color Color { get; set; } }
+    public class BorderOptions { public bool Visible { get; set; } = true; }
 
     public class TopNOptions
     {
@@ -152,10 +138,8 @@ namespace DevExpress.XtraCharts
     public class Series : ISupportInitialize
     {
         public Series() { }
-        public Series(string name, ViewType viewType) { Name = name; }
         public string Name { get; set; }
         public bool Visible { get; set; } = true;
-        public object Tag { get; set; }
         public object DataSource { get; set; }
         public string ArgumentDataMember { get; set; }
         public ScaleType ArgumentScaleType { get; set; }
@@ -215,7 +199,6 @@ namespace DevExpress.XtraCharts
             return points;
         }
     }
-    public enum ViewType { Bar, Pie, Line, StepLine }
     public class ValueDataMemberCollection : List<string>
     {
         public void AddRange(params string[] members) { base.AddRange(members); }
@@ -233,8 +216,6 @@ namespace DevExpress.XtraCharts
         public bool Visible { get; set; } = true;
         public bool Antialiasing { get; set; }
         public StringAlignment Alignment { get; set; } = StringAlignment.Center;
-        public ChartTitleDockStyle Dock { get; set; }
-        public int Indent { get; set; }
         internal RectangleF Bounds;
         public void BeginInit() { }
         public void EndInit() { }
@@ -252,8 +233,6 @@ namespace DevExpress.XtraCharts
 
     public class AxisLabel
     {
-        public NumericOptions NumericOptions { get; } = new NumericOptions();
-        public bool Visible { get; set; } = true;
         public int Angle { get; set; }
         public bool Antialiasing { get; set; }
         public bool Staggered { get; set; }
@@ -269,7 +248,6 @@ namespace DevExpress.XtraCharts
     {
         public bool SideMarginsEnabled { get; set; } = true;
         public AxisRange ScrollingRange { get { return this; } }
-        public bool Auto { get; set; } = true;
     }
     public class Axis
     {
@@ -278,13 +256,10 @@ namespace DevExpress.XtraCharts
         public double GridSpacing { get; set; } = 1;
         public bool GridSpacingAuto { get; set; } = true;
         public string VisibleInPanesSerializable { get; set; }
-        public DateTimeOptions DateTimeOptions { get; } = new DateTimeOptions();
         public AxisTitle Title { get; } = new AxisTitle();
     }
     public class AxisXBase : Axis { }
     public class AxisYBase : Axis { }
-    public enum DateTimeFormat { General, ShortDate, LongDate, MonthAndDay, MonthAndYear, Custom }
-    public class DateTimeOptions { public DateTimeFormat Format { get; set; } public string FormatString { get; set; } }
     public class XYDiagramPane { public Color BackColor { get; set; } }
     public class Diagram : ISupportInitialize { public void BeginInit() { } public void EndInit() { } }
     public class XYDiagram : Diagram
@@ -292,7 +267,6 @@ namespace DevExpress.XtraCharts
         public Axis AxisX { get; } = new Axis();
         public Axis AxisY { get; } = new Axis();
         public XYDiagramPane DefaultPane { get; } = new XYDiagramPane();
-        public bool Rotated { get; set; }
         public int LabelsResolveOverlappingMinIndent { get; set; }
     }
 
@@ -349,7 +323,6 @@ namespace DevExpress.XtraCharts
         public void RefreshData() { Invalidate(); }
         public Series GetSeriesByName(string name) { return Series.FirstOrDefault(s => s.Name == name); }
         public void ClearSelection(bool clearHot) { SelectedObject = null; Invalidate(); }
-        public void ClearSelection() { ClearSelection(true); }
 
         protected override void OnPaint(PaintEventArgs e) { Draw(e.Graphics, ClientRectangle); }
 
@@ -483,8 +456,6 @@ namespace DevExpress.XtraCharts
             return bmp;
         }
         void IPrintSource.AddTo(PrintDoc doc) { doc.AddImage(Picture()); }
-        public void ShowPrintPreview() { PrintHelper.For(this).ShowPreviewDialog(); }
-        public void ExportToImage(string path, System.Drawing.Imaging.ImageFormat format) { using (var b = Picture()) b.Save(path, format); }
     }
 }
 

@@ -32,8 +32,6 @@ namespace DevExpress.XtraGrid.Columns
                 if (g != null) foreach (System.Windows.Forms.DataGridViewColumn c in g.Columns) if (c.Tag == this) c.HeaderText = GetTextCaption();
             }
         }
-        public string ToolTip { get; set; }
-        public object Tag { get; set; }
         public bool Visible
         {
             get { return visible; }
@@ -44,27 +42,20 @@ namespace DevExpress.XtraGrid.Columns
             get { return visibleIndex; }
             set { visibleIndex = value; visible = value >= 0; Changed(); }
         }
-        public int AbsoluteIndex { get { return View?.Columns.IndexOf(this) ?? -1; } }
         public int Width { get; set; } = 75;
-        public int MinWidth { get; set; } = 20;
         public int ImageIndex { get; set; } = -1;
         public StringAlignment ImageAlignment { get; set; }
         public RepositoryItem ColumnEdit { get; set; }
         public UnboundColumnType UnboundType { get; set; }
         public ColumnSortOrder SortOrder { get; set; }
         public ColumnSortMode SortMode { get; set; }
-        public int GroupIndex { get; set; } = -1;
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
-        public FormatInfo GroupFormat { get; } = new FormatInfo();
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
         public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
         public Type ColumnType { get { return UnboundType.ToType(); } }
 
         public string GetTextCaption() { return string.IsNullOrEmpty(caption) ? FieldName : caption; }
-        public string GetCaption() { return GetTextCaption(); }
-        public void BestFit() { }
 
         void Changed() { if (View?.IsLoading == false) View.GridControl?.Bind(); }
         public override string ToString() { return GetTextCaption(); }
@@ -73,15 +64,11 @@ namespace DevExpress.XtraGrid.Columns
     public class OptionsColumn
     {
         public bool AllowEdit { get; set; } = true;
-        public bool AllowFocus { get; set; } = true;
         public bool AllowSize { get; set; } = true;
-        public bool AllowSort { get; set; } = true;
-        public bool AllowMove { get; set; } = true;
         public DefaultBoolean AllowGroup { get; set; }
         public bool ReadOnly { get; set; }
         public bool ShowCaption { get; set; } = true;
         public bool FixedWidth { get; set; }
-        public bool ShowInCustomizationForm { get; set; } = true;
     }
     public class OptionsColumnFilter
     {
@@ -104,11 +91,6 @@ namespace DevExpress.XtraGrid.Columns
         public int Add(GridColumn column) { column.View = view; int i = List.Add(column); Changed(); return i; }
         public void AddRange(GridColumn[] columns) { foreach (var c in columns) { c.View = view; List.Add(c); } Changed(); }
         public GridColumn AddField(string fieldName) { var c = view.CreateColumn(); c.FieldName = fieldName; c.Name = "col" + fieldName; Add(c); return c; }
-        public GridColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; return c; }
-        public GridColumn AddVisible(string fieldName, string caption) { var c = AddVisible(fieldName); c.Caption = caption; return c; }
-        public void Remove(GridColumn column) { List.Remove(column); Changed(); }
-        public bool Contains(GridColumn column) { return List.Contains(column); }
-        public int IndexOf(GridColumn column) { return List.IndexOf(column); }
         protected override void OnClearComplete() { Changed(); }
         void Changed() { if (view?.IsLoading == false) view.GridControl?.Bind(); }
     }
@@ -121,9 +103,7 @@ namespace DevExpress.XtraGrid.Columns
     }
     public class GridColumnSortInfoCollection : CollectionBase
     {
-        public GridColumnSortInfo this[int index] { get { return (GridColumnSortInfo)List[index]; } }
         public void AddRange(GridColumnSortInfo[] items) { foreach (var i in items) { List.Add(i); i.Column.SortOrder = i.SortOrder; } }
-        public int Add(GridColumnSortInfo item) { item.Column.SortOrder = item.SortOrder; return List.Add(item); }
     }
 
     internal static class UnboundTypes
@@ -150,20 +130,14 @@ namespace DevExpress.XtraGrid
     public class StyleFormatCondition
     {
         public StyleFormatCondition() { }
-        public StyleFormatCondition(FormatConditionEnum condition, GridColumn column, string tag, object value1)
-        { Condition = condition; Column = column; Value1 = value1; }
         public FormatConditionEnum Condition { get; set; }
         public GridColumn Column { get; set; }
         public object Value1 { get; set; }
-        public object Value2 { get; set; }
-        public string Expression { get; set; }
         public bool ApplyToRow { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
     public class StyleFormatConditionCollection : CollectionBase
     {
-        public StyleFormatCondition this[int index] { get { return (StyleFormatCondition)List[index]; } }
-        public int Add(StyleFormatCondition item) { return List.Add(item); }
         public void AddRange(StyleFormatCondition[] items) { foreach (var i in items) List.Add(i); }
     }
 }

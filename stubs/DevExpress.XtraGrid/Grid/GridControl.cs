@@ -36,7 +36,6 @@ namespace DevExpress.XtraGrid
         }
 
         public object DataSource { get { return dataSource; } set { dataSource = value; Bind(); } }
-        public string DataMember { get { return dataMember; } set { dataMember = value ?? ""; Bind(); } }
         public BaseView MainView
         {
             get { return mainView; }
@@ -46,7 +45,6 @@ namespace DevExpress.XtraGrid
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public GridLevelNode LevelTree { get; } = new GridLevelNode();
         public bool ShowOnlyPredefinedDetails { get; set; }
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public DevExpress.Utils.ToolTipController ToolTipController { get; set; }
 
         bool initializing;
@@ -113,10 +111,6 @@ namespace DevExpress.XtraGrid
             finally { refreshing = false; }
         }
 
-        public void ForceInitialize() { Bind(); }
-        public void BeginUpdate() { Grid.SuspendLayout(); }
-        public void EndUpdate() { Grid.ResumeLayout(); Grid.Refresh(); }
-
         public BaseView GetViewAt(Point pt) { return mainView; }
 
         internal override void AddTo(PrintDoc doc) { (mainView as ColumnView)?.AddTo(doc); }
@@ -126,7 +120,6 @@ namespace DevExpress.XtraGrid
     {
         readonly GridControl owner;
         internal ViewRepositoryCollection(GridControl owner) { this.owner = owner; }
-        public BaseView this[int index] { get { return (BaseView)List[index]; } }
         public int Add(BaseView view) { view.GridControl = owner; return List.Add(view); }
         public void AddRange(BaseView[] views) { foreach (var v in views) Add(v); }
         public bool Contains(BaseView view) { return List.Contains(view); }

@@ -14,7 +14,6 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     public class BandedGridColumn : GridColumn
     {
         public GridBand OwnerBand { get; set; }
-        public int RowIndex { get; set; }
     }
 
     public class GridBand
@@ -23,33 +22,18 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         public string Name { get; set; }
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
-        public int VisibleIndex { get; set; }
         public int Width { get; set; } = 75;
-        public int MinWidth { get; set; }
-        public object Tag { get; set; }
         public BandedGridColumnCollection Columns { get; private set; }
-        public GridBandCollection Children { get; } = new GridBandCollection();
-        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
-        public OptionsBand OptionsBand { get; } = new OptionsBand();
-    }
-    public class OptionsBand
-    {
-        public bool AllowMove { get; set; } = true;
-        public bool AllowSize { get; set; } = true;
-        public bool ShowCaption { get; set; } = true;
     }
 
     public class BandedGridColumnCollection : CollectionBase
     {
         readonly GridBand band;
         internal BandedGridColumnCollection(GridBand band) { this.band = band; }
-        public BandedGridColumn this[int index] { get { return (BandedGridColumn)List[index]; } }
         public int Add(BandedGridColumn c) { c.OwnerBand = band; return List.Add(c); }
-        public void AddRange(BandedGridColumn[] columns) { foreach (var c in columns) Add(c); }
     }
     public class GridBandCollection : CollectionBase
     {
-        public GridBand this[int index] { get { return (GridBand)List[index]; } }
         public int Add(GridBand b) { return List.Add(b); }
         public void AddRange(GridBand[] bands) { foreach (var b in bands) Add(b); }
     }
@@ -57,14 +41,12 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     public class BandedGridView : GridView
     {
         public BandedGridView() { }
-        public BandedGridView(GridControl grid) : base(grid) { }
         public GridBandCollection Bands { get; } = new GridBandCollection();
         internal protected override GridColumn CreateColumn() { return new BandedGridColumn(); }
     }
     public class AdvBandedGridView : BandedGridView
     {
         public AdvBandedGridView() { }
-        public AdvBandedGridView(GridControl grid) : base(grid) { }
     }
 }
 
@@ -76,7 +58,6 @@ namespace DevExpress.XtraGrid.Views.Layout
     public class LayoutViewField : LayoutControlItem
     {
         public int EditorPreferredWidth { get; set; }
-        public Columns.LayoutViewColumn Column { get; set; }
     }
 
     public class LayoutViewCard : LayoutControlGroup { }
@@ -99,20 +80,15 @@ namespace DevExpress.XtraGrid.Views.Layout
         public AppearanceObject FieldValue { get; } = new AppearanceObject();
         public AppearanceObject FieldCaption { get; } = new AppearanceObject();
         public AppearanceObject EmptySpace { get; } = new AppearanceObject();
-        public AppearanceObject Card { get; } = new AppearanceObject();
     }
 
     public class LayoutView : ColumnView
     {
         public LayoutView() { }
-        public LayoutView(GridControl grid) { GridControl = grid; }
         public LayoutViewOptionsView OptionsView { get; } = new LayoutViewOptionsView();
         public LayoutViewOptionsMultiRecordMode OptionsMultiRecordMode { get; } = new LayoutViewOptionsMultiRecordMode();
-        public LayoutViewAppearances Appearance { get; } = new LayoutViewAppearances();
         public LayoutViewCard TemplateCard { get; set; } = new LayoutViewCard();
         public Size CardMinSize { get; set; }
-        public int FocusedCardTopFieldIndex { get; set; }
-        public ScrollVisibility VertScrollVisibility { get; set; }
         public LayoutGroupItemCollection HiddenItems { get; } = new LayoutControlGroup().Items;
         internal protected override GridColumn CreateColumn() { return new Columns.LayoutViewColumn(); }
     }
@@ -131,7 +107,6 @@ namespace DevExpress.XtraGrid.Views.Card
     public class CardView : ColumnView
     {
         public CardView() { }
-        public CardView(GridControl grid) { GridControl = grid; }
         public Layout.LayoutViewAppearances Appearance { get; } = new Layout.LayoutViewAppearances();
         public int FocusedCardTopFieldIndex { get; set; }
         public int DetailHeight { get; set; } = 350;

@@ -23,8 +23,6 @@ namespace DevExpress.XtraGrid.Views.Base
 
     public class RowEventArgs : EventArgs
     {
-        public RowEventArgs(int rowHandle) { RowHandle = rowHandle; }
-        public int RowHandle { get; private set; }
     }
     public delegate void RowEventHandler(object sender, RowEventArgs e);
 
@@ -118,14 +116,12 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         GridControl grid;
         public string Name { get; set; }
-        public object Tag { get; set; }
         public virtual GridControl GridControl { get { return grid; } set { if (grid == value) return; grid = value; OnGridChanged(); } }
         string filter = "";
         public string ActiveFilterString { get { return filter; } set { filter = value ?? ""; OnFilterChanged(); } }
         protected virtual void OnFilterChanged() { }
         public bool IsLoading { get; private set; }
         public DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions OptionsPrint { get; } = new DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions();
-        public OptionsLayoutGrid OptionsLayout { get; } = new OptionsLayoutGrid();
         public string ViewCaption { get; set; }
 
         public event EventHandler Click;
@@ -141,11 +137,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public virtual void BeginInit() { IsLoading = true; }
         public virtual void EndInit() { IsLoading = false; grid?.Bind(); }
-        public void BeginUpdate() { }
-        public void EndUpdate() { grid?.Bind(); }
-        public void Invalidate() { grid?.Grid.Invalidate(); }
         public virtual void RefreshData() { grid?.RefreshDataSource(); }
-        public void Focus() { grid?.Grid.Focus(); }
 
         protected DataGridView Dgv { get { return grid?.Grid; } }
 
@@ -170,17 +162,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public virtual void RestoreLayoutFromXml(string path) { if (File.Exists(path)) using (var s = File.OpenRead(path)) RestoreLayoutFromStream(s); }
         public virtual void SaveLayoutToStream(Stream stream) { }
         public virtual void RestoreLayoutFromStream(Stream stream) { }
-        public void SaveLayoutToRegistry(string path) { }
-        public void RestoreLayoutFromRegistry(string path) { }
-
-        PrintingSystem Printing() { var ps = new PrintingSystem(); (this as ColumnView)?.AddTo(ps.Doc); return ps; }
-        public void ShowPrintPreview() { Printing().ShowPreviewDialog(); }
-        public void Print() { Printing().Print(); }
-        public void ExportToPdf(string path) { Printing().ExportToPdf(path); }
-        public void ExportToHtml(string path) { Printing().ExportToHtml(path); }
-        public void ExportToXls(string path) { Printing().ExportToXls(path); }
-        public void ExportToRtf(string path) { Printing().ExportToRtf(path); }
-        public void ExportToText(string path) { Printing().ExportToText(path); }
     }
 
     public class ColumnView : BaseView
@@ -232,14 +213,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 else if (prev != value) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, value));
             }
         }
-        public GridColumn FocusedColumn
-        {
-            get { var c = Dgv?.CurrentCell; return c == null ? null : Dgv.Columns[c.ColumnIndex].Tag as GridColumn; }
-            set { }
-        }
 
         public object GetRow(int rowHandle) { var l = DataSource; return l != null && rowHandle >= 0 && rowHandle < l.Count ? l[rowHandle] : null; }
-        public object GetFocusedRow() { return GetRow(FocusedRowHandle); }
         public int GetDataSourceRowIndex(int rowHandle) { return rowHandle; }
 
         internal object ValueOf(object row, int index, GridColumn column)
@@ -254,14 +229,8 @@ namespace DevExpress.XtraGrid.Views.Base
         }
 
         public object GetRowCellValue(int rowHandle, GridColumn column) { return ValueOf(GetRow(rowHandle), rowHandle, column); }
-        public object GetRowCellValue(int rowHandle, string fieldName) { return GetRowCellValue(rowHandle, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }); }
-        public object GetFocusedRowCellValue(GridColumn column) { return GetRowCellValue(FocusedRowHandle, column); }
-        public object GetFocusedRowCellValue(string fieldName) { return GetRowCellValue(FocusedRowHandle, fieldName); }
-        public object GetListSourceRowCellValue(int listSourceRowIndex, GridColumn column) { return GetRowCellValue(listSourceRowIndex, column); }
-        public object GetListSourceRowCellValue(int listSourceRowIndex, string fieldName) { return GetRowCellValue(listSourceRowIndex, fieldName); }
 
         public string GetRowCellDisplayText(int rowHandle, GridColumn column) { return DisplayText(rowHandle, column, GetRowCellValue(rowHandle, column)); }
-        public string GetRowCellDisplayText(int rowHandle, string fieldName) { return GetRowCellDisplayText(rowHandle, Columns[fieldName]); }
 
         internal string DisplayText(int rowHandle, GridColumn column, object value)
         {
@@ -293,8 +262,6 @@ namespace DevExpress.XtraGrid.Views.Base
             CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
         }
         public void SetRowCellValue(int rowHandle, string fieldName, object value) { SetRowCellValue(rowHandle, Columns[fieldName] ?? new GridColumn { FieldName = fieldName }, value); }
-        public void SetFocusedRowCellValue(GridColumn column, object value) { SetRowCellValue(FocusedRowHandle, column, value); }
-        public void SetFocusedRowCellValue(string fieldName, object value) { SetRowCellValue(FocusedRowHandle, fieldName, value); }
 
         public int[] GetSelectedRows()
         {
@@ -305,18 +272,11 @@ namespace DevExpress.XtraGrid.Views.Base
             return IsValidRowHandle(f) ? new[] { f } : new int[0];
         }
         public int SelectedRowsCount { get { return GetSelectedRows().Length; } }
-        public void SelectAll() { Dgv?.SelectAll(); }
-        public void ClearSelection() { Dgv?.ClearSelection(); }
 
-        public void MoveFirst() { FocusedRowHandle = 0; }
-        public void MoveNext() { if (FocusedRowHandle < RowCount - 1) FocusedRowHandle++; }
-
-        public void PostEditor() { Dgv?.EndEdit(); }
         public bool UpdateCurrentRow() { return Dgv?.EndEdit() ?? true; }
         public void CloseEditor() { Dgv?.EndEdit(); }
         public void PopulateColumns() { Columns.Clear(); AddAutoColumns(); GridControl?.Bind(); }
         internal protected virtual GridColumn CreateColumn() { return new GridColumn(); }
-        public void HideCustomization() { }
 
         public override void RefreshData() { base.RefreshData(); }
 
@@ -518,8 +478,6 @@ namespace DevExpress.XtraGrid.Views.Base
     public class ColumnViewOptionsBehavior
     {
         public bool Editable { get; set; } = true;
-        public bool ReadOnly { get; set; }
-        public bool KeepSelectedOnClick { get; set; }
         public bool AutoExpandAllGroups { get; set; }
         public ScrollVisibility ScrollVisibility { get; set; }
         public bool FieldAutoHeight { get; set; }
@@ -528,22 +486,12 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         public bool MultiSelect { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
-        public bool EnableAppearanceFocusedRow { get; set; } = true;
         public bool UseIndicatorForSelection { get; set; }
-        public bool InvertSelection { get; set; }
     }
     public class ColumnViewOptionsFilter
     {
         public bool AllowFilterEditor { get; set; } = true;
         public bool AllowColumnMRUFilterList { get; set; } = true;
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowAutoFilter { get; set; }
-        public bool ImmediateUpdateAutoFilter { get; set; }
-    }
-    public class OptionsLayoutGrid
-    {
-        public bool StoreAppearance { get; set; }
-        public string LayoutVersion { get; set; }
     }
 }
 
@@ -557,14 +505,12 @@ namespace DevExpress.XtraGrid.Views.Grid
     {
         public RowClickEventArgs(MouseEventArgs e, int rowHandle) : base(e.Button, e.Clicks, e.X, e.Y, e.Delta) { RowHandle = rowHandle; }
         public int RowHandle { get; private set; }
-        public bool Handled { get; set; }
     }
     public delegate void RowClickEventHandler(object sender, RowClickEventArgs e);
 
     public class GridView : ColumnView
     {
         public GridView() { }
-        public GridView(GridControl grid) { GridControl = grid; }
         public GridViewOptionsView OptionsView { get; } = new GridViewOptionsView();
         public GridOptionsCustomization OptionsCustomization { get; } = new GridOptionsCustomization();
         public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
@@ -578,8 +524,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public int DetailHeight { get; set; } = 350;
         public Rectangle CustomizationFormBounds { get; set; }
         public string PreviewFieldName { get; set; }
-        public ScrollVisibility HorzScrollVisibility { get; set; }
-        public ScrollVisibility VertScrollVisibility { get; set; }
 
         public event RowClickEventHandler RowClick;
         public event RowCellStyleEventHandler RowCellStyle;
@@ -595,10 +539,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public void CollapseAllGroups() { groupsCollapsed = true; }
         public bool GetRowExpanded(int rowHandle) { return rowHandle < 0 && !groupsCollapsed; }
         public string GetGroupRowDisplayText(int rowHandle) { return ""; }
-        public void BestFitColumns() { Dgv?.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells); }
-        public void ShowCustomizationForm() { }
-        public void HideCustomizationForm() { }
-        public void DestroyCustomization() { }
         // The filter editor shows the view's criteria as text, a new one for the column given, to edit and apply.
         public void ShowFilterEditor(GridColumn column)
         {
@@ -633,7 +573,6 @@ namespace DevExpress.XtraGrid.Views.Grid
                 : h.Type == DataGridViewHitTestType.ColumnHeader ? ViewInfo.GridHitTest.Column : ViewInfo.GridHitTest.EmptyRow;
             return info;
         }
-        public ViewInfo.GridHitInfo CalcHitInfo(int x, int y) { return CalcHitInfo(new Point(x, y)); }
 
         protected override void OnPopulated(DataGridView g)
         {
@@ -702,24 +641,18 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool ShowColumns { get; set; } = true;
         public bool ShowHorzLines { get; set; } = true;
         public bool ShowVertLines { get; set; } = true;
-        public bool ShowFocusedFrame { get; set; } = true;
         public bool ShowDetailButtons { get; set; } = true;
         public bool ShowAutoFilterRow { get; set; }
-        public bool ShowFooter { get; set; }
         public bool ShowPreview { get; set; }
         public bool RowAutoHeight { get; set; }
         public bool ColumnAutoWidth { get; set; } = true;
         public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
         public bool AutoCalcPreviewLineCount { get; set; }
-        public bool AutoScaleBands { get; set; }
-        public bool ShowButtons { get; set; } = true;
     }
     public class GridOptionsCustomization
     {
         public bool AllowGroup { get; set; } = true;
         public bool AllowSort { get; set; } = true;
-        public bool AllowFilter { get; set; } = true;
         public bool AllowColumnMoving { get; set; } = true;
     }
     public class GridOptionsMenu
@@ -731,7 +664,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     public class GridViewPrintOptions
     {
         public bool PrintDetails { get; set; }
-        public bool AutoWidth { get; set; } = true;
     }
     public class GridViewAppearances
     {
@@ -759,7 +691,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public AppearanceObject FilterPanel { get; } = new AppearanceObject();
         public AppearanceObject FixedLine { get; } = new AppearanceObject();
         public AppearanceObject RowSeparator { get; } = new AppearanceObject();
-        public AppearanceObject ViewCaption { get; } = new AppearanceObject();
     }
 }
 
@@ -781,6 +712,5 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         public int RowHandle { get; set; } = GridControl.InvalidRowHandle;
         public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
         public GridHitTest HitTest { get; set; }
-        public bool IsValid { get { return true; } }
     }
 }

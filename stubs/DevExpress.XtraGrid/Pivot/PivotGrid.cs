@@ -37,8 +37,6 @@ namespace DevExpress.XtraPivotGrid
         public void Add(object value) { if (!values.Contains(value)) values.Add(value); }
         public void Remove(object value) { values.Remove(value); }
         public void Clear() { values.Clear(); }
-        public bool Contains(object value) { return values.Contains(value); }
-        public object[] Values { get { return values.ToArray(); } }
         // Values listed are left out.
         internal bool Keeps(object value) { return !values.Any(v => Equals(v, value) || Equals(Convert.ToString(v), Convert.ToString(value))); }
     }
@@ -52,7 +50,6 @@ namespace DevExpress.XtraPivotGrid
         public PivotArea Area { get; set; }
         public int AreaIndex { get; set; }
         public bool Visible { get; set; } = true;
-        public int Width { get; set; } = 100;
         public string UnboundFieldName { get; set; }
         public UnboundColumnType UnboundType { get; set; }
         public FormatInfo CellFormat { get; } = new FormatInfo();
@@ -60,8 +57,6 @@ namespace DevExpress.XtraPivotGrid
         public PivotGridFieldFilterValues FilterValues { get; } = new PivotGridFieldFilterValues();
         public int TopValueCount { get; set; }
         public bool TopValueShowOthers { get; set; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public PivotGridFieldOptions Options { get; } = new PivotGridFieldOptions();
 
         public object[] GetUniqueValues()
         {
@@ -70,21 +65,13 @@ namespace DevExpress.XtraPivotGrid
         internal string Text(object v) { return ValueFormat.GetDisplayText(v); }
         public override string ToString() { return Caption ?? FieldName; }
     }
-    public class PivotGridFieldOptions
-    {
-        public bool AllowDrag { get; set; } = true;
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowSort { get; set; } = true;
-    }
 
     public class PivotGridFieldCollection : CollectionBase
     {
         readonly PivotGridControl owner;
         internal PivotGridFieldCollection(PivotGridControl owner) { this.owner = owner; }
-        public PivotGridField this[int index] { get { return (PivotGridField)List[index]; } }
         public PivotGridField this[string name] { get { return List.Cast<PivotGridField>().FirstOrDefault(f => f.Name == name || f.FieldName == name); } }
         public int Add(PivotGridField f) { f.Owner = owner; return List.Add(f); }
-        public PivotGridField Add(string fieldName, PivotArea area) { var f = new PivotGridField { FieldName = fieldName, Area = area, Name = "field" + fieldName }; Add(f); return f; }
         public void AddRange(PivotGridField[] fields) { foreach (var f in fields) Add(f); }
     }
 
@@ -106,15 +93,9 @@ namespace DevExpress.XtraPivotGrid
     public class PivotGridOptionsCustomization
     {
         public bool AllowFilter { get; set; } = true;
-        public bool AllowDrag { get; set; } = true;
-        public bool AllowSort { get; set; } = true;
-    }
-    public class PivotGridOptionsView
-    {
     }
     public class Prefilter
     {
-        public bool Enabled { get; set; } = true;
         public void ChangePrefilterVisible() { }
     }
 
@@ -141,9 +122,7 @@ namespace DevExpress.XtraPivotGrid
         public PivotGridCells Cells { get; private set; }
         public PivotGridOptionsChartDataSource OptionsChartDataSource { get; } = new PivotGridOptionsChartDataSource();
         public PivotGridOptionsCustomization OptionsCustomization { get; } = new PivotGridOptionsCustomization();
-        public PivotGridOptionsView OptionsView { get; } = new PivotGridOptionsView();
         public Prefilter Prefilter { get; } = new Prefilter();
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public object DataSource { get { return dataSource; } set { dataSource = value; RefreshData(); } }
         public event CustomFieldDataEventHandler CustomUnboundFieldData;
         public event EventHandler ShowCustomizationForm;

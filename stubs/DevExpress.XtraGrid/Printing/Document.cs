@@ -60,8 +60,6 @@ namespace DevExpress.XtraPrinting
             return Pages[index];
         }
 
-        public DocPage Current { get { return Page(Math.Max(0, (int)(Y / Usable))); } }
-
         // Places an item at a y offset in the flowing body; it moves to the next page if it would cross the bottom.
         public void Place(DocItem item, float y)
         {

@@ -16,7 +16,6 @@ namespace DevExpress.XtraPrinting
     public enum BrickModifier { None, Detail, DetailHeader, DetailFooter, MarginalHeader, MarginalFooter, ReportHeader, ReportFooter, InnerPageHeader, InnerPageFooter }
     public enum BrickAlignment { None, Near, Center, Far }
     public enum PageInfo { None, Number, NumberOfTotal, RomLowNumber, RomHiNumber, DateTime, UserName, Total }
-    public enum TextAlignment { TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, TopJustify, MiddleJustify, BottomJustify }
 
     public class PrintDocumentEventArgs : EventArgs
     {
@@ -44,9 +43,6 @@ namespace DevExpress.XtraPrinting
     {
         internal DocItem Item;
         internal BrickModifier Modifier;
-        public RectangleF Rect { get { return Item.Rect; } set { Item.Rect = value; } }
-        public object Value { get; set; }
-        public string Text { get { return Item.Text; } set { Item.Text = value; } }
     }
     public class TextBrick : Brick { }
     public class ImageBrick : Brick { }
@@ -227,10 +223,7 @@ namespace DevExpress.XtraPrinting
         public void ExportToHtml(string path) { Final().ExportHtml(path); }
         public void ExportToRtf(string path) { Final().ExportRtf(path); }
         public void ExportToXls(string path) { Final().ExportText(path, "\t"); }
-        public void ExportToXlsx(string path) { Final().ExportText(path, "\t"); }
         public void ExportToText(string path) { Final().ExportText(path, "\t"); }
-        public void ExportToCsv(string path) { Final().ExportText(path, ","); }
-        public void ExportToImage(string path) { Final().ExportImage(path, ImageFormat.Png); }
         public void ExportToImage(string path, ImageFormat format) { Final().ExportImage(path, format); }
 
         internal PrintDocument PrintDocument()
@@ -241,7 +234,6 @@ namespace DevExpress.XtraPrinting
             return pd;
         }
 
-        public void Print() { PrintDocument().Print(); }
         public void PrintDlg()
         {
             var pd = PrintDocument();
@@ -297,11 +289,8 @@ namespace DevExpress.XtraPrinting
             PrintingSystem.ClearContent();
             AddTo(PrintingSystem.Doc);
         }
-        public void CreateDocument(PrintingSystem ps) { PrintingSystem = ps; CreateDocument(); }
         public void ShowPreview() { PrintingSystem.ShowPreview(); }
         public void ShowPreviewDialog() { PrintingSystem.ShowPreviewDialog(); }
-        public void Print(string printerName) { PrintingSystem.Print(); }
-        public void PrintDlg() { PrintingSystem.PrintDlg(); }
     }
 
     public class Link : LinkBase
@@ -325,13 +314,10 @@ namespace DevExpress.XtraPrinting
         void IPrintSource.AddTo(PrintDoc doc) { AddTo(doc); }
         PrintingSystem Printing() { return PrintHelper.For(this); }
         public void ShowPrintPreview() { Printing().ShowPreviewDialog(); }
-        public void Print() { Printing().Print(); }
         public void ExportToPdf(string path) { Printing().ExportToPdf(path); }
         public void ExportToHtml(string path) { Printing().ExportToHtml(path); }
         public void ExportToXls(string path) { Printing().ExportToXls(path); }
-        public void ExportToXlsx(string path) { Printing().ExportToXlsx(path); }
         public void ExportToRtf(string path) { Printing().ExportToRtf(path); }
-        public void ExportToText(string path) { Printing().ExportToText(path); }
     }
 
     internal static class PrintHelper
@@ -350,7 +336,6 @@ namespace DevExpress.XtraPrinting.Preview
 {
     public class PrintPreviewFormExBase : Form
     {
-        public PrintPreviewFormExBase() { }
         internal PrintPreviewFormExBase(PrintingSystemBase ps)
         {
             Text = "Preview";
@@ -399,7 +384,6 @@ namespace DevExpress.XtraPrintingLinks
 
     public class CompositeLink : LinkBase
     {
-        public CompositeLink() { }
         public CompositeLink(PrintingSystem ps) : base(ps) { }
         public LinkCollection Links { get; } = new LinkCollection();
         internal override void AddTo(PrintDoc doc) { foreach (var l in Links) l.AddTo(doc); }

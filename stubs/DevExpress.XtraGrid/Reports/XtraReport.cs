@@ -15,17 +15,12 @@ using DevExpress.XtraPrinting;
 
 namespace DevExpress.XtraReports.UI
 {
-    public enum ReportUnit { HundredthsOfAnInch, TenthsOfAMillimeter, Pixels }
-    public enum LineDirection { Horizontal, Vertical, Slant, BackSlant }
-
     public class StyleUsing
     {
         public bool UseFont { get; set; } = true;
         public bool UseBackColor { get; set; } = true;
-        public bool UseForeColor { get; set; } = true;
         public bool UseBorders { get; set; } = true;
         public bool UseBorderWidth { get; set; } = true;
-        public bool UseBorderColor { get; set; } = true;
     }
 
     public class XRBinding
@@ -41,9 +36,7 @@ namespace DevExpress.XtraReports.UI
     public class XRBindingCollection : List<XRBinding>
     {
         public new void Add(XRBinding binding) { base.Add(binding); }
-        public void Add(string propertyName, object dataSource, string dataMember) { Add(new XRBinding(propertyName, dataSource, dataMember)); }
         public new void AddRange(IEnumerable<XRBinding> bindings) { base.AddRange(bindings); }
-        public XRBinding this[string propertyName] { get { return this.FirstOrDefault(b => b.PropertyName == propertyName); } }
     }
 
     public class XRControlCollection : List<XRControl>
@@ -52,7 +45,6 @@ namespace DevExpress.XtraReports.UI
         internal XRControlCollection(XRControl owner) { this.owner = owner; }
         public new void Add(XRControl c) { c.Parent = owner; base.Add(c); }
         public new void AddRange(IEnumerable<XRControl> controls) { foreach (var c in controls) Add(c); }
-        public XRControl this[string name] { get { return this.FirstOrDefault(c => c.Name == name); } }
     }
 
     public class XRControl : Component
@@ -64,8 +56,6 @@ namespace DevExpress.XtraReports.UI
         public Size Size { get; set; } = new Size(100, 25);
         public int Width { get { return Size.Width; } set { Size = new Size(value, Size.Height); } }
         public virtual int Height { get { return Size.Height; } set { Size = new Size(Size.Width, value); } }
-        public int Left { get { return Location.X; } set { Location = new Point(value, Location.Y); } }
-        public int Top { get { return Location.Y; } set { Location = new Point(Location.X, value); } }
         public Font Font { get; set; }
         public Color ForeColor { get; set; } = Color.Black;
         public Color BackColor { get; set; } = Color.Transparent;
@@ -73,15 +63,11 @@ namespace DevExpress.XtraReports.UI
         public BorderSide Borders { get; set; }
         public int BorderWidth { get; set; } = 1;
         public bool Visible { get; set; } = true;
-        public bool Multiline { get; set; }
-        public bool WordWrap { get; set; } = true;
         public object Tag { get; set; }
-        public DevExpress.XtraPrinting.TextAlignment TextAlignment { get; set; }
         public StyleUsing ParentStyleUsing { get; } = new StyleUsing();
         public XRBindingCollection DataBindings { get; } = new XRBindingCollection();
         public XRControlCollection Controls { get; private set; }
         public XRControl Parent { get; internal set; }
-        public XtraReport Report { get { var p = this; while (p != null && !(p is XtraReport)) p = p.Parent; return (XtraReport)p; } }
 
         public event PrintEventHandler BeforePrint;
 
@@ -142,7 +128,6 @@ namespace DevExpress.XtraReports.UI
     public class XRLine : XRControl
     {
         public int LineWidth { get; set; } = 1;
-        public LineDirection LineDirection { get; set; }
         internal override void Emit(List<DocItem> items, PointF origin, int page, int pages)
         {
             float y = origin.Y + Location.Y + Size.Height / 2f;
@@ -167,7 +152,6 @@ namespace DevExpress.XtraReports.UI
         internal BandCollection(XtraReport owner) { this.owner = owner; }
         public new void Add(Band b) { b.Parent = owner; base.Add(b); }
         public new void AddRange(IEnumerable<Band> bands) { foreach (var b in bands) Add(b); }
-        public Band this[string name] { get { return this.FirstOrDefault(b => b.Name == name); } }
     }
 
     public class XtraReport : Band, ISupportInitialize
@@ -182,9 +166,6 @@ namespace DevExpress.XtraReports.UI
         public bool Landscape { get; set; }
         public PaperKind PaperKind { get; set; } = PaperKind.Letter;
         public Margins Margins { get; set; } = new Margins(100, 100, 100, 100);
-        public ReportUnit ReportUnit { get; set; }
-        public string Version { get; set; }
-        public string DisplayName { get; set; }
         public PrintingSystem PrintingSystem { get { return ps ?? (ps = new PrintingSystem()); } }
 
         public void BeginInit() { }
@@ -275,24 +256,11 @@ namespace DevExpress.XtraReports.UI
         public void ShowPreview() { Ensure(); PrintingSystem.ShowPreview(); }
         // No report designer here: the report is shown as its preview.
         public void ShowDesigner() { ShowPreview(); }
-        public void ShowPreviewDialog() { Ensure(); PrintingSystem.ShowPreviewDialog(); }
-        public void Print() { Ensure(); PrintingSystem.Print(); }
-        public void PrintDialog() { Ensure(); PrintingSystem.PrintDlg(); }
         public void ExportToPdf(string path) { Ensure(); PrintingSystem.ExportToPdf(path); }
         public void ExportToHtml(string path) { Ensure(); PrintingSystem.ExportToHtml(path); }
         public void ExportToXls(string path) { Ensure(); PrintingSystem.ExportToXls(path); }
-        public void ExportToRtf(string path) { Ensure(); PrintingSystem.ExportToRtf(path); }
         public void ExportToText(string path) { Ensure(); PrintingSystem.ExportToText(path); }
-        public void ExportToCsv(string path) { Ensure(); PrintingSystem.ExportToCsv(path); }
-        public void ExportToImage(string path) { Ensure(); PrintingSystem.ExportToImage(path); }
 
-        // The layout is each named control's text, place, size and visibility.
-        public void SaveLayout(string path)
-        {
-            new XElement("ReportLayout", Bands.SelectMany(b => b.All()).Where(c => !string.IsNullOrEmpty(c.Name)).Select(c => new XElement("Control",
-                new XAttribute("Name", c.Name), new XAttribute("Text", c.Text ?? ""), new XAttribute("X", c.Location.X), new XAttribute("Y", c.Location.Y),
-                new XAttribute("Width", c.Size.Width), new XAttribute("Height", c.Size.Height), new XAttribute("Visible", c.Visible)))).Save(path);
-        }
         public void LoadLayout(string path)
         {
             if (!File.Exists(path)) return;

@@ -150,7 +150,6 @@ namespace DevExpress.XtraScheduler
 
     public class Appointment
     {
-        public Appointment() : this(AppointmentType.Normal, DateTime.Now, DateTime.Now, "") { }
         public Appointment(AppointmentType type, DateTime start, DateTime end, string subject)
         {
             Type = type; Start = start; End = end; Subject = subject;
@@ -161,8 +160,6 @@ namespace DevExpress.XtraScheduler
         public DateTime End { get; set; }
         public TimeSpan Duration { get { return End - Start; } }
         public string Subject { get; set; }
-        public string Description { get; set; }
-        public bool AllDay { get; set; }
         public RecurrenceInfo RecurrenceInfo { get; private set; }
 
         // The index-th occurrence of a pattern, or null past its range.
@@ -224,7 +221,6 @@ namespace DevExpress.XtraScheduler.UI
         protected new virtual void Show() { }
 
         protected static NumericUpDown Number(int min, int max) { return new NumericUpDown { Minimum = min, Maximum = max, Width = 50 }; }
-        protected static ComboBox Choice(Type e) { var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 90 }; foreach (var v in Enum.GetValues(e)) c.Items.Add(v); c.SelectedIndex = 0; return c; }
         protected void Add(params Control[] controls) { foreach (var c in controls) { if (c is Label l) l.AutoSize = true; Panel.Controls.Add(c); } }
         protected static readonly WeekDays[] Days = { WeekDays.Monday, WeekDays.Tuesday, WeekDays.Wednesday, WeekDays.Thursday, WeekDays.Friday, WeekDays.Saturday, WeekDays.Sunday, WeekDays.WorkDays, WeekDays.WeekendDays, WeekDays.EveryDay };
         protected static ComboBox DayChoice() { var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Width = 100 }; foreach (var d in Days) c.Items.Add(d); c.SelectedIndex = 0; return c; }

@@ -63,8 +63,6 @@ namespace DevExpress.XtraTreeList
         List<TreeListNode> Items { get { var n = tree.FocusedNode; return n == null ? new List<TreeListNode>() : new List<TreeListNode> { n }; } }
         public int Count { get { return Items.Count; } }
         public TreeListNode this[int index] { get { return Items[index]; } }
-        public void Clear() { tree.FocusedNode = null; }
-        public void Add(TreeListNode node) { tree.FocusedNode = node; }
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
     }
 
@@ -126,11 +124,9 @@ namespace DevExpress.XtraTreeList
         public TreeListOptionsSelection OptionsSelection { get; } = new TreeListOptionsSelection();
         public TreeListOptionsMenu OptionsMenu { get; } = new TreeListOptionsMenu();
         public TreeListOptionsLayout OptionsLayout { get; } = new TreeListOptionsLayout();
-        public TreeListOptionsPrint OptionsPrint { get; } = new TreeListOptionsPrint();
         public TreeListAppearanceCollection Appearance { get; } = new TreeListAppearanceCollection();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public DevExpress.Utils.ToolTipController ToolTipController { get; set; }
         public string KeyFieldName { get; set; } = "ID";
         public string ParentFieldName { get; set; } = "ParentID";
         public string PreviewFieldName { get; set; }
@@ -166,8 +162,6 @@ namespace DevExpress.XtraTreeList
         public void EndInit() { ApplyOptions(); }
         public void BeginUnboundLoad() { View.BeginUpdate(); }
         public void EndUnboundLoad() { View.EndUpdate(); }
-        public void BeginUpdate() { View.BeginUpdate(); }
-        public void EndUpdate() { View.EndUpdate(); }
 
         internal void ApplyOptions()
         {
@@ -185,7 +179,6 @@ namespace DevExpress.XtraTreeList
             set { View.SelectedNode = value?.TreeNode; OnFocusChanged(); }
         }
         public void SetFocusedNode(TreeListNode node) { FocusedNode = node; node?.TreeNode.EnsureVisible(); }
-        public TreeListColumn FocusedColumn { get { return VisibleColumns.FirstOrDefault(); } set { } }
 
         void OnFocusChanged()
         {
@@ -214,10 +207,7 @@ namespace DevExpress.XtraTreeList
         public void CollapseAll() { View.CollapseAll(); }
         public void BestFitColumns() { }
         public void MoveFirst() { FocusedNode = Nodes.FirstNode; }
-        public TreeListNode GetFirstNode() { return Nodes.FirstNode; }
-        public TreeListNode GetNextNode(TreeListNode node) { return node?.NextNode; }
         public TreeListNode FindNodeByID(int id) { return AllNodes().FirstOrDefault(n => n.Id == id); }
-        public TreeListNode FindNodeByKeyID(object key) { return AllNodes().FirstOrDefault(n => Equals(Field(n.Record, KeyFieldName), key)); }
 
         internal IEnumerable<TreeListNode> AllNodes() { return Walk(Nodes); }
         static IEnumerable<TreeListNode> Walk(TreeListNodes nodes)
@@ -362,7 +352,6 @@ namespace DevExpress.XtraTreeList
         public bool ShowRoot { get; set; } = true;
         public bool ShowCheckBoxes { get; set; }
         public bool ShowFocusedFrame { get; set; } = true;
-        public bool ShowPreview { get; set; }
         public bool AutoWidth { get; set; } = true;
         public bool EnableAppearanceEvenRow { get; set; }
         public bool EnableAppearanceOddRow { get; set; }
@@ -380,21 +369,15 @@ namespace DevExpress.XtraTreeList
     {
         public bool EnableAppearanceFocusedCell { get; set; } = true;
         public bool EnableAppearanceFocusedRow { get; set; } = true;
-        public bool MultiSelect { get; set; }
-        public bool InvertSelection { get; set; }
     }
     public class TreeListOptionsMenu
     {
         public bool EnableFooterMenu { get; set; } = true;
-        public bool EnableColumnMenu { get; set; } = true;
     }
     public class TreeListOptionsLayout
     {
         public bool StoreAppearance { get; set; }
         public string LayoutVersion { get; set; }
-    }
-    public class TreeListOptionsPrint
-    {
     }
     public class TreeListAppearanceCollection : DevExpress.XtraGrid.Views.Grid.GridViewAppearances
     {
@@ -410,15 +393,11 @@ namespace DevExpress.XtraTreeList.Nodes
         readonly TreeList tree;
         internal TreeListNodes(TreeList tree, TreeListNode parent) { this.tree = tree; ParentNode = parent; }
         public TreeListNode ParentNode { get; private set; }
-        public TreeList TreeList { get { return tree; } }
         TreeNodeCollection Target { get { return ParentNode?.TreeNode.Nodes ?? tree.View.Nodes; } }
         public int Count { get { return items.Count; } }
         public TreeListNode this[int index] { get { return items[index]; } }
         public TreeListNode FirstNode { get { return items.FirstOrDefault(); } }
-        public TreeListNode LastNode { get { return items.LastOrDefault(); } }
         public IEnumerator GetEnumerator() { return items.ToList().GetEnumerator(); }
-        public int IndexOf(TreeListNode node) { return items.IndexOf(node); }
-        public bool Contains(TreeListNode node) { return items.Contains(node); }
 
         internal void Add(TreeListNode node)
         {
@@ -434,12 +413,6 @@ namespace DevExpress.XtraTreeList.Nodes
             else if (node?.Owner != null && node.Owner != this) node.Owner.Remove(node);
         }
         public void Clear() { items.Clear(); Target.Clear(); }
-        internal void Move(TreeListNode node, int index)
-        {
-            items.Remove(node); node.TreeNode.Remove();
-            index = Math.Max(0, Math.Min(index, items.Count));
-            items.Insert(index, node); Target.Insert(index, node.TreeNode);
-        }
     }
 
     public class TreeListNode
@@ -467,16 +440,7 @@ namespace DevExpress.XtraTreeList.Nodes
         public bool Expanded { get { return TreeNode.IsExpanded; } set { if (value) TreeNode.Expand(); else TreeNode.Collapse(); } }
         public bool Checked { get { return TreeNode.Checked; } set { TreeNode.Checked = value; } }
         public CheckState CheckState { get { return Checked ? CheckState.Checked : CheckState.Unchecked; } set { Checked = value != CheckState.Unchecked; } }
-        public bool Selected { get { return TreeList.FocusedNode == this; } set { if (value) TreeList.FocusedNode = this; } }
-        public bool Focused { get { return Selected; } }
-        public bool Visible { get; set; } = true;
-        public int ImageIndex { get { return TreeNode.ImageIndex; } set { TreeNode.ImageIndex = value; } }
-        public int StateImageIndex { get { return TreeNode.StateImageIndex; } set { TreeNode.StateImageIndex = value; } }
         public TreeListNode FirstNode { get { return Nodes.FirstNode; } }
-        public TreeListNode LastNode { get { return Nodes.LastNode; } }
-        public TreeListNode NextNode { get { int i = Owner?.IndexOf(this) ?? -1; return i >= 0 && i + 1 < Owner.Count ? Owner[i + 1] : null; } }
-
-        public object this[object columnId] { get { return GetValue(columnId); } set { SetValue(columnId, value); } }
 
         TreeListColumn Column(object columnId)
         {
@@ -521,8 +485,6 @@ namespace DevExpress.XtraTreeList.Nodes
         }
 
         public void ExpandAll() { TreeNode.ExpandAll(); }
-        public void Collapse() { TreeNode.Collapse(); }
-        public void Expand() { TreeNode.Expand(); }
 
         internal void UpdateText()
         {
@@ -556,16 +518,12 @@ namespace DevExpress.XtraTreeList.Columns
         public int AbsoluteIndex { get { return Tree?.Columns.IndexOf(this) ?? -1; } }
         public int Width { get; set; } = 75;
         public int MinWidth { get; set; } = 20;
-        public object Tag { get; set; }
         public RepositoryItem ColumnEdit { get; set; }
         public FormatInfo Format { get; } = new FormatInfo();
         public SortOrder SortOrder { get; set; }
         public TreeListOptionsColumn OptionsColumn { get; } = new TreeListOptionsColumn();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
-        public TreeList TreeList { get { return Tree; } }
         public string GetCaption() { return string.IsNullOrEmpty(caption) ? fieldName : caption; }
-        public void BestFit() { }
     }
 
     public class TreeListOptionsColumn
@@ -574,10 +532,7 @@ namespace DevExpress.XtraTreeList.Columns
         public bool AllowFocus { get; set; } = true;
         public bool AllowSort { get; set; } = true;
         public bool AllowSize { get; set; } = true;
-        public bool AllowMove { get; set; } = true;
         public bool ReadOnly { get; set; }
-        public bool FixedWidth { get; set; }
-        public bool ShowInCustomizationForm { get; set; } = true;
     }
 
     public class TreeListColumnCollection : CollectionBase
@@ -594,13 +549,10 @@ namespace DevExpress.XtraTreeList.Columns
                 return null;
             }
         }
-        public TreeListColumn ColumnByFieldName(string fieldName) { return this[fieldName]; }
         public int Add(TreeListColumn column) { column.Tree = tree; int i = List.Add(column); tree.ColumnsChanged(); return i; }
         public TreeListColumn Add() { var c = new TreeListColumn(); Add(c); return c; }
         public void AddRange(TreeListColumn[] columns) { foreach (var c in columns) { c.Tree = tree; List.Add(c); } tree.ColumnsChanged(); }
         public TreeListColumn AddField(string fieldName) { var c = new TreeListColumn { FieldName = fieldName, Name = "col" + fieldName }; Add(c); return c; }
-        public TreeListColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; return c; }
-        public void Remove(TreeListColumn column) { List.Remove(column); tree.ColumnsChanged(); }
         public int IndexOf(TreeListColumn column) { return List.IndexOf(column); }
         protected override void OnClearComplete() { tree.ColumnsChanged(); }
     }
