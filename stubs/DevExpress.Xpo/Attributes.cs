@@ -19,7 +19,6 @@ namespace DevExpress.Xpo
     public sealed class KeyAttribute : Attribute
     {
         public KeyAttribute() { }
-        public KeyAttribute(bool autoGenerate) { AutoGenerate = autoGenerate; }
         public bool AutoGenerate { get; set; }
     }
 
@@ -27,7 +26,6 @@ namespace DevExpress.Xpo
     public sealed class SizeAttribute : Attribute
     {
         public const int DefaultStringMappingFieldSize = 100;
-        public const int Unlimited = -1;
         public SizeAttribute(int size) { Size = size; }
         public int Size { get; }
     }
@@ -48,7 +46,6 @@ namespace DevExpress.Xpo
     [AttributeUsage(AttributeTargets.Field | AttributeTargets.Property)]
     public sealed class AssociationAttribute : Attribute
     {
-        public AssociationAttribute() { }
         public AssociationAttribute(string name) { Name = name; }
         public AssociationAttribute(string name, Type elementType) { Name = name; ElementType = elementType; }
         public string Name { get; }
@@ -61,7 +58,6 @@ namespace DevExpress.Xpo
     [AttributeUsage(AttributeTargets.Field | AttributeTargets.Property)]
     public sealed class DelayedAttribute : Attribute
     {
-        public DelayedAttribute() { }
         public DelayedAttribute(string fieldName) { FieldName = fieldName; }
         public string FieldName { get; }
     }

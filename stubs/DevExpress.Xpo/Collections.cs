@@ -52,13 +52,11 @@ namespace DevExpress.Xpo
 
         public Session Session { get { return session ?? (session = Session.DefaultSession); } set { session = value; Reset(); } }
         public Type ObjectType { get { return classInfo?.ClassType; } set { classInfo = value == null ? null : XPClassInfo.Get(value); Reset(); } }
-        public CriteriaOperator Criteria { get { return criteria; } set { criteria = value; Reset(); } }
         public SortingCollection Sorting { get { return sorting; } set { sorting = value ?? new SortingCollection(); Reset(); } }
         public int TopReturnedObjects { get; set; }
         public string DisplayableProperties { get; set; }
         public bool LoadingEnabled { get; set; } = true;
         public CollectionBindingBehavior BindingBehavior { get; set; } = CollectionBindingBehavior.AllowNewAndRemove;
-        public bool IsLoaded { get { return items != null; } }
 
         void Reset()
         {

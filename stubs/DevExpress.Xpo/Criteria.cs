@@ -23,14 +23,12 @@ namespace DevExpress.Data.Filtering
 
     public class OperandProperty : CriteriaOperator
     {
-        public OperandProperty() { }
         public OperandProperty(string propertyName) { PropertyName = propertyName; }
         public string PropertyName { get; set; }
     }
 
     public class OperandValue : CriteriaOperator
     {
-        public OperandValue() { }
         public OperandValue(object value) { Value = value; }
         public object Value { get; set; }
     }
@@ -39,7 +37,6 @@ namespace DevExpress.Data.Filtering
 
     public class BinaryOperator : CriteriaOperator
     {
-        public BinaryOperator() { }
         public BinaryOperator(CriteriaOperator leftOperand, CriteriaOperator rightOperand, BinaryOperatorType type)
         {
             LeftOperand = leftOperand; RightOperand = rightOperand; OperatorType = type;
@@ -56,7 +53,6 @@ namespace DevExpress.Data.Filtering
     public class GroupOperator : CriteriaOperator
     {
         public GroupOperator() { }
-        public GroupOperator(params CriteriaOperator[] operands) : this(GroupOperatorType.And, operands) { }
         public GroupOperator(GroupOperatorType type, params CriteriaOperator[] operands)
         {
             OperatorType = type;
@@ -72,7 +68,6 @@ namespace DevExpress.Data.Filtering
 
     public class UnaryOperator : CriteriaOperator
     {
-        public UnaryOperator() { }
         public UnaryOperator(UnaryOperatorType type, CriteriaOperator operand) { OperatorType = type; Operand = operand; }
         public UnaryOperatorType OperatorType { get; set; }
         public CriteriaOperator Operand { get; set; }
@@ -80,7 +75,6 @@ namespace DevExpress.Data.Filtering
 
     public class NullOperator : UnaryOperator
     {
-        public NullOperator() : base(UnaryOperatorType.IsNull, null) { }
         public NullOperator(string propertyName) : base(UnaryOperatorType.IsNull, new OperandProperty(propertyName)) { }
         public NullOperator(CriteriaOperator operand) : base(UnaryOperatorType.IsNull, operand) { }
     }

@@ -50,8 +50,6 @@ namespace DevExpress.Xpo
         internal int loading;
         internal bool deleted;
 
-        protected XPBaseObject() : this(null) { }
-
         protected XPBaseObject(Session session)
         {
             this.session = session ?? Session.DefaultSession;
@@ -115,20 +113,17 @@ namespace DevExpress.Xpo
 
     public abstract class XPLiteObject : XPBaseObject
     {
-        protected XPLiteObject() { }
         protected XPLiteObject(Session session) : base(session) { }
     }
 
     public abstract class XPCustomObject : XPBaseObject
     {
-        protected XPCustomObject() { }
         protected XPCustomObject(Session session) : base(session) { }
     }
 
     public abstract class XPObject : XPCustomObject
     {
         int oid;
-        protected XPObject() { }
         protected XPObject(Session session) : base(session) { }
 
         [Key(AutoGenerate = true), Persistent("OID")]
@@ -157,7 +152,6 @@ namespace DevExpress.Xpo
             get { if (loader != null) { value = loader(); loader = null; } return value; }
             set { this.value = value; loader = null; }
         }
-        public bool IsLoaded { get { return loader == null; } }
         internal void LoadLater(Func<object> load) { loader = load; value = null; }
     }
 }

@@ -20,11 +20,9 @@ namespace DevExpress.Xpo
 
     public class SortProperty
     {
-        public SortProperty() { }
         public SortProperty(string propertyName, SortingDirection direction) { PropertyName = propertyName; Direction = direction; }
         public string PropertyName { get; set; }
         public SortingDirection Direction { get; set; }
-        public OperandProperty Property { get { return new OperandProperty(PropertyName); } }
     }
 
     public class SortingCollection : List<SortProperty>
@@ -130,14 +128,12 @@ namespace DevExpress.Xpo
     public class SimpleDataLayer : BaseDataLayer
     {
         public SimpleDataLayer(IDataStore provider) : base(null, provider) { }
-        public SimpleDataLayer(XPDictionary dictionary, IDataStore provider) : base(dictionary, provider) { }
     }
 
     // Every store call runs under the store's lock, so sessions on several threads may share this layer.
     public class ThreadSafeDataLayer : BaseDataLayer
     {
         public ThreadSafeDataLayer(XPDictionary dictionary, IDataStore provider, params Assembly[] persistentObjectsAssemblies) : base(dictionary, provider) { }
-        public ThreadSafeDataLayer(IDataStore provider) : base(null, provider) { }
     }
 
     public static class XpoDefault
@@ -193,7 +189,6 @@ namespace DevExpress.Xpo
         public string ConnectionString { get; set; }
         public AutoCreateOption AutoCreateOption { get; set; } = AutoCreateOption.DatabaseAndSchema;
         public LockingOption LockingOption { get; set; } = LockingOption.Optimistic;
-        public IDataLayer DataLayer { get { return dataLayer; } }
         public XPDictionary Dictionary { get { return dataLayer?.Dictionary ?? dictionary; } }
         Session Helpers.ISessionProvider.Session { get { return this; } }
 
@@ -514,8 +509,6 @@ namespace DevExpress.Xpo
     public class UnitOfWork : Session
     {
         readonly List<object> pending = new List<object>();
-        public UnitOfWork() { }
-        public UnitOfWork(IDataLayer layer) : base(layer) { }
 
         public override void Save(object theObject) { if (!pending.Contains(theObject)) pending.Add(theObject); }
 
@@ -580,7 +573,5 @@ namespace DevExpress.Xpo
             table = ColumnTable[i];
             return c;
         }
-
-        public string KeyName(int table) { return Tables[table].Key?.Name ?? Tables[0].Key.Name; }
     }
 }

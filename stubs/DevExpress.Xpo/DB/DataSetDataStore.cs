@@ -18,8 +18,6 @@ namespace DevExpress.Xpo.DB
             this.data = data;
         }
 
-        public DataSet Data { get { return data; } }
-
         static Type ColumnType(ColumnInfo c)
         {
             return c.ClrType == typeof(byte[]) ? typeof(byte[]) : ColumnInfo.StorageType(c.ClrType) ?? typeof(string);

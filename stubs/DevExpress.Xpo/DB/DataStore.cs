@@ -16,7 +16,6 @@ namespace DevExpress.Xpo.DB
 
     public class DBColumn
     {
-        public DBColumn() { }
         public DBColumn(string name, bool isKey, DBColumnType type, int size) { Name = name; IsKey = isKey; ColumnType = type; Size = size; }
         public string Name { get; set; }
         public bool IsKey { get; set; }
@@ -54,7 +53,6 @@ namespace DevExpress.Xpo.DB
 
     public class DBTable
     {
-        public DBTable() { }
         public DBTable(string name) { Name = name; }
         public string Name { get; set; }
         public List<DBColumn> Columns { get; } = new List<DBColumn>();
@@ -67,7 +65,6 @@ namespace DevExpress.Xpo.DB
 
     public interface IDataStore
     {
-        AutoCreateOption AutoCreateOption { get; }
     }
 
     // Every call runs under SyncRoot, so one store serves the sessions of several threads.
