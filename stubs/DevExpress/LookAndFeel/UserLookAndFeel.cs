@@ -12,7 +12,6 @@ namespace DevExpress.LookAndFeel
         string skinName = "DevExpress Style";
         UserLookAndFeel parent;
         public UserLookAndFeel() { }
-        public UserLookAndFeel(object owner) { }
 
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
         // A control's look follows the default look unless a parent is set.
@@ -30,9 +29,6 @@ namespace DevExpress.LookAndFeel
         public void SetWindowsXPStyle() { SetStyle(LookAndFeelStyle.Style3D, true); }
         public void SetStyle(LookAndFeelStyle style, bool useWindowsXPTheme, bool useDefaultLookAndFeel = false)
         { Style = style; UseWindowsXPTheme = useWindowsXPTheme; UseDefaultLookAndFeel = useDefaultLookAndFeel; }
-        public void Assign(UserLookAndFeel source)
-        { skinName = source.skinName; Style = source.Style; UseWindowsXPTheme = source.UseWindowsXPTheme; UseDefaultLookAndFeel = source.UseDefaultLookAndFeel; }
-        public void Reset() { UseDefaultLookAndFeel = true; }
 
     }
 

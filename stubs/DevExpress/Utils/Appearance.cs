@@ -68,13 +68,6 @@ namespace DevExpress.Utils
         public LinearGradientMode GradientMode { get; set; }
         public Image Image { get; set; }
 
-        public void Reset()
-        {
-            font = null; backColor = foreColor = Color.Empty;
-            Options.UseFont = Options.UseBackColor = Options.UseForeColor = false;
-            OnChanged();
-        }
-
         public void Assign(AppearanceObject source)
         {
             font = source.font; backColor = source.backColor; foreColor = source.foreColor;

@@ -19,6 +19,5 @@ namespace DevExpress.Utils
             try { return string.Format(Format, f, value); } catch (FormatException) { return value.ToString(); }
         }
         public void Assign(FormatInfo source) { FormatType = source.FormatType; FormatString = source.FormatString; Format = source.Format; }
-        public void Reset() { FormatType = FormatType.None; FormatString = ""; }
     }
 }

@@ -16,9 +16,6 @@ namespace DevExpress.Utils
         public List<Image> Images { get; } = new List<Image>();
         public Size ImageSize { get; set; } = new Size(16, 16);
         public object ImageStream { get; set; }
-        public int Count => Images.Count;
         public Image this[int index] => index >= 0 && index < Images.Count ? Images[index] : null;
-        public void AddImage(Image image) { Images.Add(image); }
-        public void Clear() { Images.Clear(); }
     }
 }

@@ -7,7 +7,6 @@ namespace DevExpress.Utils
     public class WaitDialogForm : Form
     {
         readonly Label label = new Label { Dock = DockStyle.Fill, TextAlign = ContentAlignment.MiddleCenter };
-        public WaitDialogForm() : this("Loading Data. Please Wait.") { }
         public WaitDialogForm(string caption) : this(caption, "Loading Data. Please Wait.") { }
         public WaitDialogForm(string caption, string title) : this(caption, title, new Size(260, 50)) { }
         public WaitDialogForm(string caption, string title, Size size) : this(caption, title, size, null) { }

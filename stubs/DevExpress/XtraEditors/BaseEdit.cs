@@ -15,7 +15,6 @@ namespace DevExpress.XtraEditors
         ToolTipController toolTipController;
         string toolTip;
         SuperToolTip superTip;
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public ToolTipController ToolTipController { get { return toolTipController; } set { toolTipController = value; ApplyToolTip(); } }
         public string ToolTip { get { return toolTip; } set { toolTip = value; ApplyToolTip(); } }
         public string ToolTipTitle { get; set; }
@@ -49,7 +48,6 @@ namespace DevExpress.XtraEditors
 
         protected virtual Size DefaultEditSize => new Size(100, 20);
         protected virtual RepositoryItem CreateRepositoryItem() { return new RepositoryItem(); }
-        public virtual string EditorTypeName => Properties.EditorTypeName;
 
         public RepositoryItem Properties
         {
@@ -67,16 +65,12 @@ namespace DevExpress.XtraEditors
         }
 
         public event EventHandler EditValueChanged { add { Properties.EditValueChanged += value; } remove { Properties.EditValueChanged -= value; } }
-        public event ChangingEventHandler EditValueChanging { add { Properties.EditValueChanging += value; } remove { Properties.EditValueChanging -= value; } }
 
         [Bindable(true)]
         public virtual object EditValue { get { return editValue; } set { SetEditValue(value, true); } }
         public object OldEditValue { get; private set; }
         public bool IsModified { get; set; }
-        public bool ReadOnly { get { return Properties.ReadOnly; } set { Properties.ReadOnly = value; } }
-        public BorderStyles BorderStyle { get { return Properties.BorderStyle; } set { Properties.BorderStyle = value; } }
         public string ErrorText { get; set; }
-        public ErrorIconAlignment ErrorIconAlignment { get; set; }
         public bool EditorContainsFocus => ContainsFocus;
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
@@ -173,10 +167,7 @@ namespace DevExpress.XtraEditors
         protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); Properties.RaiseValidating(this, e); }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (Inner != null) Inner.Enabled = Enabled; }
 
-        public virtual void SelectAll() { }
-        public void Reset() { EditValue = null; }
         public virtual void BeginInit() { Properties.BeginInit(); }
         public virtual void EndInit() { Properties.EndInit(); }
-        public void CreateControl(bool force) { CreateControl(); }
     }
 }

@@ -54,14 +54,10 @@ namespace DevExpress.XtraEditors
             Appearance.Changed += (s, e) => Appearance.ApplyTo(this);
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public BorderStyles BorderStyle { get; set; }
         public bool LineVisible { get; set; }
         public Color LineColor { get; set; }
         public object StyleController { get; set; }
-        public string ToolTip { get; set; }
-        public ToolTipController ToolTipController { get; set; }
-        public SuperToolTip SuperTip { get; set; }
         public LabelAutoSizeMode AutoSizeMode
         {
             get { return autoSizeMode; }
@@ -93,14 +89,7 @@ namespace DevExpress.XtraEditors
         ImageLocation imageLocation;
         public SimpleButton() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
         public new AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public object StyleController { get; set; }
-        public bool AllowFocus { get { return GetStyle(ControlStyles.Selectable); } set { SetStyle(ControlStyles.Selectable, value); } }
-        public bool AllowHtmlDraw { get; set; }
-        public string ToolTip { get; set; }
-        public ToolTipController ToolTipController { get; set; }
-        public SuperToolTip SuperTip { get; set; }
-        public ImageList ImageList { get { return base.ImageList; } set { base.ImageList = value; } }
         public ImageLocation ImageLocation
         {
             get { return imageLocation; }
@@ -135,7 +124,6 @@ namespace DevExpress.XtraEditors
             Appearance.Changed += (s, e) => Appearance.ApplyTo(this);
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public new BorderStyles BorderStyle
         {
             get { return borderStyle; }
@@ -151,8 +139,6 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public bool ShowCaption { get; set; } = true;
-        public BorderStyles BorderStyle { get; set; }
         public override string Text { get { return base.Text; } set { base.Text = value; } }
     }
 
@@ -162,7 +148,6 @@ namespace DevExpress.XtraEditors
         public void EndInit() { }
         public XtraScrollableControl() { AutoScroll = true; Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public int ScrollBarSmallChange { get { return base.VerticalScroll.SmallChange; } set { base.VerticalScroll.SmallChange = value; base.HorizontalScroll.SmallChange = value; } }
     }
 
@@ -179,11 +164,6 @@ namespace DevExpress.XtraEditors
         }
         public new SplitGroupPanel Panel1 { get; }
         public new SplitGroupPanel Panel2 { get; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public BorderStyles BorderStyle { get; set; }
-        public bool Horizontal { get { return Orientation == Orientation.Vertical; } set { Orientation = value ? Orientation.Vertical : Orientation.Horizontal; } }
-        public bool ShowCaption { get; set; }
         public int SplitterPosition
         {
             get { return splitterPosition < 0 ? SplitterDistance : splitterPosition; }
@@ -219,20 +199,11 @@ namespace DevExpress.XtraEditors
         internal SplitGroupPanel(SplitContainerControl owner, SplitterPanel panel, bool first) { this.owner = owner; this.panel = panel; this.first = first; }
         public Control.ControlCollection Controls => panel.Controls;
         public string Text { get { return panel.Text; } set { panel.Text = value; } }
-        public string Name { get { return panel.Name; } set { panel.Name = value; } }
         public bool ShowCaption { get; set; }
         public int MinSize
         {
             get { return first ? owner.Panel1MinSize : owner.Panel2MinSize; }
             set { try { if (first) owner.Panel1MinSize = value; else owner.Panel2MinSize = value; } catch (ArgumentOutOfRangeException) { } }
         }
-        // The panels' place and size follow the splitter; the designer's values are kept only.
-        public int TabIndex { get; set; }
-        public Size Size { get; set; }
-        public Point Location { get; set; }
-        public DockStyle Dock { get; set; }
-        public void SuspendLayout() { panel.SuspendLayout(); }
-        public void ResumeLayout() { panel.ResumeLayout(); }
-        public void ResumeLayout(bool performLayout) { panel.ResumeLayout(performLayout); }
     }
 }

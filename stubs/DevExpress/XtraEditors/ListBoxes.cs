@@ -15,16 +15,7 @@ namespace DevExpress.XtraEditors
         public void EndInit() { }
         public BaseListBoxControl() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public BorderStyles BorderStyle { get; set; }
-        public bool HotTrackItems { get; set; }
-        public bool HighlightedItemStyle { get; set; }
-        public ToolTipController ToolTipController { get; set; }
         public new ImageList ImageList { get; set; }
-        public object GetItem(int index) { return index >= 0 && index < Items.Count ? Items[index] : null; }
-        public string GetItemText(int index) { return index >= 0 && index < Items.Count ? GetItemText(Items[index]) : ""; }
-        public void SelectAll() { for (int i = 0; i < Items.Count; i++) SetSelected(i, true); }
-        public int IndexFromPoint(Point p) { return base.IndexFromPoint(p); }
     }
 
     public class ListBoxControl : BaseListBoxControl { }
@@ -35,7 +26,6 @@ namespace DevExpress.XtraEditors
         internal ImageListBoxItemCollection(ListBox.ObjectCollection items) { this.items = items; }
         public int Count => items.Count;
         public object this[int index] { get { return items[index]; } set { items[index] = value; } }
-        public int Add(object item) { return items.Add(item); }
         public int Add(object value, int imageIndex) { return items.Add(new ImageListBoxItem(value, imageIndex)); }
         public void Insert(int index, object item) { items.Insert(index, item); }
         public void RemoveAt(int index) { items.RemoveAt(index); }
@@ -76,9 +66,6 @@ namespace DevExpress.XtraEditors
             base.ItemCheck += OnBaseItemCheck;
         }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public BorderStyles BorderStyle { get; set; }
-        public bool HotTrackItems { get; set; }
         public SortOrder SortOrder { get; set; }
         public new CheckedListBoxItemCollection Items { get; }
         public new event Controls.ItemCheckEventHandler ItemCheck;
@@ -110,7 +97,6 @@ namespace DevExpress.XtraEditors
         public System.Collections.IEnumerator GetEnumerator() { return owner.BaseItems.GetEnumerator(); }
         public void Clear() { owner.BaseItems.Clear(); }
         public int Add(object value) { return Add(value as CheckedListBoxItem ?? new CheckedListBoxItem(value)); }
-        public int Add(object value, bool isChecked) { return Add(value, isChecked ? CheckState.Checked : CheckState.Unchecked, true); }
         public int Add(object value, CheckState state, bool enabled)
         {
             var item = value as CheckedListBoxItem ?? new CheckedListBoxItem(value);
@@ -132,9 +118,5 @@ namespace DevExpress.XtraEditors
             if (item.CheckState != CheckState.Unchecked) owner.SetItemCheckState(i, item.CheckState);
             return i;
         }
-        public void AddRange(CheckedListBoxItem[] items) { foreach (var i in items) Add(i); }
-        public void Remove(object item) { owner.BaseItems.Remove(item); }
-        public void RemoveAt(int index) { owner.BaseItems.RemoveAt(index); }
-        public int IndexOf(object item) { return owner.BaseItems.IndexOf(item); }
     }
 }

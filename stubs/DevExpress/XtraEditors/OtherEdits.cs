@@ -139,7 +139,6 @@ namespace DevExpress.XtraEditors
             get { try { return Convert.ToInt32(EditValue ?? 0); } catch (Exception) { return 0; } }
             set { EditValue = Math.Max(Properties.Minimum, Math.Min(Properties.Maximum, value)); }
         }
-        public void Increment(int value) { Position += value; }
         protected override void ApplyProperties()
         {
             bar.Minimum = Math.Min(Properties.Minimum, Properties.Maximum);
@@ -160,7 +159,6 @@ namespace DevExpress.XtraEditors
         }
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemTrackBar(); }
         public new RepositoryItemTrackBar Properties => (RepositoryItemTrackBar)base.Properties;
-        public event EventHandler ValueChanged { add { Properties.ValueChanged += value; } remove { Properties.ValueChanged -= value; } }
         public int Value
         {
             get { try { return Convert.ToInt32(EditValue ?? 0); } catch (Exception) { return 0; } }

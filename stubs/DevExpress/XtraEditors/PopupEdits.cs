@@ -16,8 +16,6 @@ namespace DevExpress.XtraEditors
         ToolStripDropDown dropDown;
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemPopupBase(); }
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)base.Properties;
-        public event EventHandler Popup { add { Properties.Popup += value; } remove { Properties.Popup -= value; } }
-        public event ClosedEventHandler Closed { add { Properties.Closed += value; } remove { Properties.Closed -= value; } }
         public bool IsPopupOpen { get; protected set; }
 
         // The control shown in the drop-down, or null where the hosted control drops down by itself.
@@ -52,7 +50,6 @@ namespace DevExpress.XtraEditors
             IsPopupOpen = false;
             Properties.RaiseClosed(this, new ClosedEventArgs(PopupCloseMode.Normal));
         }
-        public void ShowPopup(bool force) { ShowPopup(); }
 
         protected void FinishPopup(Control content, bool accept)
         {
@@ -137,13 +134,11 @@ namespace DevExpress.XtraEditors
         }
         public override void ShowPopup() { Combo.DroppedDown = true; }
         public override void ClosePopup() { Combo.DroppedDown = false; }
-        public override void SelectAll() { Combo.SelectAll(); }
     }
 
     public class ImageComboBoxEdit : ComboBoxEdit
     {
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemImageComboBox(); }
-        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)base.Properties;
         protected override object ItemValue(object item) { return item is ImageComboBoxItem i ? i.Value : item; }
     }
 
@@ -218,7 +213,6 @@ namespace DevExpress.XtraEditors
             get { return Combo.SelectedItem != null ? Combo.Text : Properties.GetDisplayText(EditValue); }
             set { EditValue = Properties.GetKeyValueByDisplayText(value); }
         }
-        public int ItemIndex { get { return Properties.FindRow(EditValue); } set { var rows = Properties.GetRows(); EditValue = value >= 0 && value < rows.Count ? Properties.GetKeyValue(rows[value]) : null; } }
         public override void ShowPopup() { Combo.DroppedDown = true; }
         public override void ClosePopup() { Combo.DroppedDown = false; }
     }

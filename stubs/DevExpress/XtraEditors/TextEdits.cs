@@ -57,18 +57,7 @@ namespace DevExpress.XtraEditors
 
         public int SelectionStart { get { return TextBox?.SelectionStart ?? 0; } set { if (TextBox != null) TextBox.SelectionStart = value; } }
         public int SelectionLength { get { return TextBox?.SelectionLength ?? 0; } set { if (TextBox != null) TextBox.SelectionLength = value; } }
-        public string SelectedText { get { return TextBox?.SelectedText ?? ""; } set { if (TextBox != null) TextBox.SelectedText = value; } }
-        public int MaxLength { get { return Properties.MaxLength; } set { Properties.MaxLength = value; } }
-        public override void SelectAll() { TextBox?.SelectAll(); }
-        public void Select(int start, int length) { TextBox?.Select(start, length); }
-        public void DeselectAll() { TextBox?.DeselectAll(); }
         public void ScrollToCaret() { TextBox?.ScrollToCaret(); }
-        public void Copy() { TextBox?.Copy(); }
-        public void Cut() { TextBox?.Cut(); }
-        public void Paste() { TextBox?.Paste(); }
-        public void Undo() { TextBox?.Undo(); }
-        public bool CanUndo => TextBox?.CanUndo ?? false;
-        public void AppendText(string text) { TextBox?.AppendText(text); }
     }
 
     public class MemoEdit : TextEdit
@@ -92,7 +81,6 @@ namespace DevExpress.XtraEditors
             TextBox.AcceptsReturn = Properties.AcceptsReturn;
             TextBox.AcceptsTab = Properties.AcceptsTab;
         }
-        public string[] Lines { get { return TextBox.Lines; } set { TextBox.Lines = value; } }
     }
 
     public class ButtonEdit : TextEdit
@@ -193,7 +181,6 @@ namespace DevExpress.XtraEditors
             spin.ReadOnly = Properties.ReadOnly;
         }
         protected override void UpdateDisplay() { spin.Value = Math.Max(spin.Minimum, Math.Min(spin.Maximum, Value)); }
-        public override void SelectAll() { spin.Select(0, spin.Text.Length); }
     }
 
     public class CalcEdit : ButtonEdit
@@ -201,11 +188,6 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemCalcEdit(); }
         public new RepositoryItemCalcEdit Properties => (RepositoryItemCalcEdit)base.Properties;
         protected override bool HasButtons => false;
-        public decimal Value
-        {
-            get { decimal d; return decimal.TryParse(Text, out d) ? d : 0m; }
-            set { EditValue = value; }
-        }
     }
 
     public class HyperLinkEdit : BaseEdit

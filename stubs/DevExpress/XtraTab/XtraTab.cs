@@ -44,7 +44,6 @@ namespace DevExpress.XtraTab
                 else if (value && hiddenFrom != null) { hiddenFrom.TabPages.Insert(Math.Min(hiddenIndex, hiddenFrom.TabPages.Count), this); hiddenFrom = null; }
             }
         }
-        public XtraTabControl TabControl => Parent as XtraTabControl ?? hiddenFrom;
     }
 
     public class XtraTabControl : TabControl, System.ComponentModel.ISupportInitialize
@@ -62,7 +61,6 @@ namespace DevExpress.XtraTab
         public BorderStyles BorderStylePage { get; set; }
         public DefaultBoolean ShowHeaderFocus { get; set; }
         public DefaultBoolean ShowToolTips { get; set; }
-        public object Images { get; set; }
         public DefaultBoolean ShowTabHeader
         {
             get { return showTabHeader; }

@@ -32,13 +32,11 @@ namespace DevExpress.XtraWizard
     public class WelcomeWizardPage : BaseWizardPage
     {
         public string IntroductionText { get; set; } = "";
-        public string ProceedText { get; set; } = "";
     }
 
     public class CompletionWizardPage : BaseWizardPage
     {
         public string FinishText { get; set; } = "";
-        public string ProceedText { get; set; } = "";
     }
 
     public class WizardPageCollection : CollectionBase
@@ -49,8 +47,6 @@ namespace DevExpress.XtraWizard
         // A page added again moves to the end, so AddRange after Controls.Add gives the designer's order.
         public int Add(BaseWizardPage page) { if (List.Contains(page)) List.Remove(page); return List.Add(page); }
         public void AddRange(BaseWizardPage[] pages) { foreach (var p in pages) Add(p); }
-        public void Insert(int index, BaseWizardPage page) { List.Insert(index, page); }
-        public void Remove(BaseWizardPage page) { List.Remove(page); }
         public int IndexOf(BaseWizardPage page) { return List.IndexOf(page); }
         public bool Contains(BaseWizardPage page) { return List.Contains(page); }
         protected override void OnInsertComplete(int index, object value) { owner.OnPageAdded((BaseWizardPage)value); }
@@ -88,9 +84,7 @@ namespace DevExpress.XtraWizard
 
         public WizardPageCollection Pages { get; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
         public WizardStyle WizardStyle { get; set; }
-        public Image Image { get; set; }
         bool useCancel = true;
         public string NextText { get { return nextText; } set { nextText = value; UpdateButtons(); } }
         public string PreviousText { get { return back.Text; } set { back.Text = value; } }

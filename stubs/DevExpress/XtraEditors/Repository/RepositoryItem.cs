@@ -29,7 +29,6 @@ namespace DevExpress.XtraEditors.Repository
 
         public string Name { get; set; }
         public object Tag { get; set; }
-        public virtual string EditorTypeName => "BaseEdit";
         public BaseEdit OwnerEdit { get; internal set; }
         public bool ReadOnly { get { return readOnly; } set { readOnly = value; OnPropertiesChanged(); } }
         public bool AutoHeight { get { return autoHeight; } set { autoHeight = value; } }
@@ -42,18 +41,14 @@ namespace DevExpress.XtraEditors.Repository
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
-        public DefaultBoolean AllowHtmlDraw { get; set; } = DefaultBoolean.Default;
         public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
         public bool IsLoading { get; private set; }
-
-        protected virtual BaseEdit CreateEditorCore() { return new TextEdit(); }
 
         public virtual string GetDisplayText(object editValue)
         {
             string text = DisplayFormat.GetDisplayText(editValue);
             return editValue == null || editValue is DBNull ? NullText : text;
         }
-        public string GetDisplayText(FormatInfo format, object editValue) { return GetDisplayText(editValue); }
 
         public virtual void Assign(RepositoryItem item)
         {
@@ -64,13 +59,6 @@ namespace DevExpress.XtraEditors.Repository
             EditValueChanged = item.EditValueChanged; EditValueChanging = item.EditValueChanging; Click = item.Click;
             DoubleClick = item.DoubleClick; Enter = item.Enter; Leave = item.Leave; KeyDown = item.KeyDown; KeyUp = item.KeyUp;
             KeyPress = item.KeyPress; MouseDown = item.MouseDown; MouseUp = item.MouseUp; Validating = item.Validating;
-        }
-
-        public RepositoryItem Clone()
-        {
-            var copy = (RepositoryItem)Activator.CreateInstance(GetType());
-            copy.Assign(this);
-            return copy;
         }
 
         public virtual void BeginInit() { IsLoading = true; }
@@ -97,9 +85,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemCollection : CollectionBase
     {
-        public RepositoryItem this[int index] => (RepositoryItem)List[index];
-        public RepositoryItem this[string name]
-        { get { foreach (RepositoryItem i in List) if (i.Name == name) return i; return null; } }
         public int Add(RepositoryItem item) { return List.Contains(item) ? List.IndexOf(item) : List.Add(item); }
         public RepositoryItem Add(string editorTypeName)
         {
@@ -109,15 +94,9 @@ namespace DevExpress.XtraEditors.Repository
             return item;
         }
         public void AddRange(RepositoryItem[] items) { foreach (var i in items) Add(i); }
-        public void Remove(RepositoryItem item) { List.Remove(item); }
-        public bool Contains(RepositoryItem item) { return List.Contains(item); }
-        public int IndexOf(RepositoryItem item) { return List.IndexOf(item); }
     }
 
     public class PersistentRepository : Component
     {
-        public RepositoryItemCollection Items { get; } = new RepositoryItemCollection();
-        public PersistentRepository() { }
-        public PersistentRepository(IContainer container) : this() { container?.Add(this); }
     }
 }

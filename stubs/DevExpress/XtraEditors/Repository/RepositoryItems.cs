@@ -15,8 +15,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         int maxLength;
         char passwordChar;
-        public override string EditorTypeName => "TextEdit";
-        protected override BaseEdit CreateEditorCore() { return new TextEdit(); }
         public MaskProperties Mask { get; } = new MaskProperties();
         public int MaxLength { get { return maxLength; } set { maxLength = value; OnPropertiesChanged(); } }
         public char PasswordChar { get { return passwordChar; } set { passwordChar = value; OnPropertiesChanged(); } }
@@ -33,8 +31,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         TextEditStyles textEditStyle;
         public RepositoryItemButtonEdit() { Buttons.Add(new EditorButton()); }
-        public override string EditorTypeName => "ButtonEdit";
-        protected override BaseEdit CreateEditorCore() { return new ButtonEdit(); }
         public event ButtonPressedEventHandler ButtonClick;
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
         ButtonPredefines defaultKind;
@@ -75,16 +71,11 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemComboBox : RepositoryItemPopupBase
     {
         public RepositoryItemComboBox() { Items.Changed += (s, e) => OnPropertiesChanged(); }
-        public override string EditorTypeName => "ComboBoxEdit";
-        protected override BaseEdit CreateEditorCore() { return new ComboBoxEdit(); }
         public event EventHandler SelectedIndexChanged;
         public virtual ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
         public int DropDownRows { get; set; } = 7;
         public bool ImmediatePopup { get; set; }
-        public bool AutoComplete { get; set; } = true;
-        public bool CaseSensitiveSearch { get; set; }
         public bool Sorted { get; set; }
-        public bool HighlightedItemStyle { get; set; }
         protected internal void RaiseSelectedIndexChanged(object sender, EventArgs e) { SelectedIndexChanged?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
         {
@@ -99,12 +90,8 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemImageComboBox : RepositoryItemComboBox
     {
-        public override string EditorTypeName => "ImageComboBoxEdit";
-        protected override BaseEdit CreateEditorCore() { return new ImageComboBoxEdit(); }
         public override ComboBoxItemCollection Items { get; } = new ImageComboBoxItemCollection();
         public object SmallImages { get; set; }
-        public object LargeImages { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
         public override string GetDisplayText(object editValue)
         {
             var i = ((ImageComboBoxItemCollection)Items).GetItem(editValue);
@@ -126,7 +113,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowFooter { get; set; } = true;
         public SearchMode SearchMode { get; set; }
         public bool ImmediatePopup { get; set; }
-        public bool CaseSensitiveSearch { get; set; }
 
         public IList GetRows() { return ListSource.GetRows(dataSource); }
         public object GetRowValue(object row, string field) { return ListSource.GetValue(row, field); }
@@ -164,8 +150,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemLookUpEdit : RepositoryItemLookUpEditBase
     {
-        public override string EditorTypeName => "LookUpEdit";
-        protected override BaseEdit CreateEditorCore() { return new LookUpEdit(); }
         public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
         public int ActionButtonIndex { get; set; }
         public object GetDataSourceRowByDisplayValue(object displayValue)
@@ -180,7 +164,6 @@ namespace DevExpress.XtraEditors.Repository
             var rows = GetRows();
             foreach (PropertyDescriptor p in ListSource.GetProperties(DataSource)) Columns.Add(new LookUpColumnInfo(p.Name));
         }
-        public void ForceInitialize() { }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
@@ -191,8 +174,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemCheckEdit : RepositoryItem
     {
         string caption = "Check";
-        public override string EditorTypeName => "CheckEdit";
-        protected override BaseEdit CreateEditorCore() { return new CheckEdit(); }
         public event EventHandler CheckedChanged;
         public event EventHandler CheckStateChanged;
         public string Caption { get { return caption; } set { caption = value; OnPropertiesChanged(); } }
@@ -201,7 +182,6 @@ namespace DevExpress.XtraEditors.Repository
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }
         public bool AllowGrayed { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
         public int RadioGroupIndex { get; set; } = -1;
         public CheckState GetStateByValue(object value)
         {
@@ -230,8 +210,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         decimal minValue, maxValue, increment = 1;
         public RepositoryItemSpinEdit() { Buttons[0].Kind = ButtonPredefines.SpinUp; }
-        public override string EditorTypeName => "SpinEdit";
-        protected override BaseEdit CreateEditorCore() { return new SpinEdit(); }
         public decimal MinValue { get { return minValue; } set { minValue = value; OnPropertiesChanged(); } }
         public decimal MaxValue { get { return maxValue; } set { maxValue = value; OnPropertiesChanged(); } }
         public decimal Increment { get { return increment; } set { increment = value; OnPropertiesChanged(); } }
@@ -245,14 +223,10 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemCalcEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "CalcEdit";
-        protected override BaseEdit CreateEditorCore() { return new CalcEdit(); }
     }
 
     public class RepositoryItemDateEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "DateEdit";
-        protected override BaseEdit CreateEditorCore() { return new DateEdit(); }
         public DateTime MinValue { get; set; } = DateTime.MinValue;
         public DateTime MaxValue { get; set; } = DateTime.MaxValue;
         public DateTime NullDate { get; set; } = DateTime.MinValue;
@@ -261,8 +235,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemMemoEdit : RepositoryItemTextEdit
     {
-        public override string EditorTypeName => "MemoEdit";
-        protected override BaseEdit CreateEditorCore() { return new MemoEdit(); }
         public ScrollBars ScrollBars { get; set; } = ScrollBars.Vertical;
         public bool WordWrap { get; set; } = true;
         public bool AcceptsReturn { get; set; } = true;
@@ -272,8 +244,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemMemoExEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "MemoExEdit";
-        protected override BaseEdit CreateEditorCore() { return new MemoExEdit(); }
         public ScrollBars ScrollBars { get; set; } = ScrollBars.Vertical;
         public bool WordWrap { get; set; } = true;
         public bool ShowIcon { get; set; } = true;
@@ -282,29 +252,19 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemPictureEdit : RepositoryItem
     {
         PictureSizeMode sizeMode;
-        public override string EditorTypeName => "PictureEdit";
-        protected override BaseEdit CreateEditorCore() { return new PictureEdit(); }
         public PictureSizeMode SizeMode { get { return sizeMode; } set { sizeMode = value; OnPropertiesChanged(); } }
         public ContentAlignment PictureAlignment { get; set; } = ContentAlignment.MiddleCenter;
         public bool ShowMenu { get; set; } = true;
-        public ImageLayout ImageLayout => sizeMode == PictureSizeMode.Clip ? ImageLayout.None
-            : sizeMode == PictureSizeMode.Stretch ? ImageLayout.Stretch : ImageLayout.Zoom;
         public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemPictureEdit p) { sizeMode = p.sizeMode; ShowMenu = p.ShowMenu; } }
     }
 
     public class RepositoryItemImageEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "ImageEdit";
-        protected override BaseEdit CreateEditorCore() { return new ImageEdit(); }
-        public PictureSizeMode SizeMode { get; set; }
-        public bool ShowMenu { get; set; } = true;
     }
 
     public class RepositoryItemProgressBar : RepositoryItem
     {
         int minimum, maximum = 100, step = 10;
-        public override string EditorTypeName => "ProgressBarControl";
-        protected override BaseEdit CreateEditorCore() { return new ProgressBarControl(); }
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
         public int Step { get { return step; } set { step = value; OnPropertiesChanged(); } }
@@ -315,8 +275,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemColorEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "ColorEdit";
-        protected override BaseEdit CreateEditorCore() { return new ColorEdit(); }
         public bool StoreColorAsInteger { get; set; }
         public bool ShowCustomColors { get; set; } = true;
         public bool ShowColorDialog { get; set; } = true;
@@ -329,8 +287,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemHyperLinkEdit : RepositoryItemButtonEdit
     {
-        public override string EditorTypeName => "HyperLinkEdit";
-        protected override BaseEdit CreateEditorCore() { return new HyperLinkEdit(); }
         public event OpenLinkEventHandler OpenLink;
         public string Caption { get; set; } = "";
         public bool SingleClick { get; set; }
@@ -343,8 +299,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemTrackBar : RepositoryItem
     {
         int minimum, maximum = 10;
-        public override string EditorTypeName => "TrackBarControl";
-        protected override BaseEdit CreateEditorCore() { return new TrackBarControl(); }
         public event EventHandler ValueChanged;
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
@@ -363,8 +317,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemZoomTrackBar : RepositoryItemTrackBar
     {
-        public override string EditorTypeName => "ZoomTrackBarControl";
-        protected override BaseEdit CreateEditorCore() { return new ZoomTrackBarControl(); }
         public ScrollThumbStyle ScrollThumbStyle { get; set; }
     }
 
@@ -373,12 +325,9 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemRadioGroup : RepositoryItem
     {
         public RepositoryItemRadioGroup() { Items.Changed += (s, e) => OnPropertiesChanged(); }
-        public override string EditorTypeName => "RadioGroup";
-        protected override BaseEdit CreateEditorCore() { return new RadioGroup(); }
         public event EventHandler SelectedIndexChanged;
         public RadioGroupItemCollection Items { get; } = new RadioGroupItemCollection();
         public int Columns { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
         protected internal void RaiseSelectedIndexChanged(object sender, EventArgs e) { SelectedIndexChanged?.Invoke(sender, e); }
         public override string GetDisplayText(object editValue)
         {
@@ -394,8 +343,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemPopupContainerEdit : RepositoryItemPopupBase
     {
-        public override string EditorTypeName => "PopupContainerEdit";
-        protected override BaseEdit CreateEditorCore() { return new PopupContainerEdit(); }
         public PopupContainerControl PopupControl { get; set; }
         public bool ShowPopupCloseButton { get; set; } = true;
         public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemPopupContainerEdit p) { PopupControl = p.PopupControl; } }
