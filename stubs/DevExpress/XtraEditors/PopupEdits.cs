@@ -136,12 +136,6 @@ namespace DevExpress.XtraEditors
         public override void ClosePopup() { Combo.DroppedDown = false; }
     }
 
-    public class ImageComboBoxEdit : ComboBoxEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemImageComboBox(); }
-        protected override object ItemValue(object item) { return item is ImageComboBoxItem i ? i.Value : item; }
-    }
-
     public class LookUpEditBase : PopupBaseEdit
     {
         protected override bool HasButtons => false;
@@ -306,18 +300,6 @@ namespace DevExpress.XtraEditors
                 ScrollBars = Properties.ScrollBars, Size = new Size(Math.Max(Width, 200), 120) };
         }
         protected override object PopupResult(Control popup) { return popup.Text; }
-    }
-
-    public class ImageEdit : PopupBaseEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemImageEdit(); }
-        public new RepositoryItemImageEdit Properties => (RepositoryItemImageEdit)base.Properties;
-        public Image Image { get { return PictureEdit.ToImage(EditValue); } set { EditValue = value; } }
-        protected override void UpdateDisplay() { TextBox.Text = EditValue == null ? Properties.NullText : "(Image)"; }
-        protected override Control CreatePopupControl()
-        {
-            return new PictureBox { Image = Image, SizeMode = PictureBoxSizeMode.Zoom, Size = new Size(Math.Max(Width, 200), 200) };
-        }
     }
 
     public class PopupContainerControl : Panel, ISupportInitialize
