@@ -35,14 +35,6 @@ namespace DevExpress.XtraGrid.Views.Base
     }
     public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
 
-    public class FocusedRowChangedEventArgs : EventArgs
-    {
-        public FocusedRowChangedEventArgs(int prev, int focused) { PrevFocusedRowHandle = prev; FocusedRowHandle = focused; }
-        public int PrevFocusedRowHandle { get; private set; }
-        public int FocusedRowHandle { get; private set; }
-    }
-    public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
-
     public class CustomColumnDisplayTextEventArgs : EventArgs
     {
         public CustomColumnDisplayTextEventArgs(int listSourceRowIndex, GridColumn column, object value, string text)
@@ -124,16 +116,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions OptionsPrint { get; } = new DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions();
         public string ViewCaption { get; set; }
 
-        public event EventHandler Click;
         public event EventHandler DoubleClick;
-        public event MouseEventHandler MouseDown;
-        public event MouseEventHandler MouseUp;
-        public event MouseEventHandler MouseMove;
-        public event KeyEventHandler KeyDown;
-        public event KeyEventHandler KeyUp;
-        public event KeyPressEventHandler KeyPress;
-        public event EventHandler GotFocus;
-        public event EventHandler LostFocus;
 
         public virtual void BeginInit() { IsLoading = true; }
         public virtual void EndInit() { IsLoading = false; grid?.Bind(); }
@@ -145,16 +128,7 @@ namespace DevExpress.XtraGrid.Views.Base
         {
             var g = Dgv;
             if (g == null) return;
-            g.Click += (s, e) => { if (grid.MainView == this) Click?.Invoke(this, e); };
             g.DoubleClick += (s, e) => { if (grid.MainView == this) DoubleClick?.Invoke(this, e); };
-            g.MouseDown += (s, e) => { if (grid.MainView == this) MouseDown?.Invoke(this, e); };
-            g.MouseUp += (s, e) => { if (grid.MainView == this) MouseUp?.Invoke(this, e); };
-            g.MouseMove += (s, e) => { if (grid.MainView == this) MouseMove?.Invoke(this, e); };
-            g.KeyDown += (s, e) => { if (grid.MainView == this) KeyDown?.Invoke(this, e); };
-            g.KeyUp += (s, e) => { if (grid.MainView == this) KeyUp?.Invoke(this, e); };
-            g.KeyPress += (s, e) => { if (grid.MainView == this) KeyPress?.Invoke(this, e); };
-            g.GotFocus += (s, e) => { if (grid.MainView == this) GotFocus?.Invoke(this, e); };
-            g.LostFocus += (s, e) => { if (grid.MainView == this) LostFocus?.Invoke(this, e); };
         }
 
         // The layout is the columns' order, visibility, width and sort, kept as XML.
@@ -180,7 +154,6 @@ namespace DevExpress.XtraGrid.Views.Base
 
         public event CellValueChangedEventHandler CellValueChanged;
         public event CellValueChangedEventHandler CellValueChanging;
-        public event FocusedRowChangedEventHandler FocusedRowChanged;
         public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
         public event CustomColumnDataEventHandler CustomUnboundColumnData;
         public event CustomColumnSortEventHandler CustomColumnSort;
@@ -200,7 +173,6 @@ namespace DevExpress.XtraGrid.Views.Base
             }
             set
             {
-                int prev = FocusedRowHandle;
                 focused = value;
                 var g = Dgv;
                 if (g != null && value >= 0 && value < g.Rows.Count)
@@ -210,7 +182,6 @@ namespace DevExpress.XtraGrid.Views.Base
                     g.ClearSelection();
                     g.Rows[value].Selected = true;
                 }
-                else if (prev != value) FocusedRowChanged?.Invoke(this, new FocusedRowChangedEventArgs(prev, value));
             }
         }
 
@@ -371,10 +342,8 @@ namespace DevExpress.XtraGrid.Views.Base
                 if (GridControl.MainView != this) return;
                 int now = g.CurrentCell?.RowIndex ?? GridControl.InvalidRowHandle;
                 if (now == prev) return;
-                var args = new FocusedRowChangedEventArgs(prev, now);
                 prev = now;
                 focused = now;
-                FocusedRowChanged?.Invoke(this, args);
             };
             g.ColumnHeaderMouseClick += (s, e) =>
             {
@@ -526,11 +495,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public string PreviewFieldName { get; set; }
 
         public event RowClickEventHandler RowClick;
-        public event RowCellStyleEventHandler RowCellStyle;
-        public event RowStyleEventHandler RowStyle;
         public event RowObjectCustomDrawEventHandler CustomDrawGroupRow;
         public event RowEventHandler GroupRowExpanded;
-        public event EventHandler ShowingEditor;
         public event EventHandler EndGrouping;
 
         // The view shows its rows ungrouped; group rows (negative handles) keep the state the program last set for all.
@@ -593,46 +559,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             var g = Dgv;
             if (g == null) return;
             g.CellMouseClick += (s, e) => { if (GridControl.MainView == this && e.RowIndex >= 0) RowClick?.Invoke(this, new RowClickEventArgs(e, e.RowIndex)); };
-            g.CellBeginEdit += (s, e) => { if (GridControl.MainView == this) ShowingEditor?.Invoke(this, e); };
-            g.CellFormatting += (s, e) =>
-            {
-                if (GridControl.MainView != this || e.RowIndex < 0) return;
-                if (RowStyle != null)
-                {
-                    var a = new RowStyleEventArgs(e.RowIndex, new AppearanceObject());
-                    RowStyle(this, a);
-                    Apply(a.Appearance, e.CellStyle);
-                }
-                if (RowCellStyle != null)
-                {
-                    var a = new RowCellStyleEventArgs(e.RowIndex, g.Columns[e.ColumnIndex].Tag as GridColumn, new AppearanceObject());
-                    RowCellStyle(this, a);
-                    Apply(a.Appearance, e.CellStyle);
-                }
-            };
-        }
-
-        static void Apply(AppearanceObject a, DataGridViewCellStyle s)
-        {
-            if (a.Options.UseBackColor) s.BackColor = a.BackColor;
-            if (a.Options.UseForeColor) s.ForeColor = a.ForeColor;
-            if (a.Options.UseFont) s.Font = a.Font;
         }
     }
-
-    public class RowStyleEventArgs : EventArgs
-    {
-        public RowStyleEventArgs(int rowHandle, AppearanceObject appearance) { RowHandle = rowHandle; Appearance = appearance; }
-        public int RowHandle { get; private set; }
-        public AppearanceObject Appearance { get; private set; }
-    }
-    public delegate void RowStyleEventHandler(object sender, RowStyleEventArgs e);
-    public class RowCellStyleEventArgs : RowStyleEventArgs
-    {
-        public RowCellStyleEventArgs(int rowHandle, GridColumn column, AppearanceObject appearance) : base(rowHandle, appearance) { Column = column; }
-        public GridColumn Column { get; private set; }
-    }
-    public delegate void RowCellStyleEventHandler(object sender, RowCellStyleEventArgs e);
 
     public class GridViewOptionsView
     {

@@ -34,19 +34,6 @@ namespace DevExpress.XtraTreeList
         public TreeListNode Node { get; private set; }
     }
     public delegate void NodeEventHandler(object sender, NodeEventArgs e);
-    public class BeforeExpandEventArgs : NodeEventArgs
-    {
-        public BeforeExpandEventArgs(TreeListNode node) : base(node) { }
-        public bool CanExpand { get; set; } = true;
-    }
-    public delegate void BeforeExpandEventHandler(object sender, BeforeExpandEventArgs e);
-    public class CellValueChangedEventArgs : NodeEventArgs
-    {
-        public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; }
-        public TreeListColumn Column { get; private set; }
-        public object Value { get; private set; }
-    }
-    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
 
     public class TreeListHitInfo
     {
@@ -90,16 +77,6 @@ namespace DevExpress.XtraTreeList
                 if (CheckColumn != null) n.SetValue(CheckColumn, e.Node.Checked);
                 AfterCheckNode?.Invoke(this, new NodeEventArgs(n));
             };
-            View.BeforeExpand += (s, e) =>
-            {
-                var n = e.Node.Tag as TreeListNode;
-                if (n == null || BeforeExpand == null) return;
-                var a = new BeforeExpandEventArgs(n);
-                BeforeExpand(this, a);
-                e.Cancel = !a.CanExpand;
-            };
-            View.AfterExpand += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null) AfterExpand?.Invoke(this, new NodeEventArgs(n)); };
-            View.AfterCollapse += (s, e) => { var n = e.Node.Tag as TreeListNode; if (n != null) AfterCollapse?.Invoke(this, new NodeEventArgs(n)); };
             View.MouseDown += (s, e) => { var t = View.GetNodeAt(e.Location); if (t != null && e.Button == MouseButtons.Right) View.SelectedNode = t; OnMouseDown(e); };
             View.MouseUp += (s, e) => OnMouseUp(e);
             View.MouseClick += (s, e) => OnMouseClick(e);
@@ -153,10 +130,6 @@ namespace DevExpress.XtraTreeList
 
         public event FocusedNodeChangedEventHandler FocusedNodeChanged;
         public event NodeEventHandler AfterCheckNode;
-        public event BeforeExpandEventHandler BeforeExpand;
-        public event NodeEventHandler AfterExpand;
-        public event NodeEventHandler AfterCollapse;
-        public event CellValueChangedEventHandler CellValueChanged;
 
         public void BeginInit() { }
         public void EndInit() { ApplyOptions(); }
@@ -262,7 +235,6 @@ namespace DevExpress.XtraTreeList
                     fore, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix);
             }
         }
-        internal void RaiseCellValueChanged(TreeListNode node, TreeListColumn column, object value) { CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(node, column, value)); }
 
         internal static object Field(object record, string field)
         {
@@ -473,7 +445,6 @@ namespace DevExpress.XtraTreeList.Nodes
                 Values[i] = value;
             }
             UpdateText();
-            TreeList.RaiseCellValueChanged(this, c, value);
         }
 
         public string GetDisplayText(object columnId)
