@@ -84,17 +84,13 @@ namespace DevExpress.XtraEditors
         public override Color BackColor { get { return base.BackColor; } set { base.BackColor = value; if (Inner != null) Inner.BackColor = value; } }
         public override Color ForeColor { get { return base.ForeColor; } set { base.ForeColor = value; if (Inner != null) Inner.ForeColor = value; } }
 
-        // Sets the value; a handler of EditValueChanging may cancel it or give another one.
         protected void SetEditValue(object value, bool updateDisplay)
         {
             if (Equals(value, editValue)) { if (updateDisplay) SyncDisplay(); return; }
-            var e = new ChangingEventArgs(editValue, value);
-            Properties.RaiseEditValueChanging(this, e);
-            if (e.Cancel) { SyncDisplay(); return; }
             OldEditValue = editValue;
-            editValue = e.NewValue;
+            editValue = value;
             IsModified = true;
-            if (updateDisplay || !Equals(e.NewValue, value)) SyncDisplay();
+            if (updateDisplay) SyncDisplay();
             OnEditValueChanged();
         }
 
@@ -156,15 +152,6 @@ namespace DevExpress.XtraEditors
             base.OnKeyDown(e); Properties.RaiseKeyDown(this, e);
             if (EnterMoveNextControl && e.KeyCode == Keys.Enter && !e.Handled) Parent?.SelectNextControl(this, true, true, true, true);
         }
-        protected override void OnKeyUp(KeyEventArgs e) { base.OnKeyUp(e); Properties.RaiseKeyUp(this, e); }
-        protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); Properties.RaiseKeyPress(this, e); }
-        protected override void OnClick(EventArgs e) { base.OnClick(e); Properties.RaiseClick(this, e); }
-        protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); Properties.RaiseDoubleClick(this, e); }
-        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); Properties.RaiseMouseDown(this, e); }
-        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); Properties.RaiseMouseUp(this, e); }
-        protected override void OnEnter(EventArgs e) { base.OnEnter(e); Properties.RaiseEnter(this, e); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); Properties.RaiseLeave(this, e); }
-        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); Properties.RaiseValidating(this, e); }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (Inner != null) Inner.Enabled = Enabled; }
 
         public virtual void BeginInit() { Properties.BeginInit(); }

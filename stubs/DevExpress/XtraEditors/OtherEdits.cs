@@ -164,7 +164,6 @@ namespace DevExpress.XtraEditors
             get { try { return Convert.ToInt32(EditValue ?? 0); } catch (Exception) { return 0; } }
             set { EditValue = value; }
         }
-        protected override void OnEditValueChanged() { base.OnEditValueChanged(); Properties.RaiseValueChanged(this, EventArgs.Empty); }
         protected override void ApplyProperties()
         {
             bar.Minimum = Math.Min(Properties.Minimum, Properties.Maximum);

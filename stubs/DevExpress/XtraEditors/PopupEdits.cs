@@ -36,7 +36,6 @@ namespace DevExpress.XtraEditors
             dropDown.Items.Add(new ToolStripControlHost(content) { AutoSize = false, Size = content.Size, Margin = Padding.Empty });
             dropDown.Closed += (s, e) => { if (IsPopupOpen) FinishPopup(content, e.CloseReason != ToolStripDropDownCloseReason.Keyboard); };
             IsPopupOpen = true;
-            Properties.RaisePopup(this);
             dropDown.Show(this, new Point(0, Height));
         }
 
@@ -44,18 +43,16 @@ namespace DevExpress.XtraEditors
         public virtual void ClosePopup() { dropDown?.Close(); }
 
         // For a hosted control that drops down by itself.
-        protected void OnNativePopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
+        protected void OnNativePopup() { IsPopupOpen = true; }
         protected void OnNativeCloseUp()
         {
             IsPopupOpen = false;
-            Properties.RaiseClosed(this, new ClosedEventArgs(PopupCloseMode.Normal));
         }
 
         protected void FinishPopup(Control content, bool accept)
         {
             IsPopupOpen = false;
             if (accept) EditValue = PopupResult(content);
-            Properties.RaiseClosed(this, new ClosedEventArgs(accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel));
             dropDown?.Dispose();
             dropDown = null;
         }
@@ -280,12 +277,10 @@ namespace DevExpress.XtraEditors
         }
         public override void ShowPopup()
         {
-            Properties.RaisePopup(this);
             using (var d = new ColorDialog { Color = Color, FullOpen = Properties.ShowCustomColors })
             {
                 bool ok = d.ShowDialog(FindForm()) == DialogResult.OK;
                 if (ok) Color = d.Color;
-                Properties.RaiseClosed(this, new ClosedEventArgs(ok ? PopupCloseMode.Normal : PopupCloseMode.Cancel));
             }
         }
     }

@@ -141,14 +141,6 @@ namespace DevExpress.XtraEditors.Controls
     }
     public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
 
-    public class ChangingEventArgs : CancelEventArgs
-    {
-        public ChangingEventArgs(object oldValue, object newValue) { OldValue = oldValue; NewValue = newValue; }
-        public object OldValue { get; }
-        public object NewValue { get; set; }
-    }
-    public delegate void ChangingEventHandler(object sender, ChangingEventArgs e);
-
     public class ProcessNewValueEventArgs : EventArgs
     {
         public ProcessNewValueEventArgs(object displayValue) { DisplayValue = displayValue; }
@@ -156,15 +148,6 @@ namespace DevExpress.XtraEditors.Controls
         public bool Handled { get; set; }
     }
     public delegate void ProcessNewValueEventHandler(object sender, ProcessNewValueEventArgs e);
-
-    public enum PopupCloseMode { Normal, Cancel, Immediate, ButtonClick, CloseUpKey }
-
-    public class ClosedEventArgs : EventArgs
-    {
-        public ClosedEventArgs(PopupCloseMode mode) { CloseMode = mode; }
-        public PopupCloseMode CloseMode { get; }
-    }
-    public delegate void ClosedEventHandler(object sender, ClosedEventArgs e);
 
     public class OpenLinkEventArgs : EventArgs
     {

@@ -15,17 +15,7 @@ namespace DevExpress.XtraEditors.Repository
         string nullText = "";
         public event EventHandler PropertiesChanged;
         public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
-        public event EventHandler Click;
-        public event EventHandler DoubleClick;
-        public event EventHandler Enter;
-        public event EventHandler Leave;
         public event KeyEventHandler KeyDown;
-        public event KeyEventHandler KeyUp;
-        public event KeyPressEventHandler KeyPress;
-        public event MouseEventHandler MouseDown;
-        public event MouseEventHandler MouseUp;
-        public event CancelEventHandler Validating;
 
         public string Name { get; set; }
         public object Tag { get; set; }
@@ -56,9 +46,7 @@ namespace DevExpress.XtraEditors.Repository
             BorderStyle = item.BorderStyle; AllowFocused = item.AllowFocused;
             Appearance.Assign(item.Appearance);
             DisplayFormat.Assign(item.DisplayFormat); EditFormat.Assign(item.EditFormat);
-            EditValueChanged = item.EditValueChanged; EditValueChanging = item.EditValueChanging; Click = item.Click;
-            DoubleClick = item.DoubleClick; Enter = item.Enter; Leave = item.Leave; KeyDown = item.KeyDown; KeyUp = item.KeyUp;
-            KeyPress = item.KeyPress; MouseDown = item.MouseDown; MouseUp = item.MouseUp; Validating = item.Validating;
+            EditValueChanged = item.EditValueChanged; KeyDown = item.KeyDown;
         }
 
         public virtual void BeginInit() { IsLoading = true; }
@@ -70,17 +58,7 @@ namespace DevExpress.XtraEditors.Repository
 
         // The editor raises its item's events with itself as sender.
         protected internal virtual void RaiseEditValueChanged(object sender, EventArgs e) { EditValueChanged?.Invoke(sender, e); }
-        protected internal virtual void RaiseEditValueChanging(object sender, ChangingEventArgs e) { EditValueChanging?.Invoke(sender, e); }
-        protected internal void RaiseClick(object sender, EventArgs e) { Click?.Invoke(sender, e); }
-        protected internal void RaiseDoubleClick(object sender, EventArgs e) { DoubleClick?.Invoke(sender, e); }
-        protected internal void RaiseEnter(object sender, EventArgs e) { Enter?.Invoke(sender, e); }
-        protected internal void RaiseLeave(object sender, EventArgs e) { Leave?.Invoke(sender, e); }
         protected internal void RaiseKeyDown(object sender, KeyEventArgs e) { KeyDown?.Invoke(sender, e); }
-        protected internal void RaiseKeyUp(object sender, KeyEventArgs e) { KeyUp?.Invoke(sender, e); }
-        protected internal void RaiseKeyPress(object sender, KeyPressEventArgs e) { KeyPress?.Invoke(sender, e); }
-        protected internal void RaiseMouseDown(object sender, MouseEventArgs e) { MouseDown?.Invoke(sender, e); }
-        protected internal void RaiseMouseUp(object sender, MouseEventArgs e) { MouseUp?.Invoke(sender, e); }
-        protected internal void RaiseValidating(object sender, CancelEventArgs e) { Validating?.Invoke(sender, e); }
     }
 
     public class RepositoryItemCollection : CollectionBase

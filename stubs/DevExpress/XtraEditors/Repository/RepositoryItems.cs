@@ -54,18 +54,9 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
         public RepositoryItemPopupBase() { Buttons[0].Kind = ButtonPredefines.Combo; }
-        public event ClosedEventHandler Closed;
-        public event EventHandler Popup;
         public bool PopupSizeable { get; set; } = true;
         public ShowDropDown ShowDropDown { get; set; } = ShowDropDown.SingleClick;
         public bool ShowPopupShadow { get; set; }
-                public void RaisePopup(object sender) { Popup?.Invoke(sender, EventArgs.Empty); }
-        public void RaiseClosed(object sender, ClosedEventArgs e) { Closed?.Invoke(sender, e); }
-        public override void Assign(RepositoryItem item)
-        {
-            base.Assign(item);
-            if (item is RepositoryItemPopupBase p) { Closed = p.Closed; Popup = p.Popup; }
-        }
     }
 
     public class RepositoryItemComboBox : RepositoryItemPopupBase
@@ -299,7 +290,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemTrackBar : RepositoryItem
     {
         int minimum, maximum = 10;
-        public event EventHandler ValueChanged;
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
         public int SmallChange { get; set; } = 1;
@@ -307,11 +297,10 @@ namespace DevExpress.XtraEditors.Repository
         public int TickFrequency { get; set; } = 1;
         public TickStyle TickStyle { get; set; } = TickStyle.BottomRight;
         public Orientation Orientation { get; set; }
-        protected internal void RaiseValueChanged(object sender, EventArgs e) { ValueChanged?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
-            if (item is RepositoryItemTrackBar t) { minimum = t.minimum; maximum = t.maximum; SmallChange = t.SmallChange; LargeChange = t.LargeChange; ValueChanged = t.ValueChanged; }
+            if (item is RepositoryItemTrackBar t) { minimum = t.minimum; maximum = t.maximum; SmallChange = t.SmallChange; LargeChange = t.LargeChange; }
         }
     }
 
