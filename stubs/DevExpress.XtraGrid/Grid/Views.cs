@@ -529,14 +529,12 @@ namespace DevExpress.XtraGrid.Views.Grid
 
         public ViewInfo.GridHitInfo CalcHitInfo(Point pt)
         {
-            var info = new ViewInfo.GridHitInfo { HitPoint = pt };
+            var info = new ViewInfo.GridHitInfo();
             var g = Dgv;
             if (g == null) return info;
             var h = g.HitTest(pt.X, pt.Y);
             info.RowHandle = h.RowIndex >= 0 ? h.RowIndex : GridControl.InvalidRowHandle;
             if (h.ColumnIndex >= 0) info.Column = g.Columns[h.ColumnIndex].Tag as GridColumn;
-            info.HitTest = h.Type == DataGridViewHitTestType.Cell ? ViewInfo.GridHitTest.RowCell
-                : h.Type == DataGridViewHitTestType.ColumnHeader ? ViewInfo.GridHitTest.Column : ViewInfo.GridHitTest.EmptyRow;
             return info;
         }
 
@@ -624,8 +622,6 @@ namespace DevExpress.XtraGrid.Views.Grid
 
 namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 {
-    public enum GridHitTest { None, EmptyRow, Row, RowCell, Column, ColumnEdge, RowIndicator, GroupPanel, Footer }
-
     public class GridGroupRowInfo
     {
         public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
@@ -636,9 +632,7 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 
     public class GridHitInfo
     {
-        public Point HitPoint { get; set; }
         public int RowHandle { get; set; } = GridControl.InvalidRowHandle;
         public DevExpress.XtraGrid.Columns.GridColumn Column { get; set; }
-        public GridHitTest HitTest { get; set; }
     }
 }

@@ -40,7 +40,6 @@ namespace DevExpress.XtraTreeList
         public HitInfoType HitInfoType { get; internal set; }
         public TreeListNode Node { get; internal set; }
         public TreeListColumn Column { get; internal set; }
-        public Point MousePoint { get; internal set; }
     }
 
     public class TreeListMultiSelection : IEnumerable
@@ -287,7 +286,7 @@ namespace DevExpress.XtraTreeList
         public TreeListHitInfo CalcHitInfo(Point pt)
         {
             var h = View.HitTest(pt);
-            var info = new TreeListHitInfo { MousePoint = pt, Node = h.Node?.Tag as TreeListNode };
+            var info = new TreeListHitInfo { Node = h.Node?.Tag as TreeListNode };
             switch (h.Location)
             {
                 case TreeViewHitTestLocations.Label: case TreeViewHitTestLocations.RightOfLabel: info.HitInfoType = HitInfoType.Cell; break;
