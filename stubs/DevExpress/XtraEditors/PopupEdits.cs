@@ -1,5 +1,5 @@
-// Stands in for the DevExpress drop-down editors (PopupBaseEdit, ComboBoxEdit, ImageComboBoxEdit, LookUpEdit,
-// DateEdit, ColorEdit, MemoExEdit, ImageEdit, PopupContainerEdit) over a Windows Forms ComboBox / DateTimePicker or a
+// Stands in for the DevExpress drop-down editors (PopupBaseEdit, ComboBoxEdit, LookUpEdit,
+// DateEdit, ColorEdit, MemoExEdit, PopupContainerEdit) over a Windows Forms ComboBox / DateTimePicker or a
 // text box with a button that drops down a panel.
 using System;
 using System.Collections;

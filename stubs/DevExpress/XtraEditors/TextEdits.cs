@@ -79,7 +79,6 @@ namespace DevExpress.XtraEditors
             TextBox.ScrollBars = Properties.ScrollBars;
             TextBox.WordWrap = Properties.WordWrap;
             TextBox.AcceptsReturn = Properties.AcceptsReturn;
-            TextBox.AcceptsTab = Properties.AcceptsTab;
         }
     }
 
