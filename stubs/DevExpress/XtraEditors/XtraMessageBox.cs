@@ -1,7 +1,5 @@
 // Stands in for DevExpress.XtraEditors.XtraMessageBox: shows the Windows Forms MessageBox.
 using System.Windows.Forms;
-using DevExpress.LookAndFeel;
-using DevExpress.Utils;
 
 namespace DevExpress.XtraEditors
 {

@@ -6,7 +6,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
-using DevExpress.Utils;
 
 namespace DevExpress.XtraWizard
 {
