@@ -5,7 +5,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using DevExpress.Utils;
-using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraEditors
@@ -15,7 +14,6 @@ namespace DevExpress.XtraEditors
         ToolTipController toolTipController;
         string toolTip;
         SuperToolTip superTip;
-        public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public ToolTipController ToolTipController { get { return toolTipController; } set { toolTipController = value; ApplyToolTip(); } }
         public string ToolTip { get { return toolTip; } set { toolTip = value; ApplyToolTip(); } }
         public string ToolTipTitle { get; set; }
@@ -49,7 +47,6 @@ namespace DevExpress.XtraEditors
 
         protected virtual Size DefaultEditSize => new Size(100, 20);
         protected virtual RepositoryItem CreateRepositoryItem() { return new RepositoryItem(); }
-        public virtual string EditorTypeName => Properties.EditorTypeName;
 
         public RepositoryItem Properties
         {
@@ -67,16 +64,12 @@ namespace DevExpress.XtraEditors
         }
 
         public event EventHandler EditValueChanged { add { Properties.EditValueChanged += value; } remove { Properties.EditValueChanged -= value; } }
-        public event ChangingEventHandler EditValueChanging { add { Properties.EditValueChanging += value; } remove { Properties.EditValueChanging -= value; } }
 
         [Bindable(true)]
         public virtual object EditValue { get { return editValue; } set { SetEditValue(value, true); } }
         public object OldEditValue { get; private set; }
         public bool IsModified { get; set; }
-        public bool ReadOnly { get { return Properties.ReadOnly; } set { Properties.ReadOnly = value; } }
-        public BorderStyles BorderStyle { get { return Properties.BorderStyle; } set { Properties.BorderStyle = value; } }
         public string ErrorText { get; set; }
-        public ErrorIconAlignment ErrorIconAlignment { get; set; }
         public bool EditorContainsFocus => ContainsFocus;
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
@@ -90,17 +83,13 @@ namespace DevExpress.XtraEditors
         public override Color BackColor { get { return base.BackColor; } set { base.BackColor = value; if (Inner != null) Inner.BackColor = value; } }
         public override Color ForeColor { get { return base.ForeColor; } set { base.ForeColor = value; if (Inner != null) Inner.ForeColor = value; } }
 
-        // Sets the value; a handler of EditValueChanging may cancel it or give another one.
         protected void SetEditValue(object value, bool updateDisplay)
         {
             if (Equals(value, editValue)) { if (updateDisplay) SyncDisplay(); return; }
-            var e = new ChangingEventArgs(editValue, value);
-            Properties.RaiseEditValueChanging(this, e);
-            if (e.Cancel) { SyncDisplay(); return; }
             OldEditValue = editValue;
-            editValue = e.NewValue;
+            editValue = value;
             IsModified = true;
-            if (updateDisplay || !Equals(e.NewValue, value)) SyncDisplay();
+            if (updateDisplay) SyncDisplay();
             OnEditValueChanged();
         }
 
@@ -162,21 +151,9 @@ namespace DevExpress.XtraEditors
             base.OnKeyDown(e); Properties.RaiseKeyDown(this, e);
             if (EnterMoveNextControl && e.KeyCode == Keys.Enter && !e.Handled) Parent?.SelectNextControl(this, true, true, true, true);
         }
-        protected override void OnKeyUp(KeyEventArgs e) { base.OnKeyUp(e); Properties.RaiseKeyUp(this, e); }
-        protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); Properties.RaiseKeyPress(this, e); }
-        protected override void OnClick(EventArgs e) { base.OnClick(e); Properties.RaiseClick(this, e); }
-        protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); Properties.RaiseDoubleClick(this, e); }
-        protected override void OnMouseDown(MouseEventArgs e) { base.OnMouseDown(e); Properties.RaiseMouseDown(this, e); }
-        protected override void OnMouseUp(MouseEventArgs e) { base.OnMouseUp(e); Properties.RaiseMouseUp(this, e); }
-        protected override void OnEnter(EventArgs e) { base.OnEnter(e); Properties.RaiseEnter(this, e); }
-        protected override void OnLeave(EventArgs e) { base.OnLeave(e); Properties.RaiseLeave(this, e); }
-        protected override void OnValidating(CancelEventArgs e) { base.OnValidating(e); Properties.RaiseValidating(this, e); }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (Inner != null) Inner.Enabled = Enabled; }
 
-        public virtual void SelectAll() { }
-        public void Reset() { EditValue = null; }
         public virtual void BeginInit() { Properties.BeginInit(); }
         public virtual void EndInit() { Properties.EndInit(); }
-        public void CreateControl(bool force) { CreateControl(); }
     }
 }

@@ -1,5 +1,5 @@
-// Stands in for the DevExpress drop-down editors (PopupBaseEdit, ComboBoxEdit, ImageComboBoxEdit, LookUpEdit,
-// DateEdit, ColorEdit, MemoExEdit, ImageEdit, PopupContainerEdit) over a Windows Forms ComboBox / DateTimePicker or a
+// Stands in for the DevExpress drop-down editors (PopupBaseEdit, ComboBoxEdit, LookUpEdit,
+// DateEdit, ColorEdit, MemoExEdit, PopupContainerEdit) over a Windows Forms ComboBox / DateTimePicker or a
 // text box with a button that drops down a panel.
 using System;
 using System.Collections;
@@ -16,8 +16,6 @@ namespace DevExpress.XtraEditors
         ToolStripDropDown dropDown;
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemPopupBase(); }
         public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)base.Properties;
-        public event EventHandler Popup { add { Properties.Popup += value; } remove { Properties.Popup -= value; } }
-        public event ClosedEventHandler Closed { add { Properties.Closed += value; } remove { Properties.Closed -= value; } }
         public bool IsPopupOpen { get; protected set; }
 
         // The control shown in the drop-down, or null where the hosted control drops down by itself.
@@ -38,7 +36,6 @@ namespace DevExpress.XtraEditors
             dropDown.Items.Add(new ToolStripControlHost(content) { AutoSize = false, Size = content.Size, Margin = Padding.Empty });
             dropDown.Closed += (s, e) => { if (IsPopupOpen) FinishPopup(content, e.CloseReason != ToolStripDropDownCloseReason.Keyboard); };
             IsPopupOpen = true;
-            Properties.RaisePopup(this);
             dropDown.Show(this, new Point(0, Height));
         }
 
@@ -46,19 +43,16 @@ namespace DevExpress.XtraEditors
         public virtual void ClosePopup() { dropDown?.Close(); }
 
         // For a hosted control that drops down by itself.
-        protected void OnNativePopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
+        protected void OnNativePopup() { IsPopupOpen = true; }
         protected void OnNativeCloseUp()
         {
             IsPopupOpen = false;
-            Properties.RaiseClosed(this, new ClosedEventArgs(PopupCloseMode.Normal));
         }
-        public void ShowPopup(bool force) { ShowPopup(); }
 
         protected void FinishPopup(Control content, bool accept)
         {
             IsPopupOpen = false;
             if (accept) EditValue = PopupResult(content);
-            Properties.RaiseClosed(this, new ClosedEventArgs(accept ? PopupCloseMode.Normal : PopupCloseMode.Cancel));
             dropDown?.Dispose();
             dropDown = null;
         }
@@ -137,14 +131,6 @@ namespace DevExpress.XtraEditors
         }
         public override void ShowPopup() { Combo.DroppedDown = true; }
         public override void ClosePopup() { Combo.DroppedDown = false; }
-        public override void SelectAll() { Combo.SelectAll(); }
-    }
-
-    public class ImageComboBoxEdit : ComboBoxEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemImageComboBox(); }
-        public new RepositoryItemImageComboBox Properties => (RepositoryItemImageComboBox)base.Properties;
-        protected override object ItemValue(object item) { return item is ImageComboBoxItem i ? i.Value : item; }
     }
 
     public class LookUpEditBase : PopupBaseEdit
@@ -218,7 +204,6 @@ namespace DevExpress.XtraEditors
             get { return Combo.SelectedItem != null ? Combo.Text : Properties.GetDisplayText(EditValue); }
             set { EditValue = Properties.GetKeyValueByDisplayText(value); }
         }
-        public int ItemIndex { get { return Properties.FindRow(EditValue); } set { var rows = Properties.GetRows(); EditValue = value >= 0 && value < rows.Count ? Properties.GetKeyValue(rows[value]) : null; } }
         public override void ShowPopup() { Combo.DroppedDown = true; }
         public override void ClosePopup() { Combo.DroppedDown = false; }
     }
@@ -292,12 +277,10 @@ namespace DevExpress.XtraEditors
         }
         public override void ShowPopup()
         {
-            Properties.RaisePopup(this);
             using (var d = new ColorDialog { Color = Color, FullOpen = Properties.ShowCustomColors })
             {
                 bool ok = d.ShowDialog(FindForm()) == DialogResult.OK;
                 if (ok) Color = d.Color;
-                Properties.RaiseClosed(this, new ClosedEventArgs(ok ? PopupCloseMode.Normal : PopupCloseMode.Cancel));
             }
         }
     }
@@ -312,18 +295,6 @@ namespace DevExpress.XtraEditors
                 ScrollBars = Properties.ScrollBars, Size = new Size(Math.Max(Width, 200), 120) };
         }
         protected override object PopupResult(Control popup) { return popup.Text; }
-    }
-
-    public class ImageEdit : PopupBaseEdit
-    {
-        protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemImageEdit(); }
-        public new RepositoryItemImageEdit Properties => (RepositoryItemImageEdit)base.Properties;
-        public Image Image { get { return PictureEdit.ToImage(EditValue); } set { EditValue = value; } }
-        protected override void UpdateDisplay() { TextBox.Text = EditValue == null ? Properties.NullText : "(Image)"; }
-        protected override Control CreatePopupControl()
-        {
-            return new PictureBox { Image = Image, SizeMode = PictureBoxSizeMode.Zoom, Size = new Size(Math.Max(Width, 200), 200) };
-        }
     }
 
     public class PopupContainerControl : Panel, ISupportInitialize
