@@ -115,7 +115,7 @@ Public Class LicenceAndImageTests
 
         Assert.Equal("Sunset over the bay", ExifTool("-s3 -Caption-Abstract", sFile))
         Assert.Equal("sea", ExifTool("-s3 -Keywords", sFile))
-        Dim image = New XPCollection(New Session(DP.DPDB.dbSession.DataLayer), GetType(imageDB.ImageMetaData),
+        Dim image = New XPCollection(New Session(XpoDefault.DataLayer), GetType(imageDB.ImageMetaData),
                                      New BinaryOperator("FullPath", sFile)).Cast(Of imageDB.ImageMetaData).Single
         Assert.Equal("Sunset over the bay", image.IPTC.Caption)
         Assert.Equal("sea", CType(image.Keywords(0), imageDB.Keyword).KeywordName)

@@ -186,7 +186,7 @@ namespace MoneyManagerApp.Tests
                     AnswerFileDialog(zip, 0);
                     Call(wizard, "commandLink_Import_Click");
                     GridView entries = Field<GridView>(wizard, "gridView1");
-                    Assert.Equal("Test", entries.GetRowCellValue(0, "Name"));
+                    Assert.Equal("Test", entries.GetRowCellValue(0, entries.Columns["Name"]));
                     entries.SetRowCellValue(0, "Selected", true);
                     entries.SetRowCellValue(0, "Name", "Holiday");
                     Call(wizard, "wizardControl1_NextClick", null, new WizardCommandButtonClickEventArgs(null));
