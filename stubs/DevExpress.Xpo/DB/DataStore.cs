@@ -21,7 +21,6 @@ namespace DevExpress.Xpo.DB
         public bool IsKey { get; set; }
         public DBColumnType ColumnType { get; set; }
         public int Size { get; set; }
-        public string DBTypeName { get; set; }
 
         internal static DBColumnType TypeOf(Type t, string dbTypeName)
         {

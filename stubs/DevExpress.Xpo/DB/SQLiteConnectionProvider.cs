@@ -126,7 +126,7 @@ namespace DevExpress.Xpo.DB
                 {
                     var t = new DBTable(name);
                     foreach (var c in TableInfo(name))
-                        t.Columns.Add(new DBColumn(c.name, c.key, DBColumn.TypeOfSql(c.type), 0) { DBTypeName = c.type });
+                        t.Columns.Add(new DBColumn(c.name, c.key, DBColumn.TypeOfSql(c.type), 0));
                     return t;
                 }).ToArray();
         }

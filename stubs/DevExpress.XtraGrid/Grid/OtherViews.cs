@@ -13,12 +13,11 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
 {
     public class BandedGridColumn : GridColumn
     {
-        public GridBand OwnerBand { get; set; }
     }
 
     public class GridBand
     {
-        public GridBand() { Columns = new BandedGridColumnCollection(this); }
+        public GridBand() { Columns = new BandedGridColumnCollection(); }
         public string Name { get; set; }
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
@@ -28,9 +27,8 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
 
     public class BandedGridColumnCollection : CollectionBase
     {
-        readonly GridBand band;
-        internal BandedGridColumnCollection(GridBand band) { this.band = band; }
-        public int Add(BandedGridColumn c) { c.OwnerBand = band; return List.Add(c); }
+        internal BandedGridColumnCollection() { }
+        public int Add(BandedGridColumn c) { return List.Add(c); }
     }
     public class GridBandCollection : CollectionBase
     {

@@ -61,13 +61,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
     public class CustomColumnSortEventArgs : EventArgs
     {
-        internal CustomColumnSortEventArgs(GridColumn column, object v1, object v2, int i1, int i2)
-        { Column = column; Value1 = v1; Value2 = v2; ListSourceRowIndex1 = i1; ListSourceRowIndex2 = i2; }
-        public GridColumn Column { get; private set; }
-        public object Value1 { get; private set; }
-        public object Value2 { get; private set; }
-        public int ListSourceRowIndex1 { get; private set; }
-        public int ListSourceRowIndex2 { get; private set; }
+        internal CustomColumnSortEventArgs() { }
         public int Result { get; set; }
         public bool Handled { get; set; }
     }
@@ -359,7 +353,7 @@ namespace DevExpress.XtraGrid.Views.Base
             var l = DataSource;
             if (l == null || l.IsReadOnly || l.IsFixedSize) return;
             var rows = l.Cast<object>().Select((r, i) => new { r, i, v = ValueOf(r, i, c) }).ToList();
-            rows.Sort((a, b) => { var e = new CustomColumnSortEventArgs(c, a.v, b.v, a.i, b.i); CustomColumnSort(this, e); return e.Handled ? e.Result : Comparer.Default.Compare(a.v, b.v); });
+            rows.Sort((a, b) => { var e = new CustomColumnSortEventArgs(); CustomColumnSort(this, e); return e.Handled ? e.Result : Comparer.Default.Compare(a.v, b.v); });
             if (c.SortOrder == DevExpress.Data.ColumnSortOrder.Ascending) rows.Reverse();
             c.SortOrder = c.SortOrder == DevExpress.Data.ColumnSortOrder.Ascending ? DevExpress.Data.ColumnSortOrder.Descending : DevExpress.Data.ColumnSortOrder.Ascending;
             for (int i = 0; i < rows.Count; i++) l[i] = rows[i].r;

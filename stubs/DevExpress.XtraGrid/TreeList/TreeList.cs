@@ -22,8 +22,7 @@ namespace DevExpress.XtraTreeList
 
     public class FocusedNodeChangedEventArgs : EventArgs
     {
-        public FocusedNodeChangedEventArgs(TreeListNode oldNode, TreeListNode node) { OldNode = oldNode; Node = node; }
-        public TreeListNode OldNode { get; private set; }
+        public FocusedNodeChangedEventArgs(TreeListNode node) { Node = node; }
         public TreeListNode Node { get; private set; }
     }
     public delegate void FocusedNodeChangedEventHandler(object sender, FocusedNodeChangedEventArgs e);
@@ -156,9 +155,8 @@ namespace DevExpress.XtraTreeList
         {
             var now = FocusedNode;
             if (now == lastFocused) return;
-            var old = lastFocused;
             lastFocused = now;
-            FocusedNodeChanged?.Invoke(this, new FocusedNodeChangedEventArgs(old, now));
+            FocusedNodeChanged?.Invoke(this, new FocusedNodeChangedEventArgs(now));
         }
 
         public TreeListNode AppendNode(object nodeData, TreeListNode parentNode) { return AppendNode(nodeData, parentNode, null); }

@@ -12,7 +12,6 @@ namespace DevExpress.Skins
     public class SkinManager
     {
         public static SkinManager Default { get; } = new SkinManager();
-        static bool formSkins;
         SkinManager()
         {
             foreach (var n in new[] { "DevExpress Style", "Caramel", "Money Twins", "Lilian", "The Asphalt World", "iMaginary", "Black", "Blue", "Office 2007 Blue", "Office 2007 Black", "Office 2007 Silver" })
@@ -20,6 +19,6 @@ namespace DevExpress.Skins
         }
         public List<SkinContainer> Skins { get; } = new List<SkinContainer>();
         public void RegisterSkin(string name) { if (!Skins.Exists(s => s.SkinName == name)) Skins.Add(new SkinContainer(name)); }
-        public static void EnableFormSkinsIfNotVista() { formSkins = true; }
+        public static void EnableFormSkinsIfNotVista() { }
     }
 }

@@ -67,9 +67,6 @@ namespace DevExpress.XtraEditors
 
         [Bindable(true)]
         public virtual object EditValue { get { return editValue; } set { SetEditValue(value, true); } }
-        public object OldEditValue { get; private set; }
-        public bool IsModified { get; set; }
-        public string ErrorText { get; set; }
         public bool EditorContainsFocus => ContainsFocus;
         public object MenuManager { get; set; }
         public bool EnterMoveNextControl { get; set; }
@@ -86,9 +83,7 @@ namespace DevExpress.XtraEditors
         protected void SetEditValue(object value, bool updateDisplay)
         {
             if (Equals(value, editValue)) { if (updateDisplay) SyncDisplay(); return; }
-            OldEditValue = editValue;
             editValue = value;
-            IsModified = true;
             if (updateDisplay) SyncDisplay();
             OnEditValueChanged();
         }

@@ -17,8 +17,7 @@ namespace DevExpress.XtraTab
 
     public class TabPageChangedEventArgs : EventArgs
     {
-        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { PrevPage = prevPage; Page = page; }
-        public XtraTabPage PrevPage { get; }
+        public TabPageChangedEventArgs(XtraTabPage page) { Page = page; }
         public XtraTabPage Page { get; }
     }
     public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
@@ -79,7 +78,7 @@ namespace DevExpress.XtraTab
             base.OnSelectedIndexChanged(e);
             var prev = lastPage;
             lastPage = SelectedTabPage;
-            if (prev != lastPage) SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, lastPage));
+            if (prev != lastPage) SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(lastPage));
         }
         protected override void OnControlAdded(ControlEventArgs e)
         {

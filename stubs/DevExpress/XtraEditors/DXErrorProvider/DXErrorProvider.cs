@@ -9,10 +9,8 @@ namespace DevExpress.XtraEditors.DXErrorProvider
 
     public class GetErrorIconEventArgs : EventArgs
     {
-        public GetErrorIconEventArgs(string errorText, ErrorType errorType, object editValue) { ErrorText = errorText; ErrorType = errorType; EditValue = editValue; }
-        public string ErrorText { get; }
+        public GetErrorIconEventArgs(ErrorType errorType) { ErrorType = errorType; }
         public ErrorType ErrorType { get; }
-        public object EditValue { get; }
         public System.Drawing.Image ErrorIcon { get; set; }
     }
     public delegate void GetErrorIconEventHandler(GetErrorIconEventArgs e);
@@ -28,14 +26,13 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         {
             SetError(control, errorText);
             if (string.IsNullOrEmpty(errorText) || GetErrorIcon == null) return;
-            var e = new GetErrorIconEventArgs(errorText, errorType, (control as BaseEdit)?.EditValue);
+            var e = new GetErrorIconEventArgs(errorType);
             GetErrorIcon(e);
         }
         public new void SetError(Control control, string value)
         {
             base.SetError(control, value);
             if (string.IsNullOrEmpty(value)) withErrors.Remove(control); else withErrors.Add(control);
-            if (control is BaseEdit b) b.ErrorText = value;
         }
         public void ClearErrors() { Clear(); withErrors.Clear(); }
     }
