@@ -52,12 +52,14 @@ Public Class LicenceAndImageTests
         Return sFile
     End Function
 
-    ' The submission templates in the working folder, as the README's start line copies them there.
+    ' The templates (submissions, and the web gallery's, whose folder the submission forms need) in the working folder,
+    ' as the README's start line copies them there.
     Private Shared Sub CopyTemplates()
-        Dim sDir As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", "submissions")
-        Directory.CreateDirectory(sDir)
-        For Each f As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templates", "submissions"))
-            File.Copy(f, Path.Combine(sDir, Path.GetFileName(f)), True)
+        Dim sFrom As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templates")
+        For Each f As String In Directory.GetFiles(sFrom, "*", SearchOption.AllDirectories)
+            Dim sTo As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", f.Substring(sFrom.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(sTo))
+            File.Copy(f, sTo, True)
         Next
     End Sub
 
