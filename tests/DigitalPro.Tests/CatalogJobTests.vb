@@ -25,7 +25,7 @@ Public Class CatalogJobTests
     End Function
 
     ' Answers the message boxes that come up next, in turn, with the buttons named.
-    Private Shared Sub Answer(ByVal ParamArray buttons As String())
+    Friend Shared Sub Answer(ByVal ParamArray buttons As String())
         Dim pending As New Queue(Of String)(buttons)
         Dim t As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()

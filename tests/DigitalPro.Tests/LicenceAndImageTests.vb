@@ -12,7 +12,7 @@ Public Class LicenceAndImageTests
 
     ' Runs the action, closing each message box that the code shows meanwhile (the first start's missing layouts, a
     ' refused serial); returns their captions.
-    Private Shared Function Answering(ByVal action As Action) As List(Of String)
+    Friend Shared Function Answering(ByVal action As Action) As List(Of String)
         Dim captions As New List(Of String)
         Using t As New Timer With {.Interval = 300}
             AddHandler t.Tick, Sub()
@@ -26,9 +26,8 @@ Public Class LicenceAndImageTests
         Return captions
     End Function
 
-    ' The main window as Main starts it (cache, imaging, Init), showing a new folder that holds one camera JPEG with
-    ' EXIF and IPTC (made with exiftool), its cell selected.
-    Private Shared Function ShowCameraJpeg() As String
+    ' The main window as Main starts it (cache, imaging, Init).
+    Friend Shared Sub StartMain()
         If dpImaging.pubCache Is Nothing Then
             DP.dpAppSettings.sPreviewDir = Path.Combine(Path.GetTempPath(), "DigitalPro.Tests.previews")
             dpImaging.pubCache = New clICache
@@ -39,6 +38,12 @@ Public Class LicenceAndImageTests
             dpImaging.Init()
             Answering(AddressOf resCode.fMain.Init)
         End If
+    End Sub
+
+    ' The main window showing a new folder that holds one camera JPEG with EXIF and IPTC (made with exiftool), its cell
+    ' selected.
+    Friend Shared Function ShowCameraJpeg() As String
+        StartMain()
         Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
         Dim sFile As String = Path.Combine(sDir, "beach.jpg")
         Using bmp As New Drawing.Bitmap(1600, 1200)
@@ -54,7 +59,7 @@ Public Class LicenceAndImageTests
 
     ' The templates (submissions, and the web gallery's, whose folder the submission forms need) in the working folder,
     ' as the README's start line copies them there.
-    Private Shared Sub CopyTemplates()
+    Friend Shared Sub CopyTemplates()
         Dim sFrom As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "templates")
         For Each f As String In Directory.GetFiles(sFrom, "*", SearchOption.AllDirectories)
             Dim sTo As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", f.Substring(sFrom.Length + 1))

@@ -1,7 +1,7 @@
 Imports DigitalPro
 
-' The jobs that rest on the Windows DLL calls of stubs/Win32: INI files (print and submission templates, dpinfo.txt),
-' the recycle bin and external editors.
+' The jobs that rest on the Windows DLL calls of stubs/Win32: INI files (print and submission templates, dpinfo.txt).
+' The recycle bin and external editors are tested through the main window's commands (MainWindowJobTests).
 Public Class Win32Tests
     Private Shared Function WorkFile(ByVal sFolder As String, ByVal sName As String) As String
         Dim sDir As String = Path.Combine(DP.dpAppSettings.sWorkingDir, "templates", sFolder)
@@ -51,27 +51,6 @@ Public Class Win32Tests
         DP.dpGetFilingInfo(sDir, sPrefix, "Img_", sNumber, "0001")
         Assert.Equal("Trip_|0042", sPrefix.ToString & "|" & sNumber.ToString)
         Directory.Delete(sDir, True)
-    End Sub
-
-    <Fact>
-    Public Sub RecycledImageGoesToTheTrash()
-        Dim sName As String = Guid.NewGuid.ToString & ".jpg"
-        Dim f As String = Path.Combine(Path.GetTempPath(), sName)
-        File.WriteAllText(f, "x")
-        Assert.Equal(0, fileCode.fileRecycle(f, False))
-        Assert.False(File.Exists(f))
-        Dim sTrash As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Trash")
-        Assert.True(File.Exists(Path.Combine(sTrash, "files", sName)))
-        File.Delete(Path.Combine(sTrash, "files", sName))
-        File.Delete(Path.Combine(sTrash, "info", sName & ".trashinfo"))
-    End Sub
-
-    <Fact>
-    Public Sub ExternalEditorIsStartedOnTheFile()
-        Dim f As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
-        DP.RunFileEditor("/usr/bin/touch", f)
-        Assert.True(File.Exists(f))
-        File.Delete(f)
     End Sub
 
 End Class

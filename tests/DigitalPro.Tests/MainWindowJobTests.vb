@@ -1,0 +1,153 @@
+Imports DigitalPro
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports DevExpress.Xpo
+Imports DevExpress.Data.Filtering
+
+' The main window's jobs on the images it shows: the light table filled from the File Cabinet, delete, the external
+' editor, a submission's web gallery, and Travel & Return.
+<Collection("Catalog")>
+Public Class MainWindowJobTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    Private Shared Function NewFolder(ByVal sName As String) As String
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"), sName)).FullName
+    End Function
+
+    ' A JPEG of one colour.
+    Private Shared Function NewJpeg(ByVal sFolder As String, ByVal sName As String, ByVal c As Color) As String
+        Dim sPath As String = Path.Combine(sFolder, sName)
+        Using bmp As New Bitmap(640, 480)
+            Graphics.FromImage(bmp).Clear(c)
+            bmp.Save(sPath, Imaging.ImageFormat.Jpeg)
+        End Using
+        Return sPath
+    End Function
+
+    Private Shared Sub Pump(ByVal iMilliseconds As Integer)
+        For i As Integer = 1 To iMilliseconds \ 50
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+    End Sub
+
+    Private Shared Function Catalogued(ByVal sFile As String) As Integer
+        Return New XPCollection(New Session(DP.DPDB.dbSession.DataLayer), GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile)).Count
+    End Function
+
+    ' Main's start; then, with a new folder as the File Cabinet, its view chosen and a double-click on its shoot folder
+    ' (a red and a blue JPEG). Returns the shoot folder.
+    Private Shared Function ShowShoot() As String
+        LicenceAndImageTests.StartMain()
+        resCode.fMain.Show()
+        Dim sShoot As String = NewFolder("Shoot 1")
+        NewJpeg(sShoot, "Red.jpg", Color.Red)
+        NewJpeg(sShoot, "Blue.jpg", Color.Blue)
+        dpUtil.FC.Location = Path.GetDirectoryName(sShoot)
+        resCode.fMain.ctlFileImages.btnShowFC.PerformClick()
+        Dim tree As LogicNP.FolderViewControl.FolderView = resCode.fMain.ctlFileImages.folderTree
+        Assert.True(tree.SelectNode(sShoot, True))
+        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, {EventArgs.Empty})
+        Pump(3000)
+        Return sShoot
+    End Function
+
+    ' The light table shows a thumbnail of each image of the folder, in name order and drawn in its colours, and the
+    ' images are in the catalog.
+    <Fact>
+    Public Sub FileCabinetFolderFillsTheLightTable()
+        Dim sShoot As String = ShowShoot()
+        Dim grid As AxIMGLISTLib.AxImgList = resCode.fMain.cLightTable.ImgList
+        Assert.Equal(2, grid.CellTotal)
+        Using shot As New Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(shot, New Rectangle(Point.Empty, grid.Size))
+            Dim row As Color() = Enumerable.Range(0, shot.Width).Select(Function(x) shot.GetPixel(x, shot.Height * 2 \ 3)).ToArray
+            Dim iBlue As Integer = Array.FindIndex(row, Function(c) c.B > 200 AndAlso c.R < 50)
+            Dim iRed As Integer = Array.FindIndex(row, Function(c) c.R > 200 AndAlso c.B < 50)
+            Assert.InRange(iBlue, 0, iRed - 1)
+        End Using
+        Assert.Equal(1, Catalogued(Path.Combine(sShoot, "Red.jpg")))
+        Assert.Equal(1, Catalogued(Path.Combine(sShoot, "Blue.jpg")))
+    End Sub
+
+    ' Delete on the selected image, confirmed: the file goes to the trash, its cell and its catalog entry go.
+    <Fact>
+    Public Sub DeleteMovesTheSelectedImageToTheTrash()
+        Dim sFile As String = Path.Combine(ShowShoot(), "Blue.jpg")
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        CatalogJobTests.Answer("Yes")
+        resCode.fMain.btnDeleteLarge.PerformClick()
+        Dim sTrash As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Trash")
+        Dim sInfo As String = Directory.GetFiles(Path.Combine(sTrash, "info")).Single(Function(f) File.ReadAllText(f).Contains("Path=" & Uri.EscapeUriString(sFile) & vbLf))
+        Assert.True(File.Exists(Path.Combine(sTrash, "files", Path.GetFileNameWithoutExtension(sInfo))))
+        Assert.False(File.Exists(sFile))
+        Assert.Equal(1, resCode.fMain.pubImages.ImgList.CellTotal)
+        Assert.Equal(0, Catalogued(sFile))
+    End Sub
+
+    ' Edit > Editor 1 on the selected image starts the editor set for it on the image's file.
+    <Fact>
+    Public Sub EditorIsStartedOnTheSelectedImage()
+        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg()
+        Dim sDir As String = Path.GetDirectoryName(sFile)
+        Dim sEditor As String = Path.Combine(sDir, "editor.sh")
+        File.WriteAllText(sEditor, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Path.Combine(sDir, "edited.txt") & """" & vbLf)
+        Process.Start("chmod", "+x """ & sEditor & """").WaitForExit()
+        PSUtil.PS.SetEditorLocation(1, sEditor)
+        resCode.fMain.cLightTable.btnEditEditor1.PerformClick()
+        Pump(1000)
+        Assert.Equal(sFile, File.ReadAllText(Path.Combine(sDir, "edited.txt")).Trim)
+    End Sub
+
+    ' File > Submit Images with Web Gallery on: the gallery's start page shows the image's thumbnail and links its page,
+    ' which shows the image and its IPTC caption.
+    <Fact>
+    Public Sub SubmissionMakesAWebGallery()
+        LicenceAndImageTests.CopyTemplates()
+        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg()
+        LicenceAndImageTests.Answering(AddressOf resCode.fMain.btnSubmitImages.PerformClick)
+        Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
+        form.chkWebPages.Checked = True
+        form.cConvertLocations.radioDestination.EditValue = "Sub-Folder"
+        form.cConvertLocations.txtSubFolder.Text = "Gallery"
+        LicenceAndImageTests.Answering(AddressOf form.OKButton.PerformClick)
+
+        Dim sDir As String = Path.Combine(Path.GetDirectoryName(sFile), "Gallery")
+        Assert.Contains("<a href=""beach.htm""><img src=""beach-thumb.jpg""", File.ReadAllText(Path.Combine(sDir, "index.htm")))
+        Using thumb As Image = Image.FromFile(Path.Combine(sDir, "beach-thumb.jpg"))
+            Assert.Equal(200, thumb.Width)
+        End Using
+        Dim sPage As String = File.ReadAllText(Path.Combine(sDir, "beach.htm"))
+        Assert.Contains("<img src=""beach.jpg""", sPage)
+        Assert.Contains("Beach<br>2012:06:01 10:00:00", sPage)
+    End Sub
+
+    ' Tools > Travel & Return (a Pro job, tried behind its check): Travel gives the notebook the server's folders without
+    ' their files; Return moves the images taken on the trip into the server's folders.
+    <Fact>
+    Public Sub TravelCopiesTheFoldersAndReturnMovesTheTripsImagesBack()
+        Dim sServer As String = NewFolder("Server"), sNotebook As String = NewFolder("Notebook")
+        Directory.CreateDirectory(Path.Combine(sServer, "Birds", "Owls"))
+        File.WriteAllText(Path.Combine(sServer, "Birds", "Heron.jpg"), "server")
+        Dim travel As New frmTravel
+        travel.Show()
+        travel.txtServerFolder.Text = sServer
+        travel.txtNotebookFolder.Text = sNotebook
+        CatalogJobTests.Answer("Yes", "No") ' copy the folders; keep the filing location
+        travel.btnClone.PerformClick()
+        Assert.True(Directory.Exists(Path.Combine(sNotebook, "Birds", "Owls")))
+        Assert.False(File.Exists(Path.Combine(sNotebook, "Birds", "Heron.jpg")))
+
+        File.WriteAllText(Path.Combine(sNotebook, "Birds", "Owls", "Barn owl.jpg"), "trip")
+        travel.chkCopyReturn.Checked = False
+        CatalogJobTests.Answer("Yes", "No") ' move the files; keep the filing location
+        travel.btnSync.PerformClick()
+        travel.Dispose()
+        Assert.Equal("trip", File.ReadAllText(Path.Combine(sServer, "Birds", "Owls", "Barn owl.jpg")))
+        Assert.False(File.Exists(Path.Combine(sNotebook, "Birds", "Owls", "Barn owl.jpg")))
+        Assert.Equal("server", File.ReadAllText(Path.Combine(sServer, "Birds", "Heron.jpg")))
+    End Sub
+
+End Class
