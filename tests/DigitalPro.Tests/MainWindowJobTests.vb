@@ -34,7 +34,7 @@ Public Class MainWindowJobTests
     End Sub
 
     Private Shared Function Catalogued(ByVal sFile As String) As Integer
-        Return New XPCollection(New Session(DP.DPDB.dbSession.DataLayer), GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile)).Count
+        Return New XPCollection(New Session(XpoDefault.DataLayer), GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile)).Count
     End Function
 
     ' Main's start; then, with a new folder as the File Cabinet, its view chosen and a double-click on its shoot folder
