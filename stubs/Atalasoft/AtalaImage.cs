@@ -42,7 +42,6 @@ namespace Atalasoft.Imaging
 
     public class ImageStreamEventArgs : EventArgs
     {
-        public ImageStreamEventArgs(Stream stream) { Stream = stream; }
         public Stream Stream { get; set; }
     }
 
@@ -203,8 +202,6 @@ namespace Atalasoft.Imaging
             // written); Mono refuses every reader of a write-only handle that shares reading alone.
             using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)) encoder.Save(fs, this, progress);
         }
-
-        public void Save(Stream stream, ImageEncoder encoder, ProgressEventHandler progress) => encoder.Save(stream, this, progress);
 
         public void Dispose()
         {

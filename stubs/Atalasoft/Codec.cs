@@ -16,11 +16,11 @@ namespace Atalasoft.Imaging.Codec
 {
     public enum JpegScaleFactor { NoScaling = 1, None = 1, Full = 1, Half = 2, JpegIntegerScaleFactor2 = 2, JpegIntegerScaleFactor4 = 4, JpegIntegerScaleFactor8 = 8 }
 
-    public enum TiffCompression { Default, NoCompression, Lzw, Deflate, JpegCompression }
+    public enum TiffCompression { Default, Lzw, Deflate }
 
     public enum RawInterpolationMethods { Smooth, AdvancedInterpolation }
 
-    public enum RawWhiteBalanceMethods { None, Auto, Camera }
+    public enum RawWhiteBalanceMethods { Auto }
 
     public class ImageInfo
     {
@@ -62,8 +62,6 @@ namespace Atalasoft.Imaging.Codec
 
         /// <summary>The scale to read at for the wanted one (any scale can be read here).</summary>
         public double GetBestScale(Stream stream, int frameIndex, double wanted) => wanted;
-
-        public virtual ImageInfo GetImageInfo(Stream stream) => GetImageInfo(stream, 0);
 
         public virtual ImageInfo GetImageInfo(Stream stream, int frameIndex)
         {
@@ -331,8 +329,6 @@ namespace Atalasoft.Imaging.Codec.Tiff
                 Images.Add(d);
             }
         }
-
-        public void Save(string fileName) { using (var fs = new FileStream(fileName, FileMode.Create)) Save(fs); }
 
         /// <summary>Writes each image as one 8-bit RGB strip (zlib Deflate for TiffCompression.Deflate, else uncompressed)
         /// with its tags and Exif directory.</summary>

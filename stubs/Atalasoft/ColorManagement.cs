@@ -8,7 +8,7 @@ using Atalasoft.Imaging.Metadata;
 
 namespace Atalasoft.Imaging.ColorManagement
 {
-    public enum RenderingIntent { Perceptual, RelativeColorimetric, Saturation, AbsoluteColorimetric }
+    public enum RenderingIntent { Perceptual, RelativeColorimetric }
 
     public enum ProfileClass { Unknown, Input, Display, Output, DeviceLink, ColorSpace, Abstract, NamedColor }
 

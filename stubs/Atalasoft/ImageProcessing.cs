@@ -12,9 +12,9 @@ using GdiFormat = System.Drawing.Imaging.PixelFormat;
 
 namespace Atalasoft.Imaging.ImageProcessing
 {
-    public enum ResampleMethod { Default, NearestNeighbor, BiCubic, Bicubic = BiCubic, Hamming, Lanczos3, LanczosFilter = Lanczos3, psNoResampling }
+    public enum ResampleMethod { Default, NearestNeighbor, BiCubic, Hamming, Lanczos3, LanczosFilter = Lanczos3 }
 
-    public enum InterpolationMode { Default, NearestNeighbor, Bilinear, Bicubic }
+    public enum InterpolationMode { Default, Bicubic }
 
     public enum JpegTransformType { None, Rotate90CW, Rotate90CCW, Rotate180, FlipHorizontal, FlipVertical }
 
@@ -99,7 +99,6 @@ namespace Atalasoft.Imaging.ImageProcessing
     public class ResampleCommand : ImageCommand
     {
         public ResampleCommand(Size size) : this(size, ResampleMethod.Default) { }
-        public ResampleCommand(int longestSide) : this(longestSide, ResampleMethod.Default) { }
         public ResampleCommand(int longestSide, ResampleMethod method) : this(new Size(longestSide, longestSide), method) { KeepAspect = true; }
         public ResampleCommand(Size size, ResampleMethod method) { DestinationSize = size; Method = method; }
         public Size DestinationSize { get; set; }
@@ -151,7 +150,6 @@ namespace Atalasoft.Imaging.ImageProcessing
 
     public class ResizeCanvasCommand : ImageCommand
     {
-        public ResizeCanvasCommand(Size size, Point position) : this(size, position, Color.White) { }
         public ResizeCanvasCommand(Size size, Point position, Color fill) { Size = size; Position = position; Fill = fill; }
         public Size Size { get; set; }
         public Point Position { get; set; }
@@ -355,7 +353,7 @@ namespace Atalasoft.Imaging.ImageProcessing.Effects
 
 namespace Atalasoft.Imaging.ImageProcessing.Filters
 {
-    public enum AdaptiveUnsharpQuality { Fast, Good, Best }
+    public enum AdaptiveUnsharpQuality { Good }
 
     /// <summary>Sharpens by adding amount times the difference from the 3x3 mean (differences under threshold are kept).</summary>
     public class UnsharpMaskCommand : ImageCommand

@@ -11,7 +11,7 @@ using System.Xml;
 
 namespace Atalasoft.Imaging.Metadata
 {
-    public enum TiffTagDataType { Byte = 1, ASCII = 2, UInt16 = 3, Long = 4, Rational = 5, SByte = 6, Undefined = 7, Int16 = 8, Int32 = 9, SRational = 10, Float = 11, Double = 12 }
+    public enum TiffTagDataType { Byte = 1, ASCII = 2, UInt16 = 3, Long = 4, Rational = 5, Undefined = 7 }
 
     public enum TiffTagID { Software = 305, XmlPacket = 700, IptcData = 33723, ExifIfd = 34665, GpsIfd = 34853 }
 

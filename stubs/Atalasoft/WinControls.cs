@@ -12,12 +12,12 @@ using Atalasoft.Imaging.ImageProcessing;
 
 namespace Atalasoft.Imaging.WinControls
 {
-    public enum AutoZoomMode { None, BestFit, BestFitShrinkOnly, FitToWidth, FitToHeight, FitAlways }
-    public enum AntialiasDisplayMode { None, ScaleToGray, ReductionOnly, Full, Adaptive }
-    public enum MouseToolType { None, Pan, Selection, ZoomIn, ZoomOut, Zoom, ZoomArea, Magnifier }
-    public enum ResolutionScaleMode { None, FitToDeviceResolution }
-    public enum ScrollBarVisibility { None, Always, AsNeeded }
-    public enum DragDropMode { NoDrag, Move, Copy }
+    public enum AutoZoomMode { None, BestFit, BestFitShrinkOnly, FitAlways }
+    public enum AntialiasDisplayMode { None, ScaleToGray, ReductionOnly, Adaptive }
+    public enum MouseToolType { Pan, Magnifier }
+    public enum ResolutionScaleMode { None }
+    public enum ScrollBarVisibility { None, Always }
+    public enum DragDropMode { NoDrag }
 
     public class Margin
     {
@@ -39,8 +39,6 @@ namespace Atalasoft.Imaging.WinControls
 
     public class Selection
     {
-        public bool Visible { get; set; }
-        public Rectangle Rectangle { get; set; }
     }
 
     /// <summary>Shows a Workspace's image, zoomed to fit (AutoZoom) or at Zoom, centred or at the top left; with the
@@ -48,7 +46,6 @@ namespace Atalasoft.Imaging.WinControls
     public class WorkspaceViewer : Control, ISupportInitialize
     {
         readonly Workspace workspace = new Workspace();
-        AtalaImage shown;
 
         public WorkspaceViewer()
         {
