@@ -13,7 +13,7 @@ using DevExpress.Utils;
 namespace DevExpress.XtraBars.Docking
 {
     public enum DockingStyle { Float, Top, Bottom, Left, Right, Fill }
-    public enum DockVisibility { Visible, Hidden, AutoHide }
+    public enum DockVisibility { Visible, Hidden }
 
 
     public class DockPanelCollection : Collection<DockPanel>
@@ -33,8 +33,6 @@ namespace DevExpress.XtraBars.Docking
         public DockPanelCollection HiddenPanels { get; } = new DockPanelCollection();
         public StringCollectionEx TopZIndexControls { get; } = new StringCollectionEx();
         public object Images { get; set; }
-        public BarAndDockingController Controller { get; set; }
-        public string LayoutVersion { get; set; }
 
         public Control Form
         {
@@ -44,8 +42,6 @@ namespace DevExpress.XtraBars.Docking
 
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Place(); }
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
 
 
         void Place()
@@ -68,11 +64,6 @@ namespace DevExpress.XtraBars.Docking
         }
 
         internal Form FormOf() { return form as Form ?? form?.FindForm(); }
-
-        public void SaveLayoutToXml(string file) { }
-        public void RestoreLayoutFromXml(string file) { }
-        public void SaveLayoutToRegistry(string path) { }
-        public void RestoreLayoutFromRegistry(string path) { }
     }
 
     public class StringCollectionEx : Collection<string>
@@ -96,7 +87,6 @@ namespace DevExpress.XtraBars.Docking
         bool arranged;
 
         public DockPanel() { }
-        public DockPanel(DockManager manager, DockingStyle dock) { Manager = manager; this.dock = dock; }
 
 
         public DockManager Manager { get; internal set; }
@@ -110,9 +100,6 @@ namespace DevExpress.XtraBars.Docking
         public bool Tabbed { get; set; }
         public int SavedIndex { get; set; }
         public string TabText { get; set; }
-        public string Hint { get; set; }
-        public Image Image { get; set; }
-        public int ImageIndex { get; set; } = -1;
         public DockPanel ActiveChild { get; set; }
         public DockPanel ParentPanel => Parent as DockPanel ?? Parent?.Parent?.Parent as DockPanel;
         public ControlContainer ControlContainer => Controls.OfType<ControlContainer>().FirstOrDefault();

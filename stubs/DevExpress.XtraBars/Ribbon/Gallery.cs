@@ -13,9 +13,9 @@ using DevExpress.XtraBars.Ribbon.Gallery;
 
 namespace DevExpress.XtraBars.Ribbon.Gallery
 {
-    public enum ItemCheckMode { None, SingleCheck, SingleRadio, Multiple, SingleInGroup, SingleRadioInGroup, MultipleInGroup }
-    public enum GalleryScrollMode { Standard, Smooth }
-    public enum ShowScrollBar { Hide, Show, Auto }
+    public enum ItemCheckMode { None, SingleCheck, Multiple, SingleInGroup, MultipleInGroup }
+    public enum GalleryScrollMode { Smooth }
+    public enum ShowScrollBar { Auto }
 
     public class GalleryControlGallery : BaseGallery
     {
@@ -26,7 +26,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
 
 namespace DevExpress.XtraBars.Ribbon
 {
-    public enum RibbonItemStyles { Default = 0, Large = 1, SmallWithText = 2, SmallWithoutText = 4, All = 7 }
+    public enum RibbonItemStyles { SmallWithText = 2 }
 
     public delegate void GalleryItemCustomDrawEventHandler(object sender, GalleryItemCustomDrawEventArgs e);
     public class GalleryItemCustomDrawEventArgs : EventArgs
@@ -80,7 +80,6 @@ namespace DevExpress.XtraBars.Ribbon
     {
         readonly GalleryItemGroup group;
         internal GalleryItemCollection(GalleryItemGroup group) { this.group = group; }
-        public void AddRange(GalleryItem[] items) { foreach (var i in items) Add(i); }
         protected override void InsertItem(int index, GalleryItem item) { item.Group = group; base.InsertItem(index, item); group.Gallery?.RaiseChanged(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); group.Gallery?.RaiseChanged(); }
         protected override void ClearItems() { base.ClearItems(); group.Gallery?.RaiseChanged(); }
@@ -92,7 +91,6 @@ namespace DevExpress.XtraBars.Ribbon
         public GalleryItemGroup() { Items = new GalleryItemCollection(this); }
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
-        public object Tag { get; set; }
         public GalleryItemCollection Items { get; }
     }
 
@@ -100,7 +98,6 @@ namespace DevExpress.XtraBars.Ribbon
     {
         readonly BaseGallery gallery;
         internal GalleryItemGroupCollection(BaseGallery gallery) { this.gallery = gallery; }
-        public void AddRange(GalleryItemGroup[] groups) { foreach (var g in groups) Add(g); }
         protected override void InsertItem(int index, GalleryItemGroup group) { group.Gallery = gallery; base.InsertItem(index, group); gallery.RaiseChanged(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); gallery.RaiseChanged(); }
         protected override void ClearItems() { base.ClearItems(); gallery.RaiseChanged(); }
@@ -122,14 +119,11 @@ namespace DevExpress.XtraBars.Ribbon
         public bool AllowMarqueeSelection { get; set; }
         public bool AutoFitColumns { get; set; } = true;
         public bool AllowFilter { get; set; }
-        public int ColumnCount { get; set; }
         public ItemCheckMode ItemCheckMode { get; set; }
         public GalleryScrollMode ScrollMode { get; set; }
         public ShowScrollBar ShowScrollBar { get; set; }
         public object Images { get; set; }
         internal List<GalleryItem> GetAllItems() { return Groups.SelectMany(g => g.Items).ToList(); }
-        public void BeginUpdate() { }
-        public void EndUpdate() { Changed(); }
 
         internal void RaiseChanged() { Changed(); }
         protected virtual void Changed() { }

@@ -26,7 +26,6 @@ namespace DevExpress.XtraBars
         public BarManager() { Bars = new Bars(this); Items = new BarItems(this); }
         public BarManager(IContainer container) : this() { container?.Add(this); }
 
-        public event ItemClickEventHandler ItemClick;
         public event LayoutAllowEventHandler BeforeLoadLayout;
         public event LayoutUpgadeEventHandler LayoutUpgrade;
 
@@ -46,7 +45,6 @@ namespace DevExpress.XtraBars
         public bool AllowCustomization { get; set; } = true;
         public bool AllowMoveBarOnToolbar { get; set; } = true;
         public bool AllowShowToolbarsPopup { get; set; } = true;
-        public bool AllowQuickCustomization { get; set; } = true;
         public bool CloseButtonAffectAllTabs { get; set; } = true;
         public string RegistryPath { get; set; }
         public BarMdiMenuMergeStyle MdiMenuMergeStyle { get; set; }
@@ -66,11 +64,6 @@ namespace DevExpress.XtraBars
 
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Build(); }
-        public void BeginUpdate() { }
-        public void EndUpdate() { }
-        public void Customize() { }
-
-        internal void RaiseItemClick(ItemClickEventArgs e) { ItemClick?.Invoke(this, e); }
 
         internal static Image ImageAt(object images, int index)
         {
@@ -132,8 +125,6 @@ namespace DevExpress.XtraBars
                 }
         }
 
-        public void SaveLayoutToRegistry() { SaveLayoutToRegistry(RegistryPath); }
-        public void RestoreLayoutFromRegistry() { RestoreLayoutFromRegistry(RegistryPath); }
         public void SaveLayoutToRegistry(string path)
         {
             if (string.IsNullOrEmpty(path)) return;
@@ -211,7 +202,6 @@ namespace DevExpress.XtraBars
 
     public class BarDockControls : CollectionBase
     {
-        public BarDockControl this[int index] => (BarDockControl)List[index];
         public int Add(BarDockControl control) { return List.Add(control); }
     }
 
@@ -231,7 +221,6 @@ namespace DevExpress.XtraBars
         public bool RotateWhenVertical { get; set; } = true;
         public bool UseWholeRow { get; set; }
         public bool AllowRename { get; set; }
-        public bool Hidden { get; set; }
     }
 
     [ToolboxItem(false)]
@@ -315,17 +304,12 @@ namespace DevExpress.XtraBars
         readonly ContextMenuStrip menu = new ContextMenuStrip();
         public PopupMenu() { ItemLinks = new BarItemLinkCollection(this); LinksPersistInfo = new LinksInfo(ItemLinks); }
         public PopupMenu(IContainer container) : this() { container?.Add(this); }
-        public PopupMenu(BarManager manager) : this() { Manager = manager; }
 
         public event EventHandler Popup;
         public BarManager Manager { get; set; }
         public string Name { get; set; }
         public BarItemLinkCollection ItemLinks { get; }
         public LinksInfo LinksPersistInfo { get; }
-        public AppearanceMenu MenuAppearance { get; } = new AppearanceMenu();
-        public int MenuBarWidth { get; set; }
-        public bool ShowCaption { get; set; }
-        public string MenuCaption { get; set; }
 
         public void BeginInit() { }
         public void EndInit() { }
@@ -336,7 +320,6 @@ namespace DevExpress.XtraBars
             Popup?.Invoke(this, EventArgs.Empty);
             menu.Show(p);
         }
-        public void ShowPopup(BarManager manager, Point p) { Manager = manager; ShowPopup(p); }
         protected override void Dispose(bool disposing) { if (disposing) menu.Dispose(); base.Dispose(disposing); }
     }
 

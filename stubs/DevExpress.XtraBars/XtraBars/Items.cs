@@ -11,14 +11,14 @@ using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraBars
 {
-    public enum BarButtonStyle { Default, Check, DropDown, CheckDropDown }
-    public enum BarItemPaintStyle { Standard, Caption, CaptionInMenu, CaptionGlyph }
+    public enum BarButtonStyle { Default, Check, CheckDropDown }
+    public enum BarItemPaintStyle { Standard, Caption, CaptionGlyph }
     public enum BarItemVisibility { Always, Never, OnlyInCustomizing, OnlyInRuntime, OnlyInMenus }
-    public enum BarDockStyle { None, Left, Top, Right, Bottom, Standalone }
-    [Flags] public enum BarCanDockStyle { Floating = 1, Left = 2, Top = 4, Right = 8, Bottom = 16, Standalone = 32, All = 63 }
-    [Flags] public enum BarLinkUserDefines { None = 0, Caption = 1, PaintStyle = 4, Width = 8, KeyTip = 32, DropDownKeyTip = 64 }
-    public enum BarStaticItemSize { None, Content, Spring }
-    public enum BarMdiMenuMergeStyle { Always, WhenChildActivated, OnlyWhenChildMaximized, Never }
+    public enum BarDockStyle { Left, Top, Right, Bottom }
+    [Flags] public enum BarCanDockStyle { Bottom = 16, All = 63 }
+    [Flags] public enum BarLinkUserDefines { None = 0, Caption = 1, PaintStyle = 4, Width = 8, KeyTip = 32 }
+    public enum BarStaticItemSize { Spring }
+    public enum BarMdiMenuMergeStyle { Never }
 
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
     public class ItemClickEventArgs : EventArgs
@@ -32,7 +32,6 @@ namespace DevExpress.XtraBars
     public delegate void BarCustomDrawEventHandler(object sender, BarCustomDrawEventArgs e);
     public class BarCustomDrawEventArgs : EventArgs
     {
-        public BarCustomDrawEventArgs(Graphics graphics, Rectangle bounds) { Graphics = graphics; Bounds = bounds; }
         public Graphics Graphics { get; }
         public Rectangle Bounds { get; }
         public bool Handled { get; set; }
@@ -56,7 +55,6 @@ namespace DevExpress.XtraBars
 
     public class LinkPersistInfo
     {
-        public LinkPersistInfo() { }
         public LinkPersistInfo(BarItem item) : this(item, false) { }
         public LinkPersistInfo(BarItem item, bool beginGroup) { Item = item; BeginGroup = beginGroup; }
         public LinkPersistInfo(BarLinkUserDefines userDefine, BarItem item, BarItemPaintStyle paintStyle) : this(item, false)
@@ -110,12 +108,6 @@ namespace DevExpress.XtraBars
         internal string UserCaption { get; set; }
         public BarItemPaintStyle PaintStyle => UserPaintStyle ?? Item.PaintStyle;
         public string Caption { get { return UserCaption ?? Item.Caption; } set { UserCaption = value; } }
-        public Image Glyph => Item.Glyph;
-        public object Data { get; set; }
-        public BarManager Manager => Item.Manager;
-        public Bar Bar => Links?.Owner as Bar;
-        public bool Enabled => Item.Enabled;
-        public void Focus() { }
     }
 
     public class BarItemLinkCollection : Collection<BarItemLink>
@@ -158,7 +150,6 @@ namespace DevExpress.XtraBars
         public int Id { get; set; }
         public object Tag { get; set; }
         public Guid CategoryGuid { get; set; }
-        public BarManagerCategory Category { get; set; }
         public string Description { get; set; }
         public BarShortcut ItemShortcut { get; set; } = BarShortcut.Empty;
         public BarItemPaintStyle PaintStyle { get; set; }
@@ -168,8 +159,6 @@ namespace DevExpress.XtraBars
         public object SuperTip { get; set; }
         public Image LargeGlyph { get; set; }
         public int LargeImageIndex { get; set; } = -1;
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public BarItemLinkReadOnlyCollection Links => new BarItemLinkReadOnlyCollection(LinkList);
 
         public string Caption { get { return caption; } set { caption = value ?? ""; UpdateViews(); } }
@@ -181,7 +170,6 @@ namespace DevExpress.XtraBars
 
         public void PerformClick() { OnClick(LinkList.Count > 0 ? LinkList[0] : null); }
         public void Reset() { }
-        public virtual void Refresh() { UpdateViews(); }
 
         internal virtual void OnClick(BarItemLink link)
         {
@@ -189,7 +177,6 @@ namespace DevExpress.XtraBars
             var e = new ItemClickEventArgs(this, link);
             ItemPress?.Invoke(Manager ?? (object)this, e);
             ItemClick?.Invoke(Manager ?? (object)this, e);
-            Manager?.RaiseItemClick(e);
         }
 
         internal Image DisplayImage(bool large)
@@ -240,7 +227,7 @@ namespace DevExpress.XtraBars
         }
     }
 
-    public enum BarItemBorderStyle { Default, None, Single, Raised, Lowered }
+    public enum BarItemBorderStyle { }
 
     public class BarBaseButtonItem : BarItem
     {
@@ -285,22 +272,17 @@ namespace DevExpress.XtraBars
     {
         public BarButtonItem() { }
         public BarButtonItem(BarManager manager, string caption) { Caption = caption; manager?.Items.Add(this); }
-        public BarButtonItem(BarManager manager, string caption, int imageIndex) : this(manager, caption) { ImageIndex = imageIndex; }
     }
 
     // A large button is a button item: 021's preview takes its Compare button as a BarButtonItem.
     public class BarLargeButtonItem : BarButtonItem
     {
         public BarLargeButtonItem() { }
-        public BarLargeButtonItem(BarManager manager, string caption) { Caption = caption; manager?.Items.Add(this); }
-        public BarLargeButtonItem(BarManager manager, string caption, int imageIndex) : this(manager, caption) { ImageIndex = imageIndex; }
     }
 
     public class BarStaticItem : BarItem
     {
         public bool AutoSize { get; set; } = true;
-        public BarStaticItemSize AutoSizeMode { get { return AutoSize ? BarStaticItemSize.Content : BarStaticItemSize.None; } set { AutoSize = value != BarStaticItemSize.None; spring = value == BarStaticItemSize.Spring; UpdateViews(); } }
-        bool spring;
         public StringAlignment TextAlignment { get; set; }
         public int LeftIndent { get; set; }
         public int RightIndent { get; set; }
@@ -317,9 +299,8 @@ namespace DevExpress.XtraBars
             base.UpdateView(view);
             if (view is ToolStripStatusLabel l)
             {
-                l.Spring = spring;
                 l.TextAlign = TextAlignment == StringAlignment.Center ? ContentAlignment.MiddleCenter : TextAlignment == StringAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
-                if (!AutoSize && !spring && Width > 0) { l.AutoSize = false; l.Width = Width; }
+                if (!AutoSize && Width > 0) { l.AutoSize = false; l.Width = Width; }
             }
         }
     }
@@ -331,20 +312,18 @@ namespace DevExpress.XtraBars
             ItemLinks = new BarItemLinkCollection(this);
             LinksPersistInfo = new LinksInfo(ItemLinks);
         }
-        public event EventHandler Popup;
         public event BarCustomDrawEventHandler PaintMenuBar;
         public BarItemLinkCollection ItemLinks { get; }
         public LinksInfo LinksPersistInfo { get; }
         public AppearanceMenu MenuAppearance { get; } = new AppearanceMenu();
         public int MenuBarWidth { get; set; }
         public bool ShowMenuCaption { get; set; }
-        public string MenuCaption { get; set; }
 
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             ToolStripDropDownItem view = inMenu ? new ToolStripMenuItem() : (ToolStripDropDownItem)new ToolStripDropDownButton();
             view.DropDown = new ToolStripDropDownMenu();
-            view.DropDownOpening += (s, e) => { Popup?.Invoke(this, EventArgs.Empty); FillDropDown(view); };
+            view.DropDownOpening += (s, e) => { FillDropDown(view); };
             FillDropDown(view);
             return view;
         }
@@ -366,7 +345,6 @@ namespace DevExpress.XtraBars
     public class BarSubItem : BarCustomContainerItem
     {
         public BarSubItem() { }
-        public BarSubItem(BarManager manager, string caption) { Caption = caption; manager?.Items.Add(this); }
     }
 
     public class BarListItem : BarLinkContainerItem
@@ -452,12 +430,8 @@ namespace DevExpress.XtraBars
 
     public class BarManagerCategory
     {
-        public BarManagerCategory() { }
-        public BarManagerCategory(string name) { Name = name; }
         public BarManagerCategory(string name, Guid guid) { Name = name; Guid = guid; }
         public string Name { get; set; }
-        public string Caption => Name;
         public Guid Guid { get; set; }
-        public bool Visible { get; set; } = true;
     }
 }

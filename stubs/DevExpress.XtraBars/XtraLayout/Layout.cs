@@ -13,17 +13,16 @@ using DevExpress.XtraLayout.Utils;
 
 namespace DevExpress.XtraLayout.Utils
 {
-    public enum LayoutVisibility { Always, Never, OnlyInCustomization, OnlyInRuntime }
-    public enum LayoutType { Horizontal, Vertical }
+    public enum LayoutVisibility { Always, Never }
+    public enum LayoutType { Horizontal }
 }
 
 namespace DevExpress.XtraLayout
 {
-    public enum TextAlignModeItem { UseParentOptions, AutoSize, CustomSize, AutoSizeInGroups }
-    public enum TextAlignMode { AlignInLayoutControl, AlignInGroups, AlignInGroupsRecursive, AutoSize, CustomSize }
-    public enum TextAlignModeGroup { UseParentOptions, AlignLocal, AlignWithChildren, AutoSize, CustomSize }
-    public enum SizeConstraintsType { Default, SupportHorzAlignment, SupportVertAlignment, Custom }
-    public enum ExpandButtonLocation { AfterText, BeforeText }
+    public enum TextAlignModeItem { AutoSize, CustomSize }
+    public enum TextAlignMode { AutoSize }
+    public enum SizeConstraintsType { SupportHorzAlignment, Custom }
+    public enum ExpandButtonLocation { }
 
     public class BaseLayoutItem : Component, ISupportInitialize
     {
@@ -32,12 +31,11 @@ namespace DevExpress.XtraLayout
         LayoutVisibility visibility;
         bool shown;
         public event EventHandler Shown;
-        public event EventHandler Hidden;
         internal void SetShown(bool value)
         {
             if (shown == value) return;
             shown = value;
-            (value ? Shown : Hidden)?.Invoke(this, EventArgs.Empty);
+            if (value) Shown?.Invoke(this, EventArgs.Empty);
         }
         public string Name { get; set; }
         public string Text { get; set; } = "";
@@ -51,12 +49,8 @@ namespace DevExpress.XtraLayout
         public Locations TextLocation { get; set; }
         public bool AllowHide { get; set; } = true;
         public bool AllowHotTrack { get; set; }
-        public object Tag { get; set; }
         public LayoutControlGroup Parent { get; internal set; }
         public virtual LayoutControl Owner => Parent?.Owner;
-        public int Width { get { return Size.Width; } set { Size = new Size(value, Size.Height); } }
-        public int Height { get { return Size.Height; } set { Size = new Size(Size.Width, value); } }
-        public Rectangle Bounds => new Rectangle(Location, Size);
         public bool Visible => visibility != LayoutVisibility.Never && (Parent == null || Parent.Visible);
         public LayoutVisibility Visibility
         {
@@ -69,11 +63,6 @@ namespace DevExpress.XtraLayout
     {
         Control control;
         public LayoutControlItem() { }
-        public LayoutControlItem(LayoutControl layoutControl, Control control)
-        {
-            Control = control;
-            layoutControl?.Root.Items.Add(this);
-        }
         public Control Control { get { return control; } set { control = value; Owner?.Relayout(); } }
         public int TextToControlDistance { get; set; } = 5;
         public TextAlignModeItem TextAlignMode { get; set; }
@@ -84,7 +73,6 @@ namespace DevExpress.XtraLayout
     public class EmptySpaceItem : BaseLayoutItem
     {
         public EmptySpaceItem() { TextVisible = false; }
-        public EmptySpaceItem(LayoutControlGroup parent) : this() { parent?.Items.Add(this); }
     }
 
 
@@ -104,7 +92,6 @@ namespace DevExpress.XtraLayout
     public class OptionsItemText
     {
         public TextAlignMode TextAlignMode { get; set; }
-        public int TextToControlDistance { get; set; } = 5;
     }
 
     public class LayoutControlGroup : BaseLayoutItem
@@ -115,13 +102,8 @@ namespace DevExpress.XtraLayout
         public override LayoutControl Owner => OwnerControl ?? base.Owner ?? ParentTabbed?.Owner;
         public LayoutGroupItemCollection Items { get; }
         public bool GroupBordersVisible { get; set; } = true;
-        public bool Expanded { get; set; } = true;
         public ExpandButtonLocation ExpandButtonLocation { get; set; }
         public LayoutType DefaultLayoutType { get; set; }
-        public TextAlignModeGroup TextAlignMode { get; set; }
-        public int Count => Items.Count;
-        public void BeginUpdate() { }
-        public void EndUpdate() { Owner?.Relayout(); }
     }
 
     public class TabbedGroupPageCollection : Collection<LayoutControlGroup>
@@ -176,15 +158,10 @@ namespace DevExpress.XtraLayout
         }
         public List<BaseLayoutItem> HiddenItems { get; } = new List<BaseLayoutItem>();
         public OptionsItemText OptionsItemText { get; } = new OptionsItemText();
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
         public event EventHandler HideCustomization;
 
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Relayout(); }
-        public void BeginUpdate() { initializing = true; }
-        public void EndUpdate() { initializing = false; Relayout(); }
-        public void SaveLayoutToXml(string file) { }
-        public void RestoreLayoutFromXml(string file) { }
         public void SaveLayoutToRegistry(string path) { }
         public void RestoreLayoutFromRegistry(string path) { }
 

@@ -12,9 +12,9 @@ using DevExpress.Utils;
 
 namespace DevExpress.XtraNavBar
 {
-    public enum NavBarGroupStyle { Default, LargeIconsText, SmallIconsText, LargeIconsList, SmallIconsList, ControlContainer }
-    public enum NavBarImage { Default, Large, Small }
-    public enum SkinExplorerBarViewScrollStyle { Default, Buttons, ScrollBar }
+    public enum NavBarGroupStyle { SmallIconsText, ControlContainer }
+    public enum NavBarImage { Large }
+    public enum SkinExplorerBarViewScrollStyle { ScrollBar }
 
     public delegate void NavBarLinkEventHandler(object sender, NavBarLinkEventArgs e);
     public class NavBarLinkEventArgs : EventArgs
@@ -44,21 +44,12 @@ namespace DevExpress.XtraNavBar
         public Image SmallImage { get; set; }
         public int SmallImageIndex { get; set; } = -1;
         public int LargeImageIndex { get; set; } = -1;
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
 
     public class NavBarItem : NavElement
     {
         public NavBarItem() { }
-        public NavBarItem(string caption) { Caption = caption; }
-        public event NavBarLinkEventHandler LinkClicked;
         public bool Enabled { get; set; } = true;
-        internal readonly List<NavBarItemLink> LinkList = new List<NavBarItemLink>();
-        public NavBarItemLink[] Links => LinkList.ToArray();
-        internal void OnLinkClicked(NavBarItemLink link)
-        {
-            LinkClicked?.Invoke(this, new NavBarLinkEventArgs(link));
-        }
     }
 
     public class NavBarItemLink : IDisposable
@@ -66,11 +57,7 @@ namespace DevExpress.XtraNavBar
         internal NavBarItemLink(NavBarItem item) { Item = item; }
         public NavBarItem Item { get; }
         public NavBarGroup Group { get; internal set; }
-        internal NavBarControl NavBar => Group?.NavBar;
         public string Caption => Item.Caption;
-        public bool Visible { get { return Item.Visible; } set { Item.Visible = value; NavBar?.Rebuild(); } }
-        public bool Enabled => Item.Enabled;
-        public int Index => Group?.ItemLinks.IndexOf(this) ?? -1;
         public void Dispose() { Group?.ItemLinks.Remove(this); }
     }
 
@@ -83,22 +70,11 @@ namespace DevExpress.XtraNavBar
         public NavBarItemLink Add(NavBarItem item)
         {
             var link = new NavBarItemLink(item) { Group = group };
-            item.LinkList.Add(link);
             if (group.NavBar != null && !group.NavBar.Items.Contains(item)) group.NavBar.Items.Add(item);
             List.Add(link);
             return link;
         }
-        public void AddRange(NavBarItem[] items) { foreach (var i in items) Add(i); }
-        public NavBarItemLink Insert(int index, NavBarItem item)
-        {
-            var link = new NavBarItemLink(item) { Group = group };
-            item.LinkList.Add(link);
-            List.Insert(index, link);
-            return link;
-        }
         public void Remove(NavBarItemLink link) { if (List.Contains(link)) List.Remove(link); }
-        public int IndexOf(NavBarItemLink link) { return List.IndexOf(link); }
-        public bool Contains(NavBarItemLink link) { return List.Contains(link); }
 
         public void SortByCaption()
         {
@@ -116,7 +92,6 @@ namespace DevExpress.XtraNavBar
         protected override void OnRemoveComplete(int index, object value)
         {
             var link = (NavBarItemLink)value;
-            link.Item.LinkList.Remove(link);
             link.Group = null;
             group.NavBar?.Rebuild();
             CollectionChanged?.Invoke(this, new CollectionChangeEventArgs(CollectionChangeAction.Remove, value));
@@ -132,7 +107,6 @@ namespace DevExpress.XtraNavBar
     {
         bool expanded;
         public NavBarGroup() { ItemLinks = new NavLinkCollection(this); }
-        public NavBarGroup(string caption) : this() { Caption = caption; }
         public NavLinkCollection ItemLinks { get; }
         public NavBarGroupStyle GroupStyle { get; set; }
         public NavBarImage GroupCaptionUseImage { get; set; }
@@ -146,13 +120,8 @@ namespace DevExpress.XtraNavBar
         readonly NavBarControl owner;
         internal NavGroupCollection(NavBarControl owner) { this.owner = owner; }
         public NavBarGroup this[int index] => (NavBarGroup)List[index];
-        public NavBarGroup Add() { var g = new NavBarGroup(); Add(g); return g; }
         public int Add(NavBarGroup group) { return List.Add(group); }
         public void AddRange(NavBarGroup[] groups) { foreach (var g in groups) Add(g); }
-        public void Insert(int index, NavBarGroup group) { List.Insert(index, group); }
-        public void Remove(NavBarGroup group) { List.Remove(group); }
-        public int IndexOf(NavBarGroup group) { return List.IndexOf(group); }
-        public bool Contains(NavBarGroup group) { return List.Contains(group); }
         protected override void OnInsertComplete(int index, object value)
         {
             var g = (NavBarGroup)value;
@@ -168,11 +137,7 @@ namespace DevExpress.XtraNavBar
     {
         readonly NavBarControl owner;
         internal NavItemCollection(NavBarControl owner) { this.owner = owner; }
-        public NavBarItem this[int index] => (NavBarItem)List[index];
-        public NavBarItem Add() { var i = new NavBarItem(); Add(i); return i; }
         public int Add(NavBarItem item) { item.navBar = owner; return List.Add(item); }
-        public void AddRange(NavBarItem[] items) { foreach (var i in items) Add(i); }
-        public void Remove(NavBarItem item) { List.Remove(item); }
         public bool Contains(NavBarItem item) { return List.Contains(item); }
     }
 
@@ -350,7 +315,6 @@ namespace DevExpress.XtraNavBar
             if (!link.Item.Enabled) return;
             if (AllowSelectedLink) SelectedLink = link;
             var e = new NavBarLinkEventArgs(link);
-            link.Item.OnLinkClicked(link);
             LinkClicked?.Invoke(this, e);
         }
     }

@@ -16,8 +16,8 @@ using DevExpress.XtraVerticalGrid.Rows;
 
 namespace DevExpress.XtraVerticalGrid
 {
-    public enum ShowButtonModeEnum { Default, ShowAlways, ShowForFocusedCell, ShowForFocusedRecord, ShowForFocusedRow, ShowOnlyInEditor }
-    public enum TreeButtonStyle { Default, TreeView, ExplorerBar }
+    public enum ShowButtonModeEnum { ShowOnlyInEditor }
+    public enum TreeButtonStyle { TreeView, ExplorerBar }
 
     public class VGridOptionsBehavior
     {
@@ -27,19 +27,14 @@ namespace DevExpress.XtraVerticalGrid
     public class VGridOptionsView
     {
         public bool AutoScaleBands { get; set; }
-        public bool ShowButtons { get; set; } = true;
     }
 
     public class VGridRows : Collection<BaseRow>
     {
         internal VGridControlBase Grid;
-        internal BaseRow ParentRow;
         public void AddRange(BaseRow[] rows) { foreach (var r in rows) Add(r); }
-        public BaseRow this[string name] => this.FirstOrDefault(r => r.Name == name);
         protected override void InsertItem(int index, BaseRow row)
         {
-            row.ParentRow = ParentRow;
-            row.ownerRows = this;
             base.InsertItem(index, row);
             Grid?.Invalidate();
         }
@@ -66,7 +61,6 @@ namespace DevExpress.XtraVerticalGrid
         }
 
         public event CustomDrawRowValueCellEventHandler CustomDrawRowValueCell;
-        public event CellValueChangedEventHandler CellValueChanged;
 
         public VGridRows Rows { get; }
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
@@ -81,9 +75,6 @@ namespace DevExpress.XtraVerticalGrid
 
         public void BeginInit() { }
         public void EndInit() { Invalidate(); }
-        public void BeginUpdate() { }
-        public void EndUpdate() { Invalidate(); }
-        public void RefreshDataSource() { Invalidate(); }
 
         protected virtual object DataObject => null;
 
@@ -205,7 +196,6 @@ namespace DevExpress.XtraVerticalGrid
             if (cell == null) return;
             var p = cell.Item2.AllProperties[cell.Item3];
             SetValue(p, editor.Text);
-            CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(cell.Item2, cell.Item3, GetValue(p)));
         }
     }
 
@@ -223,21 +213,12 @@ namespace DevExpress.XtraVerticalGrid.Rows
     public class RowProperties
     {
         public RowProperties() { }
-        public RowProperties(string fieldName) { FieldName = fieldName; }
-        internal BaseRow Row;
         internal object StoredValue;
         public string Caption { get; set; } = "";
         public string FieldName { get; set; } = "";
         public FormatInfo Format { get; } = new FormatInfo();
         public RepositoryItem RowEdit { get; set; }
         public bool ReadOnly { get; set; }
-        public int ImageIndex { get; set; } = -1;
-        public string ToolTip { get; set; }
-        public object Value
-        {
-            get { return (Row?.Grid)?.GetValue(this) ?? StoredValue; }
-            set { if (Row?.Grid != null) Row.Grid.SetValue(this, value); else StoredValue = value; }
-        }
     }
 
     public class EditorRowProperties : RowProperties { }
@@ -246,66 +227,47 @@ namespace DevExpress.XtraVerticalGrid.Rows
     public class MultiEditorRowProperties : RowProperties
     {
         public MultiEditorRowProperties() { }
-        public MultiEditorRowProperties(string fieldName) : base(fieldName) { }
         public int CellWidth { get; set; }
-        public int Width { get; set; }
     }
 
     public class MultiEditorRowPropertiesCollection : Collection<MultiEditorRowProperties>
     {
-        readonly BaseRow row;
-        internal MultiEditorRowPropertiesCollection(BaseRow row) { this.row = row; }
+        internal MultiEditorRowPropertiesCollection() { }
         public void AddRange(MultiEditorRowProperties[] props) { foreach (var p in props) Add(p); }
-        protected override void InsertItem(int index, MultiEditorRowProperties p) { p.Row = row; base.InsertItem(index, p); }
     }
 
     public abstract class BaseRow : Component
     {
-        protected BaseRow() { ChildRows = new VGridRows { ParentRow = this }; }
+        protected BaseRow() { ChildRows = new VGridRows(); }
         public string Name { get; set; }
         public VGridRows ChildRows { get; }
-        internal BaseRow ParentRow { get; set; }
         public bool Expanded { get; set; } = true;
         public bool Visible { get; set; } = true;
         public int Height { get; set; }
-        public int Index => (ParentRow?.ChildRows ?? Grid?.Rows)?.IndexOf(this) ?? -1;
-        public object Tag { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public abstract RowProperties Properties { get; }
         public virtual RowProperties GetRowProperties(int index) { return Properties; }
         internal virtual IList<RowProperties> AllProperties => new[] { Properties };
-        internal VGridControlBase Grid
-        {
-            get
-            {
-                var top = this;
-                while (top.ParentRow != null) top = top.ParentRow;
-                return top.ownerRows?.Grid;
-            }
-        }
-        internal VGridRows ownerRows;
     }
 
     public class EditorRow : BaseRow
     {
         readonly EditorRowProperties props = new EditorRowProperties();
-        public EditorRow() { props.Row = this; }
-        public EditorRow(string fieldName) : this() { props.FieldName = fieldName; }
+        public EditorRow() { }
         public override RowProperties Properties => props;
     }
 
     public class CategoryRow : BaseRow
     {
         readonly CategoryRowProperties props = new CategoryRowProperties();
-        public CategoryRow() { props.Row = this; }
-        public CategoryRow(string caption) : this() { props.Caption = caption; }
+        public CategoryRow() { }
         public override RowProperties Properties => props;
         internal override IList<RowProperties> AllProperties => new RowProperties[0];
     }
 
     public class MultiEditorRow : BaseRow
     {
-        public MultiEditorRow() { PropertiesCollection = new MultiEditorRowPropertiesCollection(this); }
+        public MultiEditorRow() { PropertiesCollection = new MultiEditorRowPropertiesCollection(); }
         public MultiEditorRowPropertiesCollection PropertiesCollection { get; }
         public override RowProperties Properties => PropertiesCollection.Count > 0 ? PropertiesCollection[0] : null;
         public override RowProperties GetRowProperties(int index) { return PropertiesCollection[index]; }
@@ -331,14 +293,5 @@ namespace DevExpress.XtraVerticalGrid.Events
         public Rectangle Bounds { get; }
         public AppearanceObject Appearance { get; }
         public bool Handled { get; set; }
-    }
-
-    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
-    public class CellValueChangedEventArgs : EventArgs
-    {
-        public CellValueChangedEventArgs(BaseRow row, int cellIndex, object value) { Row = row; CellIndex = cellIndex; Value = value; }
-        public BaseRow Row { get; }
-        public int CellIndex { get; }
-        public object Value { get; }
     }
 }
