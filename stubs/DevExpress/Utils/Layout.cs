@@ -4,7 +4,7 @@ using System;
 
 namespace DevExpress.Utils
 {
-    public enum GroupElementLocation { Default, BeforeText, AfterText }
+    public enum GroupElementLocation { AfterText }
 
     public class LayoutAllowEventArgs : EventArgs
     {
@@ -26,5 +26,5 @@ namespace DevExpress.Utils
 
 namespace DevExpress.Utils.Drawing
 {
-    public enum ImageLayoutMode { Default, Stretch, ZoomInside, ZoomOutside, Squeeze, StretchHorizontal, StretchVertical, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight }
+    public enum ImageLayoutMode { Default, ZoomInside }
 }
