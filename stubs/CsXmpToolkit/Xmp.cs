@@ -9,7 +9,7 @@ using System.Xml;
 
 namespace SE.Halligang.CsXmpToolkit
 {
-    public enum XmpFileMode { ReadOnly, ForUpdate }
+    public enum XmpFileMode { ForUpdate }
 
     public static class XmpFiles
     {
