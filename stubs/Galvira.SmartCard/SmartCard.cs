@@ -9,13 +9,12 @@ using System.Text;
 
 namespace Galvira.SmartCard {
 
-    public enum SCardContextScope { User, Terminal, System }
-    public enum SCardAccessMode { Shared = 2, Exclusive = 1, Direct = 3 }
-    [Flags] public enum SCardProtocolIdentifiers { Undefined = 0, T0 = 1, T1 = 2, Raw = 4 }
-    public enum SCardDisposition { Leave, Reset, Unpower, Eject }
-    public enum CardPinEncoding { Ascii, Iso, Iso2, VerifyBCD }
+    public enum SCardContextScope { User }
+    public enum SCardAccessMode { Exclusive = 1 }
+    [Flags] public enum SCardProtocolIdentifiers { T0 = 1, T1 = 2 }
+    public enum SCardDisposition { Reset, Unpower, Eject }
+    public enum CardPinEncoding { Ascii, Iso2, VerifyBCD }
     public enum CardDataObjectEncoding { TLV, exTLV }
-    [Flags] public enum CardCaps { None = 0, HasApplication = 1 }
 
     /// <summary>The PC/SC resource manager; here it lists no reader.</summary>
     public class SCardResourceManager : IDisposable {
@@ -42,7 +41,6 @@ namespace Galvira.SmartCard {
         public byte P1 { get; set; }
         public byte P2 { get; set; }
         public int Le { get; set; }
-        public byte[] Data { get { return m_vbData; } }
 
         public void SetData(byte[] vbData) { SetData(vbData, 0, vbData.Length); }
 
@@ -69,7 +67,6 @@ namespace Galvira.SmartCard {
 
         public int SW { get; private set; }
         public byte SW1 { get { return (byte) (SW >> 8); } }
-        public byte SW2 { get { return (byte) SW; } }
         public int Lr { get { return m_vbData.Length; } }
         public bool IsSuccessful { get { return SW == 0x9000; } }
         public bool IsError { get { return SW1 != 0x90 && SW1 != 0x61 && SW1 != 0x62 && SW1 != 0x63; } }
@@ -100,7 +97,6 @@ namespace Galvira.SmartCard {
     public class CardExpress : IDisposable {
         public CardExpress(SCardResourceManager aResourceManager) { }
 
-        public CardCaps Caps { get { return CardCaps.None; } }
         public bool CanVerifyPinSecure { get { return false; } }
         public bool CanModifyPinSecure { get { return false; } }
 
