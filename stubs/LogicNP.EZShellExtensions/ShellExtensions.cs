@@ -134,11 +134,6 @@ namespace LogicNP.EZShellExtensions
 
     public class ExecuteItemEventArgs : EventArgs
     {
-        public ExecuteItemEventArgs(ShellMenuItem menuItem)
-        {
-            MenuItem = menuItem;
-        }
-
         public ShellMenuItem MenuItem { get; }
     }
 
