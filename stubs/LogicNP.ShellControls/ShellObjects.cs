@@ -14,7 +14,7 @@ namespace LogicNP.ShellObjects
     public enum HAlignments { Near }
     public enum VAlignments { Near }
     public enum ProgressBarStyle { Normal, Marquee = 3 }
-    public enum ProgressDialogAnimation { None }
+    public enum ProgressDialogAnimation { }
 
     public class ShellNotifyIcon : Component, ISupportInitialize
     {
