@@ -1,6 +1,6 @@
 // Plain stand-in for Microsoft Word's automation (COM, not to be had here). A document keeps its paragraphs'
 // text and writes it as plain text to its file on every change: a new document to a file in the temp
-// folder (FullName), SaveAs to the file named. Formatting is taken and not rendered.
+// folder (FullName). Formatting is taken and not rendered.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -45,12 +45,6 @@ namespace Microsoft.Office.Interop.Word
         public Range Range() => new Range(this, null);
 
         public string Text => string.Join(Environment.NewLine, List.Select(p => p.Text.ToString()));
-
-        public void SaveAs(object FileName)
-        {
-            FullName = Convert.ToString(FileName);
-            Save();
-        }
 
         internal void Save() => File.WriteAllText(FullName, Text);
     }
