@@ -19,9 +19,6 @@ namespace Obrotia.CryptBox.Framework.Storage
     {
         public enum TCEncryptionStatus
         {
-            NotEncrypted,
-            Encrypting,
-            Decrypting,
             Encrypted
         }
 
