@@ -6,7 +6,6 @@ namespace PSTaskDialog
 {
     public enum eTaskDialogButtons
     {
-        OK,
         OKCancel
     }
 
