@@ -1,5 +1,5 @@
 // Plain stand-in for the Photoshop automation type library (Photoshop itself is not to be had here). Opening a file
-// gives a document that holds its path, and an action does nothing; the application finds no action sets, and
+// gives a document, and an action does nothing; the application finds no action sets, and
 // executing a descriptor throws. The option and descriptor classes only exist to be created; the enums hold the
 // members DigitalPro names.
 using System.Runtime.InteropServices;
@@ -46,7 +46,7 @@ namespace Photoshop
 
         public object ExecuteActionGet(object reference) => throw NoAction();
         public object ExecuteAction(int eventID, object descriptor = null, object displayDialogs = null) => throw NoAction();
-        public object Open(object document, object As = null, object AsSmartObject = null) => new Document(System.Convert.ToString(document));
+        public object Open(object document, object As = null, object AsSmartObject = null) => new Document();
         public object DoAction(string action, string from) => null;
 
         static COMException NoAction() => new COMException("Photoshop is not installed here: no action runs.");
@@ -54,8 +54,6 @@ namespace Photoshop
 
     public class Document
     {
-        public Document(string fullName) { FullName = fullName; }
-        public string FullName { get; }
     }
 
     public class ActionDescriptorClass { }
