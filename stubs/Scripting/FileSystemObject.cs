@@ -25,7 +25,6 @@ namespace Scripting
     {
         internal readonly Drive[] Items;
         internal Drives(Drive[] items) { Items = items; }
-        public int Count => Items.Length;
         public IEnumerator GetEnumerator() => Items.GetEnumerator();
     }
 
