@@ -41,11 +41,9 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
     public class LabelArray : BaseControlArray
     {
         public LabelArray(IContainer container) : base(container) { }
-        public event EventHandler Click;
         public Label this[short index] => (Label)BaseGetItem(index);
         public void SetIndex(Label o, short index) => BaseSetIndex(o, index);
-        public short GetIndex(Label o) => BaseGetIndex(o);
-        protected override void HookUpControlEvents(Control o) => o.Click += (s, e) => Click?.Invoke(s, e);
+        protected override void HookUpControlEvents(Control o) { }
     }
 
     public class RadioButtonArray : BaseControlArray
@@ -75,16 +73,12 @@ namespace Microsoft.VisualBasic.Compatibility.VB6
         public TextBoxArray(IContainer container) : base(container) { }
         public TextBox this[short index] => (TextBox)BaseGetItem(index);
         public void SetIndex(TextBox o, short index) => BaseSetIndex(o, index);
-        public short GetIndex(TextBox o) => BaseGetIndex(o);
         protected override void HookUpControlEvents(Control o) { }
     }
 
     public class GroupBoxArray : BaseControlArray
     {
         public GroupBoxArray(IContainer container) : base(container) { }
-        public GroupBox this[short index] => (GroupBox)BaseGetItem(index);
-        public void SetIndex(GroupBox o, short index) => BaseSetIndex(o, index);
-        public short GetIndex(GroupBox o) => BaseGetIndex(o);
         protected override void HookUpControlEvents(Control o) { }
     }
 }
