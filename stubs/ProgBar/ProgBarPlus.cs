@@ -29,16 +29,16 @@ namespace ProgBar
 
     public class ProgBarPlus : Control
     {
-        public enum eBarLength { Full, Fill, UserPercent, UserPixel }
-        public enum eBarStyle { Solid, Hatch, GradientLinear, GradientPath, Texture }
-        public enum eBarType { Solid, Blocks, Cylon }
-        public enum eCornersApply { None, Both, Border, Bar }
-        public enum eFillDirection { LeftToRight, RightToLeft, BottomToTop, TopToBottom }
-        public enum eOrientation { Horizontal, Vertical }
-        public enum eShape { Rectangle, Ellipse, TriangleLeft, TriangleRight, TriangleUp, TriangleDown, Text }
-        public enum eRotateText { None, Right, Left }
-        public enum eTextPlacement { Inside, OverBar }
-        public enum eTextShow { None, Value, Percent, FormatString }
+        public enum eBarLength { UserPercent }
+        public enum eBarStyle { Texture }
+        public enum eBarType { Solid }
+        public enum eCornersApply { None }
+        public enum eFillDirection { LeftToRight }
+        public enum eOrientation { Horizontal }
+        public enum eShape { Rectangle }
+        public enum eRotateText { None }
+        public enum eTextPlacement { Inside }
+        public enum eTextShow { None }
 
         int value;
         int max = 100;
