@@ -22,16 +22,12 @@ namespace Atalasoft.Imaging
 
     public class ProgressEventArgs : EventArgs
     {
-        public ProgressEventArgs(object tag, int progress, string message) { Tag = tag; Progress = progress; Message = message; }
-        public object Tag { get; }
-        public int Progress { get; }
-        public string Message { get; }
+        public ProgressEventArgs(object tag, int progress, string message) { }
     }
 
     public class ImageEventArgs : EventArgs
     {
-        public ImageEventArgs(AtalaImage image) { Image = image; }
-        public AtalaImage Image { get; }
+        public ImageEventArgs(AtalaImage image) { }
     }
 
     public class ImageCancelEventArgs : ImageEventArgs

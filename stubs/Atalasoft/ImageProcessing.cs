@@ -167,9 +167,8 @@ namespace Atalasoft.Imaging.ImageProcessing
     public class ChangePixelFormatCommand : ImageCommand
     {
         public ChangePixelFormatCommand(PixelFormat format) : this(format, null) { }
-        public ChangePixelFormatCommand(PixelFormat format, ColorProfile profile) { PixelFormat = format; Profile = profile; }
+        public ChangePixelFormatCommand(PixelFormat format, ColorProfile profile) { PixelFormat = format; }
         public PixelFormat PixelFormat { get; set; }
-        public ColorProfile Profile { get; set; }
         protected override PixelFormat Format(AtalaImage source) => PixelFormat;
         /// <summary>Pixels stay 32bpp ARGB; alpha is dropped (onto white) for a format without it.</summary>
         protected override Bitmap Run(Bitmap s) => Draw(s.Size, PixelFormat == PixelFormat.Pixel32bppBgra || PixelFormat == PixelFormat.Pixel64bppBgra ? Color.Transparent : Color.White,
@@ -238,9 +237,8 @@ namespace Atalasoft.Imaging.ImageProcessing.Transforms
     public class RotateCommand : ImageCommand
     {
         public RotateCommand(double angle) : this(angle, InterpolationMode.Default) { }
-        public RotateCommand(double angle, InterpolationMode mode) { Angle = angle; Mode = mode; }
+        public RotateCommand(double angle, InterpolationMode mode) { Angle = angle; }
         public double Angle { get; set; }
-        public InterpolationMode Mode { get; set; }
         public Color FillColor { get; set; } = Color.Black;
 
         /// <summary>Clockwise by Angle degrees; right angles turn exactly, others grow the canvas to hold the turned image.</summary>

@@ -117,10 +117,9 @@ namespace Atalasoft.Imaging.Metadata
 
     public class IptcTag
     {
-        public IptcTag(int record, int dataSet, int index, object data) { Record = record; ID = dataSet; Index = index; Data = data; }
+        public IptcTag(int record, int dataSet, int index, object data) { Record = record; ID = dataSet; Data = data; }
         public int Record { get; set; }
         public int ID { get; set; }
-        public int Index { get; set; }
         public object Data { get; set; }
         public override string ToString() => Convert.ToString(Data);
     }
@@ -173,10 +172,9 @@ namespace Atalasoft.Imaging.Metadata
 
     public class PhotoshopResource
     {
-        public PhotoshopResource(int id, byte[] data, string name) { ID = id; Data = data; Name = name; }
+        public PhotoshopResource(int id, byte[] data, string name) { ID = id; Data = data; }
         public int ID { get; set; }
         public byte[] Data { get; set; }
-        public string Name { get; set; }
     }
 
     public class PhotoshopResourceCollection : Collection<PhotoshopResource>

@@ -181,9 +181,8 @@ namespace Atalasoft.Imaging.WinControls
 
     public class ThumbnailLoadEventArgs : EventArgs
     {
-        public ThumbnailLoadEventArgs(string fileName, int frame) { FileName = fileName; Frame = frame; }
+        public ThumbnailLoadEventArgs(string fileName, int frame) { FileName = fileName; }
         public string FileName { get; }
-        public int Frame { get; }
         public AtalaImage Image { get; set; }
     }
 
