@@ -31,10 +31,8 @@ namespace DevExpress.XtraBars.Ribbon
     public delegate void GalleryItemCustomDrawEventHandler(object sender, GalleryItemCustomDrawEventArgs e);
     public class GalleryItemCustomDrawEventArgs : EventArgs
     {
-        public GalleryItemCustomDrawEventArgs(GalleryItem item, Graphics graphics, Rectangle bounds) { Item = item; Graphics = graphics; Bounds = bounds; }
+        public GalleryItemCustomDrawEventArgs(GalleryItem item, Graphics graphics, Rectangle bounds) { Item = item; }
         public GalleryItem Item { get; }
-        public Graphics Graphics { get; }
-        public Rectangle Bounds { get; }
         public bool Handled { get; set; }
     }
 

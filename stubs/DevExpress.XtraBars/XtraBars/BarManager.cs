@@ -90,7 +90,6 @@ namespace DevExpress.XtraBars
             built = true;
             foreach (BarDockControl dc in DockControls)
             {
-                dc.Manager = this;
                 if (dc.Parent == null) { form.Controls.Add(dc); dc.SendToBack(); }
             }
             foreach (var bar in Bars.OrderByDescending(b => b.DockRow)) Place(bar);
@@ -288,7 +287,6 @@ namespace DevExpress.XtraBars
     public class BarDockControl : Panel
     {
         public BarDockControl() { CausesValidation = false; }
-        public BarManager Manager { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
 
         internal void FitToBars()

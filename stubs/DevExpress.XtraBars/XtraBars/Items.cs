@@ -23,9 +23,8 @@ namespace DevExpress.XtraBars
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
     public class ItemClickEventArgs : EventArgs
     {
-        public ItemClickEventArgs(BarItem item, BarItemLink link) { Item = item; Link = link; }
+        public ItemClickEventArgs(BarItem item, BarItemLink link) { Item = item; }
         public BarItem Item { get; }
-        public BarItemLink Link { get; }
     }
 
 
@@ -98,9 +97,8 @@ namespace DevExpress.XtraBars
 
     public class BarItemLink
     {
-        internal BarItemLink(BarItem item, BarItemLinkCollection owner) { Item = item; Links = owner; }
+        internal BarItemLink(BarItem item, BarItemLinkCollection owner) { Item = item; }
         public BarItem Item { get; }
-        public BarItemLinkCollection Links { get; }
         public bool BeginGroup { get; set; }
         public bool Visible { get; set; } = true;
         public int Width { get; set; }
@@ -112,8 +110,7 @@ namespace DevExpress.XtraBars
 
     public class BarItemLinkCollection : Collection<BarItemLink>
     {
-        internal BarItemLinkCollection(object owner) { Owner = owner; }
-        public object Owner { get; }
+        internal BarItemLinkCollection(object owner) { }
         internal event EventHandler Changed;
         public BarItemLink Add(BarItem item)
         {
@@ -430,8 +427,6 @@ namespace DevExpress.XtraBars
 
     public class BarManagerCategory
     {
-        public BarManagerCategory(string name, Guid guid) { Name = name; Guid = guid; }
-        public string Name { get; set; }
-        public Guid Guid { get; set; }
+        public BarManagerCategory(string name, Guid guid) { }
     }
 }

@@ -70,7 +70,6 @@ namespace DevExpress.XtraVerticalGrid
         public TreeButtonStyle TreeButtonStyle { get; set; }
         public int RecordWidth { get; set; } = 100;
         public int RowHeaderWidth { get; set; } = 100;
-        public BaseRow FocusedRow { get; set; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
 
         public void BeginInit() { }
@@ -177,7 +176,6 @@ namespace DevExpress.XtraVerticalGrid
             base.OnMouseClick(e);
             var hit = cells.FirstOrDefault(c => c.Item1.Contains(e.Location));
             if (hit == null) return;
-            FocusedRow = hit.Item2;
             if (hit.Item3 < 0) { hit.Item2.Expanded = !hit.Item2.Expanded; Invalidate(); return; }
             var p = hit.Item2.AllProperties[hit.Item3];
             if (!OptionsBehavior.Editable || p.ReadOnly) return;
@@ -282,16 +280,12 @@ namespace DevExpress.XtraVerticalGrid.Events
     {
         public CustomDrawRowValueCellEventArgs(BaseRow row, int cellIndex, RowProperties properties, object cellValue, string cellText, Graphics graphics, Rectangle bounds, AppearanceObject appearance)
         {
-            Row = row; CellIndex = cellIndex; Properties = properties; CellValue = cellValue; CellText = cellText; Graphics = graphics; Bounds = bounds; Appearance = appearance;
+            Row = row; CellIndex = cellIndex; CellValue = cellValue; CellText = cellText;
         }
         public BaseRow Row { get; }
         public int CellIndex { get; }
-        public RowProperties Properties { get; }
         public object CellValue { get; }
         public string CellText { get; set; }
-        public Graphics Graphics { get; }
-        public Rectangle Bounds { get; }
-        public AppearanceObject Appearance { get; }
         public bool Handled { get; set; }
     }
 }
