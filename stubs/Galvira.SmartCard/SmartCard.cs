@@ -33,14 +33,8 @@ namespace Galvira.SmartCard {
         public CardCommandAPDU(byte bCla, byte bIns, byte bP1, byte bP2, int nLe) : this(bCla, bIns, bP1, bP2, null, nLe) { }
         public CardCommandAPDU(byte bCla, byte bIns, byte bP1, byte bP2, byte[] vbData) : this(bCla, bIns, bP1, bP2, vbData, -1) { }
         public CardCommandAPDU(byte bCla, byte bIns, byte bP1, byte bP2, byte[] vbData, int nLe) {
-            Cla = bCla; Ins = bIns; P1 = bP1; P2 = bP2; m_vbData = vbData; Le = nLe;
+            m_vbData = vbData;
         }
-
-        public byte Cla { get; set; }
-        public byte Ins { get; set; }
-        public byte P1 { get; set; }
-        public byte P2 { get; set; }
-        public int Le { get; set; }
 
         public void SetData(byte[] vbData) { SetData(vbData, 0, vbData.Length); }
 
@@ -80,13 +74,8 @@ namespace Galvira.SmartCard {
     public class CardPinControl {
         public CardPinControl(CardCommandAPDU aCommand, CardPinEncoding nEncoding, int nOffset) : this(aCommand, nEncoding, nOffset, 0) { }
         public CardPinControl(CardCommandAPDU aCommand, CardPinEncoding nEncoding, int nOffset, int nNewPinOffset) {
-            Command = aCommand; Encoding = nEncoding; Offset = nOffset; NewPinOffset = nNewPinOffset;
         }
 
-        public CardCommandAPDU Command { get; private set; }
-        public CardPinEncoding Encoding { get; private set; }
-        public int Offset { get; private set; }
-        public int NewPinOffset { get; private set; }
         public int MinLength { get; set; }
         public int MaxLength { get; set; }
         /// <summary>The reader asks for the new PIN twice.</summary>
