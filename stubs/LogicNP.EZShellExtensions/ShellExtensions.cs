@@ -16,11 +16,9 @@ namespace LogicNP.EZShellExtensions
         public TargetExtensionAttribute(string extension, bool isExtension)
         {
             Extension = extension;
-            IsExtension = isExtension;
         }
 
         public string Extension { get; }
-        public bool IsExtension { get; }
     }
 
     public abstract class ShellExtension
@@ -110,7 +108,7 @@ namespace LogicNP.EZShellExtensions
 
         public ShellMenuItem AddItem(string caption, string verb, string helpString)
         {
-            var item = new ShellMenuItem { Caption = caption, Verb = verb, HelpString = helpString };
+            var item = new ShellMenuItem { Caption = caption, Verb = verb };
             Items.Add(item);
             return item;
         }
@@ -120,7 +118,6 @@ namespace LogicNP.EZShellExtensions
     {
         public string Caption { get; set; }
         public string Verb { get; set; }
-        public string HelpString { get; set; }
         public bool Separator { get; set; }
         public bool OwnerDraw { get; set; }
         public bool HasSubMenu { get; set; }
