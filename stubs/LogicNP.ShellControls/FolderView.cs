@@ -35,8 +35,7 @@ namespace LogicNP.FolderViewControl
 
     public class FolderViewCancelEventArgs : CancelEventArgs
     {
-        public FolderViewCancelEventArgs(FOVTreeNode node) { Node = node; }
-        public FOVTreeNode Node { get; }
+        public FolderViewCancelEventArgs(FOVTreeNode node) { }
     }
 
     public class BeforeShellCommandExecuteEventArgs : CancelEventArgs
