@@ -35,12 +35,10 @@ namespace TaskScheduler
         public TaskFlags Flags { get; set; }
         public int IdleWaitMinutes { get; set; }
         public ProcessPriorityClass Priority { get; set; }
-        public string AccountName { get; private set; }
         public List<Trigger> Triggers { get; private set; }
 
         public void SetAccountInformation(string accountName, string password)
         {
-            AccountName = accountName;
         }
 
         public void Save()
