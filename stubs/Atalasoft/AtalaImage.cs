@@ -22,16 +22,12 @@ namespace Atalasoft.Imaging
 
     public class ProgressEventArgs : EventArgs
     {
-        public ProgressEventArgs(object tag, int progress, string message) { Tag = tag; Progress = progress; Message = message; }
-        public object Tag { get; }
-        public int Progress { get; }
-        public string Message { get; }
+        public ProgressEventArgs(object tag, int progress, string message) { }
     }
 
     public class ImageEventArgs : EventArgs
     {
-        public ImageEventArgs(AtalaImage image) { Image = image; }
-        public AtalaImage Image { get; }
+        public ImageEventArgs(AtalaImage image) { }
     }
 
     public class ImageCancelEventArgs : ImageEventArgs
@@ -42,7 +38,6 @@ namespace Atalasoft.Imaging
 
     public class ImageStreamEventArgs : EventArgs
     {
-        public ImageStreamEventArgs(Stream stream) { Stream = stream; }
         public Stream Stream { get; set; }
     }
 
@@ -203,8 +198,6 @@ namespace Atalasoft.Imaging
             // written); Mono refuses every reader of a write-only handle that shares reading alone.
             using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)) encoder.Save(fs, this, progress);
         }
-
-        public void Save(Stream stream, ImageEncoder encoder, ProgressEventHandler progress) => encoder.Save(stream, this, progress);
 
         public void Dispose()
         {

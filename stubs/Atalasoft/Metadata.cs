@@ -11,7 +11,7 @@ using System.Xml;
 
 namespace Atalasoft.Imaging.Metadata
 {
-    public enum TiffTagDataType { Byte = 1, ASCII = 2, UInt16 = 3, Long = 4, Rational = 5, SByte = 6, Undefined = 7, Int16 = 8, Int32 = 9, SRational = 10, Float = 11, Double = 12 }
+    public enum TiffTagDataType { Byte = 1, ASCII = 2, UInt16 = 3, Long = 4, Rational = 5, Undefined = 7 }
 
     public enum TiffTagID { Software = 305, XmlPacket = 700, IptcData = 33723, ExifIfd = 34665, GpsIfd = 34853 }
 
@@ -117,10 +117,9 @@ namespace Atalasoft.Imaging.Metadata
 
     public class IptcTag
     {
-        public IptcTag(int record, int dataSet, int index, object data) { Record = record; ID = dataSet; Index = index; Data = data; }
+        public IptcTag(int record, int dataSet, int index, object data) { Record = record; ID = dataSet; Data = data; }
         public int Record { get; set; }
         public int ID { get; set; }
-        public int Index { get; set; }
         public object Data { get; set; }
         public override string ToString() => Convert.ToString(Data);
     }
@@ -173,10 +172,9 @@ namespace Atalasoft.Imaging.Metadata
 
     public class PhotoshopResource
     {
-        public PhotoshopResource(int id, byte[] data, string name) { ID = id; Data = data; Name = name; }
+        public PhotoshopResource(int id, byte[] data, string name) { ID = id; Data = data; }
         public int ID { get; set; }
         public byte[] Data { get; set; }
-        public string Name { get; set; }
     }
 
     public class PhotoshopResourceCollection : Collection<PhotoshopResource>
