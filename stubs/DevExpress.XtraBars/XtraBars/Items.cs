@@ -17,7 +17,7 @@ namespace DevExpress.XtraBars
     public enum BarDockStyle { Left, Top, Right, Bottom }
     [Flags] public enum BarCanDockStyle { Bottom = 16, All = 63 }
     [Flags] public enum BarLinkUserDefines { None = 0, Caption = 1, PaintStyle = 4, Width = 8, KeyTip = 32 }
-    public enum BarStaticItemSize { Spring }
+    public enum BarStaticItemSize { Content, Spring }
     public enum BarMdiMenuMergeStyle { Never }
 
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
@@ -279,7 +279,7 @@ namespace DevExpress.XtraBars
 
     public class BarStaticItem : BarItem
     {
-        public bool AutoSize { get; set; } = true;
+        public BarStaticItemSize AutoSize { get; set; }
         public StringAlignment TextAlignment { get; set; }
         public int LeftIndent { get; set; }
         public int RightIndent { get; set; }
@@ -297,7 +297,7 @@ namespace DevExpress.XtraBars
             if (view is ToolStripStatusLabel l)
             {
                 l.TextAlign = TextAlignment == StringAlignment.Center ? ContentAlignment.MiddleCenter : TextAlignment == StringAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
-                if (!AutoSize && Width > 0) { l.AutoSize = false; l.Width = Width; }
+                l.Spring = AutoSize == BarStaticItemSize.Spring;
             }
         }
     }
