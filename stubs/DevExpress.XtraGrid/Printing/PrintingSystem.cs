@@ -340,16 +340,10 @@ namespace DevExpress.XtraPrinting.Preview
         {
             Text = "Preview";
             Size = new Size(800, 900);
-            var document = ps.PrintDocument();
-            Controls.Add(new PrintPreviewControl { Dock = DockStyle.Fill, Document = document, Zoom = 0.75 });
-            // The print command prints the pages shown through the printer dialog (Mono's preview leaves its own
-            // controller on the document).
+            Controls.Add(new PrintPreviewControl { Dock = DockStyle.Fill, Document = ps.PrintDocument(), Zoom = 0.75 });
+            // The print command prints the pages shown through the printer dialog.
             var tools = new ToolStrip();
-            tools.Items.Add("Print", null, (s, e) =>
-            {
-                using (var dlg = new PrintDialog { Document = document, UseEXDialog = true })
-                    if (dlg.ShowDialog(this) == DialogResult.OK) { document.PrintController = new StandardPrintController(); document.Print(); }
-            });
+            tools.Items.Add("Print", null, (s, e) => ps.PrintDlg());
             Controls.Add(tools);
         }
     }
