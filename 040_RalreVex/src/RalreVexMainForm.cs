@@ -149,6 +149,8 @@ namespace RalreVex
             if (job == null || job.NonDeletedJobPageCount == 0) return;
             List<JobPage> pages = job.NonDeletedJobPages;
             FormModel form = formManager.CurrentFormModel;
+            // The letterhead form is read once for the whole job.
+            Image formImage = form != null ? formManager.GetFormImage(form) : null;
             int index = 0;
             using (PrintDocument document = new PrintDocument { DocumentName = job.documentTitle })
             {
@@ -164,8 +166,8 @@ namespace RalreVex
                     e.Graphics.PageUnit = GraphicsUnit.Point;
                     e.Graphics.ResetTransform();
                     e.Graphics.ScaleTransform(0.72f, 0.72f);
-                    if (form != null && (index == 0 || !form.FirstPageOnly))
-                        e.Graphics.DrawImage(formManager.GetFormImage(form), e.PageBounds);
+                    if (formImage != null && (index == 0 || !form.FirstPageOnly))
+                        e.Graphics.DrawImage(formImage, e.PageBounds);
                     e.Graphics.DrawImage(EMFManager.FromFile(pages[index].FileName), e.PageBounds);
                     DrawStationery(e.Graphics, e.MarginBounds, job.documentTitle, index, pages.Count, document.PrinterSettings.PrinterName);
                     e.HasMorePages = ++index < pages.Count;
