@@ -18,16 +18,14 @@ namespace BrowserTools.Tests
     }
 
     /// <summary>
-    /// 044's language choice and 009's cookie tile on a Firefox profile, in a home folder of their own
-    /// (run apart from the other tests, which set the home folder for the whole process).
+    /// A test class whose tests run in a home folder of their own, set for the whole process while they run.
     /// </summary>
-    [Collection("Own home")]
-    public class BrowserCleanJobsTests : IDisposable
+    public abstract class OwnHomeTests : IDisposable
     {
-        private readonly string home = Path.Combine(Path.GetTempPath(), "browsercleanjobs-" + Guid.NewGuid().ToString("N"));
+        protected readonly string home = Path.Combine(Path.GetTempPath(), "ownhome-" + Guid.NewGuid().ToString("N"));
         private readonly string[] saved = { Environment.GetEnvironmentVariable("HOME"), Environment.GetEnvironmentVariable("XDG_CONFIG_HOME") };
 
-        public BrowserCleanJobsTests()
+        protected OwnHomeTests()
         {
             Environment.SetEnvironmentVariable("HOME", home);
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, ".config"));
@@ -41,6 +39,29 @@ namespace BrowserTools.Tests
                 Directory.Delete(home, true);
         }
 
+        /// <summary>Runs the statements on an SQLite file; the last one's first value is returned.</summary>
+        protected static object Sql(string file, params string[] statements)
+        {
+            object result = null;
+            using (var connection = new SQLiteConnection("Data Source=" + file))
+            {
+                connection.Open();
+                foreach (string statement in statements)
+                    using (var command = new SQLiteCommand(statement, connection))
+                        result = command.ExecuteScalar();
+            }
+            return result;
+        }
+    }
+
+    /// <summary>
+    /// 044's language choice and 009's cookie tile on a Firefox profile, in a home folder of their own
+    /// (run apart from the other tests, which set the home folder for the whole process).
+    /// </summary>
+    [Collection("Own home")]
+    public class BrowserCleanJobsTests : OwnHomeTests
+    {
+
         private static object Call(object target, string method)
         {
             return target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, new object[] { target, EventArgs.Empty });
@@ -49,17 +70,6 @@ namespace BrowserTools.Tests
         private static T Field<T>(object target, string name)
         {
             return (T)target.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(target);
-        }
-
-        private static void Sql(string file, params string[] statements)
-        {
-            using (var connection = new SQLiteConnection("Data Source=" + file))
-            {
-                connection.Open();
-                foreach (string statement in statements)
-                    using (var command = new SQLiteCommand(statement, connection))
-                        command.ExecuteNonQuery();
-            }
         }
 
         [Fact]

@@ -1,5 +1,4 @@
 using System;
-using System.Data.SQLite;
 using System.IO;
 using BrowserLibs.Cleanup;
 using BrowserLibs.Cleanup.DataManager;
@@ -13,38 +12,8 @@ namespace BrowserTools.Tests
     /// 002's cleaners on a Firefox profile made in a home folder of its own.
     /// </summary>
     [Collection("Own home")]
-    public class FirefoxCleanupTests : IDisposable
+    public class FirefoxCleanupTests : OwnHomeTests
     {
-        private readonly string home = Path.Combine(Path.GetTempPath(), "firefoxcleanup-" + Guid.NewGuid().ToString("N"));
-        private readonly string[] saved = { Environment.GetEnvironmentVariable("HOME"), Environment.GetEnvironmentVariable("XDG_CONFIG_HOME") };
-
-        public FirefoxCleanupTests()
-        {
-            Environment.SetEnvironmentVariable("HOME", home);
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, ".config"));
-        }
-
-        public void Dispose()
-        {
-            Environment.SetEnvironmentVariable("HOME", saved[0]);
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", saved[1]);
-            if (Directory.Exists(home))
-                Directory.Delete(home, true);
-        }
-
-        private static object Sql(string file, params string[] statements)
-        {
-            object result = null;
-            using (var connection = new SQLiteConnection("Data Source=" + file))
-            {
-                connection.Open();
-                foreach (string statement in statements)
-                    using (var command = new SQLiteCommand(statement, connection))
-                        result = command.ExecuteScalar();
-            }
-            return result;
-        }
-
         // The history goes but for the bookmarked places and their icons; every cookie goes.
         [Fact]
         public void HistoryAndCookiesOfAFirefoxProfileAreCleaned()

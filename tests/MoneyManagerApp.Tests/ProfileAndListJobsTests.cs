@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
@@ -22,6 +21,7 @@ using Obrotia.MoneyManager.DAL;
 using Obrotia.MoneyManager.ImportExport;
 using Obrotia.MoneyManager.Wizard;
 using Xunit;
+using static MoneyManagerApp.Tests.ProgramJobsTests;
 
 namespace MoneyManagerApp.Tests
 {
@@ -38,16 +38,6 @@ namespace MoneyManagerApp.Tests
         {
             RuntimeHelpers.RunClassConstructor(typeof(ProgramJobsTests).TypeHandle);
             account = DALManager.GetAllAccounts().Find(a => a.Name == "Checking");
-        }
-
-        private static T Field<T>(object owner, string name)
-        {
-            return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(owner);
-        }
-
-        private static void Call(object owner, string name, params object[] args)
-        {
-            owner.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, args.Length == 0 ? new object[] { null, EventArgs.Empty } : args);
         }
 
         /// <summary>Answers the windows that the program opens next, as a user would, until the answer returns true.</summary>

@@ -49,14 +49,15 @@ namespace MoneyManagerApp.Tests
             });
         }
 
-        private static T Field<T>(object owner, string name)
+        internal static T Field<T>(object owner, string name)
         {
             return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(owner);
         }
 
-        private static void Call(object owner, string name)
+        /// <summary>Calls a private method of the program's, by default as an event handler.</summary>
+        internal static void Call(object owner, string name, params object[] args)
         {
-            owner.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, new object[] { null, EventArgs.Empty });
+            owner.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, args.Length == 0 ? new object[] { null, EventArgs.Empty } : args);
         }
 
         [Fact]

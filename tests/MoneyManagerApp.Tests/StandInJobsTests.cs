@@ -1,7 +1,6 @@
 using System;
 using System.Drawing;
 using System.Linq;
-using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
@@ -14,6 +13,7 @@ using Obrotia.MoneyManager;
 using Obrotia.MoneyManager.BO;
 using Obrotia.MoneyManager.DAL;
 using Xunit;
+using static MoneyManagerApp.Tests.ProgramJobsTests;
 
 namespace MoneyManagerApp.Tests
 {
@@ -30,16 +30,6 @@ namespace MoneyManagerApp.Tests
         {
             RuntimeHelpers.RunClassConstructor(typeof(ProgramJobsTests).TypeHandle);
             account = DALManager.GetAllAccounts().Find(a => a.Name == "Checking");
-        }
-
-        private static T Field<T>(object owner, string name)
-        {
-            return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(owner);
-        }
-
-        private static void Call(object owner, string name, params object[] args)
-        {
-            owner.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(owner, args.Length == 0 ? new object[] { null, EventArgs.Empty } : args);
         }
 
         private static Payee NewPayee(string name)
