@@ -1,6 +1,7 @@
 // Example host for the browser tool: it plays the part of AntiBrowserSpy.exe, which is not in the tree. One window
 // shows 008's start page and an entry for each plug-in (009, 013, 016, 023); choosing an entry shows the plug-in's
 // pages, and the plug-ins' scheduling options go to the scheduler (EventManager), as the host would hand them on.
+// At its start it finds the Firefox profiles for the plug-ins, as 044's main window does.
 // The start page and the backup page run Commons' edition check: in a source build the program ends there.
 using System;
 using System.Collections.Generic;
@@ -20,6 +21,7 @@ namespace AntiBrowserSpyHost
         {
             Application.EnableVisualStyles();
             StaticDataManager.NormalProgramStart = true;
+            UserProfileFinder.InitUserProfiles(true);
             Application.Run(new HostWindow());
         }
     }
@@ -32,10 +34,10 @@ namespace AntiBrowserSpyHost
         public HostWindow()
         {
             Text = Commons.StaticSettingsKeeper.Settings.ApplicationName;
-            ClientSize = new Size(1090, 700);
             Controls.Add(pages);
             Controls.Add(entries);
             Control welcomePage = new WelcomePage();
+            ClientSize = new Size(entries.Width + welcomePage.Width, welcomePage.Height);
             AddEntry(StaticLanguageManager.language.GetEntry("StartPage_Title"), true, () => ShowPages(null, welcomePage));
 
             var plugins = new List<IGenericPlugin> { new AlteRex.Plugin(), new SchedulingPlugin.Plugin(), new BrowserBackupPlugin.Plugin(), new BrowserMaskPlugin.Plugin() };

@@ -30,11 +30,11 @@ namespace DevExpress.XtraEditors
         public XtraUserControl() { Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
 
         // Mono moves a user control that its auto-scaling parent scales, but keeps its size (and size limits):
-        // they are scaled with it here.
+        // they are scaled with it here. One that inherits its parent's scaling Mono sizes itself.
         protected override void ScaleControl(SizeF factor, BoundsSpecified specified)
         {
             base.ScaleControl(factor, specified);
-            if ((specified & BoundsSpecified.Size) != 0) return;
+            if ((specified & BoundsSpecified.Size) != 0 || AutoScaleMode == AutoScaleMode.Inherit) return;
             Func<Size, Size> scaled = z => z.IsEmpty ? z : new Size((int)Math.Round(z.Width * factor.Width), (int)Math.Round(z.Height * factor.Height));
             Size min = scaled(MinimumSize), max = scaled(MaximumSize);
             MinimumSize = Size.Empty;

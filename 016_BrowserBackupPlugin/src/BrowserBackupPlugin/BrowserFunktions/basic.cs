@@ -211,8 +211,11 @@ namespace BrowserBackupPlugin.BrowserFunktions
                 {
                     foreach (string file in FileXmlHelper.GetFilesList(Path.Combine(export ? path : importpath, name)))
                     {
-                        if (export && !list.Contains(file))
-                            list.Add(file);
+                        if (export)
+                        {
+                            if (!list.Contains(file))
+                                list.Add(file);
+                        }
                         else
                         {
                             Directory.CreateDirectory(path);

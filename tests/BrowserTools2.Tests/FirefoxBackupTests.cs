@@ -1,0 +1,42 @@
+using System;
+using System.IO;
+using System.Linq;
+using BrowserBackupPlugin.BrowserFunktions;
+using Commons.DataManager.BrowserTypeFinder;
+using ICSharpCode.SharpZipLib.Zip;
+using Xunit;
+
+namespace BrowserTools2.Tests
+{
+    /// <summary>
+    /// 016's backup of a Firefox profile made in a made home folder.
+    /// </summary>
+    [Collection("Browser tool home")]
+    public class FirefoxBackupTests
+    {
+        private static readonly string Home = Path.Combine(Path.GetTempPath(), "firefoxbackup-" + Guid.NewGuid().ToString("N"));
+
+        static FirefoxBackupTests()
+        {
+            Environment.SetEnvironmentVariable("HOME", Home);
+        }
+
+        // Firefox keeps bookmarks and history in one file, places.sqlite: the backup packs it once and leaves it in
+        // the profile as it was.
+        [Fact]
+        public void BackupPacksPlacesOnceAndKeepsIt()
+        {
+            string profile = Path.Combine(BrowserFinder.GetFirefoxDataPath(), "q1w2e3.default");
+            Directory.CreateDirectory(profile);
+            string places = Path.Combine(profile, "places.sqlite");
+            File.WriteAllText(places, "bookmarks and history");
+            string zip = Path.Combine(Home, "FireFox3.zip");
+
+            new FireFox3().SaveBackup(zip, null);
+
+            Assert.Equal("bookmarks and history", File.ReadAllText(places));
+            using (var file = new ZipFile(zip))
+                Assert.Single(file.Cast<ZipEntry>(), entry => entry.Name == "places.sqlite");
+        }
+    }
+}
