@@ -16,8 +16,8 @@ namespace VelroRix
     /// </summary>
     public class ManualUpdateCheck
     {
-        /// <summary>The update server; on this machine.</summary>
-        public static string UpdateServerURL = "http://127.0.0.1/update/";
+        /// <summary>The update server: the app setting UpdateServerURL of the running program.</summary>
+        public static string UpdateServerURL = System.Configuration.ConfigurationManager.AppSettings["UpdateServerURL"];
 
         private const string SETTINGS_VERSION_KEY = "VelroRix.SettingsVersion";
 
