@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Windows.Forms;
@@ -31,7 +32,8 @@ namespace AbFlexTransEditor
             tools.Items.Add(new ToolStripLabel("Name"));
             tools.Items.Add(txtName);
             tools.Items.Add(new ToolStripLabel("Culture"));
-            txtCulture.Width = txtSubculture.Width = 40;
+            txtName.TextBox.MinimumSize = new Size(180, 0);
+            txtCulture.TextBox.MinimumSize = txtSubculture.TextBox.MinimumSize = new Size(40, 0);
             tools.Items.Add(txtCulture);
             tools.Items.Add(new ToolStripLabel("Subculture"));
             tools.Items.Add(txtSubculture);

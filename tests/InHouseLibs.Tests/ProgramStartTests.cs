@@ -74,6 +74,7 @@ namespace InHouseLibs.Tests
         {
             string[][] rows = null;
             string[] boxes = null;
+            bool[] boxesShowTheirText = null;
             RunMain("AbFlexTransEditor", "AbFlexTransEditor.Program", new[] { "default" }, forms =>
             {
                 Form editor = forms.OfType<AbFlexTransEditor.Form1>().SingleOrDefault();
@@ -81,7 +82,9 @@ namespace InHouseLibs.Tests
                     return false;
                 rows = All(editor).OfType<DataGridView>().Single().Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow)
                     .Select(r => r.Cells.Cast<DataGridViewCell>().Select(c => Convert.ToString(c.Value)).ToArray()).ToArray();
-                boxes = All(editor).OfType<ToolStrip>().Single().Items.OfType<ToolStripTextBox>().Select(t => t.Text).ToArray();
+                ToolStripTextBox[] textBoxes = All(editor).OfType<ToolStrip>().Single().Items.OfType<ToolStripTextBox>().ToArray();
+                boxes = textBoxes.Select(t => t.Text).ToArray();
+                boxesShowTheirText = textBoxes.Select(t => t.TextBox.Width >= TextRenderer.MeasureText(t.Text, t.Font).Width).ToArray();
                 editor.Close();
                 return true;
             });
@@ -91,6 +94,7 @@ namespace InHouseLibs.Tests
             Assert.Equal(english.Entries.Select(e => new[] { e.Key, e.Value, e.Value }), rows);
             // The new language is named after the user's culture (LANG=en_US.UTF-8).
             Assert.Equal(new[] { "English (United States)", "en", "US" }, boxes);
+            Assert.Equal(new[] { true, true, true }, boxesShowTheirText);
         }
 
         [Fact]
