@@ -10,6 +10,7 @@ using AbSettingsKeeper;
 using AbSettingsKeeper.Managers;
 using DevExpress.XtraBars;
 using DalsaBex.Controls.RemainingTime;
+using DalsaBex.Forms;
 using RalreVex.Environment;
 using RalreVex.Environment.Configuration;
 using RalreVex.Environment.Helper;
@@ -171,6 +172,28 @@ namespace RalreVex.Tests
                 Assert.Contains(All(control), c => c.Text == "23 of 30 days left");
             }
             Assert.False(RemainingTime.InstallIfNeeded(keeper));
+        }
+
+        [Fact]
+        public void TrialAndUpgradeDialogsShowTheTextsOfTheirLanguage()
+        {
+            SettingsKeeper keeper = new SettingsKeeper(ManagerType.XML, Path.Combine(dir, "settings.xml"));
+            foreach (string[] expected in new[] { new[] { "en", "Unlock the 30-day full version", "No thanks" }, new[] { "de", "30-Tage-Vollversion freischalten", "Nein danke" } })
+            {
+                LanguageInfo language = new AbFlexTrans.AbFlexTrans().GetLanguage(expected[0], "", true);
+                using (EnableTestPeriodForm trial = new EnableTestPeriodForm("29,95 €", "http://127.0.0.1/", language, keeper, "test"))
+                using (UpgradeForm upgrade = new UpgradeForm(language, "29,95 €", "http://127.0.0.1/"))
+                {
+                    upgrade.AddRemainingTime(TimeSpan.FromDays(30), keeper);
+                    upgrade.AddBenefits(new[] { "Benefit" });
+                    List<Control> controls = new List<Control> { trial, upgrade }.Concat(All(trial)).Concat(All(upgrade)).ToList();
+
+                    Assert.Equal(expected[1], trial.Text);
+                    Assert.Contains(controls, c => c.Text == expected[2]);
+                    // No text is a key that the language file lacks.
+                    Assert.DoesNotContain(controls, c => c.Text.Contains("DalsaBex."));
+                }
+            }
         }
 
         [Fact]
