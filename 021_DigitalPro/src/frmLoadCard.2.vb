@@ -443,10 +443,6 @@ Partial Friend Class frmLoadCard
             Me.Cursor = Cursors.Default
         End Try
     End Function
-    ''' <summary>
-    ''' Runs when the worker finishes. It resets every load flag, including the loader's shared
-    ''' cancel flag, so the next card starts clean.
-    ''' </summary>
     ' Offers to format the removable card just loaded; True when the offer was made.
     Private Function FormatCard(ByVal owner As Form, ByVal sDrive As String, ByVal sText As String) As Boolean
         If New IO.DriveInfo(sDrive).DriveType <> IO.DriveType.Removable Then Return False
@@ -456,6 +452,10 @@ Partial Friend Class frmLoadCard
         Return True
     End Function
 
+    ''' <summary>
+    ''' Runs when the worker finishes. It resets every load flag, including the loader's shared
+    ''' cancel flag, so the next card starts clean.
+    ''' </summary>
     Private Sub DoneLoading(ByVal sText As String, ByVal Count As Integer)
         LCFinished = True
         dpLoadProcessing = False
