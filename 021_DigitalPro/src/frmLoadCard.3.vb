@@ -174,6 +174,18 @@ Partial Friend Class frmLoadCard
         Me.SystemDrives.SetPath(path)
     End Function
 
+    Private Sub frmLoadCardWiz_Load(ByVal Sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' VerifyFolders and CreateImageList read the combo's index as a position in the Shoots
+        ' group, so the combo lists the shoots in that group's order.
+        Try
+            For Each link As DevExpress.XtraNavBar.NavBarItemLink In fMain.cProjects.Groups(fMain.DP_GROUP_SHOOTS).ItemLinks
+                ctlShootCombo.Items.Add(link.Caption)
+            Next
+        Catch ex As Exception
+            DP.dpEx(ex, "Failed to list the shoots in the load card dialog", False)
+        End Try
+    End Sub
+
     Private Sub frmLoadCardWiz_Closing(ByVal Sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Me.saveState()
         DP.SetDefault(chkEXIFInfo)

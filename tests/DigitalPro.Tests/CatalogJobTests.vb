@@ -147,6 +147,38 @@ Public Class CatalogJobTests
         Next
     End Sub
 
+    ' File > Load Card into an existing shoot: the wizard lists the shoots in the Shoots group's order, and a card
+    ' folder loads into the shoot picked there.
+    <Fact>
+    Public Sub CardLoadsIntoAShootPickedFromTheList()
+        LicenceAndImageTests.StartMain()
+        DP.dpAppSettings.sShootDir = NewFolder()
+        Shoots.AddShoot("Estuary", False)
+        Shoots.AddShoot("Harbour", False)
+        Dim sCard As String = NewFolder()
+        NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
+        resCode.fMain.btnLoadCard.PerformClick()
+        Dim wizard As frmLoadCard = resCode.fMain.fGetPhotos
+        Dim shootLinks = resCode.fMain.cProjects.Groups(resCode.fMain.DP_GROUP_SHOOTS).ItemLinks.Cast(Of DevExpress.XtraNavBar.NavBarItemLink)
+        Assert.Equal(shootLinks.Select(Function(l) l.Caption), wizard.ctlShootCombo.Items.Cast(Of String))
+        wizard.ctlShootCombo.SelectedItem = "Harbour"
+        wizard.SystemDrives.SetPath(sCard)
+        wizard.btnSelectFolders.PerformClick()
+        wizard.DeviceFolders.Nodes(0).Checked = True
+        Dim nextButton As Windows.Forms.Button = wizard.wizLoadCard.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "Next >")
+        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
+        Assert.Empty(LicenceAndImageTests.Answering(AddressOf nextButton.PerformClick))
+        wizard.wizLoadCard.SelectedPage = wizard.pgTransfer
+        nextButton.PerformClick()
+        For i As Integer = 1 To 600
+            If wizard.wizLoadCard.SelectedPage Is wizard.pgComplete Then Exit For
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        wizard.Close()
+        Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sShootDir, "Harbour", "IMG_0001.JPG")))
+    End Sub
+
     ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.
     <Fact>
     Public Sub DeliveryMemoHoldsTheCustomerAndTheImages()
