@@ -201,7 +201,8 @@ namespace DevExpress.XtraEditors
 
         public override string Text
         {
-            get { return Combo.SelectedItem != null ? Combo.Text : Properties.GetDisplayText(EditValue); }
+            // With nothing picked the text is empty: NullText is a placeholder, not the editor's text.
+            get { return Combo.SelectedItem != null ? Combo.Text : EditValue == null || EditValue is DBNull ? "" : Properties.GetDisplayText(EditValue); }
             set { EditValue = Properties.GetKeyValueByDisplayText(value); }
         }
         public override void ShowPopup() { Combo.DroppedDown = true; }
