@@ -513,7 +513,7 @@ Partial Public Module Submissions
                     Dim f0 As String, f1 As String
                     ' The output is reloaded from the destination folder by file name, whatever
                     ' folder sFiles(x) names.
-                    f0 = System.IO.Path.GetFileNameWithoutExtension(sFiles(x)) & "." & dpExt(sFiles(x))
+                    f0 = System.IO.Path.GetFileName(sFiles(x))
                     ' e.g. "IMG_01.tif" gives "IMG_01-thumb.jpg".
                     f1 = System.IO.Path.GetFileNameWithoutExtension(sFiles(x)) & "-thumb.jpg"
                     di.outputType = "Web"

@@ -42,10 +42,10 @@ Public Class LicenceAndImageTests
 
     ' The main window showing a new folder that holds one camera JPEG with EXIF and IPTC (made with exiftool), its cell
     ' selected.
-    Friend Shared Function ShowCameraJpeg() As String
+    Friend Shared Function ShowCameraJpeg(Optional ByVal sName As String = "beach.jpg") As String
         StartMain()
         Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
-        Dim sFile As String = Path.Combine(sDir, "beach.jpg")
+        Dim sFile As String = Path.Combine(sDir, sName)
         Using bmp As New Drawing.Bitmap(1600, 1200)
             Drawing.Graphics.FromImage(bmp).FillRectangle(Drawing.Brushes.SteelBlue, 0, 0, 800, 1200)
             bmp.Save(sFile, Drawing.Imaging.ImageFormat.Jpeg)

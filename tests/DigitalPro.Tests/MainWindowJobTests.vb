@@ -101,12 +101,12 @@ Public Class MainWindowJobTests
         Assert.Equal(sFile, File.ReadAllText(Path.Combine(sDir, "edited.txt")).Trim)
     End Sub
 
-    ' File > Submit Images with Web Gallery on: the gallery's start page shows the image's thumbnail and links its page,
-    ' which shows the image and its IPTC caption.
+    ' File > Submit Images with Web Gallery on, for an image named as a camera names it: the gallery's start page shows
+    ' the image's thumbnail and links its page, which shows the image and its IPTC caption.
     <Fact>
     Public Sub SubmissionMakesAWebGallery()
         LicenceAndImageTests.CopyTemplates()
-        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg()
+        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg("IMG_0001.JPG")
         LicenceAndImageTests.Answering(AddressOf resCode.fMain.btnSubmitImages.PerformClick)
         Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
         form.chkWebPages.Checked = True
@@ -115,12 +115,12 @@ Public Class MainWindowJobTests
         LicenceAndImageTests.Answering(AddressOf form.OKButton.PerformClick)
 
         Dim sDir As String = Path.Combine(Path.GetDirectoryName(sFile), "Gallery")
-        Assert.Contains("<a href=""beach.htm""><img src=""beach-thumb.jpg""", File.ReadAllText(Path.Combine(sDir, "index.htm")))
-        Using thumb As Image = Image.FromFile(Path.Combine(sDir, "beach-thumb.jpg"))
+        Assert.Contains("<a href=""IMG_0001.htm""><img src=""IMG_0001-thumb.jpg""", File.ReadAllText(Path.Combine(sDir, "index.htm")))
+        Using thumb As Image = Image.FromFile(Path.Combine(sDir, "IMG_0001-thumb.jpg"))
             Assert.Equal(200, thumb.Width)
         End Using
-        Dim sPage As String = File.ReadAllText(Path.Combine(sDir, "beach.htm"))
-        Assert.Contains("<img src=""beach.jpg""", sPage)
+        Dim sPage As String = File.ReadAllText(Path.Combine(sDir, "IMG_0001.htm"))
+        Assert.Contains("<img src=""IMG_0001.JPG""", sPage)
         Assert.Contains("Beach<br>2012:06:01 10:00:00", sPage)
     End Sub
 
