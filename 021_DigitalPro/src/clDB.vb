@@ -1169,6 +1169,14 @@ Class clDB
                     ' Overwrite is True so the selected backup replaces the live catalog file in
                     ' place. All sessions were disconnected just before.
                     File.Copy(fOpenDialog.FileName, dbFilePath(""), True)
+                    ' The objects loaded so far are the old catalog's: the sessions forget them, and
+                    ' the images on show load their records from the restored catalog when next used.
+                    For Each xSession As DevExpress.Xpo.Session In allSessions
+                        xSession.DropIdentityMap()
+                    Next
+                    For Each img As clImage In resCode.fMain.pubImages.ImgCollection
+                        img.Meta = Nothing
+                    Next
                     Cursor.Current = Cursors.WaitCursor
                 Catch ex As Exception
                     DP.dpEx(ex, String.Format("Failure restoring catalog in: {0}", dbFilePath("")), True)

@@ -217,6 +217,9 @@ namespace DevExpress.Xpo
 
         public void Dispose() { Disconnect(); }
 
+        // Forgets the objects it has loaded, so the next load reads them from the store anew.
+        public void DropIdentityMap() { lock (identity) identity.Clear(); }
+
         public int ExecuteNonQuery(string sql) { return Store.ExecuteSql(sql); }
 
         internal BaseDataLayer Layer { get { Connect(); return (BaseDataLayer)dataLayer; } }

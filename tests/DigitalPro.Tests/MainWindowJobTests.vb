@@ -124,6 +124,40 @@ Public Class MainWindowJobTests
         Assert.Contains("Beach<br>2012:06:01 10:00:00", sPage)
     End Sub
 
+    ' Catalog > Restore, then Priority 2 on the selected image: it lands on that image's row of the restored catalog,
+    ' where the image has another object id (there the two images' rows trade places).
+    <Fact>
+    Public Sub PriorityAfterRestoreLandsOnTheSelectedImage()
+        Dim sShoot As String = ShowShoot()
+        Dim sBlue As String = Path.Combine(sShoot, "Blue.jpg"), sRed As String = Path.Combine(sShoot, "Red.jpg")
+        Dim sBackup As String = Path.Combine(sShoot, "Backup.db")
+        File.Copy(Path.Combine(clDB.dbFolder, "DigitalPro_Catalog.db"), sBackup)
+        Using backup As New Session With {.ConnectionString = DB.SQLiteConnectionProvider.GetConnectionString(sBackup)}
+            Dim blue = backup.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sBlue))
+            Dim red = backup.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sRed))
+            blue.FullPath = "" : blue.Save()
+            red.FullPath = sBlue : red.Save()
+            blue.FullPath = sRed : blue.Save()
+        End Using
+        ' The restore's file dialog gets the backup.
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f.AcceptButton Is Button)
+                               If dialog Is Nothing Then Exit Sub
+                               t.Stop()
+                               dialog.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sBackup
+                               CType(dialog.AcceptButton, Button).PerformClick()
+                           End Sub
+        t.Start()
+        resCode.fMain.mnuDBRestore.PerformClick()
+
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        resCode.fMain.btnPriority2.PerformClick()
+        Dim restored As New Session(XpoDefault.DataLayer)
+        Assert.Equal("2", restored.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sBlue)).IPTC.Urgency)
+        Assert.NotEqual("2", restored.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sRed)).IPTC.Urgency)
+    End Sub
+
     ' Tools > Travel & Return (a Pro job, tried behind its check): Travel gives the notebook the server's folders without
     ' their files; Return moves the images taken on the trip into the server's folders.
     <Fact>
