@@ -101,12 +101,12 @@ Public Class MainWindowJobTests
         Assert.Equal(sFile, File.ReadAllText(Path.Combine(sDir, "edited.txt")).Trim)
     End Sub
 
-    ' File > Submit Images with Web Gallery on: the gallery's start page shows the image's thumbnail and links its page,
-    ' which shows the image and its IPTC caption.
+    ' File > Submit Images with Web Gallery on, for an image named as a camera names it: the gallery's start page shows
+    ' the image's thumbnail and links its page, which shows the image and its IPTC caption.
     <Fact>
     Public Sub SubmissionMakesAWebGallery()
         LicenceAndImageTests.CopyTemplates()
-        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg()
+        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg("IMG_0001.JPG")
         LicenceAndImageTests.Answering(AddressOf resCode.fMain.btnSubmitImages.PerformClick)
         Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
         form.chkWebPages.Checked = True
@@ -115,13 +115,47 @@ Public Class MainWindowJobTests
         LicenceAndImageTests.Answering(AddressOf form.OKButton.PerformClick)
 
         Dim sDir As String = Path.Combine(Path.GetDirectoryName(sFile), "Gallery")
-        Assert.Contains("<a href=""beach.htm""><img src=""beach-thumb.jpg""", File.ReadAllText(Path.Combine(sDir, "index.htm")))
-        Using thumb As Image = Image.FromFile(Path.Combine(sDir, "beach-thumb.jpg"))
+        Assert.Contains("<a href=""IMG_0001.htm""><img src=""IMG_0001-thumb.jpg""", File.ReadAllText(Path.Combine(sDir, "index.htm")))
+        Using thumb As Image = Image.FromFile(Path.Combine(sDir, "IMG_0001-thumb.jpg"))
             Assert.Equal(200, thumb.Width)
         End Using
-        Dim sPage As String = File.ReadAllText(Path.Combine(sDir, "beach.htm"))
-        Assert.Contains("<img src=""beach.jpg""", sPage)
+        Dim sPage As String = File.ReadAllText(Path.Combine(sDir, "IMG_0001.htm"))
+        Assert.Contains("<img src=""IMG_0001.JPG""", sPage)
         Assert.Contains("Beach<br>2012:06:01 10:00:00", sPage)
+    End Sub
+
+    ' Catalog > Restore, then Priority 2 on the selected image: it lands on that image's row of the restored catalog,
+    ' where the image has another object id (there the two images' rows trade places).
+    <Fact>
+    Public Sub PriorityAfterRestoreLandsOnTheSelectedImage()
+        Dim sShoot As String = ShowShoot()
+        Dim sBlue As String = Path.Combine(sShoot, "Blue.jpg"), sRed As String = Path.Combine(sShoot, "Red.jpg")
+        Dim sBackup As String = Path.Combine(sShoot, "Backup.db")
+        File.Copy(Path.Combine(clDB.dbFolder, "DigitalPro_Catalog.db"), sBackup)
+        Using backup As New Session With {.ConnectionString = DB.SQLiteConnectionProvider.GetConnectionString(sBackup)}
+            Dim blue = backup.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sBlue))
+            Dim red = backup.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sRed))
+            blue.FullPath = "" : blue.Save()
+            red.FullPath = sBlue : red.Save()
+            blue.FullPath = sRed : blue.Save()
+        End Using
+        ' The restore's file dialog gets the backup.
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f.AcceptButton Is Button)
+                               If dialog Is Nothing Then Exit Sub
+                               t.Stop()
+                               dialog.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sBackup
+                               CType(dialog.AcceptButton, Button).PerformClick()
+                           End Sub
+        t.Start()
+        resCode.fMain.mnuDBRestore.PerformClick()
+
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        resCode.fMain.btnPriority2.PerformClick()
+        Dim restored As New Session(XpoDefault.DataLayer)
+        Assert.Equal("2", restored.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sBlue)).IPTC.Urgency)
+        Assert.NotEqual("2", restored.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sRed)).IPTC.Urgency)
     End Sub
 
     ' Tools > Travel & Return (a Pro job, tried behind its check): Travel gives the notebook the server's folders without
