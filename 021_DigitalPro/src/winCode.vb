@@ -130,7 +130,9 @@ Public Module winCode
     ''' uParam is UInt16, so callers must convert their value explicitly, as SetWallpaper does
     ''' with Convert.ToUInt16.
     ''' </summary>
-    Private Declare Function SystemParametersInfo Lib "user32" Alias "SystemParametersInfoA" (ByVal uAction As Int32, ByVal uParam As UInt16, ByVal lpvParam As String, ByVal fuWinIni As Int32) As Int32
+    Private Function SystemParametersInfo(ByVal uAction As Int32, ByVal uParam As UInt16, ByVal lpvParam As String, ByVal fuWinIni As Int32) As Int32
+        Return Win32.User32.SystemParametersInfo(uAction, uParam, lpvParam, fuWinIni)
+    End Function
     Declare Function SHFormatDrive Lib "shell32.dll" (ByVal hwnd As Int32, ByVal idrive As Int16, ByVal iID As Int16, ByVal iOptions As Int16) As Int32 'Returns -1 for error codes
 
     Public Declare Function GetLastError Lib "kernel32" () As Int32
@@ -649,8 +651,7 @@ Public Module winCode
             Dim bmp2 As New Atalasoft.Imaging.Codec.BmpEncoder
             img.Save(wpFile, bmp2, Nothing)  'we only have 1 frame
             ' CSIDL_FONTS holds 20 (&H14), the same value as SPI_SETDESKWALLPAPER, so this
-            ' call sets the desktop wallpaper. The Declare uses the ANSI entry point, so
-            ' wpFile reaches Windows in the system code page. The flags 1 Or 2 = 3 store the
+            ' call sets the desktop wallpaper. The flags 1 Or 2 = 3 store the
             ' setting in the user profile and broadcast the change, and a nonzero return means
             ' success.
             If SystemParametersInfo(CSIDL_FONTS, System.Convert.ToUInt16(0), wpFile, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE) <> 0 Then

@@ -1,7 +1,7 @@
 // Stand-in for the Windows DLL functions (kernel32, shell32, user32, winmm, mscms) that 021 DigitalPro's jobs need a
 // result from; the DLLs are not to be had here. Same names as the Windows functions, a VB Declare's ByVal String buffer
 // as a ref string. The INI files are read and written for real, files go to the desktop's trash, programs start
-// through Process.Start.
+// through Process.Start and addresses through xdg-open, the wallpaper is the user's desktop setting.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -10,6 +10,7 @@ using System.Linq;
 using System.Media;
 using System.Text;
 using System.Threading;
+using Microsoft.Win32;
 
 namespace Win32
 {
@@ -156,13 +157,18 @@ namespace Win32
         }
 
         /// <summary>Starts lpFile (a program, or a document through the desktop's opener) with lpParameters in
-        /// lpDirectory; above 32 on success, SE_ERR_FNF (2) or SE_ERR_NOASSOC (31) on failure.</summary>
+        /// lpDirectory; an address (web, mailto:) goes to the desktop's opener, xdg-open, which Mono's Process.Start
+        /// doesn't reach. Above 32 on success, SE_ERR_FNF (2) or SE_ERR_NOASSOC (31) on failure.</summary>
         public static int ShellExecute(int hwnd, string lpOperation, string lpFile, string lpParameters, string lpDirectory, int nShowCmd)
         {
             string file = (lpFile ?? "").Trim('"');
             try
             {
-                Process.Start(new ProcessStartInfo(file, lpParameters ?? "") { UseShellExecute = true, WorkingDirectory = lpDirectory ?? "" });
+                Uri address;
+                if (Uri.TryCreate(file, UriKind.Absolute, out address) && !address.IsFile)
+                    Process.Start("xdg-open", "\"" + file + "\"");
+                else
+                    Process.Start(new ProcessStartInfo(file, lpParameters ?? "") { UseShellExecute = true, WorkingDirectory = lpDirectory ?? "" });
                 return 42;
             }
             catch (Exception)
@@ -185,6 +191,19 @@ namespace Win32
     {
         /// <summary>There is no desktop window here: 0, no owner.</summary>
         public static int GetDesktopWindow() => 0;
+
+        const int SPI_SETDESKWALLPAPER = 20;
+
+        /// <summary>SPI_SETDESKWALLPAPER: the picture lpvParam becomes the desktop's wallpaper setting, kept where Windows
+        /// keeps it (HKEY_CURRENT_USER\Control Panel\Desktop, Wallpaper; Mono keeps the registry per user). Nonzero on
+        /// success; 0 for a missing picture or another action.</summary>
+        public static int SystemParametersInfo(int uAction, ushort uParam, string lpvParam, int fuWinIni)
+        {
+            if (uAction != SPI_SETDESKWALLPAPER || !File.Exists(lpvParam)) return 0;
+            using (var desktop = Registry.CurrentUser.CreateSubKey(@"Control Panel\Desktop"))
+                desktop.SetValue("Wallpaper", lpvParam);
+            return 1;
+        }
     }
 
     public static class Winmm
