@@ -1,7 +1,7 @@
 // Plain stand-in for the Photoshop automation type library (Photoshop itself is not to be had here). Opening a file
-// gives a document, and an action does nothing; the application finds no action sets, and
-// executing a descriptor throws. The option and descriptor classes only exist to be created; the enums hold the
-// members DigitalPro names.
+// gives a document, and an action, a contact sheet or a PDF presentation does nothing; the application finds no action
+// sets, and executing a descriptor throws. The option and descriptor classes only exist to be created (the contact
+// sheet's and presentation's hold the options DigitalPro sets); the enums hold the members DigitalPro names.
 using System.Runtime.InteropServices;
 
 namespace Photoshop
@@ -48,6 +48,8 @@ namespace Photoshop
         public object ExecuteAction(int eventID, object descriptor = null, object displayDialogs = null) => throw NoAction();
         public object Open(object document, object As = null, object AsSmartObject = null) => new Document();
         public object DoAction(string action, string from) => null;
+        public string MakeContactSheet(object inputFiles, object options = null) => "";
+        public string MakePDFPresentation(object inputFiles, string outputFile, object options = null) => "";
 
         static COMException NoAction() => new COMException("Photoshop is not installed here: no action runs.");
     }
@@ -69,8 +71,25 @@ namespace Photoshop
     public class TargaSaveOptionsClass { }
     public class PhotoshopSaveOptionsClass { }
     public class RawFormatOpenOptionsClass { }
-    public class ContactSheetOptionsClass { }
-    public class PresentationOptionsClass { }
+    public class ContactSheetOptionsClass
+    {
+        public bool AcrossFirst { get; set; }
+        public bool Caption { get; set; }
+        public int ColumnCount { get; set; }
+        public bool Flatten { get; set; }
+        public PsNewDocumentMode Mode { get; set; }
+        public double Resolution { get; set; }
+        public int RowCount { get; set; }
+        public bool UseAutoSpacing { get; set; }
+    }
+    public class PresentationOptionsClass
+    {
+        public bool AutoAdvance { get; set; }
+        public bool IncludeFilename { get; set; }
+        public int Interval { get; set; }
+        public PsMagnificationType Magnification { get; set; }
+        public PsTransitionType Transition { get; set; }
+    }
     public class GalleryOptionsClass { }
     public class GalleryImagesOptionsClass { }
     public class GallerySecurityOptionsClass { }
