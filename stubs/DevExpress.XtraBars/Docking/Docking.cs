@@ -83,6 +83,7 @@ namespace DevExpress.XtraBars.Docking
         DockVisibility visibility = DockVisibility.Visible;
         readonly Label caption = new Label { Dock = System.Windows.Forms.DockStyle.Top, Height = 20, TextAlign = ContentAlignment.MiddleLeft, BackColor = SystemColors.ActiveCaption, ForeColor = SystemColors.ActiveCaptionText };
         TabControl tabs;
+        DockPanel tabOwner;
         FloatForm floatForm;
         bool arranged;
 
@@ -101,7 +102,7 @@ namespace DevExpress.XtraBars.Docking
         public int SavedIndex { get; set; }
         public string TabText { get; set; }
         public DockPanel ActiveChild { get; set; }
-        public DockPanel ParentPanel => Parent as DockPanel ?? Parent?.Parent?.Parent as DockPanel;
+        public DockPanel ParentPanel => Parent as DockPanel ?? tabOwner;
         public ControlContainer ControlContainer => Controls.OfType<ControlContainer>().FirstOrDefault();
 
         public override string Text
@@ -142,6 +143,7 @@ namespace DevExpress.XtraBars.Docking
                 foreach (var child in children)
                 {
                     child.Arrange(false);
+                    child.tabOwner = this;
                     var page = new TabPage(child.TabText ?? child.Text);
                     child.SetDock(System.Windows.Forms.DockStyle.Fill);
                     page.Controls.Add(child);
