@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports DevExpress.Xpo
 Imports DevExpress.Data.Filtering
 
-' The main window's jobs on the images it shows: the light table filled from the File Cabinet, delete, the external
-' editor, a submission's web gallery, and Travel & Return.
+' The main window's jobs on the images it shows: the light table filled from the File Cabinet, a re-created thumbnail,
+' delete, the external editor, a submission's web gallery, and Travel & Return.
 <Collection("Catalog")>
 Public Class MainWindowJobTests
     Public Sub New()
@@ -70,6 +70,23 @@ Public Class MainWindowJobTests
         End Using
         Assert.Equal(1, Catalogued(Path.Combine(sShoot, "Red.jpg")))
         Assert.Equal(1, Catalogued(Path.Combine(sShoot, "Blue.jpg")))
+    End Sub
+
+    ' Image > Re-create Thumbnail(s) on an image whose file has changed: its cell shows the new picture at once.
+    <Fact>
+    Public Sub RecreatedThumbnailShowsAtOnce()
+        Dim sShoot As String = ShowShoot()
+        NewJpeg(sShoot, "Red.jpg", Color.Lime)
+        Dim grid As AxIMGLISTLib.AxImgList = resCode.fMain.cLightTable.ImgList
+        grid.SelectCell(1, 1)
+        resCode.fMain.btnRecreateThumbnail.PerformClick()
+        Pump(500)
+        Using shot As New Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(shot, New Rectangle(Point.Empty, grid.Size))
+            Dim row As Color() = Enumerable.Range(0, shot.Width).Select(Function(x) shot.GetPixel(x, shot.Height * 2 \ 3)).ToArray
+            Assert.Contains(row, Function(c) c.G > 200 AndAlso c.R < 50 AndAlso c.B < 50)
+            Assert.DoesNotContain(row, Function(c) c.R > 200 AndAlso c.G < 50 AndAlso c.B < 50)
+        End Using
     End Sub
 
     ' Delete on the selected image, confirmed: the file goes to the trash, its cell and its catalog entry go.

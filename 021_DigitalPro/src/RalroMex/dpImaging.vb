@@ -1442,13 +1442,13 @@ Partial Public Class dpImaging
         If tmpImages.Count > 0 Then Call ReThumbnailCollection(tmpImages)
     End Sub
 
-    ' Drops the cached previews of the images and makes them again.
+    ' Drops the cached previews of the images, makes them again and shows each in its cell.
     Public Shared Sub ReThumbnailCollection(ByVal tmpImages As DP.dpImages)
         For Each tmpImage As clImage In tmpImages
             pubCache.DeleteImage(tmpImage.sFullPath)
             BackGeneratePreview(tmpImage.sFullPath, 0, True, tmpImage)
+            resCode.fMain.pubImages.SetCell(tmpImage.lDisplayIndex, tmpImage, True, False)
         Next
-        resCode.fMain.pubImages.ImgList.Refresh()
     End Sub
 
     Public Shared Sub SetWallpaperSelected()
