@@ -156,9 +156,9 @@ namespace Win32
             catch (UnauthorizedAccessException) { return 5; }
         }
 
-        /// <summary>Starts lpFile (a program, or a document through the desktop's opener) with lpParameters in
-        /// lpDirectory; an address (web, mailto:) goes to the desktop's opener, xdg-open, which Mono's Process.Start
-        /// doesn't reach. Above 32 on success, SE_ERR_FNF (2) or SE_ERR_NOASSOC (31) on failure.</summary>
+        /// <summary>Starts lpFile (a program) with lpParameters in lpDirectory; an address (web, mailto:), and a
+        /// document or folder that Mono's Process.Start can't start, go to the desktop's opener, xdg-open, which
+        /// Process.Start doesn't reach. Above 32 on success, SE_ERR_FNF (2) or SE_ERR_NOASSOC (31) on failure.</summary>
         public static int ShellExecute(int hwnd, string lpOperation, string lpFile, string lpParameters, string lpDirectory, int nShowCmd)
         {
             string file = (lpFile ?? "").Trim('"');
@@ -173,7 +173,9 @@ namespace Win32
             }
             catch (Exception)
             {
-                return File.Exists(file) || Directory.Exists(file) ? 31 : 2;
+                if (!File.Exists(file) && !Directory.Exists(file)) return 2;
+                try { Process.Start("xdg-open", "\"" + file + "\""); return 42; }
+                catch (Exception) { return 31; }
             }
         }
 
