@@ -104,6 +104,32 @@ Public Class CatalogJobTests
         Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
     End Sub
 
+    ' A finder report over more than one page lists each image found once.
+    <Fact>
+    Public Sub FinderReportOverPagesListsEachImageOnce()
+        DP.dpAppSettings.sPreviewDir = Directory.CreateDirectory(Path.Combine(NewFolder(), "Previews")).FullName
+        For i As Integer = 1 To 11
+            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+            meta.FullPath = "/pages/plover" & i & ".jpg"
+            meta.FileTitle = "plover" & i & ".jpg"
+            meta.Save()
+        Next
+        Dim finder As New frmFindImage
+        finder.init()
+        finder.Show()
+        finder.btnClear.PerformClick()
+        finder.txtInFileName.Text = "plover"
+        finder.btnFind.PerformClick()
+        Dim rpt As New frmReport
+        rpt.init(finder.gridImagesControl.DataSource, "Image Report")
+        Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
+        rpt.ExportToText(sText)
+        finder.Close()
+        Dim titles = File.ReadAllLines(sText).Where(Function(l) l.StartsWith("plover")).Select(Function(l) l.Split(vbTab)(0)).ToList
+        Assert.Equal(11, titles.Distinct.Count)
+        Assert.Equal(11, titles.Count)
+    End Sub
+
     ' Catalog > Compact: after rows are deleted, the catalog file is smaller and still opens.
     <Fact>
     Public Sub CompactShrinksTheCatalogAfterDeletes()

@@ -211,9 +211,9 @@ namespace DevExpress.XtraReports.UI
                 page++;
                 pageItems.Add(new List<DocItem>());
                 y = 0;
-                current = rows.FirstOrDefault();
                 foreach (var b in Of<PageHeaderBand>()) Put(b, pageItems[page], doc, ref y);
             };
+            current = rows.FirstOrDefault();
             newPage();
             foreach (var b in Of<ReportHeaderBand>()) Put(b, pageItems[page], doc, ref y);
             current = rows.FirstOrDefault();
