@@ -407,8 +407,9 @@ namespace DevExpress.XtraBars
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             var box = new ToolStripTextBox { Text = Convert.ToString(editValue) };
-            if (Width > 0) box.Width = Width;
-            if (link.Width > 0) box.Width = link.Width;
+            int width = link.Width > 0 ? link.Width : Width;
+            // Mono's strip lays a hosted box out at its text's width: the width is held as the box's least and most size.
+            if (width > 0) box.Control.MinimumSize = box.Control.MaximumSize = new Size(width, 0);
             box.TextChanged += (s, e) => { if (!updating) EditValue = box.Text; };
             box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) OnClick(link); };
             return box;
