@@ -114,9 +114,9 @@ namespace DevExpress.XtraPrinting
                     using (var b = new SolidBrush(it.Color))
                     using (var f = new StringFormat(StringFormatFlags.NoClip | StringFormatFlags.LineLimit) { Alignment = it.Align, Trimming = StringTrimming.EllipsisCharacter })
                     {
-                        // A box shows at least one whole line of its font.
+                        // A box shows at least one whole line of its font, as high as this graphics lays a line out.
                         var font = it.Font ?? BodyFont;
-                        r.Height = Math.Max(r.Height, font.GetHeight(g));
+                        r.Height = Math.Max(r.Height, g.MeasureString("X", font).Height);
                         g.DrawString(it.Text, font, b, r, f);
                     }
             }
