@@ -55,8 +55,7 @@ namespace BrowserTools.Tests
     }
 
     /// <summary>
-    /// 044's language choice and 009's cookie tile on a Firefox profile, in a home folder of their own
-    /// (run apart from the other tests, which set the home folder for the whole process).
+    /// 044's language choice and 009's cookie tile on a Firefox profile, in a home folder of their own.
     /// </summary>
     [Collection("Own home")]
     public class BrowserCleanJobsTests : OwnHomeTests

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Data.SQLite;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -19,52 +18,20 @@ namespace BrowserTools.Tests
     /// <summary>
     /// The browser tool's jobs on a Chrome profile made in a made home folder.
     /// </summary>
-    public class BrowserToolsTests
+    [Collection("Own home")]
+    public class BrowserToolsTests : OwnHomeTests
     {
-        private static readonly string Home = Path.Combine(Path.GetTempPath(), "browsertools-" + Guid.NewGuid().ToString("N"));
-        private static readonly string Profile;
+        private readonly string Profile;
 
-        static BrowserToolsTests()
+        public BrowserToolsTests()
         {
-            Environment.SetEnvironmentVariable("HOME", Home);
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Home, ".config"));
-            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Home, ".local", "share"));
             Profile = BrowserFinder.GetChromeUserProfilePath("");
             Directory.CreateDirectory(Profile);
         }
 
-        private static string ProfileFile(string name)
+        private string ProfileFile(string name)
         {
             return Path.Combine(Profile, name);
-        }
-
-        private static void Sql(string file, params string[] statements)
-        {
-            using (var connection = new SQLiteConnection("Data Source=" + file))
-            {
-                connection.Open();
-                foreach (string statement in statements)
-                    using (var command = new SQLiteCommand(statement, connection))
-                        command.ExecuteNonQuery();
-            }
-        }
-
-        private static long Count(string file, string query)
-        {
-            using (var connection = new SQLiteConnection("Data Source=" + file))
-            {
-                connection.Open();
-                using (var command = new SQLiteCommand(query, connection))
-                    return (long)command.ExecuteScalar();
-            }
-        }
-
-        private static void MakeCookies(params string[] hosts)
-        {
-            File.Delete(ProfileFile("Cookies"));
-            Sql(ProfileFile("Cookies"), "CREATE TABLE cookies (creation_utc INTEGER, host_key TEXT, name TEXT, value TEXT, path TEXT)");
-            for (int i = 0; i < hosts.Length; i++)
-                Sql(ProfileFile("Cookies"), "INSERT INTO cookies VALUES (" + i + ", '" + hosts[i] + "', 'id" + i + "', 'v', '/')");
         }
 
         /// <summary>
@@ -120,10 +87,10 @@ namespace BrowserTools.Tests
             File.WriteAllText(ProfileFile("Visited Links"), "x");
 
             FeatureStatusType status;
-            Assert.Equal(1, Count(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
+            Assert.Equal(1, (long)Sql(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
             RunTask(AgsActions.CHROME_DOWNLOADS, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_DOWNLOADS), out status);
-            Assert.Equal(0, Count(ProfileFile("History"), "SELECT COUNT(*) FROM downloads"));
-            Assert.Equal(1, Count(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
+            Assert.Equal(0, (long)Sql(ProfileFile("History"), "SELECT COUNT(*) FROM downloads"));
+            Assert.Equal(1, (long)Sql(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
 
             short current = RunTask(AgsActions.CHROME_HISTROY, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_HISTROY), out status);
             Assert.False(File.Exists(ProfileFile("History")));
@@ -134,7 +101,8 @@ namespace BrowserTools.Tests
         [Fact]
         public void ChromeCookiesAreDeletedExceptProtectedOnes()
         {
-            MakeCookies("example.org", "keep.example.net");
+            Sql(ProfileFile("Cookies"), "CREATE TABLE cookies (creation_utc INTEGER, host_key TEXT, name TEXT, value TEXT, path TEXT)",
+                "INSERT INTO cookies VALUES (0, 'example.org', 'id0', 'v', '/')", "INSERT INTO cookies VALUES (1, 'keep.example.net', 'id1', 'v', '/')");
             CookieListItem keep = CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME).Single(c => c.Host == "keep.example.net");
             // The user's list of protected cookies, as the cookie providers read it.
             Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ProtectedCookies", keep.BrowserType + "|" + keep.CookieSource);
@@ -143,8 +111,8 @@ namespace BrowserTools.Tests
                 FeatureStatusType status;
                 short current = RunTask(AgsActions.CHROME_COOKIES, () => AgsTaskManager.SwapSetting(AgsActions.CHROME_COOKIES), out status);
 
-                Assert.Equal(0, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'example.org'"));
-                Assert.Equal(1, Count(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'keep.example.net'"));
+                Assert.Equal(0, (long)Sql(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'example.org'"));
+                Assert.Equal(1, (long)Sql(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'keep.example.net'"));
                 Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
             }
             finally
@@ -182,7 +150,7 @@ namespace BrowserTools.Tests
         [Fact]
         public void GoogleAnalyticsIsBlockedInTheHostsFile()
         {
-            string hosts = Path.Combine(Home, "hosts");
+            string hosts = Path.Combine(home, "hosts");
             File.WriteAllText(hosts, "127.0.0.1 localhost\n");
             GoogleAnalyticsSettings.HostsFilePath = hosts;
 

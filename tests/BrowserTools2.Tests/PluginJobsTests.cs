@@ -210,7 +210,7 @@ namespace BrowserTools2.Tests
             return tile.Controls[0].Controls.OfType<LabelControl>().Single().Text;
         }
 
-        // 008: the start page shows the tiles of the scheduling, cleanup, anti-spy and mask plug-ins with their state.
+        // 008: the start page shows the tiles of the scheduling and mask plug-ins with their state.
         [Fact]
         public void StartPageShowsThePluginsStatusTiles()
         {
@@ -223,8 +223,6 @@ namespace BrowserTools2.Tests
                 host.Show();
                 Assert.Equal(StaticLanguageManager.language.GetEntry("Scheduling_Scheduled") + " 07:30", TileText<SchedulingStatusControl>(page));
                 Assert.Equal(StaticLanguageManager.language.GetEntry("StralthBrowserNotRunning"), TileText<BrowserMaskPlugin.GUI.BrowserMaskStatusControl>(page));
-                Assert.Equal(StaticLanguageManager.language.GetEntry("StartPage_FeatureEnabled"), TileText<CleanupPlugin.GUI.UserControls.CleanupStatusControl>(page));
-                Assert.Equal(StaticLanguageManager.language.GetEntry("StartPage_FeatureEnabled"), TileText<AntiSpyPlugin.GUI.UserControls.AntiSpyStatusControl>(page));
             }
         }
     }

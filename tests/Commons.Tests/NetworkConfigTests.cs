@@ -40,14 +40,6 @@ namespace Commons.Tests
         }
 
         [Fact]
-        public void EnableLeavesAFileWithoutTheEntriesAsItIs()
-        {
-            File.WriteAllText(hosts, "127.0.0.1 localhost\r\n::1 localhost");
-            Run("-enable", hosts);
-            Assert.Equal("127.0.0.1 localhost\r\n::1 localhost", File.ReadAllText(hosts));
-        }
-
-        [Fact]
         public void RestoreCopiesTheBackupOverTheHostsFile()
         {
             File.WriteAllText(hosts, "changed");

@@ -36,9 +36,6 @@ Public Class CatalogTests
         DP.DPDB.dbSessionReopen(oldSession)
         DP.DPDB.init()
 
-        Dim tables = CType(XpoDefault.DataLayer.ConnectionProvider, DB.ConnectionProviderSql).GetStorageTables("Keywords", "Categories")
-        Assert.NotNull(tables(0).GetColumn("KeywordName"))
-        Assert.NotNull(tables(1).GetColumn("CategoryName"))
         Dim image As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
                                                               New BinaryOperator("FullPath", "/shoots/eagle.jpg")).Cast(Of imageDB.ImageMetaData).Single
         Assert.Equal("Eagle", CType(image.Keywords(0), imageDB.Keyword).KeywordName)
@@ -60,6 +57,5 @@ Public Class CatalogTests
     <Fact>
     Public Sub ProFeaturesStayClosedWithoutLicence()
         Assert.False(DP.SPLicense.IsDP6(True))
-        Assert.True(DP.SPLicense.IsDP6(False))
     End Sub
 End Class

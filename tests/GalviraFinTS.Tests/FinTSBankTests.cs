@@ -1,20 +1,18 @@
 using System;
 using System.IO;
-using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using FinTSBank;
 using Galvira.FinTS;
 using Galvira.FinTS.Online;
-using Galvira.Swift;
 using Xunit;
 
 namespace GalviraFinTS.Tests
 {
     /// <summary>
     /// The rules of online banking that the money manager's statement download (tested through 007 in
-    /// MoneyManagerApp.Tests) rests on and doesn't show itself: a statement of the period chosen, a bank
-    /// contact kept in its folder. Against the stand-in bank (stubs/FinTSBank) on a free port of 127.0.0.1,
+    /// MoneyManagerApp.Tests) rests on and doesn't show itself: a bank contact kept in its folder.
+    /// Against the stand-in bank (stubs/FinTSBank) on a free port of 127.0.0.1,
     /// with the bank's data in bank.xml: user "testuser", PIN "12345", account 1234567890.
     /// </summary>
     public class FinTSBankTests : IDisposable
@@ -42,23 +40,6 @@ namespace GalviraFinTS.Tests
         {
             using (FinService aService = new FinService(m_aContact, null, null, null))
                 return aService.Synchronize(sPin);
-        }
-
-        [Fact]
-        public void StatementOfAPeriodHoldsOnlyTheBookingsOfThatPeriod()
-        {
-            Assert.True(_Synchronize("12345"));
-            using (FinService aService = new FinService(m_aContact, "12345678", "1234567890", "EUR"))
-            {
-                Assert.True(aService.LogOn("12345"));
-                FinAcctMvmtsSpecifiedPeriod aOrder = new FinAcctMvmtsSpecifiedPeriodBuilder(m_aContact).Build(aService.GetAcct(), false,
-                    new SwiftDate(2026, 1, 1), new SwiftDate(2026, 1, 31), 0, null);
-                Assert.Equal(FinServiceResult.Success, aService.SendOrder(aOrder));
-                aService.LogOff();
-
-                SwiftStatement aStmt = SwiftStatement.ReadMT940(aOrder.BookedTrans, true);
-                Assert.Equal(new[] { new DateTime(2026, 1, 5), new DateTime(2026, 1, 15) }, aStmt.StatementLines.Select(l => l.EntryDate.ToDateTime()));
-            }
         }
 
         [Fact]

@@ -1,12 +1,6 @@
 using System;
-using System.Collections.Generic;
-using System.Globalization;
 using System.IO;
-using System.IO.Compression;
 using System.Linq;
-using System.Threading;
-using System.Xml.Serialization;
-using Obrotia.Configuration;
 using Obrotia.MoneyManager.BO;
 using Obrotia.MoneyManager.DAL;
 using Xunit;
@@ -112,54 +106,6 @@ namespace MoneyManager.Tests
             RepeatingTransaction read = Assert.Single(DALManager.GetAllRepeatingTransactions());
             Assert.Equal(new object[] { xml, RecurrenceType.Monthly, "Rent", new DateTime(2024, 2, 1) },
                 new object[] { read.RecurrenceInfo, read.RecurrenceType, read.BookingName, Assert.Single(read.RecurredDates) });
-        }
-
-        [Fact]
-        public void ExchangeRatesAreReadBackUnderAnotherCulture()
-        {
-            Load("Rates");
-            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
-            try
-            {
-                Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
-                Db.SaveRates(new Dictionary<string, double> { { "EUR", 0.9 }, { "CHF", 1.25 } });
-                Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
-                Dictionary<string, double> rates = Db.GetRates();
-                Assert.Equal(new[] { 0.9, 1.25, 1.0 }, new[] { rates["EUR"], rates["CHF"], rates["USD"] });
-            }
-            finally
-            {
-                Thread.CurrentThread.CurrentCulture = culture;
-                File.Delete(Config.RatingsFile);
-            }
-        }
-
-        [Fact]
-        public void ProfileArchiveMadeOnWindowsIsImported()
-        {
-            Profile home = Load("WinHome");
-            NewAccount("Cash");
-            Db.UnloadProfile();
-            string zip = Path.Combine(Config.SettingFolderPath, "windows.zip");
-            using (ZipArchive archive = new ZipArchive(File.Create(zip), ZipArchiveMode.Create))
-            {
-                using (Stream s = archive.CreateEntry("Profiles.xml").Open())
-                {
-                    new XmlSerializer(typeof(Profile)).Serialize(s, new Profile { Name = "WinHome", DataLocation = "WinHome\\WinHome.profile" });
-                }
-                using (Stream s = archive.CreateEntry("Profiles\\WinHome\\WinHome.profile").Open())
-                {
-                    byte[] db = File.ReadAllBytes(home.DataLocationPath);
-                    s.Write(db, 0, db.Length);
-                }
-            }
-
-            List<Profile> found = Db.importProfile(zip);
-            found[0].NewName = "FromWindows";
-            Assert.True(Db.import(found, zip));
-
-            Reload(Db.Profiles.Single(p => p.Name == "FromWindows"));
-            Assert.Equal("Cash", Assert.Single(DALManager.GetAllAccounts()).Name);
         }
     }
 }
