@@ -239,7 +239,6 @@ namespace Atalasoft.Imaging.ImageProcessing.Transforms
         public RotateCommand(double angle) : this(angle, InterpolationMode.Default) { }
         public RotateCommand(double angle, InterpolationMode mode) { Angle = angle; }
         public double Angle { get; set; }
-        public Color FillColor { get; set; } = Color.Black;
 
         /// <summary>Clockwise by Angle degrees; right angles turn exactly, others grow the canvas to hold the turned image.</summary>
         protected override Bitmap Run(Bitmap s)
@@ -254,7 +253,7 @@ namespace Atalasoft.Imaging.ImageProcessing.Transforms
             }
             double rad = a * Math.PI / 180, c = Math.Abs(Math.Cos(rad)), n = Math.Abs(Math.Sin(rad));
             var size = new Size((int)Math.Ceiling(s.Width * c + s.Height * n), (int)Math.Ceiling(s.Width * n + s.Height * c));
-            return Draw(size, FillColor, g =>
+            return Draw(size, Color.Black, g =>
             {
                 g.TranslateTransform(size.Width / 2f, size.Height / 2f);
                 g.RotateTransform((float)a);

@@ -108,7 +108,6 @@ namespace DevExpress.XtraGrid.Views.Base
         protected virtual void OnFilterChanged() { }
         public bool IsLoading { get; private set; }
         public DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions OptionsPrint { get; } = new DevExpress.XtraGrid.Views.Grid.GridViewPrintOptions();
-        public string ViewCaption { get; set; }
 
         public event EventHandler DoubleClick;
 
@@ -408,7 +407,7 @@ namespace DevExpress.XtraGrid.Views.Base
         internal void AddTo(PrintDoc doc)
         {
             var cols = VisibleColumns.ToList();
-            var t = new PrintTable { Title = ViewCaption, Headers = cols.Select(c => c.GetTextCaption()).ToArray() };
+            var t = new PrintTable { Headers = cols.Select(c => c.GetTextCaption()).ToArray() };
             var g = Dgv;
             for (int r = 0; r < RowCount; r++) if (g == null || r >= g.Rows.Count || g.Rows[r].Visible) t.Rows.Add(cols.Select(c => GetRowCellDisplayText(r, c)).ToArray());
             doc.AddTable(t);
@@ -542,7 +541,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             if (RowHeight > 0 && !OptionsView.RowAutoHeight) g.RowTemplate.Height = RowHeight;
             if (OptionsView.EnableAppearanceEvenRow && Appearance.EvenRow.Options.UseBackColor) g.AlternatingRowsDefaultCellStyle.BackColor = Appearance.EvenRow.BackColor;
             if (OptionsView.RowAutoHeight) g.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells;
-            if (OptionsView.ColumnAutoWidth) g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
+            g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
         }
 
         protected override void OnGridChanged()
@@ -565,7 +564,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool ShowAutoFilterRow { get; set; }
         public bool ShowPreview { get; set; }
         public bool RowAutoHeight { get; set; }
-        public bool ColumnAutoWidth { get; set; } = true;
         public bool EnableAppearanceEvenRow { get; set; }
         public bool AutoCalcPreviewLineCount { get; set; }
     }

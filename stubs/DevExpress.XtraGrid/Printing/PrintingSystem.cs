@@ -276,7 +276,6 @@ namespace DevExpress.XtraPrinting
         public LinkBase(PrintingSystem ps) { PrintingSystem = ps; }
         public PrintingSystemBase PrintingSystem { get { return ps ?? (ps = new PrintingSystem()); } set { ps = value; } }
         public bool Landscape { get; set; }
-        public PaperKind PaperKind { get; set; } = PaperKind.A4;
         public Margins Margins { get; set; }
 
         internal virtual void AddTo(PrintDoc doc) { }
@@ -284,7 +283,6 @@ namespace DevExpress.XtraPrinting
         public void CreateDocument()
         {
             PrintingSystem.PageSettings.Landscape = Landscape;
-            PrintingSystem.PageSettings.PaperKind = PaperKind;
             if (Margins != null) PrintingSystem.PageSettings.Margins = Margins;
             PrintingSystem.ClearContent();
             AddTo(PrintingSystem.Doc);

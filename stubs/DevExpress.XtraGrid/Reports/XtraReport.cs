@@ -162,9 +162,7 @@ namespace DevExpress.XtraReports.UI
         public XtraReport() { Bands = new BandCollection(this); }
         public BandCollection Bands { get; private set; }
         public object DataSource { get; set; }
-        public string DataMember { get; set; }
         public bool Landscape { get; set; }
-        public PaperKind PaperKind { get; set; } = PaperKind.Letter;
         public Margins Margins { get; set; } = new Margins(100, 100, 100, 100);
         public PrintingSystem PrintingSystem { get { return ps ?? (ps = new PrintingSystem()); } }
 
@@ -193,13 +191,13 @@ namespace DevExpress.XtraReports.UI
         {
             var system = PrintingSystem;
             system.PageSettings.Landscape = Landscape;
-            system.PageSettings.PaperKind = PaperKind;
+            system.PageSettings.PaperKind = PaperKind.Letter;
             system.PageSettings.Margins = new Margins(Margins.Left, Margins.Right, Margins.Top, Margins.Bottom);
             system.ClearContent();
             var doc = system.Doc;
             float usable = doc.Usable;
             float footer = Of<PageFooterBand>().Sum(b => b.Height);
-            var rows = DataSource == null ? new List<object> { null } : ((System.Windows.Forms.ListBindingHelper.GetList(DataSource, DataMember) as IEnumerable)?.Cast<object>().ToList() ?? new List<object>());
+            var rows = DataSource == null ? new List<object> { null } : ((System.Windows.Forms.ListBindingHelper.GetList(DataSource) as IEnumerable)?.Cast<object>().ToList() ?? new List<object>());
             var detailLabels = Of<DetailBand>().SelectMany(b => b.All()).OfType<XRLabel>().Where(l => !(l is XRPageInfo)).OrderBy(l => l.Location.X).ToList();
             var table = new PrintTable { Headers = detailLabels.Select(l => l.Name ?? "").ToArray() };
             var bodies = new List<List<Tuple<Band, float>>>();

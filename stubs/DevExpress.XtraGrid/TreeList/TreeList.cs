@@ -105,7 +105,6 @@ namespace DevExpress.XtraTreeList
         public string KeyFieldName { get; set; } = "ID";
         public string ParentFieldName { get; set; } = "ParentID";
         public string PreviewFieldName { get; set; }
-        public string DataMember { get; set; }
         public int TreeLevelWidth { get { return View.Indent; } set { View.Indent = Math.Max(0, value); } }
         public bool BestFitVisibleOnly { get; set; }
         public ScrollVisibility HorzScrollVisibility { get; set; }
@@ -247,7 +246,7 @@ namespace DevExpress.XtraTreeList
 
         public void RefreshDataSource()
         {
-            var list = dataSource == null ? null : ListBindingHelper.GetList(dataSource, DataMember) as IList;
+            var list = dataSource == null ? null : ListBindingHelper.GetList(dataSource) as IList;
             Nodes.Clear();
             if (list == null) return;
             View.BeginUpdate();

@@ -69,7 +69,6 @@ namespace DevExpress.XtraEditors
         public virtual object EditValue { get { return editValue; } set { SetEditValue(value, true); } }
         public bool EditorContainsFocus => ContainsFocus;
         public object MenuManager { get; set; }
-        public bool EnterMoveNextControl { get; set; }
 
         public override string Text
         {
@@ -144,7 +143,6 @@ namespace DevExpress.XtraEditors
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e); Properties.RaiseKeyDown(this, e);
-            if (EnterMoveNextControl && e.KeyCode == Keys.Enter && !e.Handled) Parent?.SelectNextControl(this, true, true, true, true);
         }
         protected override void OnEnabledChanged(EventArgs e) { base.OnEnabledChanged(e); if (Inner != null) Inner.Enabled = Enabled; }
 

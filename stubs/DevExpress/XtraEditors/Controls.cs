@@ -104,13 +104,7 @@ namespace DevExpress.XtraEditors
 
     public class DropDownButton : SimpleButton
     {
-        public object DropDownControl { get; set; }
         public bool ShowArrowButton { get; set; } = true;
-        protected override void OnClick(EventArgs e)
-        {
-            base.OnClick(e);
-            if (DropDownControl is ContextMenuStrip m) m.Show(this, new Point(0, Height));
-        }
     }
 
     public class PanelControl : Panel, ISupportInitialize

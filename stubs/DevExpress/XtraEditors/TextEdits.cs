@@ -176,7 +176,7 @@ namespace DevExpress.XtraEditors
             spin.Minimum = unbounded ? -1000000000000m : Properties.MinValue;
             spin.Maximum = unbounded ? 1000000000000m : Math.Max(Properties.MinValue, Properties.MaxValue);
             spin.Increment = Properties.Increment;
-            spin.DecimalPlaces = Properties.IsFloatValue ? 2 : 0;
+            spin.DecimalPlaces = 2;
             spin.ReadOnly = Properties.ReadOnly;
         }
         protected override void UpdateDisplay() { spin.Value = Math.Max(spin.Minimum, Math.Min(spin.Maximum, Value)); }

@@ -51,10 +51,8 @@ namespace DevExpress.XtraTab
         public void EndInit() { }
         DefaultBoolean showTabHeader = DefaultBoolean.Default;
         XtraTabPage lastPage;
-        public XtraTabControl() { AppearancePage.PageClient.Changed += (s, e) => { foreach (TabPage p in TabPages) AppearancePage.PageClient.ApplyTo(p); }; }
         public event TabPageChangedEventHandler SelectedPageChanged;
         public new AppearanceObject Appearance { get; } = new AppearanceObject();
-        public PageAppearance AppearancePage { get; } = new PageAppearance();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public BorderStyles BorderStyle { get; set; }
         public BorderStyles BorderStylePage { get; set; }

@@ -13,24 +13,20 @@ namespace DevExpress.XtraWizard
 
     public class BaseWizardPage : Panel
     {
-        bool allowBack = true, allowNext = true, allowCancel = true, allowFinish = true;
+        bool allowBack = true, allowNext = true, allowCancel = true;
         public bool AllowBack { get { return allowBack; } set { allowBack = value; Owner?.UpdateButtons(); } }
         public bool AllowNext { get { return allowNext; } set { allowNext = value; Owner?.UpdateButtons(); } }
         public bool AllowCancel { get { return allowCancel; } set { allowCancel = value; Owner?.UpdateButtons(); } }
-        public bool AllowFinish { get { return allowFinish; } set { allowFinish = value; Owner?.UpdateButtons(); } }
         public WizardControl Owner => Parent as WizardControl;
         public override string Text { get { return base.Text; } set { base.Text = value; Owner?.UpdateHeader(); } }
     }
 
     public class WizardPage : BaseWizardPage
     {
-        string description = "";
-        public string DescriptionText { get { return description; } set { description = value; Owner?.UpdateHeader(); } }
     }
 
     public class WelcomeWizardPage : BaseWizardPage
     {
-        public string IntroductionText { get; set; } = "";
     }
 
     public class CompletionWizardPage : BaseWizardPage
@@ -161,7 +157,7 @@ namespace DevExpress.XtraWizard
         internal void UpdateHeader()
         {
             title.Text = selected?.Text ?? "";
-            description.Text = selected is WizardPage w ? w.DescriptionText : selected is WelcomeWizardPage wp ? wp.IntroductionText : selected is CompletionWizardPage c ? c.FinishText : "";
+            description.Text = selected is CompletionWizardPage c ? c.FinishText : "";
         }
 
         internal void UpdateButtons()
@@ -169,7 +165,7 @@ namespace DevExpress.XtraWizard
             int i = SelectedPageIndex;
             back.Enabled = i > 0 && (selected?.AllowBack ?? false);
             next.Text = IsLast ? finishText : nextText;
-            next.Enabled = selected != null && (IsLast ? selected.AllowFinish : selected.AllowNext);
+            next.Enabled = selected != null && (IsLast || selected.AllowNext);
             cancel.Enabled = selected?.AllowCancel ?? true;
         }
 

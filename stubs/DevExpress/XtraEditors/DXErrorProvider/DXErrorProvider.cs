@@ -13,21 +13,16 @@ namespace DevExpress.XtraEditors.DXErrorProvider
         public ErrorType ErrorType { get; }
         public System.Drawing.Image ErrorIcon { get; set; }
     }
-    public delegate void GetErrorIconEventHandler(GetErrorIconEventArgs e);
 
     public class DXErrorProvider : ErrorProvider
     {
         readonly System.Collections.Generic.HashSet<Control> withErrors = new System.Collections.Generic.HashSet<Control>();
-        public static event GetErrorIconEventHandler GetErrorIcon;
         public bool HasErrors => withErrors.Count > 0;
         public DXErrorProvider() { }
         public DXErrorProvider(IContainer container) : base(container) { }
         public void SetError(Control control, string errorText, ErrorType errorType)
         {
             SetError(control, errorText);
-            if (string.IsNullOrEmpty(errorText) || GetErrorIcon == null) return;
-            var e = new GetErrorIconEventArgs(errorType);
-            GetErrorIcon(e);
         }
         public new void SetError(Control control, string value)
         {

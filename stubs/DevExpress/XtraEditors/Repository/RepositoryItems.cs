@@ -168,21 +168,18 @@ namespace DevExpress.XtraEditors.Repository
         public event EventHandler CheckStateChanged;
         public string Caption { get { return caption; } set { caption = value; OnPropertiesChanged(); } }
         public CheckStyles CheckStyle { get; set; }
-        public object ValueChecked { get; set; } = true;
-        public object ValueUnchecked { get; set; } = false;
-        public object ValueGrayed { get; set; }
         public bool AllowGrayed { get; set; }
         public int RadioGroupIndex { get; set; } = -1;
         public CheckState GetStateByValue(object value)
         {
-            if (ListSource.ValuesEqual(value, ValueChecked)) return CheckState.Checked;
-            if (ListSource.ValuesEqual(value, ValueUnchecked)) return CheckState.Unchecked;
+            if (ListSource.ValuesEqual(value, true)) return CheckState.Checked;
+            if (ListSource.ValuesEqual(value, false)) return CheckState.Unchecked;
             if (value is bool b) return b ? CheckState.Checked : CheckState.Unchecked;
             return AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
         }
         public object GetValueByState(CheckState state)
         {
-            return state == CheckState.Checked ? ValueChecked : state == CheckState.Unchecked ? ValueUnchecked : ValueGrayed;
+            return state == CheckState.Indeterminate ? null : (object)(state == CheckState.Checked);
         }
         protected internal void RaiseCheckedChanged(object sender, EventArgs e) { CheckedChanged?.Invoke(sender, e); CheckStateChanged?.Invoke(sender, e); }
         public override void Assign(RepositoryItem item)
@@ -190,8 +187,8 @@ namespace DevExpress.XtraEditors.Repository
             base.Assign(item);
             if (item is RepositoryItemCheckEdit c)
             {
-                caption = c.caption; CheckStyle = c.CheckStyle; ValueChecked = c.ValueChecked; ValueUnchecked = c.ValueUnchecked;
-                ValueGrayed = c.ValueGrayed; AllowGrayed = c.AllowGrayed; CheckedChanged = c.CheckedChanged; CheckStateChanged = c.CheckStateChanged;
+                caption = c.caption; CheckStyle = c.CheckStyle;
+                AllowGrayed = c.AllowGrayed; CheckedChanged = c.CheckedChanged; CheckStateChanged = c.CheckStateChanged;
             }
         }
     }
@@ -203,11 +200,10 @@ namespace DevExpress.XtraEditors.Repository
         public decimal MinValue { get { return minValue; } set { minValue = value; OnPropertiesChanged(); } }
         public decimal MaxValue { get { return maxValue; } set { maxValue = value; OnPropertiesChanged(); } }
         public decimal Increment { get { return increment; } set { increment = value; OnPropertiesChanged(); } }
-        public bool IsFloatValue { get; set; } = true;
         public override void Assign(RepositoryItem item)
         {
             base.Assign(item);
-            if (item is RepositoryItemSpinEdit s) { minValue = s.minValue; maxValue = s.maxValue; increment = s.increment; IsFloatValue = s.IsFloatValue; }
+            if (item is RepositoryItemSpinEdit s) { minValue = s.minValue; maxValue = s.maxValue; increment = s.increment; }
         }
     }
 
@@ -278,11 +274,10 @@ namespace DevExpress.XtraEditors.Repository
     {
         public event OpenLinkEventHandler OpenLink;
         public string Caption { get; set; } = "";
-        public bool SingleClick { get; set; }
         public Color LinkColor { get; set; } = Color.Blue;
         public Image Image { get; set; }
         protected internal bool RaiseOpenLink(object sender, OpenLinkEventArgs e) { OpenLink?.Invoke(sender, e); return e.Handled; }
-        public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemHyperLinkEdit h) { OpenLink = h.OpenLink; Caption = h.Caption; SingleClick = h.SingleClick; } }
+        public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemHyperLinkEdit h) { OpenLink = h.OpenLink; Caption = h.Caption; } }
     }
 
     public class RepositoryItemTrackBar : RepositoryItem
