@@ -1,12 +1,12 @@
+// Stands in for the halves of Atalasoft's IPP JPEG codec classes that the tree lacks. The native IPP JPEG library
+// is not to be had, so the encoder writes through the dotImage JPEG codec at its own quality, and the decoder reads
+// through the ImageDecoder base.
 using System.IO;
 
 using Atalasoft.Imaging;
 
 namespace Atalasoft.Imaging.Codec.IppJpeg
 {
-    // The halves of these classes that the tree lacks. The native IPP JPEG library is not to be had, so the
-    // encoder writes through the dotImage JPEG codec at its own quality, and the decoder reads through the
-    // ImageDecoder base.
     partial class CoderCustomSource
     {
         internal CoderCustomSource(Stream stream, ProgressEventHandler progressFunc) : base(stream, progressFunc) { }
