@@ -14,7 +14,8 @@ namespace AbNewsletterAbo
     /// </summary>
     public class NewsletterAboGui : Form
     {
-        public static string SubscribeURL = "http://127.0.0.1/newsletter";
+        public static string SubscribeURL =
+            System.Configuration.ConfigurationManager.AppSettings["SubscribeURL"] ?? "http://www.shop.example/newsletter";
 
         private readonly SettingsKeeper settings;
         private readonly TextBox email = new TextBox { Dock = DockStyle.Top };

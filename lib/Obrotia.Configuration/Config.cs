@@ -215,10 +215,10 @@ namespace Obrotia.Configuration
             get { return Path.Combine(GetAppDirectory(), isGerman ? "Handbuch.pdf" : "Manual.pdf"); }
         }
 
-        /// <summary>The website; on this machine.</summary>
-        public const string SupportUrl = "http://127.0.0.1/";
+        /// <summary>The website.</summary>
+        public const string SupportUrl = "http://www.shop.example/";
 
-        /// <summary>The page to buy the full edition; on this machine.</summary>
-        public const string UpgradeURL = "http://127.0.0.1/upgrade";
+        /// <summary>The page to buy the full edition.</summary>
+        public const string UpgradeURL = "http://www.shop.example/upgrade";
     }
 }

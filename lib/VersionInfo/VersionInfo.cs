@@ -24,8 +24,8 @@ namespace VersionInfo
         /// <summary>Sales partner id the program was sold through; empty for none.</summary>
         public static string Affiliate = "";
 
-        /// <summary>The shop; on this machine.</summary>
-        public static string BuyBaseURL = "http://127.0.0.1/buy";
+        /// <summary>The shop.</summary>
+        public static string BuyBaseURL = "http://www.shop.example/buy";
 
         /// <summary>
         /// The shop page for the program and edition, in the user's language, naming the sales partner.
