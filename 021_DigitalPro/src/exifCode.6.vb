@@ -342,7 +342,7 @@ Partial Public Module exifCode
         Try
             ExifProcess = New System.Diagnostics.Process
             With ExifProcess.StartInfo
-                .FileName = If(IO.File.Exists("/usr/bin/exiftool"), "/usr/bin/exiftool", System.IO.Path.Combine(Application.StartupPath, "exiftool.exe"))
+                .FileName = System.IO.Path.Combine(Application.StartupPath, "exiftool.exe")
                 If Not System.IO.File.Exists(.FileName) Then
                     ' This should never happen.
                     MsgBox("Can't find EXIFtool at: " & .FileName & ". It should normally be installed by the DigitalPro installer.", MsgBoxStyle.Exclamation, "Unable to launch EXIFTool")
