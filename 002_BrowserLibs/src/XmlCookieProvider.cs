@@ -192,7 +192,7 @@ internal sealed class XmlCookieProvider : ICookieProvider
         // DeleteNonExistantProtectedCookies receives them.
         StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, false, cookies);
         StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, true, cookiesThatWillNotBeCle);
-        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.SAFARI);   
+        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.SAFARI);
     }
 
     /// <inheritdoc />

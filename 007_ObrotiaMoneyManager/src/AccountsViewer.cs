@@ -63,7 +63,7 @@ namespace Obrotia.MoneyManager
             // German-language setups use the online-banking dialog unless the licence is PRO
             // without BankingLite. OnEdit applies the same test, so both paths open the same kind
             // of dialog.
-            if (Config.isGerman && (Config.License != AbCommons.Enums.LicenseTypeEnum.PRO || Config.BankingLite)) 
+            if (Config.isGerman && (Config.License != AbCommons.Enums.LicenseTypeEnum.PRO || Config.BankingLite))
             {
                 // An empty Guid as the ID opens the dialog for a new account rather than an
                 // existing one.

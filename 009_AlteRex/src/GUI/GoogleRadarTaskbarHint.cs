@@ -1,5 +1,5 @@
-using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
-using DataManager = Commons.DataManager; 
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
+using DataManager = Commons.DataManager;
 using System;
 using System.ComponentModel;
 using System.Security.Principal;

@@ -42,7 +42,7 @@ namespace Commons.DataManager
                 AbFlexTrans.AbFlexTrans tmp = new AbFlexTrans.AbFlexTrans();
                 languageInfoSave = languageInfo;
                 languageInfo = null;
-                SettingEntry setting = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture"); // language attribute eg. "de" , "it" or "en" 
+                SettingEntry setting = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + ".languageCulture"); // language attribute eg. "de" , "it" or "en"
                 SettingEntry settingSubCultur = StaticSettingsKeeper.Settings.Sk.GetEntry(StaticSettingsKeeper.Settings.ApplicationName + ".languageSubCulture");  // e.g. "AT"
 
                 if (setting != null)

@@ -1,5 +1,5 @@
-using Commons.GUI.InfoForms; 
-using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
+using Commons.GUI.InfoForms;
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System;
 using System.Collections.Generic;
 using System.Linq;

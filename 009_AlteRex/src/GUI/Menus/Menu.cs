@@ -1,4 +1,4 @@
-using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;

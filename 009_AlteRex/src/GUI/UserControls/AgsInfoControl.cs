@@ -1,4 +1,4 @@
-using StaticSettingsKeeper = Commons.StaticSettingsKeeper; 
+using StaticSettingsKeeper = Commons.StaticSettingsKeeper;
 using System.Windows.Forms;
 
 using Commons;

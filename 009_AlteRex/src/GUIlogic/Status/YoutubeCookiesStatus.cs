@@ -1,4 +1,4 @@
-using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder; 
+using BrowserTypeFinder = Commons.DataManager.BrowserTypeFinder;
 using System.Drawing;
 using System.Collections.Generic;
 using Commons.DataManager;

@@ -1,4 +1,4 @@
-using AbGoogleLib; 
+using AbGoogleLib;
 using System.Collections.Generic;
 
 
