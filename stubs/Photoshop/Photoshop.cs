@@ -1,7 +1,8 @@
 // Plain stand-in for the Photoshop automation type library (Photoshop itself is not to be had here). Opening a file
-// gives a document, and an action, a contact sheet or a PDF presentation does nothing; the application finds no action
-// sets, and executing a descriptor throws. The option and descriptor classes only exist to be created (the contact
-// sheet's and presentation's hold the options DigitalPro sets); the enums hold the members DigitalPro names.
+// gives a document, and an action, a contact sheet, a PDF presentation, a web photo gallery or a script does nothing;
+// the application has no install folder, finds no action sets, and executing a descriptor throws. The option and
+// descriptor classes only exist to be created (the contact sheet's, presentation's and gallery's hold the options
+// DigitalPro sets); the enums hold the members DigitalPro names.
 using System.Runtime.InteropServices;
 
 namespace Photoshop
@@ -33,6 +34,8 @@ namespace Photoshop
     public class ApplicationClass
     {
         public string Version => "0";
+        public string Path => "";
+        public PsDialogModes DisplayDialogs { get; set; }
 
         /// <summary>The four characters as one big-endian number, as Photoshop's own ids.</summary>
         public int CharIDToTypeID(string charID)
@@ -50,6 +53,8 @@ namespace Photoshop
         public object DoAction(string action, string from) => null;
         public string MakeContactSheet(object inputFiles, object options = null) => "";
         public string MakePDFPresentation(object inputFiles, string outputFile, object options = null) => "";
+        public string MakePhotoGallery(object inputFolder, object outputFolder, object options = null) => "";
+        public string DoJavaScriptFile(string javaScriptFile, object arguments = null, object executionMode = null) => "";
 
         static COMException NoAction() => new COMException("Photoshop is not installed here: no action runs.");
     }
@@ -90,8 +95,33 @@ namespace Photoshop
         public PsMagnificationType Magnification { get; set; }
         public PsTransitionType Transition { get; set; }
     }
-    public class GalleryOptionsClass { }
-    public class GalleryImagesOptionsClass { }
-    public class GallerySecurityOptionsClass { }
-    public class GalleryThumbnailOptionsClass { }
+    public class GalleryOptionsClass
+    {
+        public string EmailAddress { get; set; }
+        public GalleryImagesOptionsClass ImagesOptions { get; set; }
+        public bool IncludeSubFolders { get; set; }
+        public bool PreserveAllMetadata { get; set; }
+        public GallerySecurityOptionsClass SecurityOptions { get; set; }
+        public GalleryThumbnailOptionsClass ThumbnailOptions { get; set; }
+    }
+    public class GalleryImagesOptionsClass
+    {
+        public int Border { get; set; }
+        public bool Caption { get; set; }
+        public int ImageQuality { get; set; }
+        public bool IncludeCopyright { get; set; }
+        public bool IncludeCredits { get; set; }
+        public PsGalleryConstrainType ResizeConstraint { get; set; }
+        public bool ResizeImages { get; set; }
+    }
+    public class GallerySecurityOptionsClass
+    {
+        public PsGallerySecurityType Content { get; set; }
+        public int Opacity { get; set; }
+    }
+    public class GalleryThumbnailOptionsClass
+    {
+        public bool Caption { get; set; }
+        public int RowCount { get; set; }
+    }
 }
