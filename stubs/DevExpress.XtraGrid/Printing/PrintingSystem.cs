@@ -340,7 +340,12 @@ namespace DevExpress.XtraPrinting.Preview
         {
             Text = "Preview";
             Size = new Size(800, 900);
-            Controls.Add(new PrintPreviewControl { Dock = DockStyle.Fill, Document = ps.PrintDocument(), Zoom = 0.75 });
+            // Mono's preview lays each page out at its paper's width and height whatever the orientation: a landscape
+            // document is previewed on its paper turned.
+            var pd = ps.PrintDocument();
+            var page = pd.DefaultPageSettings;
+            if (page.Landscape) page.PaperSize = new PaperSize(page.PaperSize.PaperName, page.PaperSize.Height, page.PaperSize.Width);
+            Controls.Add(new PrintPreviewControl { Dock = DockStyle.Fill, Document = pd, Zoom = 0.75 });
             // The print command prints the pages shown through the printer dialog.
             var tools = new ToolStrip();
             tools.Items.Add("Print", null, (s, e) => ps.PrintDlg());
