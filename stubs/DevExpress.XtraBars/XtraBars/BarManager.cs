@@ -80,7 +80,10 @@ namespace DevExpress.XtraBars
             foreach (var link in links)
             {
                 if (link.BeginGroup && target.Count > 0) target.Add(new ToolStripSeparator());
-                target.Add(link.Item.MakeView(link, inMenu));
+                var view = link.Item.MakeView(link, inMenu);
+                // An edit item whose paint style shows its caption has it as a label before its box.
+                if (link.Item is BarEditItem && link.PaintStyle != BarItemPaintStyle.Standard && view.Available) target.Add(new ToolStripLabel(link.Caption));
+                target.Add(view);
             }
         }
 
