@@ -48,8 +48,8 @@ Partial Friend Class frmLoadCard
             Dim pathRoot As String = SystemDrives.SelectedItem.Path
             ' A bare drive letter such as "E" becomes "E:\"; a root such as "/" stays as it is.
             If Len(pathRoot) = 1 AndAlso Char.IsLetter(pathRoot, 0) Then pathRoot = pathRoot & ":\"
-            ' Only the first character, the drive letter, is stored.
-            SetDrive(pathRoot.Substring(0, 1), True)
+            ' The drive letter is stored; a card with none, such as one mounted at /media/CARD, is stored whole.
+            SetDrive(If(pathRoot.StartsWith(IO.Path.DirectorySeparatorChar), pathRoot, pathRoot.Substring(0, 1)), True)
             GetPath = pathRoot
         Catch ex As Exception
             dpEx(ex, "Failed to get path", False)

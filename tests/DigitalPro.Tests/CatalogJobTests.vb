@@ -205,6 +205,34 @@ Public Class CatalogJobTests
         Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sShootDir, "Harbour", "IMG_0001.JPG")))
     End Sub
 
+    ' File > Load Card from a whole card: a card without a drive letter (one mounted at a folder) is kept by its path,
+    ' so its own images load into the new shoot, and nothing from the root of the file system.
+    <Fact>
+    Public Sub WholeCardLoadsThatCardsImagesOnly()
+        LicenceAndImageTests.StartMain()
+        DP.dpAppSettings.sShootDir = NewFolder()
+        Dim sCard As String = NewFolder()
+        NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
+        resCode.fMain.btnLoadCard.PerformClick()
+        Dim wizard As frmLoadCard = resCode.fMain.fGetPhotos
+        wizard.SystemDrives.SetPath(sCard)
+        wizard.chkCopyImages.Checked = True
+        wizard.txtNewShootName.Text = "Card"
+        Dim nextButton As Windows.Forms.Button = wizard.wizLoadCard.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "Next >")
+        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
+        Assert.Empty(LicenceAndImageTests.Answering(AddressOf nextButton.PerformClick))
+        Assert.Equal(sCard, wizard.DriveLetterFirst())
+        wizard.wizLoadCard.SelectedPage = wizard.pgTransfer
+        nextButton.PerformClick()
+        For i As Integer = 1 To 600
+            If wizard.wizLoadCard.SelectedPage Is wizard.pgComplete Then Exit For
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        wizard.Close()
+        Assert.Equal({"IMG_0001.JPG"}, Directory.GetFiles(Path.Combine(DP.dpAppSettings.sShootDir, "Card")).Select(AddressOf Path.GetFileName))
+    End Sub
+
     ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.
     <Fact>
     Public Sub DeliveryMemoHoldsTheCustomerAndTheImages()
