@@ -378,7 +378,7 @@ Public Class DataExport
                         If Not ipic.Urgency = "" AndAlso Not ipic.Urgency = "0" Then _
                            currMeta.Meta.IPTC.Urgency = ipic.Urgency
 
-                        currMeta.MetaSave(False)
+                        currMeta.MetaSave(True)
                     End SyncLock
                 Catch ex As Exception
                     dpEx(ex, "Failed to export image: " & ipic.FullPath)

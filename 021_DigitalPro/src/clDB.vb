@@ -190,13 +190,14 @@ Class clDB
 
     ''' <summary>
     ''' Builds a prefix search as a range instead of LIKE so the store can use an index on the
-    ''' field. The value is lowercased and its last character is bumped by one to form the upper
+    ''' field. The value is lowercased where file names ignore case, as the stored paths are
+    ''' (DP.LPath.GetFullPath), and its last character is bumped by one to form the upper
     ''' bound, e.g. "c:\shoots" gives the range "c:\shoots" &lt; FullPath &lt; "c:\shoott", which
     ''' also covers every subfolder. Greater is strict, so a row equal to the value itself is not
     ''' matched. An empty or Nothing value makes Asc fail on an empty string and throws.
     ''' </summary>
     Friend Shared Function FastLikeOperator(FieldName As String, FieldValue As String) As GroupOperator
-        FieldValue = LCase(FieldValue)
+        If Path.DirectorySeparatorChar <> "/"c Then FieldValue = LCase(FieldValue)
         Dim endValue As String = Nothing
         Dim nextChar As String = Chr(Asc(Right(FieldValue, 1)) + 1)
         endValue = Left(FieldValue, Len(FieldValue) - 1) & nextChar
@@ -922,7 +923,12 @@ Class clDB
 
     End Function
 
+    ''' <summary>
+    ''' Brings the tables of the catalog that pSession has open up to the current persistent classes:
+    ''' the tables and columns an older catalog lacks are added.
+    ''' </summary>
     Friend Shared Sub UpdateCatalog(ByVal pSession As DevExpress.Xpo.Session)
+        pSession.UpdateSchema()
     End Sub
 
     Friend Sub ImportKeywords()

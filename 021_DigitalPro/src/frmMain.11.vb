@@ -226,7 +226,14 @@ Partial Friend Class frmMain
 
     Private Sub btnUpgradeCatalog_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnUpgradeCatalog.ItemClick
         ' With no catalog database open, the button does nothing.
-        If DPDB IsNot Nothing Then clDB.UpdateCatalog(DPDB.dbSession)
+        If DPDB IsNot Nothing Then
+            Try
+                clDB.UpdateCatalog(DPDB.dbSession)
+                DevExpress.XtraEditors.XtraMessageBox.Show("Your catalog has been updated to the current version.")
+            Catch ex As Exception
+                dpEx(ex, "Failed to update the catalog to the current version", True)
+            End Try
+        End If
     End Sub
 
     Private Sub cHistoViewer_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cHistoViewer.Resize

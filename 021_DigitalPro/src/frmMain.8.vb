@@ -274,7 +274,7 @@ Partial Friend Class frmMain
         End Try
 
     End Sub
-    Private Sub btnHelpReadMe_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub btnHelpReadMe_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnHelpReadMe.ItemClick
 
         Dim sPath As String
 

@@ -224,8 +224,9 @@ namespace DevExpress.Xpo
 
         public XPClassInfo GetClassInfo(Type classType) { return XPClassInfo.Get(classType); }
 
-        // Creates the tables of the persistent classes found in the assemblies that use XPO.
-        public void UpdateSchema() { foreach (var ci in AppClasses()) EnsureSchema(ci); }
+        // Creates the tables of the persistent classes found in the assemblies that use XPO, and adds the columns that
+        // the classes have and the tables lack, also to tables already in use.
+        public void UpdateSchema() { foreach (var ci in AppClasses()) EnsureSchema(ci, true); }
 
         public void CreateObjectTypeRecords() { foreach (var ci in AppClasses()) Layer.TypeId(ci, this); }
 
@@ -238,12 +239,12 @@ namespace DevExpress.Xpo
 
         readonly HashSet<XPClassInfo> ensured = new HashSet<XPClassInfo>();
 
-        internal void EnsureSchema(XPClassInfo ci)
+        internal void EnsureSchema(XPClassInfo ci, bool update = false)
         {
-            lock (ensured) if (!ensured.Add(ci)) return;
+            lock (ensured) if (!ensured.Add(ci) && !update) return;
             if (!ci.IsPersistent) throw new InvalidOperationException(ci.FullName + " is not a persistent class.");
-            foreach (var t in ci.Tables().Concat(ci.Descendants.SelectMany(d => d.Tables()))) Store.Ensure(t);
-            if (ci.HasObjectType) EnsureSchema(XPClassInfo.Get(typeof(XPObjectType)));
+            foreach (var t in ci.Tables().Concat(ci.Descendants.SelectMany(d => d.Tables()))) Store.Ensure(t, update);
+            if (ci.HasObjectType) EnsureSchema(XPClassInfo.Get(typeof(XPObjectType)), update);
         }
 
         internal static object KeyOf(XPBaseObject o)

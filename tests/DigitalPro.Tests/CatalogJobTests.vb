@@ -165,7 +165,7 @@ Public Class CatalogJobTests
     End Sub
 
     ' Catalog > Export writes the catalog as XML; its import puts the images back into a catalog that has lost them,
-    ' with their keywords, also where a path has capitals.
+    ' and stores their keywords, categories and ratings, also where a path has capitals.
     <Fact>
     Public Sub CatalogXmlExportImportsItsImagesAgain()
         ShowMain()
@@ -173,6 +173,8 @@ Public Class CatalogJobTests
         meta.FullPath = NewJpeg(Path.Combine(NewFolder(), "Shoot A"), "Eagle.JPG")
         meta.FileTitle = "Eagle.JPG"
         meta.AddKeyword(DP.DPDB.CreateKeyword("Sea Eagle", "Sea Eagle", Nothing), False, True)
+        meta.AddCategory(DP.DPDB.CreateCategory("Raptors", "Raptors", "0"), False, True)
+        meta.Rating = 4
         meta.Save()
         DataExport.ExportClassToXML("Catalog")
         DP.DPDB.dbSession.Delete(meta)
@@ -180,9 +182,33 @@ Public Class CatalogJobTests
         Dim exported As New Data.DataSet
         exported.ReadXml(DataExport.ExportPath("Catalog"), Data.XmlReadMode.Auto)
         DataExport.ImportImagesFromSession(New Session(New SimpleDataLayer(New DB.DataSetDataStore(exported))))
-        Dim back As imageDB.ImageMetaData = New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
+        ' Read in a new session, so what counts is what the catalog stored.
+        Dim back As imageDB.ImageMetaData = New XPCollection(New Session(XpoDefault.DataLayer), GetType(imageDB.ImageMetaData),
                                                              New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
         Assert.Equal("Sea Eagle", back.Keywords.Cast(Of imageDB.Keyword).Single.KeywordName)
+        Assert.Equal("Raptors", back.Categories.Cast(Of imageDB.Category).Single.CategoryName)
+        Assert.Equal(4, back.Rating)
+    End Sub
+
+    ' The folder list that the light table shows and the image report reads finds the images of a folder whose path
+    ' has capitals.
+    <Fact>
+    Public Sub FolderListFindsTheImagesOfAFolderWithCapitals()
+        Dim sFolder As String = Path.Combine(NewFolder(), "Shoot B")
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = Path.Combine(sFolder, "Osprey.JPG")
+        meta.Save()
+        Dim found As XPCollection = DP.DPDB.ListFolder(DP.DPDB.dbSession, sFolder, Nothing)
+        Assert.Equal(meta.FullPath, found.Cast(Of imageDB.ImageMetaData).Single.FullPath)
+    End Sub
+
+    ' Catalog > Update Catalog to Current Version adds a column that an older catalog lacks to the open catalog.
+    <Fact>
+    Public Sub UpdateCatalogAddsAColumnAnOlderCatalogLacks()
+        DP.DPDB.dbSession.ExecuteNonQuery("ALTER TABLE GPS_Track_Ranges DROP COLUMN Altitude")
+        clDB.UpdateCatalog(DP.DPDB.dbSession)
+        Dim tracks As DB.DBTable = CType(XpoDefault.DataLayer.ConnectionProvider, DB.ConnectionProviderSql).GetStorageTables("GPS_Track_Ranges")(0)
+        Assert.NotNull(tracks.GetColumn("Altitude"))
     End Sub
 
     ' Tools > Travel & Return (a Pro job, tried behind its check): a file changed on both sides is not copied over

@@ -76,11 +76,12 @@ namespace DevExpress.Xpo.DB
 
         public AutoCreateOption AutoCreateOption { get; }
 
-        internal void Ensure(TableMap t)
+        // update: the table is compared with its class again, though it was already checked.
+        internal void Ensure(TableMap t, bool update = false)
         {
             lock (SyncRoot)
             {
-                if (ensured.Contains(t)) return;
+                if (ensured.Contains(t) && !update) return;
                 if (AutoCreateOption == AutoCreateOption.DatabaseAndSchema || AutoCreateOption == AutoCreateOption.SchemaOnly) CreateOrUpdate(t);
                 ensured.Add(t);
             }
