@@ -30,6 +30,8 @@ namespace DevExpress.XtraBars.Docking
 
 
         public DockPanelCollection RootPanels { get; } = new DockPanelCollection();
+        // Every panel placed by this manager, nested and hidden ones included.
+        public DockPanelCollection Panels { get; } = new DockPanelCollection();
         public DockPanelCollection HiddenPanels { get; } = new DockPanelCollection();
         public StringCollectionEx TopZIndexControls { get; } = new StringCollectionEx();
         public object Images { get; set; }
@@ -89,7 +91,12 @@ namespace DevExpress.XtraBars.Docking
         public DockPanel() { }
 
 
-        public DockManager Manager { get; internal set; }
+        DockManager manager;
+        public DockManager Manager
+        {
+            get { return manager; }
+            internal set { manager = value; if (value != null && !value.Panels.Contains(this)) value.Panels.Add(this); }
+        }
         public Guid ID { get; set; }
         public DockPanelOptions Options { get; } = new DockPanelOptions();
         public AppearanceObject Appearance { get; } = new AppearanceObject();

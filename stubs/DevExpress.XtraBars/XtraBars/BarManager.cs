@@ -1,6 +1,7 @@
 // Stands in for DevExpress.XtraBars.BarManager, Bar, BarDockControl, PopupMenu and the bar-and-docking controllers:
 // the manager turns each bar into a Windows Forms MenuStrip/ToolStrip/StatusStrip inside its dock controls, handles
-// item shortcuts and keeps a plain layout (bar visibility) in the registry or an XML file.
+// item shortcuts and keeps a plain layout (bar visibility) in the registry or an XML file, where the visibility of the
+// joined DockManager's panels goes with it.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -149,20 +150,28 @@ namespace DevExpress.XtraBars
         public void SaveToXml(string xmlFile) { SaveLayoutToXml(xmlFile); }
         public void RestoreLayoutFromXml(string xmlFile) { if (File.Exists(xmlFile)) Restore(XDocument.Load(xmlFile)); }
 
+        // The dock panels of the DockManager joined to this manager; their layout is saved with the bars'.
+        IEnumerable<Docking.DockPanel> DockPanels()
+        {
+            return (DockManager as Docking.DockManager)?.Panels ?? new Docking.DockPanelCollection();
+        }
+
         XDocument SaveLayout()
         {
             return new XDocument(new XElement("BarManagerLayout", new XAttribute("LayoutVersion", LayoutVersion ?? ""),
-                Bars.Select(b => new XElement("Bar", new XAttribute("Name", b.BarName ?? b.Text ?? ""), new XAttribute("Visible", b.Visible ? "1" : "0")))));
+                Bars.Select(b => new XElement("Bar", new XAttribute("Name", b.BarName ?? b.Text ?? ""), new XAttribute("Visible", b.Visible ? "1" : "0"))),
+                DockPanels().Select(p => new XElement("DockPanel", new XAttribute("Name", p.Name), new XAttribute("Visible", p.Visibility == Docking.DockVisibility.Visible ? "1" : "0")))));
         }
 
         void Restore(XDocument doc)
         {
             var values = doc.Root.Elements("Bar").ToDictionary(e => (string)e.Attribute("Name"), e => (string)e.Attribute("Visible"));
             values["LayoutVersion"] = (string)doc.Root.Attribute("LayoutVersion") ?? "";
-            Apply(values);
+            var panels = doc.Root.Elements("DockPanel").ToDictionary(e => (string)e.Attribute("Name"), e => (string)e.Attribute("Visible"));
+            Apply(values, panels);
         }
 
-        void Apply(Dictionary<string, string> values)
+        void Apply(Dictionary<string, string> values, Dictionary<string, string> panels = null)
         {
             string previous;
             values.TryGetValue("LayoutVersion", out previous);
@@ -174,6 +183,12 @@ namespace DevExpress.XtraBars
                 string v;
                 if (values.TryGetValue(bar.BarName ?? bar.Text ?? "", out v)) bar.Visible = v == "1";
             }
+            if (panels != null)
+                foreach (var panel in DockPanels())
+                {
+                    string v;
+                    if (panels.TryGetValue(panel.Name, out v)) panel.Visibility = v == "1" ? Docking.DockVisibility.Visible : Docking.DockVisibility.Hidden;
+                }
             if ((previous ?? "") != (LayoutVersion ?? "")) LayoutUpgrade?.Invoke(this, new LayoutUpgadeEventArgs(previous ?? ""));
         }
     }
