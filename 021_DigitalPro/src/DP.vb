@@ -1711,10 +1711,12 @@ ByVal lpFileName As String) As Integer
 
     ''' <summary>
     ''' Lower-cased path parts for case-insensitive comparisons: GetBasePath of
-    ''' "C:\Shots\IMG_01.NEF" gives "c:\shots\img_01".
+    ''' "C:\Shots\IMG_01.NEF" gives "c:\shots\img_01". Paths (GetBasePath, GetFullPath,
+    ''' GetDirectoryName) are lower-cased only where file names ignore case.
     ''' </summary>
     Friend Class LPath
         Public Shared Function GetBasePath(ByVal sFile As String) As String
+            If Path.DirectorySeparatorChar = "/"c Then Return Path.Combine(Path.GetDirectoryName(sFile), Path.GetFileNameWithoutExtension(sFile))
             Return Path.Combine(LCase(Path.GetDirectoryName(sFile)), LCase(Path.GetFileNameWithoutExtension(sFile)))
         End Function
 
@@ -1731,6 +1733,7 @@ ByVal lpFileName As String) As Integer
         End Function
 
         Public Shared Function GetDirectoryName(ByVal sFile As String) As String
+            If Path.DirectorySeparatorChar = "/"c Then Return Path.GetDirectoryName(sFile)
             Return LCase(Path.GetDirectoryName(sFile))
         End Function
 

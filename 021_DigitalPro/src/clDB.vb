@@ -665,12 +665,13 @@ Class clDB
                             bIsVerified = False
                             ' Missing folders under the shoot or submission directory are removed
                             ' without asking, but only while that base directory itself is
-                            ' reachable. The prefix is compared against the lowercased setting.
+                            ' reachable. The prefix is compared against the setting as LPath gives
+                            ' it, lowercased only where file names ignore case.
                             If (dpUtil.Files.DirectoryPathOkay(DP.dpAppSettings.sShootDir)) AndAlso
-                               LastDir.StartsWith(LCase(DP.dpAppSettings.sShootDir)) Then
+                               LastDir.StartsWith(DP.LPath.GetFullPath(DP.dpAppSettings.sShootDir)) Then
                                 resultStr = DialogResult.Yes
                             ElseIf (dpUtil.Files.DirectoryPathOkay(DP.dpAppSettings.sSubmissionDir)) AndAlso
-                                   LastDir.StartsWith(LCase(DP.dpAppSettings.sSubmissionDir)) Then
+                                   LastDir.StartsWith(DP.LPath.GetFullPath(DP.dpAppSettings.sSubmissionDir)) Then
                                 resultStr = DialogResult.Yes
                             ElseIf DP.dpIsGALNORIA() Then
                                 resultStr = DialogResult.Yes

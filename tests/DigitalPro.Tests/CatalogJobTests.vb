@@ -288,6 +288,24 @@ Public Class CatalogJobTests
         Assert.Equal(meta.FullPath, found.Cast(Of imageDB.ImageMetaData).Single.FullPath)
     End Sub
 
+    ' Catalog > Remove Orphans in a shoot folder whose path has capitals keeps the entry of an image that is there and
+    ' removes that of a deleted one.
+    <Fact>
+    Public Sub RemoveOrphansKeepsTheImagesOfAFolderWithCapitals()
+        DP.DPDB.dbSession.Delete(New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData)))
+        DP.dpAppSettings.sShootDir = NewFolder()
+        Dim sFolder As String = Path.Combine(DP.dpAppSettings.sShootDir, "Shoot C")
+        For Each sName As String In {"Gannet.JPG", "Puffin.JPG"}
+            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+            meta.FullPath = NewJpeg(sFolder, sName)
+            meta.Save()
+        Next
+        File.Delete(Path.Combine(sFolder, "Puffin.JPG"))
+        DP.DPDB.RemoveOrphans()
+        Dim left = New XPCollection(New Session(XpoDefault.DataLayer), GetType(imageDB.ImageMetaData)).Cast(Of imageDB.ImageMetaData)
+        Assert.Equal({Path.Combine(sFolder, "Gannet.JPG")}, left.Select(Function(m) m.FullPath))
+    End Sub
+
     ' Catalog > Update Catalog to Current Version adds a column that an older catalog lacks to the open catalog.
     <Fact>
     Public Sub UpdateCatalogAddsAColumnAnOlderCatalogLacks()

@@ -433,11 +433,11 @@ Public Class ctlFileCabinet
                     'Update all image records
                     Dim aryImages As DevExpress.Xpo.XPCollection = DPDB.ListFolder(DPDB.dbSession, Folder, Nothing)
                     For Each MD As imageDB.ImageMetaData In aryImages
-                        ' Every occurrence of the old folder text is replaced, and only the
-                        ' inserted part is lowercased. Example: moving "D:\Photos\Trip" to
-                        ' "E:\Archive" turns "D:\Photos\Trip\IMG1.JPG" into
-                        ' "e:\archive\trip\IMG1.JPG".
-                        Dim newFullPath As String = Replace(MD.FullPath, Folder, LCase(IO.Path.Combine(fPath, System.IO.Path.GetFileName(Folder))))
+                        ' Every occurrence of the old folder text is replaced, and SetFullPath
+                        ' lowercases the path only where file names ignore case. Example: moving
+                        ' "D:\Photos\Trip" to "E:\Archive" turns "D:\Photos\Trip\IMG1.JPG" into
+                        ' "e:\archive\trip\img1.jpg"; on Linux the path keeps its case.
+                        Dim newFullPath As String = Replace(MD.FullPath, Folder, IO.Path.Combine(fPath, System.IO.Path.GetFileName(Folder)))
                         If Not newFullPath = "" Then
                             MD.SetFullPath(newFullPath)
                             MD.MetaSafeSave(True) 'resave to database
