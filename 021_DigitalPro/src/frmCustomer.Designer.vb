@@ -17,7 +17,7 @@ Partial Class frmCustomer
     Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
-    'It can be modified using the Windows Form Designer.  
+    'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     Friend WithEvents lstCustomers As System.Windows.Forms.ListBox
     Friend WithEvents lblOrganizationName As System.Windows.Forms.Label

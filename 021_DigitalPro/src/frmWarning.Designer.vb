@@ -17,7 +17,7 @@ Partial Class frmWarning
     Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
-    'It can be modified using the Windows Form Designer.  
+    'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     Friend WithEvents lblMessage As System.Windows.Forms.Label
     Friend WithEvents chkDontShow As DevExpress.XtraEditors.CheckEdit
