@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Linq;
 using BrowserBackupPlugin.BrowserFunktions;
-using Commons.DataManager.BrowserTypeFinder;
 using ICSharpCode.SharpZipLib.Zip;
 using Xunit;
 
@@ -19,6 +18,7 @@ namespace BrowserTools2.Tests
         static FirefoxBackupTests()
         {
             Environment.SetEnvironmentVariable("HOME", Home);
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Home, ".config"));
         }
 
         // Firefox keeps bookmarks and history in one file, places.sqlite: the backup packs it once and leaves it in
@@ -26,7 +26,7 @@ namespace BrowserTools2.Tests
         [Fact]
         public void BackupPacksPlacesOnceAndKeepsIt()
         {
-            string profile = Path.Combine(BrowserFinder.GetFirefoxDataPath(), "q1w2e3.default");
+            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
             Directory.CreateDirectory(profile);
             string places = Path.Combine(profile, "places.sqlite");
             File.WriteAllText(places, "bookmarks and history");

@@ -25,7 +25,7 @@ namespace BrowserBackupPlugin.BrowserFunktions
     {
         protected readonly string profilesPath;
 
-        public FireFox2() : this(Path.DirectorySeparatorChar == '\\' ? Path.Combine(BrowserFinder.GetFirefoxDataPath(), "Profiles") : BrowserFinder.GetFirefoxDataPath())
+        public FireFox2() : this(Path.Combine(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla"), "Firefox"), "Profiles"))
         {
             CurrentBrowserName = browserNames.Browsername.FireFox.ToString();
             SetFiles("bookmarks.html", "history.dat", "cookies.txt", "signons*.txt;key3.db", "cert8.db", "formhistory.dat");
@@ -76,7 +76,7 @@ namespace BrowserBackupPlugin.BrowserFunktions
 
     public class FireFox3 : FireFox2
     {
-        public FireFox3() : this(Path.DirectorySeparatorChar == '\\' ? Path.Combine(BrowserFinder.GetFirefoxDataPath(), "Profiles") : BrowserFinder.GetFirefoxDataPath())
+        public FireFox3() : this(Path.Combine(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla"), "Firefox"), "Profiles"))
         {
             CurrentBrowserName = browserNames.Browsername.FireFox3.ToString();
         }

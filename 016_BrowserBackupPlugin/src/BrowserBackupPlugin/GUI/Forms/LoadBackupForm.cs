@@ -81,6 +81,7 @@ namespace BrowserBackupPlugin.GUI.Forms
                 lblBrowser.Text = StaticLanguageManager.language.GetEntry("_RestoreMenuBrowser");
                 lblCreationDatum.Text = StaticLanguageManager.language.GetEntry("_RestoreMenuDate");
                 lblComment.Text = StaticLanguageManager.language.GetEntry("_RestoreMenuComment");
+                lblFirefoxProfile.Text = StaticLanguageManager.language.GetEntry("_BackupProfile");
                 btnSelectPath.Text = StaticLanguageManager.language.GetEntry("_RestoreMenuRestore");
                 btnCancel.Text = StaticLanguageManager.language.GetEntry("_RestoreMenuCancel");
 
