@@ -195,8 +195,11 @@ namespace Atalasoft.Imaging
         public void Save(string fileName, ImageEncoder encoder, ProgressEventHandler progress)
         {
             // Readers may open the file meanwhile, as Windows lets them (021's paint thread reads the preview cache while it is
-            // written); Mono refuses every reader of a write-only handle that shares reading alone.
-            using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)) encoder.Save(fs, this, progress);
+            // written); Mono refuses every reader of a write-only handle that shares reading alone. The file is made only
+            // once the encoding is done, so such a reader finds no empty file.
+            var encoded = new MemoryStream();
+            encoder.Save(encoded, this, progress);
+            using (var fs = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)) encoded.WriteTo(fs);
         }
 
         public void Dispose()
