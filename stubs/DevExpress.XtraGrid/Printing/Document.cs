@@ -32,7 +32,6 @@ namespace DevExpress.XtraPrinting
 
     internal class PrintTable
     {
-        public string Title;
         public string[] Headers;
         public List<string[]> Rows = new List<string[]>();
     }
@@ -76,7 +75,6 @@ namespace DevExpress.XtraPrinting
             int n = Math.Max(1, t.Headers.Length);
             float w = Width / n, h = 18;
             if (Y > 0 && Y % Usable != 0) Y += h;
-            if (!string.IsNullOrEmpty(t.Title)) { Place(new DocItem { Rect = new RectangleF(0, 0, Width, h), Text = t.Title, Font = HeadFont }, Y); Y += h; }
             AddRow(t.Headers, w, h, HeadFont);
             foreach (var r in t.Rows) AddRow(r, w, h, BodyFont);
         }
@@ -135,7 +133,6 @@ namespace DevExpress.XtraPrinting
         {
             foreach (var t in Tables)
             {
-                if (!string.IsNullOrEmpty(t.Title)) yield return new[] { t.Title };
                 yield return t.Headers;
                 foreach (var r in t.Rows) yield return r;
             }
@@ -154,7 +151,6 @@ namespace DevExpress.XtraPrinting
             var sb = new StringBuilder("<html><head><meta charset=\"utf-8\"></head><body>\n");
             foreach (var t in Tables)
             {
-                if (!string.IsNullOrEmpty(t.Title)) sb.Append("<h3>").Append(WebUtility.HtmlEncode(t.Title)).Append("</h3>\n");
                 sb.Append("<table border=\"1\" cellspacing=\"0\">\n<tr>");
                 foreach (var h in t.Headers) sb.Append("<th>").Append(WebUtility.HtmlEncode(h)).Append("</th>");
                 sb.Append("</tr>\n");

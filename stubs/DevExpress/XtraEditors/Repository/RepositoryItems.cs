@@ -174,7 +174,6 @@ namespace DevExpress.XtraEditors.Repository
         {
             if (ListSource.ValuesEqual(value, true)) return CheckState.Checked;
             if (ListSource.ValuesEqual(value, false)) return CheckState.Unchecked;
-            if (value is bool b) return b ? CheckState.Checked : CheckState.Unchecked;
             return AllowGrayed ? CheckState.Indeterminate : CheckState.Unchecked;
         }
         public object GetValueByState(CheckState state)
