@@ -1715,9 +1715,14 @@ ByVal lpFileName As String) As Integer
     ''' GetDirectoryName) are lower-cased only where file names ignore case.
     ''' </summary>
     Friend Class LPath
+        ' sPath lower-cased where file names ignore case; as it is where they keep it, so it still opens the file.
+        Public Shared Function FileCase(ByVal sPath As String) As String
+            If Path.DirectorySeparatorChar = "/"c Then Return sPath
+            Return LCase(sPath)
+        End Function
+
         Public Shared Function GetBasePath(ByVal sFile As String) As String
-            If Path.DirectorySeparatorChar = "/"c Then Return Path.Combine(Path.GetDirectoryName(sFile), Path.GetFileNameWithoutExtension(sFile))
-            Return Path.Combine(LCase(Path.GetDirectoryName(sFile)), LCase(Path.GetFileNameWithoutExtension(sFile)))
+            Return Path.Combine(FileCase(Path.GetDirectoryName(sFile)), FileCase(Path.GetFileNameWithoutExtension(sFile)))
         End Function
 
         Public Shared Function GetFileName(ByVal sFile As String) As String
@@ -1728,13 +1733,11 @@ ByVal lpFileName As String) As Integer
             If sFile Is Nothing OrElse sFile = "" Then Return ""
             ' Resolves a relative path against the current directory. Empty or Nothing returns
             ' "". Lower-cased only where file names ignore case, so the path still opens the file.
-            If Path.DirectorySeparatorChar = "/"c Then Return Trim(Path.GetFullPath(sFile))
-            Return LCase(Trim(Path.GetFullPath(sFile)))
+            Return FileCase(Trim(Path.GetFullPath(sFile)))
         End Function
 
         Public Shared Function GetDirectoryName(ByVal sFile As String) As String
-            If Path.DirectorySeparatorChar = "/"c Then Return Path.GetDirectoryName(sFile)
-            Return LCase(Path.GetDirectoryName(sFile))
+            Return FileCase(Path.GetDirectoryName(sFile))
         End Function
 
         Public Shared Function GetExtension(ByVal sFile As String) As String

@@ -197,7 +197,7 @@ Class clDB
     ''' matched. An empty or Nothing value makes Asc fail on an empty string and throws.
     ''' </summary>
     Friend Shared Function FastLikeOperator(FieldName As String, FieldValue As String) As GroupOperator
-        If Path.DirectorySeparatorChar <> "/"c Then FieldValue = LCase(FieldValue)
+        FieldValue = DP.LPath.FileCase(FieldValue)
         Dim endValue As String = Nothing
         Dim nextChar As String = Chr(Asc(Right(FieldValue, 1)) + 1)
         endValue = Left(FieldValue, Len(FieldValue) - 1) & nextChar

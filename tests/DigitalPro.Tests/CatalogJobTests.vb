@@ -24,6 +24,28 @@ Public Class CatalogJobTests
         Return Path.Combine(Path.GetTempPath(), "DP " & Guid.NewGuid.ToString("N"))
     End Function
 
+    ' The Load Card wizard's Next button takes the destination page, with no message box.
+    Private Shared Sub PassDestination(ByVal wizard As frmLoadCard)
+        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
+        Assert.Empty(LicenceAndImageTests.Answering(AddressOf NextButton(wizard).PerformClick))
+    End Sub
+
+    ' Runs the wizard's transfer page until the Complete page shows, then closes the wizard.
+    Private Shared Sub TransferAndClose(ByVal wizard As frmLoadCard)
+        wizard.wizLoadCard.SelectedPage = wizard.pgTransfer
+        NextButton(wizard).PerformClick()
+        For i As Integer = 1 To 600
+            If wizard.wizLoadCard.SelectedPage Is wizard.pgComplete Then Exit For
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Next
+        wizard.Close()
+    End Sub
+
+    Private Shared Function NextButton(ByVal wizard As frmLoadCard) As Windows.Forms.Button
+        Return wizard.wizLoadCard.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "Next >")
+    End Function
+
     ' Answers the message boxes that come up next, in turn, with the buttons named.
     Friend Shared Sub Answer(ByVal ParamArray buttons As String())
         Dim pending As New Queue(Of String)(buttons)
@@ -191,17 +213,8 @@ Public Class CatalogJobTests
         wizard.SystemDrives.SetPath(sCard)
         wizard.btnSelectFolders.PerformClick()
         wizard.DeviceFolders.Nodes(0).Checked = True
-        Dim nextButton As Windows.Forms.Button = wizard.wizLoadCard.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "Next >")
-        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
-        Assert.Empty(LicenceAndImageTests.Answering(AddressOf nextButton.PerformClick))
-        wizard.wizLoadCard.SelectedPage = wizard.pgTransfer
-        nextButton.PerformClick()
-        For i As Integer = 1 To 600
-            If wizard.wizLoadCard.SelectedPage Is wizard.pgComplete Then Exit For
-            Windows.Forms.Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Next
-        wizard.Close()
+        PassDestination(wizard)
+        TransferAndClose(wizard)
         Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sShootDir, "Harbour", "IMG_0001.JPG")))
     End Sub
 
@@ -218,18 +231,9 @@ Public Class CatalogJobTests
         wizard.SystemDrives.SetPath(sCard)
         wizard.chkCopyImages.Checked = True
         wizard.txtNewShootName.Text = "Card"
-        Dim nextButton As Windows.Forms.Button = wizard.wizLoadCard.Controls.OfType(Of Windows.Forms.Button).Single(Function(b) b.Text = "Next >")
-        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
-        Assert.Empty(LicenceAndImageTests.Answering(AddressOf nextButton.PerformClick))
+        PassDestination(wizard)
         Assert.Equal(sCard, wizard.DriveLetterFirst())
-        wizard.wizLoadCard.SelectedPage = wizard.pgTransfer
-        nextButton.PerformClick()
-        For i As Integer = 1 To 600
-            If wizard.wizLoadCard.SelectedPage Is wizard.pgComplete Then Exit For
-            Windows.Forms.Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Next
-        wizard.Close()
+        TransferAndClose(wizard)
         Assert.Equal({"IMG_0001.JPG"}, Directory.GetFiles(Path.Combine(DP.dpAppSettings.sShootDir, "Card")).Select(AddressOf Path.GetFileName))
     End Sub
 
