@@ -25,7 +25,15 @@ namespace BrowserBackupPlugin.BrowserFunktions
     {
         protected readonly string profilesPath;
 
-        public FireFox2() : this(Path.Combine(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla"), "Firefox"), "Profiles"))
+        /// <summary>
+        /// The program's own place of the Firefox profiles, where Commons' UserProfileFinder finds them.
+        /// </summary>
+        protected static string FirefoxProfilesPath
+        {
+            get { return Path.Combine(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla"), "Firefox"), "Profiles"); }
+        }
+
+        public FireFox2() : this(FirefoxProfilesPath)
         {
             CurrentBrowserName = browserNames.Browsername.FireFox.ToString();
             SetFiles("bookmarks.html", "history.dat", "cookies.txt", "signons*.txt;key3.db", "cert8.db", "formhistory.dat");
@@ -76,7 +84,7 @@ namespace BrowserBackupPlugin.BrowserFunktions
 
     public class FireFox3 : FireFox2
     {
-        public FireFox3() : this(Path.Combine(Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla"), "Firefox"), "Profiles"))
+        public FireFox3() : this(FirefoxProfilesPath)
         {
             CurrentBrowserName = browserNames.Browsername.FireFox3.ToString();
         }
