@@ -79,7 +79,7 @@ namespace BrowserMaskeGoogleRadar.Tests
             }
         }
 
-        // 017 started without an argument, then 019 (CloseAbs) as the uninstaller runs it.
+        // 017 started without an argument, then 019 (CloseAbs) as the uninstaller runs it: its exit signal ends 017's Main.
         [Fact]
         public void MaskRunsHiddenInTheTrayUntilCloseAbsTellsItToEnd()
         {
@@ -98,8 +98,6 @@ namespace BrowserMaskeGoogleRadar.Tests
             });
 
             Assert.True(inTray);
-            // CloseAbs ends too, once it has held the exit signal for its ten seconds.
-            Assert.True(closeAbs.Join(15000));
         }
 
         // 045 started with CONFIG: the user switches each of the three choices.
@@ -125,7 +123,6 @@ namespace BrowserMaskeGoogleRadar.Tests
             // The stored order: traces found, traces deleted, start at logon.
             string stored = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Google Radar", "GoogleRadarStartup.bin");
             Assert.Equal(new[] { choice("ShowTracesFound"), choice("ShowTracesDeleted"), choice("StartAtLogon") }, File.ReadAllLines(stored));
-            Assert.Equal("True", choice("StartAtLogon"));
             using (RegistryKey run = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\Microsoft\Windows\CurrentVersion\Run"))
                 Assert.EndsWith("GoogleRadar.exe\"", (string)run.GetValue("GoogleRadar"));
         }

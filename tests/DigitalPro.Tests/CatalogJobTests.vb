@@ -98,16 +98,18 @@ Public Class CatalogJobTests
         Assert.All(lines, Sub(l) Assert.Contains(Today.ToShortDateString & vbTab & "Spring sale" & vbTab & "Sale" & vbTab & "Harbor Press", l))
     End Sub
 
-    ' The finder's report export (frmReport over the images found) carries each image's title and capture date, and a
-    ' caption edited in the finder's grid is stored.
+    ' The finder's report export (frmReport over the images found) lists each image once, with its title and capture
+    ' date, also over more than one page; a caption edited in the finder's grid is stored.
     <Fact>
     Public Sub FinderExportCarriesTitlesAndDates()
         DP.dpAppSettings.sPreviewDir = Directory.CreateDirectory(Path.Combine(NewFolder(), "Previews")).FullName
-        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
-        meta.FullPath = "/finder/kestrel.jpg"
-        meta.FileTitle = "kestrel.jpg"
-        meta.CaptureDate = #6/2/2011 8:15:00 AM#
-        meta.Save()
+        For i As Integer = 1 To 11
+            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+            meta.FullPath = "/finder/kestrel" & i & ".jpg"
+            meta.FileTitle = "kestrel" & i & ".jpg"
+            meta.CaptureDate = #6/2/2011 8:15:00 AM#
+            meta.Save()
+        Next
         Dim finder As New frmFindImage
         finder.init()
         finder.Show()
@@ -121,35 +123,11 @@ Public Class CatalogJobTests
         Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
         rpt.ExportToText(sText)
         finder.Close()
-        Assert.Contains("kestrel.jpg" & vbTab & #6/2/2011 8:15:00 AM#.ToString, File.ReadAllText(sText))
-        DP.DPDB.dbSession.Reload(meta)
-        Assert.Equal("Kestrel hovering", meta.IPTC.Caption)
-    End Sub
-
-    ' A finder report over more than one page lists each image found once.
-    <Fact>
-    Public Sub FinderReportOverPagesListsEachImageOnce()
-        DP.dpAppSettings.sPreviewDir = Directory.CreateDirectory(Path.Combine(NewFolder(), "Previews")).FullName
-        For i As Integer = 1 To 11
-            Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
-            meta.FullPath = "/pages/plover" & i & ".jpg"
-            meta.FileTitle = "plover" & i & ".jpg"
-            meta.Save()
-        Next
-        Dim finder As New frmFindImage
-        finder.init()
-        finder.Show()
-        finder.btnClear.PerformClick()
-        finder.txtInFileName.Text = "plover"
-        finder.btnFind.PerformClick()
-        Dim rpt As New frmReport
-        rpt.init(finder.gridImagesControl.DataSource, "Image Report")
-        Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".txt")
-        rpt.ExportToText(sText)
-        finder.Close()
-        Dim titles = File.ReadAllLines(sText).Where(Function(l) l.StartsWith("plover")).Select(Function(l) l.Split(vbTab)(0)).ToList
-        Assert.Equal(11, titles.Distinct.Count)
-        Assert.Equal(11, titles.Count)
+        Dim listed = File.ReadAllLines(sText).Where(Function(l) l.StartsWith("kestrel")).Select(Function(l) String.Join(vbTab, l.Split(vbTab).Take(2)))
+        Assert.Equal(Enumerable.Range(1, 11).Select(Function(i) "kestrel" & i & ".jpg" & vbTab & #6/2/2011 8:15:00 AM#.ToString).OrderBy(Function(l) l), listed.OrderBy(Function(l) l))
+        Dim edited As imageDB.ImageMetaData = found(0)
+        DP.DPDB.dbSession.Reload(edited)
+        Assert.Equal("Kestrel hovering", edited.IPTC.Caption)
     End Sub
 
     ' Catalog > Compact: after rows are deleted, the catalog file is smaller and still opens.

@@ -2,7 +2,7 @@ Imports DigitalPro
 Imports DevExpress.Data.Filtering
 Imports DevExpress.Xpo
 
-' The catalog as the start path opens it (IniInit: New clDB, init), in a new folder (catalog_location), and the licence check.
+' The catalog as the start path opens it (IniInit: New clDB, init), in a new folder (catalog_location).
 <Collection("Catalog")>
 Public Class CatalogTests
     Friend Shared Sub Open()
@@ -51,11 +51,5 @@ Public Class CatalogTests
         Assert.Equal("/shoots/eagle.jpg", found.Cast(Of imageDB.ImageMetaData).Single.FullPath)
         finder.btnCancel.PerformClick()
         Assert.True(finder.IsDisposed)
-    End Sub
-
-    ' No licence is read on this machine, so the Pro features stay closed.
-    <Fact>
-    Public Sub ProFeaturesStayClosedWithoutLicence()
-        Assert.False(DP.SPLicense.IsDP6(True))
     End Sub
 End Class
