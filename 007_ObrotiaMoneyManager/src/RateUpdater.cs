@@ -17,7 +17,7 @@ namespace Obrotia.MoneyManager
   internal class RateUpdater
   {
     /// <summary>Address of the rates service, {0} the base currency: the app setting RatesURL.</summary>
-    internal static string updateUrl = ConfigurationManager.AppSettings["RatesURL"] ?? "http://127.0.0.1/latest?base={0}";
+    internal static string updateUrl = ConfigurationManager.AppSettings["RatesURL"];
 
     public static Dictionary<string, double> DownloadRates(string currency, List<string> codes)
     {

@@ -1,5 +1,6 @@
 // Stand-in for the maker's update server: answers the update checks with the newest versions of a data file,
-// over HTTP on 127.0.0.1.
+// the exchange-rate download with the rates of rates.ini and the newsletter sign-up (into newsletter.txt), over HTTP
+// on 127.0.0.1.
 using System;
 
 namespace UpdateServer

@@ -2,6 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
@@ -12,6 +14,7 @@ using Obrotia.MoneyManager;
 using Obrotia.MoneyManager.BO;
 using Obrotia.MoneyManager.DAL;
 using Obrotia.MoneyManager.OnlineBanking;
+using VersionServer = UpdateServer.VersionServer;
 using Xunit;
 
 namespace MoneyManagerApp.Tests
@@ -98,11 +101,17 @@ namespace MoneyManagerApp.Tests
         [Fact]
         public void RatesDownloadedAtTheStartAreStoredForTheCurrenciesListed()
         {
-            string file = Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests", "rates.json");
-            // Eleven listed currencies (a download of fewer keeps the stored rates) and gold, which the program doesn't list.
-            File.WriteAllText(file, "{\"base\":\"USD\",\"date\":\"2024-01-02\",\"rates\":{\"AUD\":1.47,\"BGN\":1.78,\"BRL\":4.9,\"CAD\":1.33," +
-                "\"CHF\":0.85,\"CNY\":7.1,\"CZK\":22.4,\"DKK\":6.8,\"EUR\":0.91,\"GBP\":0.79,\"JPY\":141.5,\"XAU\":0.0005}}");
-            RateUpdater.updateUrl = new Uri(file).AbsoluteUri;
+            // The stand-in rates service (stubs/UpdateServer) on a free port, with rates.ini beside its data file: eleven
+            // listed currencies (a download of fewer keeps the stored rates) and gold, which the program doesn't list.
+            string folder = Path.Combine(Path.GetTempPath(), "MoneyManagerApp.Tests");
+            File.WriteAllText(Path.Combine(folder, "rates.ini"), "[USD]\nAUD=1.47\nBGN=1.78\nBRL=4.9\nCAD=1.33\nCHF=0.85\nCNY=7.1\n" +
+                "CZK=22.4\nDKK=6.8\nEUR=0.91\nGBP=0.79\nJPY=141.5\nXAU=0.0005\n");
+            TcpListener port = new TcpListener(IPAddress.Loopback, 0);
+            port.Start();
+            int number = ((IPEndPoint)port.LocalEndpoint).Port;
+            port.Stop();
+            VersionServer server = new VersionServer(Path.Combine(folder, "updates.ini"), number);
+            RateUpdater.updateUrl = server.Url + "rates?base={0}";
             try
             {
                 // As the program does at its start.
@@ -126,6 +135,7 @@ namespace MoneyManagerApp.Tests
             }
             finally
             {
+                server.Dispose();
                 File.Delete(Config.RatingsFile);
             }
         }
