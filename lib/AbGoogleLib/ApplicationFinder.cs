@@ -26,6 +26,8 @@ namespace AbGoogleLib
                 case GoogleApplicationType.UPDATE:
                 case GoogleApplicationType.UPDATE_SERVICE: return GOOGLE_KEY + @"\Update";
                 case GoogleApplicationType.TALK: return GOOGLE_KEY + @"\Google Talk";
+                case GoogleApplicationType.SEARCH_APP: return GOOGLE_KEY + @"\Google Search App";
+                case GoogleApplicationType.SKETCHUP: return GOOGLE_KEY + @"\Google SketchUp";
                 default: return null;
             }
         }

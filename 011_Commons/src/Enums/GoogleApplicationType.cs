@@ -13,6 +13,8 @@ namespace Commons.Enums {
         TOOLBAR_IE,
         TOOLBAR,
         PICASA,
-        TALK
+        TALK,
+        SEARCH_APP,
+        SKETCHUP
     }
 }

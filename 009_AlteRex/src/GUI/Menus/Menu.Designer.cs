@@ -42,7 +42,7 @@ namespace AlteRex.GUI.Menus
             tabControl.SelectedPageChanged += tabControl_SelectedPageChanged;
 
             // Overview
-            tabOverview = Page();
+            tabOverview = Page("Overview");
             headlineBrowserSecurityStatus = Headline(tabOverview);
             xtraScrollableControl1 = new XtraScrollableControl { Dock = DockStyle.Fill };
             tabOverview.Controls.Add(xtraScrollableControl1);
@@ -83,7 +83,7 @@ namespace AlteRex.GUI.Menus
             groupInstalledApps.Controls.Add(googleApplicationSummary1);
 
             // Chrome settings
-            tabGoogleChrome = Page();
+            tabGoogleChrome = Page("Google Chrome");
             headlineControlCH = Headline(tabGoogleChrome);
             agsInfoControlChrome = Info(tabGoogleChrome);
             groupBrowserOptionsCh = Group(tabGoogleChrome, 0);
@@ -97,7 +97,7 @@ namespace AlteRex.GUI.Menus
             featureStatusControl25 = Feature(groupBrowserOptionsCh, SetChromeDnsPrefetch, ShowDnsPrefetchInfo);
 
             // Chrome cleanup
-            tabChromeCleanup = Page();
+            tabChromeCleanup = Page("Chrome cleanup");
             headlineControl6 = Headline(tabChromeCleanup);
             agsInfoControlChromeClean = Info(tabChromeCleanup);
             groupControl6 = Group(tabChromeCleanup, 0);
@@ -107,7 +107,7 @@ namespace AlteRex.GUI.Menus
             featureStatusControlChromeCookies = Feature(groupControl6, ManageChromeCookies, ShowChromeCookiesInfo);
 
             // Google Desktop
-            tabPageGoogleDesktop = Page();
+            tabPageGoogleDesktop = Page("Google Desktop");
             headlineControl1 = Headline(tabPageGoogleDesktop);
             agsInfoControlDesktop = Info(tabPageGoogleDesktop);
             groupControl1 = Group(tabPageGoogleDesktop, 0);
@@ -120,7 +120,7 @@ namespace AlteRex.GUI.Menus
             groupControl1.Controls.Add(lblGDesktopFFIEHint);
 
             // Google Earth
-            tabPageGoogleEarth = Page();
+            tabPageGoogleEarth = Page("Google Earth");
             headlineControl2 = Headline(tabPageGoogleEarth);
             agsInfoControlEarth = Info(tabPageGoogleEarth);
             groupControl2 = Group(tabPageGoogleEarth, 0);
@@ -130,7 +130,7 @@ namespace AlteRex.GUI.Menus
             featureStatusControl15 = Feature(groupControl2, CleanEarthCache, ShowEarthCacheInfo);
 
             // Google Toolbar
-            tabPageGoogleToolbar = Page();
+            tabPageGoogleToolbar = Page("Google Toolbar");
             headlineControl3 = Headline(tabPageGoogleToolbar);
             agsInfoControlToolbar = Info(tabPageGoogleToolbar);
             groupControl3 = Group(tabPageGoogleToolbar, 0);
@@ -143,7 +143,7 @@ namespace AlteRex.GUI.Menus
             featureStatusControl18 = Feature(groupControl3, featureStatusControl18_ControlClickedEvent, ShowToolbarSuggestInfo);
 
             // Google Update
-            tabPageGoogleUpdate = Page();
+            tabPageGoogleUpdate = Page("Google Update");
             headlineControl4 = Headline(tabPageGoogleUpdate);
             agsInfoControlUpdate = Info(tabPageGoogleUpdate);
             groupControl4 = Group(tabPageGoogleUpdate, 0);
@@ -153,14 +153,14 @@ namespace AlteRex.GUI.Menus
             featureStatusControl30 = Feature(groupControl4, SetGUpdateAutoupdate, ShowGUpdateAutoupdateInfo);
 
             // Picasa
-            tabPageGooglePicasa = Page();
+            tabPageGooglePicasa = Page("Google Picasa");
             headlineControl5 = Headline(tabPageGooglePicasa);
             agsInfoControlPicasa = Info(tabPageGooglePicasa);
             groupControl5 = Group(tabPageGooglePicasa, 0);
             featureStatusControl22 = Feature(groupControl5, CleanPicasaCache, ShowPicasaCacheInfo);
 
             // Tracking cookies
-            tabPageGoogleCookies = Page();
+            tabPageGoogleCookies = Page("Tracking cookies");
             headlineControl7 = Headline(tabPageGoogleCookies);
             groupControl7 = Group(tabPageGoogleCookies, 160);
             featureStatusControl24 = Feature(groupControl7, featureStatusControl24_ControlClickedEvent, null);
@@ -188,7 +188,7 @@ namespace AlteRex.GUI.Menus
             groupControlCookies.Controls.Add(abList1);
 
             // YouTube cookies
-            tabYoutube = Page();
+            tabYoutube = Page("YouTube");
             headlineControlYoutube = Headline(tabYoutube);
             groupControlYoutubeCookiesOptions = Group(tabYoutube, 160);
             panel3 = new Panel { Dock = DockStyle.Top, Height = 80 };
@@ -212,12 +212,12 @@ namespace AlteRex.GUI.Menus
             groupControlYotubeCookies.Controls.Add(abList2);
 
             // Google Analytics and Street View
-            tabGoogleAnalytics = Page();
+            tabGoogleAnalytics = Page("Google Analytics");
             headlineControl8 = Headline(tabGoogleAnalytics);
             googleAnalyticsUserControl1 = new GoogleAnalyticsUserControl { Dock = DockStyle.Fill };
             tabGoogleAnalytics.Controls.Add(googleAnalyticsUserControl1);
             googleAnalyticsUserControl1.BringToFront();
-            tabStreetView = Page();
+            tabStreetView = Page("Street View");
             headlineControl9 = Headline(tabStreetView);
             googleStreetViewUserControl1 = new GoogleStreetViewUserControl { Dock = DockStyle.Fill };
             tabStreetView.Controls.Add(googleStreetViewUserControl1);
@@ -236,9 +236,9 @@ namespace AlteRex.GUI.Menus
             ResumeLayout(false);
         }
 
-        private static XtraTabPage Page()
+        private static XtraTabPage Page(string title)
         {
-            return new XtraTabPage();
+            return new XtraTabPage { Text = title };
         }
 
         private static Commons.GUI.HeadlineControl Headline(Control page)

@@ -25,6 +25,8 @@ namespace AlteRex.GUIlogic.Helpers
                 case GoogleApplicationType.TOOLBAR: return"Google Toolbar";
                 case GoogleApplicationType.UPDATE: return "Google Update";
                 case GoogleApplicationType.UPDATE_SERVICE: return "Google Update Service";
+                case GoogleApplicationType.SEARCH_APP: return "Google Search App";
+                case GoogleApplicationType.SKETCHUP: return "Google SketchUp";
                 default:
                     // Empty string, not null, so callers can concatenate or display the result
                     // without a null check.

@@ -127,14 +127,15 @@ namespace BrowserLibs.Settings.GoogleChorme
         }
 
         /// <summary>
-        /// True when the JSON file holds the setting with a value in it.
+        /// True when the JSON file holds the setting with a value in it: a plain value that is not
+        /// empty, or a list or object with items.
         /// </summary>
         public static bool HasItems(string file, string path)
         {
             if (!File.Exists(file))
                 return false;
             JToken token = JObject.Parse(File.ReadAllText(file)).SelectToken(path);
-            return token != null && token.HasValues;
+            return token != null && (token is JValue ? token.ToString() != "" : token.HasValues);
         }
 
         public static void Remove(string path)

@@ -38,8 +38,8 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			{
 				GoogleApplicationType.CHROME,
 				GoogleApplicationType.EARTH,
-				GoogleApplicationType.UNDEFINED,
-				GoogleApplicationType.UNDEFINED,
+				GoogleApplicationType.SEARCH_APP,
+				GoogleApplicationType.SKETCHUP,
 				GoogleApplicationType.TALK,
 				GoogleApplicationType.TOOLBAR_IE
 			};
