@@ -172,7 +172,7 @@ namespace SchedulingPlugin.GUI.Controls
 
         private void SetupUserProfiles(TimingPoint point)
         {
-            string firefox = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\\Mozilla\\Firefox";
+            string firefox = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\\Mozilla\\Firefox\\Profiles";
             string netscape = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) + "\\Mozilla\\Profiles";
             List<String> firefoxProfiles = UserProfileFinder.GetProfiles(firefox);
             List<String> netscapeProfiles = UserProfileFinder.GetProfiles(netscape);
