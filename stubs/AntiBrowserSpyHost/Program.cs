@@ -36,8 +36,7 @@ namespace AntiBrowserSpyHost
             Text = Commons.StaticSettingsKeeper.Settings.ApplicationName;
             Controls.Add(pages);
             Controls.Add(entries);
-            Control welcomePage = new WelcomePage();
-            ClientSize = new Size(entries.Width + welcomePage.Width, welcomePage.Height);
+            Control welcomePage = null;
             AddEntry(StaticLanguageManager.language.GetEntry("StartPage_Title"), true, () => ShowPages(null, welcomePage));
 
             var plugins = new List<IGenericPlugin> { new AlteRex.Plugin(), new SchedulingPlugin.Plugin(), new BrowserBackupPlugin.Plugin(), new BrowserMaskPlugin.Plugin() };
@@ -52,6 +51,9 @@ namespace AntiBrowserSpyHost
                 IGenericPlugin chosen = plugin;
                 AddEntry(plugin.DisplayedPluginName, plugin.PluginEnabled, () => ShowPlugin(chosen));
             }
+            // The start page's tiles read what the plug-ins and their scheduling options set up.
+            welcomePage = new WelcomePage();
+            ClientSize = new Size(entries.Width + welcomePage.Width, welcomePage.Height);
             ShowPages(null, welcomePage);
         }
 
