@@ -41,6 +41,8 @@ namespace Commons.DataManager
         /// </summary>
         public static event Action<int> OverallStatusChanged;
 
+        public static void InvokeOverallStatusChanged(int percent) { if (OverallStatusChanged != null) OverallStatusChanged(percent); }
+
         /// <summary>
         /// A beta build carries "beta" in its informational version.
         /// </summary>

@@ -190,6 +190,7 @@ namespace AlteRex.GUI.Menus
                         // both kinds present shows 60. The clamp above keeps the value from going
                         // below 0.
                         abGaugeControl1.Percent = progress;
+                        StaticDataManager.InvokeOverallStatusChanged(progress);
 
                         #endregion
 
