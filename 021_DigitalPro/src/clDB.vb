@@ -190,14 +190,14 @@ Class clDB
 
     ''' <summary>
     ''' Builds a prefix search as a range instead of LIKE so the store can use an index on the
-    ''' field. The value is lowercased where file names ignore case, as the stored paths are
-    ''' (DP.LPath.GetFullPath), and its last character is bumped by one to form the upper
-    ''' bound, e.g. "c:\shoots" gives the range "c:\shoots" &lt; FullPath &lt; "c:\shoott", which
-    ''' also covers every subfolder. Greater is strict, so a row equal to the value itself is not
-    ''' matched. An empty or Nothing value makes Asc fail on an empty string and throws.
+    ''' field. The value, a folder, ends in one separator and is lowercased where file names ignore
+    ''' case, as the stored paths are (DP.LPath.GetFullPath), and its last character is bumped by one
+    ''' to form the upper bound, e.g. "c:\shoots" gives the range "c:\shoots\" &lt; FullPath &lt;
+    ''' "c:\shoots]", which covers the folder and every subfolder but no sibling "c:\shootsold".
+    ''' Greater is strict, so a row equal to the folder itself is not matched.
     ''' </summary>
     Friend Shared Function FastLikeOperator(FieldName As String, FieldValue As String) As GroupOperator
-        FieldValue = DP.LPath.FileCase(FieldValue)
+        FieldValue = DP.LPath.FileCase(FieldValue.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar)
         Dim endValue As String = Nothing
         Dim nextChar As String = Chr(Asc(Right(FieldValue, 1)) + 1)
         endValue = Left(FieldValue, Len(FieldValue) - 1) & nextChar

@@ -260,11 +260,12 @@ Partial Friend Class clImgView
         ' records from imageIndex to the end are checked.
         For index As Integer = pImages.Count - 1 To imageIndex Step -1
             pMeta = pImages.Object(index)
-            ' A record is dropped when its file sits in another directory or no longer exists. It
-            ' leaves the collection first and is then deleted.
+            ' A record leaves the collection when its file sits in another directory (a subfolder)
+            ' or no longer exists; only in the latter case is it then deleted.
             If Not New IO.FileInfo(pMeta.FullPath).Directory.FullName = dir OrElse Not IO.File.Exists(pMeta.FullPath) Then
-                DP.dpLog("Deleting orphaned image record for: ", pMeta.FullPath, True)
                 pImages.Remove(pMeta)
+                If IO.File.Exists(pMeta.FullPath) Then Continue For
+                DP.dpLog("Deleting orphaned image record for: ", pMeta.FullPath, True)
                 pMeta.CleanDelete()
 
             End If

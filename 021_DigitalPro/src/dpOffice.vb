@@ -143,11 +143,19 @@ Friend Module dpOffice
                 End With
             End If
             Dim iSeq As Integer = 0
+            ' The columns ticked in frmDelivery, with the defaults its init reads them back with;
+            ' Credit and Copyright have no box there and stay in.
+            Dim sKeys() As String = {"SequenceNumber", "ImageName", "ImageDescription", "ImageCaption", "ImageCredit", "ImageCopyright"}
+            Dim sDefaults() As String = {"0", "1", "1", "0", "1", "1"}
             For Each oImage As clImage In oImages
                 iSeq += 1
-                Dim sLine As String = iSeq.ToString & vbTab & oImage.sTitle
-                If Not oImage.Meta Is Nothing Then sLine &= vbTab & oImage.Meta.IPTC.Headline & vbTab & oImage.Meta.IPTC.Caption & vbTab & oImage.Meta.IPTC.Credit & vbTab & oImage.Meta.IPTC.Copyright
-                oDoc.Range().InsertAfter(vbCrLf & sLine)
+                Dim sCols() As String = {iSeq.ToString, oImage.sTitle}
+                If Not oImage.Meta Is Nothing Then sCols = {iSeq.ToString, oImage.sTitle, oImage.Meta.IPTC.Headline, oImage.Meta.IPTC.Caption, oImage.Meta.IPTC.Credit, oImage.Meta.IPTC.Copyright}
+                Dim sLine As New List(Of String)
+                For i As Integer = DP_COLUMN_SEQUENCE_NUMBER To sCols.Length - 1
+                    If Val(DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "DeliveryMemo", sKeys(i), sDefaults(i))) <> 0 Then sLine.Add(sCols(i))
+                Next
+                oDoc.Range().InsertAfter(vbCrLf & String.Join(vbTab, sLine))
             Next
         Catch ex As Exception
             DP.dpEx(ex, "Creating delivery memo", True)
