@@ -229,7 +229,7 @@ Public Class CatalogJobTests
         Dim memo As String = Directory.GetFiles(Path.GetTempPath(), "Document*.txt").Select(Function(f) File.ReadAllText(f)) _
                                       .Single(Function(t) t.Contains(cust.OrganizationName))
         Assert.Contains("Bath", memo)
-        Assert.Contains("1" & vbTab & "Tern.jpg", memo)
+        Assert.Contains(vbCrLf & "Tern.jpg", memo)
     End Sub
 
     ' Catalog > Export writes the catalog as XML; its import puts the images back into a catalog that has lost them,
