@@ -5,8 +5,11 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
+using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.Utils;
+using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.Repository;
 
 namespace DevExpress.XtraBars
@@ -399,20 +402,54 @@ namespace DevExpress.XtraBars
             {
                 if (Equals(editValue, value)) return;
                 editValue = value;
-                foreach (var v in Views) if (v is ToolStripTextBox t && t.Text != Convert.ToString(value)) t.Text = Convert.ToString(value);
+                foreach (var v in Views)
+                    if (v is ToolStripTextBox t && t.Text != Convert.ToString(value)) t.Text = Convert.ToString(value);
+                    else if ((v as ToolStripControlHost)?.Control is BaseEdit e) e.EditValue = value;
                 EditValueChanged?.Invoke(this, EventArgs.Empty);
             }
         }
 
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
-            var box = new ToolStripTextBox { Text = Convert.ToString(editValue) };
             int width = link.Width > 0 ? link.Width : Width;
+            if (edit != null) return CreateEditor(width);
+            var box = new ToolStripTextBox { Text = Convert.ToString(editValue) };
             // Mono's strip lays a hosted box out at its text's width: the width is held as the box's least and most size.
             if (width > 0) box.Control.MinimumSize = box.Control.MaximumSize = new Size(width, 0);
             box.TextChanged += (s, e) => { if (!updating) EditValue = box.Text; };
             box.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter) OnClick(link); };
             return box;
+        }
+
+        // The box of an item with a repository item is the editor of that item's kind (the one whose own Properties
+        // are of its type), which takes the item's settings and events, so that these reach the program with the
+        // editor as sender; its value is the bar item's.
+        ToolStripItem CreateEditor(int width)
+        {
+            var kind = edit.GetType();
+            Type editorType;
+            while ((editorType = typeof(BaseEdit).Assembly.GetTypes().FirstOrDefault(t => typeof(BaseEdit).IsAssignableFrom(t)
+                && t.GetProperty("Properties", BindingFlags.Public | BindingFlags.Instance | BindingFlags.DeclaredOnly)?.PropertyType == kind)) == null) kind = kind.BaseType;
+            var editor = (BaseEdit)Activator.CreateInstance(editorType);
+            EventHandler assign = (s, e) =>
+            {
+                editor.Properties.Assign(edit);
+                editor.EditValueChanged += (s2, e2) => { if (!updating) EditValue = editor.EditValue; };
+                editor.Properties.EndUpdate();
+            };
+            assign(null, null);
+            edit.PropertiesChanged += assign;
+            editor.Disposed += (s, e) => edit.PropertiesChanged -= assign;
+            editor.EditValue = editValue;
+            if (width > 0) editor.MinimumSize = editor.MaximumSize = new Size(width, editor.Height);
+            return new EditorHost(editor);
+        }
+
+        // The caption shows on the label before the editor, not in it.
+        class EditorHost : ToolStripControlHost
+        {
+            public EditorHost(Control editor) : base(editor) { }
+            public override string Text { get { return ""; } set { } }
         }
 
         // The box shows the edit value, not the caption; redrawing it raises no EditValueChanged.

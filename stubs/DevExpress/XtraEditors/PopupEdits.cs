@@ -24,7 +24,7 @@ namespace DevExpress.XtraEditors
 
         protected override void OnButtonClick(EditorButton button)
         {
-            if (button.Kind == ButtonPredefines.Combo || button.Kind == ButtonPredefines.DropDown || button.Index == 0) ShowPopup();
+            if (button.Kind == ButtonPredefines.Combo || button.Kind == ButtonPredefines.DropDown || button.Index == Properties.ActionButtonIndex) ShowPopup();
         }
 
         public virtual void ShowPopup()
@@ -183,6 +183,7 @@ namespace DevExpress.XtraEditors
 
         protected override void ApplyProperties()
         {
+            base.ApplyProperties();
             var c = Combo;
             c.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
             c.Enabled = Enabled && !Properties.ReadOnly;

@@ -85,7 +85,7 @@ namespace DevExpress.XtraEditors
     public class ButtonEdit : TextEdit
     {
         readonly FlowLayoutPanel buttonPanel = new FlowLayoutPanel { Dock = DockStyle.Right, AutoSize = true, WrapContents = false, Padding = Padding.Empty, Margin = Padding.Empty };
-        public ButtonEdit() { if (HasButtons) { Controls.Add(buttonPanel); Inner.BringToFront(); } }
+        public ButtonEdit() { Controls.Add(buttonPanel); Inner.BringToFront(); }
         protected override RepositoryItem CreateRepositoryItem() { return new RepositoryItemButtonEdit(); }
         public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)base.Properties;
         protected virtual bool HasButtons => true;
@@ -99,11 +99,11 @@ namespace DevExpress.XtraEditors
                 TextBox.ReadOnly |= Properties.TextEditStyle == TextEditStyles.DisableTextEditor;
                 TextBox.Visible = Properties.TextEditStyle != TextEditStyles.HideTextEditor;
             }
-            if (!HasButtons) return;
             buttonPanel.Controls.Clear();
             foreach (EditorButton b in Properties.Buttons)
             {
-                if (!b.Visible) continue;
+                // An editor over a control that drops down by itself shows only its other buttons.
+                if (!b.Visible || !HasButtons && (b.Kind == ButtonPredefines.Combo || b.Kind == ButtonPredefines.DropDown)) continue;
                 var btn = new EditorButtonControl { Caption = ButtonText(b), Image = b.Image, Enabled = b.Enabled, Tag = b, Margin = Padding.Empty,
                     Width = b.Width > 0 ? b.Width : Math.Max(22, TextRenderer.MeasureText(ButtonText(b), Font).Width + 10), Height = Height, Padding = Padding.Empty };
                 btn.Click += (s, e) => PerformClick((EditorButton)((Control)s).Tag);

@@ -53,6 +53,8 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
         public RepositoryItemPopupBase() { Buttons[0].Kind = ButtonPredefines.Combo; }
+        public int ActionButtonIndex { get; set; }
+        public override void Assign(RepositoryItem item) { base.Assign(item); if (item is RepositoryItemPopupBase p) ActionButtonIndex = p.ActionButtonIndex; }
         public bool PopupSizeable { get; set; } = true;
         public ShowDropDown ShowDropDown { get; set; } = ShowDropDown.SingleClick;
         public bool ShowPopupShadow { get; set; }
@@ -141,7 +143,6 @@ namespace DevExpress.XtraEditors.Repository
     public class RepositoryItemLookUpEdit : RepositoryItemLookUpEditBase
     {
         public LookUpColumnInfoCollection Columns { get; } = new LookUpColumnInfoCollection();
-        public int ActionButtonIndex { get; set; }
         public object GetDataSourceRowByDisplayValue(object displayValue)
         {
             foreach (var r in GetRows()) if (ListSource.ValuesEqual(GetDisplayValue(r), displayValue)) return r;

@@ -1,0 +1,30 @@
+Imports DigitalPro
+Imports System.Windows.Forms
+Imports DevExpress.Xpo
+Imports DevExpress.Data.Filtering
+
+' The light table's bar Keyword box gives a keyword to the selected images.
+<Collection("Catalog")>
+Public Class LightTableKeywordTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    Private Shared Function All(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(All(x)))
+    End Function
+
+    ' A new keyword typed into the box and Enter, agreed to at the program's question, is the selected image's.
+    <Fact>
+    Public Sub NewKeywordTypedAndEnterGoesToTheSelectedImage()
+        Dim sFile As String = LicenceAndImageTests.ShowCameraJpeg()
+        resCode.fMain.pubImages.SelectCells(0, 1)
+        Dim box As ComboBox = All(resCode.fMain.cLightTable).OfType(Of DevExpress.XtraEditors.LookUpEdit) _
+            .Single(Function(e) e.Properties.Name = "RepositoryItemLookUpEditKeyword").Controls.OfType(Of ComboBox).Single
+        box.Text = "Gull"
+        CatalogJobTests.Answer("Yes")
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+        Dim meta As imageDB.ImageMetaData = New Session(XpoDefault.DataLayer).FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sFile))
+        Assert.Contains("Gull", meta.Keywords.Cast(Of imageDB.Keyword).Select(Function(k) k.KeywordName))
+    End Sub
+End Class
