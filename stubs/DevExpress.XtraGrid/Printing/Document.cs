@@ -133,7 +133,7 @@ namespace DevExpress.XtraPrinting
         {
             foreach (var t in Tables)
             {
-                yield return t.Headers;
+                if (t.Headers.Length > 0) yield return t.Headers;
                 foreach (var r in t.Rows) yield return r;
             }
             if (Tables.Count == 0)
@@ -151,9 +151,8 @@ namespace DevExpress.XtraPrinting
             var sb = new StringBuilder("<html><head><meta charset=\"utf-8\"></head><body>\n");
             foreach (var t in Tables)
             {
-                sb.Append("<table border=\"1\" cellspacing=\"0\">\n<tr>");
-                foreach (var h in t.Headers) sb.Append("<th>").Append(WebUtility.HtmlEncode(h)).Append("</th>");
-                sb.Append("</tr>\n");
+                sb.Append("<table border=\"1\" cellspacing=\"0\">\n");
+                if (t.Headers.Length > 0) sb.Append("<tr>").Append(string.Concat(t.Headers.Select(h => "<th>" + WebUtility.HtmlEncode(h) + "</th>"))).Append("</tr>\n");
                 foreach (var r in t.Rows) sb.Append("<tr>").Append(string.Concat(r.Select(c => "<td>" + WebUtility.HtmlEncode(c) + "</td>"))).Append("</tr>\n");
                 sb.Append("</table>\n");
             }

@@ -199,7 +199,8 @@ namespace DevExpress.XtraReports.UI
             float footer = Of<PageFooterBand>().Sum(b => b.Height);
             var rows = DataSource == null ? new List<object> { null } : ((System.Windows.Forms.ListBindingHelper.GetList(DataSource) as IEnumerable)?.Cast<object>().ToList() ?? new List<object>());
             var detailLabels = Of<DetailBand>().SelectMany(b => b.All()).OfType<XRLabel>().Where(l => !(l is XRPageInfo)).OrderBy(l => l.Location.X).ToList();
-            var table = new PrintTable { Headers = detailLabels.Select(l => l.Name ?? "").ToArray() };
+            // The detail labels' texts, as the printed report shows them; a label's name is no header.
+            var table = new PrintTable { Headers = new string[0] };
             var bodies = new List<List<Tuple<Band, float>>>();
             var pageItems = new List<List<DocItem>>();
             int page = -1;
@@ -239,7 +240,7 @@ namespace DevExpress.XtraReports.UI
                     fy += b.Height;
                 }
             }
-            if (table.Headers.Length > 0) doc.Tables.Add(table);
+            if (detailLabels.Count > 0) doc.Tables.Add(table);
             current = null;
         }
 
