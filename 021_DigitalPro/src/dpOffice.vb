@@ -147,13 +147,17 @@ Friend Module dpOffice
             ' Credit and Copyright have no box there and stay in.
             Dim sKeys() As String = {"SequenceNumber", "ImageName", "ImageDescription", "ImageCaption", "ImageCredit", "ImageCopyright"}
             Dim sDefaults() As String = {"0", "1", "1", "0", "1", "1"}
+            Dim bTicked(DP_COLUMN_COPYRIGHT) As Boolean
+            For i As Integer = DP_COLUMN_SEQUENCE_NUMBER To DP_COLUMN_COPYRIGHT
+                bTicked(i) = Val(DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "DeliveryMemo", sKeys(i), sDefaults(i))) <> 0
+            Next
             For Each oImage As clImage In oImages
                 iSeq += 1
                 Dim sCols() As String = {iSeq.ToString, oImage.sTitle}
                 If Not oImage.Meta Is Nothing Then sCols = {iSeq.ToString, oImage.sTitle, oImage.Meta.IPTC.Headline, oImage.Meta.IPTC.Caption, oImage.Meta.IPTC.Credit, oImage.Meta.IPTC.Copyright}
                 Dim sLine As New List(Of String)
                 For i As Integer = DP_COLUMN_SEQUENCE_NUMBER To sCols.Length - 1
-                    If Val(DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "DeliveryMemo", sKeys(i), sDefaults(i))) <> 0 Then sLine.Add(sCols(i))
+                    If bTicked(i) Then sLine.Add(sCols(i))
                 Next
                 oDoc.Range().InsertAfter(vbCrLf & String.Join(vbTab, sLine))
             Next
