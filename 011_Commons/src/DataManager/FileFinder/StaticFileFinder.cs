@@ -17,11 +17,12 @@ namespace Commons.DataManager.FileFinder
         /// <summary>
         /// Opens every file that matches the pattern below the folder. The folder is a special
         /// folder's name ("APPDATA", "LOCALAPPDATA", "Cookies", ...) or a path; a pattern that is
-        /// only an extension (".txt") or "*" matches the folder's own files.
+        /// only an extension (".txt") or "*" matches the folder's own files. A pattern that is
+        /// already a full path is taken where it is.
         /// </summary>
         public static List<StreamReader> OpenFile(string folder, string pattern)
         {
-            string path = Path.Combine(ResolveFolder(folder), pattern.StartsWith(".") ? "*" + pattern : pattern.TrimStart('\\', '/'));
+            string path = Path.Combine(ResolveFolder(folder), pattern.StartsWith(".") ? "*" + pattern : pattern.TrimStart('\\'));
             var readers = new List<StreamReader>();
             foreach (string file in FileXmlHelper.GetFilesList(path))
             {
@@ -36,7 +37,7 @@ namespace Commons.DataManager.FileFinder
 
         public static void WriteFile(string folder, string fileName, string content, Encoding encoding)
         {
-            WriteFile(Path.Combine(ResolveFolder(folder), fileName.TrimStart('\\', '/')), content, encoding);
+            WriteFile(Path.Combine(ResolveFolder(folder), fileName.TrimStart('\\')), content, encoding);
         }
 
         public static void WriteFile(string path, string content, Encoding encoding)
