@@ -8,6 +8,7 @@ using AbGoogleLib;
 using BrowserLibs.Cleanup;
 using BrowserLibs.DataManager.Cookies;
 using BrowserLibs.Settings;
+using BrowserLibs.Settings.GoogleChorme;
 using Commons.DataManager.BrowserTypeFinder;
 using Commons.Enums;
 using Newtonsoft.Json.Linq;
@@ -85,6 +86,8 @@ namespace BrowserTools.Tests
             Sql(ProfileFile("History"), "CREATE TABLE urls (id INTEGER, url TEXT)", "INSERT INTO urls VALUES (1, 'http://example.org/')",
                 "CREATE TABLE downloads (id INTEGER, target_path TEXT)", "INSERT INTO downloads VALUES (1, '/tmp/a.zip')");
             File.WriteAllText(ProfileFile("Visited Links"), "x");
+            string localState = GoogleChromeSettingsChanger.LocalStateFile;
+            File.WriteAllText(localState, "{\"HostReferralList\":[[\"http://a.example/\",[\"http://b.example/\",2.0]]],\"StartupDNSPrefetchList\":[\"http://a.example/\"],\"browser\":{\"last_known_version\":\"1.0\"}}");
 
             FeatureStatusType status;
             Assert.Equal(1, (long)Sql(ProfileFile("History"), "SELECT COUNT(*) FROM urls"));
@@ -96,6 +99,11 @@ namespace BrowserTools.Tests
             Assert.False(File.Exists(ProfileFile("History")));
             Assert.False(File.Exists(ProfileFile("Visited Links")));
             Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
+            // The DNS lists leave Local State, its other keys stay.
+            JObject state = JObject.Parse(File.ReadAllText(localState));
+            Assert.Null(state["HostReferralList"]);
+            Assert.Null(state["StartupDNSPrefetchList"]);
+            Assert.Equal("1.0", (string)state.SelectToken("browser.last_known_version"));
         }
 
         [Fact]
@@ -144,6 +152,18 @@ namespace BrowserTools.Tests
             {
                 PreferencesManager.SavePreference(AgsActions.CHROME_PHISHING_FILTER, AgsEnum.CleanerSetting.OFF);
             }
+        }
+
+        // 009's "Protect everything now" removes Chrome's id, which Local State keeps as a plain string value.
+        [Fact]
+        public void ChromeIdInLocalStateIsRemoved()
+        {
+            string localState = GoogleChromeSettingsChanger.LocalStateFile;
+            File.WriteAllText(localState, "{\"user_experience_metrics\":{\"client_id2\":\"5a8b1c2d-0000-4000-8000-123456789abc\"}}");
+
+            AgsTaskManager.SetAllSettingsToPreferences(new List<AgsActions> { AgsActions.CHROME_CLEAN_ID });
+
+            Assert.Null(JObject.Parse(File.ReadAllText(localState)).SelectToken("user_experience_metrics.client_id2"));
         }
 
         // 009's Google Analytics switch blocks the analytics servers in the hosts file (through 010).
