@@ -6,6 +6,7 @@ using System.Runtime.InteropServices;
 using LogicNP.EZShellExtensions;
 using System.Windows.Forms;
 using System.Diagnostics;
+using System.Threading;
 
 namespace EmailOpenViewProEMLextension
 {
@@ -153,8 +154,8 @@ namespace EmailOpenViewProEMLextension
 		}
 
 		/// <summary>
-		/// This blocks until the viewer exits. Output is read to the end before WaitForExit so a
-		/// full output pipe cannot stall both processes. Callers ignore the returned text.
+		/// This returns once the viewer has started. Output is read to the end before WaitForExit on a
+		/// worker thread so a full output pipe cannot stall the viewer. Callers ignore the returned text.
 		/// </summary>
 		private string RunProcess(string exe, string args)
 		{
@@ -166,11 +167,16 @@ namespace EmailOpenViewProEMLextension
 			psi.RedirectStandardOutput = true;
 			Process proc = Process.Start(psi);
 
-			// Read the standard output of the spawned process:
-			string result = proc.StandardOutput.ReadToEnd();
+			string result = "";
+			ThreadPool.QueueUserWorkItem(delegate(object state)
+			{
+				// Read the standard output of the spawned process:
+				proc.StandardOutput.ReadToEnd();
 
-			// Wait for the spawned process to end:
-			proc.WaitForExit();
+				// Wait for the spawned process to end:
+				proc.WaitForExit();
+				proc.Dispose();
+			});
 
 			return result;
 		}
