@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Xml;
 using BrowserLibs.Cleanup.EventManager;
 using BrowserLibs.Cleanup.Interfaces;
@@ -51,7 +52,7 @@ namespace BrowserLibs.Cleanup.AppleSafari
 
 			XmlNodeList rootNodes = oXmlDoc.SelectNodes("/plist/array/dict");
 			if (rootNodes != null)
-				foreach (XmlNode dict in rootNodes)
+				foreach (XmlNode dict in rootNodes.Cast<XmlNode>().ToList())
 					if (dict.Name.Equals("dict"))
 					{
 						// The Created value identifies a cookie here, because RefreshCookiesList
@@ -77,7 +78,7 @@ namespace BrowserLibs.Cleanup.AppleSafari
 							{
 								try
 								{
-									// The node is removed while rootNodes is being enumerated; a
+									// The node is removed while a copy of rootNodes is being enumerated; a
 									// failure is logged and the next cookie is tried.
 									XmlNode parentNode = dict.SelectSingleNode("..");
 									parentNode.RemoveChild(dict);
@@ -114,6 +115,7 @@ namespace BrowserLibs.Cleanup.AppleSafari
 			{
 				if (!File.Exists(fullName))
 					return;
+				PlConverter.ConvertPlistFile(fullName);
 				oXmlDoc.Load(fullName);
 			}
 			catch
