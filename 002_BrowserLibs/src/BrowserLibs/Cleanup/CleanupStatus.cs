@@ -543,9 +543,16 @@ namespace BrowserLibs.Cleanup
             {
                 Logger.LogException(ex);
             }
-            // This call is outside any try. An exception thrown while building controller rows
-            // leaves GetCleanupStatus, and the pending count below is not reported.
-            cleanupStatusList.AddRange(CustomBrowsersCleanupStatus());
+            // An exception thrown while building controller rows is logged, and the pending count
+            // below is still reported.
+            try
+            {
+                cleanupStatusList.AddRange(CustomBrowsersCleanupStatus());
+            }
+            catch (Exception ex)
+            {
+                Logger.LogException(ex);
+            }
             try
             {
                 int count = 0;
