@@ -110,7 +110,9 @@ namespace BrowserTools.Tests
             Directory.CreateDirectory(profile);
             string cookies = Path.Combine(profile, "cookies.sqlite");
             Sql(cookies, "CREATE TABLE moz_cookies (id INTEGER PRIMARY KEY, name TEXT, host TEXT, path TEXT)",
-                "INSERT INTO moz_cookies (name, host, path) VALUES ('NID', '.google.com', '/'), ('sid', 'example.org', '/')");
+                "INSERT INTO moz_cookies (name, host, path) VALUES ('NID', '.google.com', '/'), ('sid', 'example.org', '/'), ('SID', '.google.com', '/')");
+            // The user protected one Google cookie; it shares host and path with the one deleted.
+            Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ProtectedCookies", "FIREFOX_3|SID@.google.com");
 
             var cleaned = new ManualResetEvent(false);
             SettingChangedDelegate handler = (status, action, current, preset) =>
@@ -131,6 +133,7 @@ namespace BrowserTools.Tests
             finally
             {
                 AgsTaskManager.SettingChanged -= handler;
+                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("ProtectedCookies");
             }
 
             using (var connection = new SQLiteConnection("Data Source=" + cookies))
@@ -139,6 +142,7 @@ namespace BrowserTools.Tests
                 using (var command = new SQLiteCommand("SELECT host FROM moz_cookies", connection))
                     Assert.Equal("example.org", command.ExecuteScalar());
             }
+            Assert.Equal("sid,SID", Sql(cookies, "SELECT group_concat(name) FROM moz_cookies"));
         }
     }
 }

@@ -110,8 +110,9 @@ namespace BrowserTools.Tests
         public void ChromeCookiesAreDeletedExceptProtectedOnes()
         {
             Sql(ProfileFile("Cookies"), "CREATE TABLE cookies (creation_utc INTEGER, host_key TEXT, name TEXT, value TEXT, path TEXT)",
-                "INSERT INTO cookies VALUES (0, 'example.org', 'id0', 'v', '/')", "INSERT INTO cookies VALUES (1, 'keep.example.net', 'id1', 'v', '/')");
-            CookieListItem keep = CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME).Single(c => c.Host == "keep.example.net");
+                "INSERT INTO cookies VALUES (0, 'example.org', 'id0', 'v', '/')", "INSERT INTO cookies VALUES (1, 'keep.example.net', 'id1', 'v', '/')",
+                "INSERT INTO cookies VALUES (2, 'keep.example.net', 'id2', 'v', '/')");
+            CookieListItem keep = CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME).Single(c => c.CookieSource == "id1@keep.example.net");
             // The user's list of protected cookies, as the cookie providers read it.
             Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ProtectedCookies", keep.BrowserType + "|" + keep.CookieSource);
             try
@@ -121,6 +122,8 @@ namespace BrowserTools.Tests
 
                 Assert.Equal(0, (long)Sql(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'example.org'"));
                 Assert.Equal(1, (long)Sql(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies WHERE host_key = 'keep.example.net'"));
+                // Of the two cookies with the same host and path, the protected one stays.
+                Assert.Equal("id1", Sql(ProfileFile("Cookies"), "SELECT name FROM cookies WHERE host_key = 'keep.example.net'"));
                 Assert.Equal(AgsEnum.CleanerSetting.CLEANED, current);
             }
             finally

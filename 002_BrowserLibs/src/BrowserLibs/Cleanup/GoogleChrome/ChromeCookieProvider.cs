@@ -110,15 +110,16 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 					{
 						string host = ci.Host;
 						string path = ci.Path;
+						string name = ci.CookieSource.Substring(0, ci.CookieSource.Length - (host ?? string.Empty).Length - 1);
 
 						//create a query string
 
 						SQLiteCommand cleanupCommand = cookiesDb.CreateCommand();
 						cleanupCommand.CommandType = System.Data.CommandType.Text;
-						cleanupCommand.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path";
-						// Rows are deleted by host and path, so every cookie sharing them goes,
-						// not only the one whose name matched.
+						cleanupCommand.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path AND name = @name";
+						// Rows are deleted by host, path and name, so only the matched cookie goes.
 						cleanupCommand.Parameters.AddWithValue("@host", host ?? string.Empty);
+						cleanupCommand.Parameters.AddWithValue("@name", name);
 						cleanupCommand.Parameters.AddWithValue("@path", path ?? string.Empty);
 
 						cleanupCommand.ExecuteNonQuery();
@@ -147,9 +148,14 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 				}
 				finally
 				{
-					// The connection is closed only when there was something to delete.
+					// The connection is closed here when there was something to delete.
 					cookiesDb.Close();
 				}
+			}
+			else
+			{
+				t.Rollback();
+				cookiesDb.Close();
 			}
 
 			RefreshCookiesList();

@@ -140,12 +140,13 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                             // Remove cookie file
                             SQLiteCommand command = conn.CreateCommand();
                             command.CommandType = CommandType.Text;
-                            // Deletes every cookie sharing this host and path, not only the named
-                            // one, so same-scoped cookies go with it.
+                            // Deletes the cookie with this row id, so other cookies sharing its
+                            // host and path stay.
                             command.CommandText =
-                                "DELETE FROM moz_cookies WHERE host = @host AND path = @path";
+                                "DELETE FROM moz_cookies WHERE host = @host AND path = @path AND id = @id";
                             command.Parameters.AddWithValue("@host", host);
                             command.Parameters.AddWithValue("@path", path);
+                            command.Parameters.AddWithValue("@id", item.CookiePath);
 
                             Logger.Log("FF3CP: DeleteCookiesList: Command: " + command.CommandText);
                             command.ExecuteNonQuery();
@@ -244,9 +245,12 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                                            deleteCounter +
                                            " AND path = @path" +
                                            deleteCounter +
+                                           " AND id = @id" +
+                                           deleteCounter +
                                            ")";
                             parameters.Add(new SQLiteParameter("@host" + deleteCounter, host));
                             parameters.Add(new SQLiteParameter("@path" + deleteCounter, path));
+                            parameters.Add(new SQLiteParameter("@id" + deleteCounter, item.CookiePath));
                             and = " OR ";
                             deleteCounter++;
                         }
