@@ -46,7 +46,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
             try
             {
                 List<StreamReader> cookieFileReaders = StaticFileFinder.OpenFile("APPDATA",
-                                                                                    "\\Mozilla\\Firefox\\Profiles\\*\\cookiesDeleteList.txt");
+                                                                                    "\\Mozilla\\Firefox\\Profiles\\*\\cookies.txt");
                 if (cookieFileReaders.Count > 0)
                 {
                     cookieFileReader =
@@ -101,10 +101,10 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.FIREFOX_2);
                 cookie.CookiePath = domain + '@' + issuer;
                 bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
-                if (cookieProtected)
+                if (cookieProtected || (cookiesDeleteList != null && !IsInDeleteList(cookiesDeleteList, cookie.CookiePath)))
                 {
-                    // Only protected cookie lines are written back. Every unprotected line is
-                    // dropped regardless of which cookies were passed in.
+                    // Protected cookie lines and lines not in the given list are written back; a null list
+                    // keeps only the protected ones.
                     newText += cookieLine + '\n';
                 }
             }
@@ -241,6 +241,18 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 }
             }
             DeleteCookiesList(googleCookies);
+        }
+
+        private static bool IsInDeleteList(List<CookieListItem> cookiesDeleteList, string cookiePath)
+        {
+            foreach (CookieListItem item in cookiesDeleteList)
+            {
+                if (item.CookiePath == cookiePath)
+                {
+                    return true;
+                }
+            }
+            return false;
         }
     }
 }
