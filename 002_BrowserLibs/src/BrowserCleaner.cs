@@ -186,7 +186,7 @@ internal sealed class BrowserCleaner : ICleanCache, ICleanOfflineContent, IClean
             return true;
         }
 
-        foreach (var _fileName in Directory.GetFiles(_profileDirPath))
+        foreach (var _fileName in Directory.Exists(_profileDirPath) ? Directory.GetFiles(_profileDirPath) : new string[0])
         {
             if (_fileName.EndsWith(".bak"))
             {
@@ -195,7 +195,7 @@ internal sealed class BrowserCleaner : ICleanCache, ICleanOfflineContent, IClean
             }                
         }
         
-        foreach (var _fileName in Directory.GetFiles(_profileDirPath))
+        foreach (var _fileName in Directory.Exists(_profileDirPath) ? Directory.GetFiles(_profileDirPath) : new string[0])
         {
             FileInfo _fileInfo = new FileInfo(_fileName);
             if (_fileInfo.Name.StartsWith("cookies.sqlite") && _fileInfo.Name.EndsWith(".old") )

@@ -172,14 +172,14 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 return true;
 
             // Firefox log files
-            string[] dirToSearch = Directory.GetFiles(sendTabToDeviceDir);
+            string[] dirToSearch = Directory.Exists(sendTabToDeviceDir) ? Directory.GetFiles(sendTabToDeviceDir) : new string[0];
             foreach (string fileName in dirToSearch)
             {
                 if (fileName.EndsWith(".log")) return true;
             }
 
             // session store files
-            dirToSearch = Directory.GetFiles(sendTabToDeviceDir);
+            dirToSearch = Directory.Exists(sendTabToDeviceDir) ? Directory.GetFiles(sendTabToDeviceDir) : new string[0];
             foreach (string fileName in dirToSearch)
             {
                 FileInfo fi = new FileInfo(fileName);
