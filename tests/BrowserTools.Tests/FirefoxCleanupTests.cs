@@ -48,5 +48,32 @@ namespace BrowserTools.Tests
             Assert.Equal(0L, Sql(places, "SELECT (SELECT COUNT(*) FROM moz_historyvisits) + (SELECT COUNT(*) FROM moz_inputhistory)"));
             Assert.Equal(0L, Sql(cookies, "SELECT COUNT(*) FROM moz_cookies"));
         }
+
+        // A cookie file that can't be read leaves the user's list of protected cookies as it was.
+        [Fact]
+        public void ProtectedCookiesStayWhenTheCookieFileCannotBeRead()
+        {
+            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
+            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
+            Directory.CreateDirectory(profile);
+            File.WriteAllText(Path.Combine(profile, "cookies.sqlite"), "This is not an SQLite database file.");
+            string chrome = BrowserFinder.GetChromeUserProfilePath("");
+            Directory.CreateDirectory(chrome);
+            File.WriteAllText(Path.Combine(chrome, "Cookies"), "This is not an SQLite database file.");
+            const string protectedCookies = "FIREFOX_3|SID@.google.com\nCHROME|id1@keep.example.net";
+            Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ProtectedCookies", protectedCookies);
+            try
+            {
+                UserProfileFinder.InitUserProfiles(false);
+                CookieDataManager.RefreshAndGetCookieLists(BrowserType.FIREFOX_3);
+                CookieDataManager.RefreshAndGetCookieLists(BrowserType.CHROME);
+
+                Assert.Equal(protectedCookies, Commons.StaticSettingsKeeper.Settings.Sk.GetEntry("ProtectedCookies").Value);
+            }
+            finally
+            {
+                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("ProtectedCookies");
+            }
+        }
     }
 }

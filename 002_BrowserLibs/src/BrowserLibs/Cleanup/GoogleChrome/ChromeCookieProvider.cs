@@ -165,6 +165,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 		{
 			cookiesList.Clear();
 			protectedCookiesList.Clear();
+			bool readFailed = false;
 			//don't read anything if a running instance is detected or if chrome is ignored
 			if (!BrowserFinder.IsBrowserIgnored(BrowserType.CHROME) &&
 				!BrowserFinder.IsBrowserRunning(BrowserType.CHROME))
@@ -217,6 +218,7 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 				}
 				catch (TimeoutException te)
 				{
+					readFailed = true;
 					Logger.LogException(te);
 				}
 				catch (SQLiteException sqlite)
@@ -225,16 +227,22 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 					if (sqlite.ToString().Contains("no such table"))
 						Logger.LogExpectedException(sqlite);
 					else
+					{
+						readFailed = true;
 						Logger.LogException(sqlite);
+					}
 				}
 				catch (Exception exc)
 				{
+					readFailed = true;
 					Logger.LogException(exc);
 				}
 			}
 
-			// The GUI is notified even when Chrome was skipped or the read failed, so it shows
-			// whatever the lists hold.
+			if (readFailed)
+				return;
+
+			// The GUI is notified even when Chrome was skipped, so it shows whatever the lists hold.
 			StaticActionsHub.RefreshCookieList(BrowserType.CHROME, false, cookiesList);
 			StaticActionsHub.RefreshCookieList(BrowserType.CHROME, true, protectedCookiesList);
 

@@ -125,6 +125,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 }
 
                 SQLiteTransaction transaction = conn.BeginTransaction();
+                try
+                {
                 if (cookiesList.Count > 0)
                 {
                     foreach (CookieListItem item in cookiesList)
@@ -185,6 +187,12 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                     {
                         Logger.LogException(tex);
                     }
+                    conn.Close();
+                }
+                }
+                finally
+                {
+                    transaction.Dispose();
                     conn.Close();
                 }
 
@@ -306,6 +314,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 GetPathToCookies();
 
 
+            bool readFailed = false;
             using (SQLiteConnection conn = new SQLiteConnection(connectionString))
             {
                 try
@@ -344,6 +353,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 }
                 catch (TimeoutException tex)
                 {
+                    readFailed = true;
                     Logger.LogException(tex);
                 }
                 catch (Exception ex)
@@ -356,6 +366,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                     }
                     else
                     {
+                        readFailed = true;
                         Logger.LogException(ex);
                     }
                 }
@@ -371,6 +382,9 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                     }
                 }
             }
+
+            if (readFailed)
+                return;
 
             // Unprotected and protected lists are published separately; the bool selects which
             // one.
