@@ -25,6 +25,10 @@ namespace BrowserLibs.Cleanup.Opera
         string opCacheDir1 = BrowserFinder.GetOperaProfileDir
           (Environment.SpecialFolder.LocalApplicationData) + "\\cache4";
 
+        if (!Directory.Exists(opCacheDir))
+          opCacheDir = BrowserFinder.GetOperaProfileDir
+            (Environment.SpecialFolder.ApplicationData) + "\\opcache";
+
         // The cache4 folder is looked for under local app data first, then under roaming app data,
         // because some installs redirect local app data there.
         if (!Directory.Exists(opCacheDir1))
