@@ -98,13 +98,14 @@ namespace BrowserLibs.Cleanup.Opera15
                             var cmd = dbcon.CreateCommand();
                             cmd.CommandType = CommandType.Text;
 
-                            // Rows are matched on host and path only, so every cookie sharing host
-                            // and path with a selected one is removed too.
-                            cmd.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path";
+                            // Rows are matched on host, path and creation time, so only the
+                            // selected cookie is removed.
+                            cmd.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path AND creation_utc = @creation";
                             // Null host or path becomes an empty string, since a null parameter
                             // would never equal a stored value.
                             cmd.Parameters.AddWithValue("@host", domain ?? "");
                             cmd.Parameters.AddWithValue("@path", path ?? "");
+                            cmd.Parameters.AddWithValue("@creation", aCookieToDelete.CookiePath);
 
                             cmd.ExecuteNonQuery();
                         }
