@@ -117,8 +117,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                 {
                     object val;
                     // When version 8 is installed the "Enabled" value is read, otherwise
-                    // "EnabledV8". The comparison below follows the same split: "1" for version 8
-                    // and "01" for version 7.
+                    // "EnabledV8". Both are DWORD values where 1 means enabled.
                     if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.INTERNET_EXPLORER, true, 8))
                         val = reg.GetValue("Enabled");
                     else
@@ -140,7 +139,7 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                         }
                         else
                         {
-                            return text.ToLower().Equals("01");
+                            return text.ToLower().Equals("1");
                         }
                     }
                 }
@@ -193,12 +192,12 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
 
             if (enable)
             {
-                reg.SetValue("EnabledV8", "01", Microsoft.Win32.RegistryValueKind.DWord);
+                reg.SetValue("EnabledV8", 1, Microsoft.Win32.RegistryValueKind.DWord);
                 reg.SetValue("Enabled", "1", Microsoft.Win32.RegistryValueKind.DWord);
             }
             else
             {
-                reg.SetValue("EnabledV8", "1", Microsoft.Win32.RegistryValueKind.DWord);
+                reg.SetValue("EnabledV8", 0, Microsoft.Win32.RegistryValueKind.DWord);
                 reg.SetValue("Enabled", "0", Microsoft.Win32.RegistryValueKind.DWord);
             }
         }
@@ -831,12 +830,19 @@ namespace BrowserLibs.Settings.MicrosoftInternetExplorer
                 try
                 {
                     // DeleteSubKey throws when the key still has subkeys or is already gone. That
-                    // outcome is logged as expected rather than as an error.
+                    // outcome is logged as expected, and "EnabledV8" is then set to 0 instead.
                     Registry.CurrentUser.DeleteSubKey(@"Software\Microsoft\Windows\CurrentVersion\Internet Settings");
                 }
                 catch (Exception ex)
                 {
                     Logger.LogExpectedException(ex);
+                    using (RegistryKey isReg = Registry.CurrentUser.OpenSubKey(@"Software\Microsoft\Windows\CurrentVersion\Internet Settings", true))
+                    {
+                        if (isReg != null)
+                        {
+                            isReg.SetValue("EnabledV8", 0, Microsoft.Win32.RegistryValueKind.DWord);
+                        }
+                    }
                 }
             }
         }
