@@ -159,10 +159,9 @@ internal sealed class HistoryCleaner : IHistoryProvider
 
             foreach (string temp in files)
             {
-                // The file name is lowered but the suffix keeps its capital D, so with EndsWith's
-                // culture-sensitive ordinal-case comparison this match differs from the delete
-                // pass.
-                if (temp.ToLower().EndsWith(".customDestinations-ms"))
+                // The file name is matched against the same suffix, with the same comparison, as
+                // in the delete pass.
+                if (temp.EndsWith(".customDestinations-ms"))
                 {
                     if (!s.Contains(temp))
                     {
