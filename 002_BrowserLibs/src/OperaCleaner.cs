@@ -30,6 +30,11 @@ internal sealed class OperaCleaner : ICleanCache, ICleanDownloadList
                 _fileCacheDir = BrowserFinder.GetOperaProfileDir(Environment.SpecialFolder.ApplicationData) + @"\opcache";
             }
 
+            if (!Directory.Exists(_tempContentDir))
+            {
+                _tempContentDir = BrowserFinder.GetOperaProfileDir(Environment.SpecialFolder.ApplicationData) + @"\cache";
+            }
+
             // Without an opcache folder, the cache folder is left alone too and this section
             // returns.
             if (!Directory.Exists(_fileCacheDir))
