@@ -4,6 +4,7 @@ using BrowserLibs.Cleanup;
 using BrowserLibs.Cleanup.Interfaces;
 using Commons.DataManager.BrowserTypeFinder;
 using System.Collections.Generic;
+using System.Linq;
 using System.IO;
 using Commons.Helper;
 using BrowserLibs.DataManager.Cookies;
@@ -61,9 +62,9 @@ internal sealed class XmlCookieProvider : ICookieProvider
 
         if (xnList != null)
         {
-            foreach (XmlNode xn in xnList)
+            foreach (XmlNode xn in xnList.Cast<XmlNode>().ToList())
             {
-                if (!xn.Name.Equals("item"))
+                if (!xn.Name.Equals("cookies"))
                 {
                     continue;
                 }
@@ -98,8 +99,8 @@ internal sealed class XmlCookieProvider : ICookieProvider
                         // entry.
                         try
                         {
-                            XmlNode node = xn.SelectSingleNode("valstr");
-                            node.RemoveChild(xn);
+                            xn.ParentNode.RemoveChild(xn);
+                            break;
                         }
                         catch (Exception ex)
                         {
