@@ -3,8 +3,7 @@ using System;
 namespace Obrotia.MoneyManager.BO
 {
 	/// <summary>
-	/// Account ordered by Name. An empty Name on either side always sorts first, so two empty-named
-	/// accounts each report "less than" the other.
+	/// Account ordered by Name. An empty Name sorts before any non-empty Name.
 	/// </summary>
 	public class Account : IComparable<Account>
 	{
@@ -90,12 +89,12 @@ namespace Obrotia.MoneyManager.BO
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);
