@@ -141,19 +141,19 @@ namespace Obrotia.MoneyManager.BO
 		#region Methoden
 
 		/// <summary>
-		/// Sorted by Name; an empty Name on either side always returns -1, so empty names gather at
+		/// Sorted by Name; an empty Name sorts before any non-empty Name, so empty names gather at
 		/// the front.
 		/// </summary>
 		public int CompareTo(Booking other)
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);
