@@ -3,7 +3,7 @@ using System;
 namespace Obrotia.MoneyManager.BO
 {
 	/// <summary>
-	/// Category sorted by Name; empty names always compare as smaller.
+	/// Category sorted by Name; an empty name sorts before any non-empty name.
 	/// </summary>
 	public class Category : IComparable<Category>
 	{
@@ -57,12 +57,12 @@ namespace Obrotia.MoneyManager.BO
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);
