@@ -3,7 +3,7 @@ using System;
 namespace Obrotia.MoneyManager.BO
 {
 	/// <summary>
-	/// Currency sorted by Name rather than Code; an empty Name always compares smaller.
+	/// Currency sorted by Name rather than Code; an empty Name sorts before any non-empty Name.
 	/// </summary>
 	public class Currency : IComparable<Currency>
 	{
@@ -38,12 +38,12 @@ namespace Obrotia.MoneyManager.BO
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);
