@@ -3,7 +3,7 @@ using System;
 namespace Obrotia.MoneyManager.BO
 {
 	/// <summary>
-	/// Payee sorted by Name; an empty Name on either side always returns -1.
+	/// Payee sorted by Name; an empty Name sorts before any non-empty Name.
 	/// </summary>
 	public class Payee : IComparable<Payee>
 	{
@@ -107,12 +107,12 @@ namespace Obrotia.MoneyManager.BO
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);

@@ -91,6 +91,20 @@ namespace MoneyManager.Tests
         }
 
         [Fact]
+        public void PayeeWithAnEmptyNameSortsFirst()
+        {
+            Profile profile = Load("Sort");
+            foreach (string name in new[] { "Grocer", "", "Bakery" })
+            {
+                DALManager.AddEditPayee(new Payee { Name = name });
+            }
+
+            Reload(profile);
+
+            Assert.Equal(new[] { "", "Bakery", "Grocer" }, DALManager.GetAllPayees().Select(p => p.Name));
+        }
+
+        [Fact]
         public void RepeatingTransactionKeepsItsRecurrenceXml()
         {
             Profile profile = Load("Repeat");
