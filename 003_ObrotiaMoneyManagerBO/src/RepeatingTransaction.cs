@@ -79,18 +79,18 @@ namespace Obrotia.MoneyManager.BO
 		#region Methoden
 
 		/// <summary>
-		/// Sorted by BookingName, not Description; an empty name always compares smaller.
+		/// Sorted by BookingName, not Description; an empty name sorts before any non-empty name.
 		/// </summary>
 		public int CompareTo(RepeatingTransaction other)
 		{
 			if (string.IsNullOrEmpty(BookingName))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.BookingName) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.BookingName))
 			{
-				return -1;
+				return 1;
 			}
 
 			return BookingName.CompareTo(other.BookingName);
