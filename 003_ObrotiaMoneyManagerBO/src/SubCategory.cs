@@ -57,12 +57,12 @@ namespace Obrotia.MoneyManager.BO
 		{
 			if (string.IsNullOrEmpty(Name))
 			{
-				return -1;
+				return string.IsNullOrEmpty(other.Name) ? 0 : -1;
 			}
 
 			if (string.IsNullOrEmpty(other.Name))
 			{
-				return -1;
+				return 1;
 			}
 
 			return Name.CompareTo(other.Name);
