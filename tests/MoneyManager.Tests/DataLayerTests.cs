@@ -120,6 +120,11 @@ namespace MoneyManager.Tests
             RepeatingTransaction read = Assert.Single(DALManager.GetAllRepeatingTransactions());
             Assert.Equal(new object[] { xml, RecurrenceType.Monthly, "Rent", new DateTime(2024, 2, 1) },
                 new object[] { read.RecurrenceInfo, read.RecurrenceType, read.BookingName, Assert.Single(read.RecurredDates) });
+
+            // Loading the booking looked its account up; the file must be free for the next write.
+            DALManager.AddEditPayee(new Payee { Name = "Landlord" });
+            Reload(profile);
+            Assert.Equal("Landlord", Assert.Single(DALManager.GetAllPayees()).Name);
         }
     }
 }

@@ -26,7 +26,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", repeatingTransactionID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     // The ID is the key, so this loop runs at most once. The assignments sit
                     // inside it, so a missing row leaves the defaults in place.
                     while (reader.Read())
@@ -47,7 +47,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", repeatingTransactionID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         repeatingTransaction.RecurredDates.Add(reader.GetDateTime(0));
@@ -94,7 +94,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         RepeatingTransaction repeatingTransaction = new RepeatingTransaction();
@@ -113,7 +113,7 @@ namespace Obrotia.MoneyManager.DAL
                         using (SQLiteCommand SQLiteCommand2 = new SQLiteCommand(query, cnn))
                         {
                             SQLiteCommand2.Parameters.AddWithValue("@ID", repeatingTransaction.ID);
-                            SQLiteDataReader reader2 = SQLiteCommand2.ExecuteReader();
+                            using (SQLiteDataReader reader2 = SQLiteCommand2.ExecuteReader())
                             while (reader2.Read())
                             {
                                 repeatingTransaction.RecurredDates.Add(reader2.GetDateTime(0));
@@ -219,7 +219,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", bookingID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         // Returning from inside the loop ends the read after the first row. The
@@ -270,7 +270,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Booking booking = new Booking();
@@ -352,7 +352,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", accountID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         return new Account
@@ -398,7 +398,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Account account = new Account();
@@ -475,7 +475,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", categoryID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         return new Category
@@ -545,7 +545,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Category category = new Category();
@@ -578,7 +578,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         SubCategory category = new SubCategory();
@@ -741,7 +741,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", payeeID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         return new Payee
@@ -791,7 +791,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Payee payee = new Payee();
@@ -870,7 +870,7 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
                     SQLiteCommand.Parameters.AddWithValue("@ID", transactionID);
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         return new Transaction
@@ -921,7 +921,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Transaction transaction = new Transaction();
@@ -1030,7 +1030,7 @@ namespace Obrotia.MoneyManager.DAL
                     // The filter compares against the name string, because that is how
                     // AddEditTransaction stores the type.
                     SQLiteCommand.Parameters.AddWithValue("@TransactionType", transactionType.ToString());
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         Transaction transaction = new Transaction();
@@ -1091,7 +1091,7 @@ namespace Obrotia.MoneyManager.DAL
 
                 using (SQLiteCommand SQLiteCommand = new SQLiteCommand(query, cnn))
                 {
-                    SQLiteDataReader reader = SQLiteCommand.ExecuteReader();
+                    using (SQLiteDataReader reader = SQLiteCommand.ExecuteReader())
                     while (reader.Read())
                     {
                         OnlineBankingTemplate loader = new OnlineBankingTemplate();
