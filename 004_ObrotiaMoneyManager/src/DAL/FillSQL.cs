@@ -36,6 +36,11 @@ namespace Obrotia.MoneyManager.DAL
                 using (SQLiteConnection connection = new SQLiteConnection(dbConnection))
                 {
                     connection.Open();
+
+                    using (SQLiteCommand command = new SQLiteCommand("SELECT count(*) FROM sqlite_master", connection))
+                    {
+                        command.ExecuteScalar();
+                    }
                 }
 
                 return true;
