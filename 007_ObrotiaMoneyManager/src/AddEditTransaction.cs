@@ -325,6 +325,7 @@ namespace Obrotia.MoneyManager
                         txtMemo2.Text = "";
                     }
 
+                    SetOldTransferRate(amount, amount2);
                     txtAmount1.EditValue = Math.Abs(amount);
                     txtAmount2.EditValue = Math.Abs(amount2);
                 }
@@ -770,7 +771,9 @@ namespace Obrotia.MoneyManager
             // Anzeigeelemente vorher setzen
             //
             textEdit_Excange.Properties.Mask.Culture = MoneyFormatter.Default.GetCulture(selected.Code);
+            set = true;
             textEdit_Excange.EditValue = 0m;
+            set = false;
 
             labelControl_ExcangeAmount.Visible = textEdit_Excange.Visible = labelControl_Rate.Visible = textEditRate2.Visible = true;
 
@@ -792,7 +795,9 @@ namespace Obrotia.MoneyManager
             // the rate field shows 1.235.
             double amount = 1.0f;
             double.TryParse(txtAmount0.EditValue.ToString(), out amount);
+            set = true;
             textEdit_Excange.EditValue = amount * rate;
+            set = false;
         }
         
         /// <summary>

@@ -249,9 +249,29 @@ namespace MoneyManagerApp.Tests
                 SubCategoryID = DALManager.GetAllSubCategories().Find(s => s.CategoryID == accounts.ID && s.Name == CategoryTranslation.getOpeningTranslation()).ID,
                 PayeeID = euro.ID, CurrencyCode = "EUR"
             });
-            DBManager.Instance.SaveRates(new Dictionary<string, double> { { "USD", 1 }, { "EUR", 0.8 } });
+            DBManager.Instance.SaveRates(new Dictionary<string, double> { { "USD", 1 }, { "EUR", 0.8 }, { "GBP", 0.7777 } });
             try
             {
+                // A payment of 100 keeps its amount when its currency is changed twice; the converted one shows 77.77 pounds.
+                using (ManageTransaction payment = new ManageTransaction(Guid.Empty.ToString(), TransactionType.Payment, account.ID))
+                {
+                    payment.Show();
+                    AddEditTransaction editor = Field<AddEditTransaction>(payment, "addEditTransaction");
+                    Field<TextEdit>(editor, "txtAmount0").EditValue = 100.0;
+                    ComboBoxEdit currency = Field<ComboBoxEdit>(editor, "ComboBox_Currency");
+                    currency.SelectedItem = currency.Properties.Items.Cast<Currency>().Single(c => c.Code == "EUR");
+                    currency.SelectedItem = currency.Properties.Items.Cast<Currency>().Single(c => c.Code == "GBP");
+                    Assert.Equal(100, Convert.ToDouble(Field<TextEdit>(editor, "txtAmount0").EditValue), 2);
+                    Assert.Equal(77.77, Convert.ToDouble(Field<TextEdit>(editor, "textEdit_Excange").EditValue), 2);
+                }
+                // A transfer template keeps its own amounts (50 sent, 45 arrived), not 40 at the stored rates.
+                using (ManageTransaction template = new ManageTransaction(Guid.Empty.ToString(), TransactionType.Transfer, account.ID))
+                {
+                    AddEditTransaction editor = Field<AddEditTransaction>(template, "addEditTransaction");
+                    editor.UpdateValues(TransactionType.Transfer, account.ID, "", "", "", euro.Name, "", -50, 45);
+                    Assert.Equal(50, Convert.ToDouble(Field<TextEdit>(editor, "txtAmount1").EditValue), 2);
+                    Assert.Equal(45, Convert.ToDouble(Field<TextEdit>(editor, "txtAmount2").EditValue), 2);
+                }
                 using (ManageTransaction dialog = new ManageTransaction(Guid.Empty.ToString(), TransactionType.Transfer, account.ID))
                 {
                     AddEditTransaction editor = Field<AddEditTransaction>(dialog, "addEditTransaction");
