@@ -79,7 +79,8 @@ public partial class Alerts : XtraUserControl
 	apptri.Periodicity = ri.Periodicity;
 	apptri.WeekOfMonth = ri.WeekOfMonth;
 
-	apptri.OccurrenceCount = 1;
+	apptri.OccurrenceCount = ri.OccurrenceCount;
+	apptri.End = ri.End;
 
 	int recOccurenceNumber = 0; ;
 
