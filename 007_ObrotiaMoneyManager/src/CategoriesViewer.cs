@@ -307,7 +307,7 @@ namespace Obrotia.MoneyManager
             }
             // The node is removed after the data layer call, so a failing delete throws before the
             // tree changes; child nodes go with the parent node.
-            treeCategories.Nodes.Remove(node);
+            node.ParentNode.Nodes.Remove(node);
 
         }
 
