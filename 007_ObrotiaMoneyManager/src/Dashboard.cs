@@ -321,7 +321,7 @@ namespace Obrotia.MoneyManager
                         break;
 
                     case ExportFileFormat.Rtf:
-                        compositeLink.PrintingSystem.ExportToImage(dlg.FileName, System.Drawing.Imaging.ImageFormat.Png);
+                        compositeLink.PrintingSystem.ExportToRtf(dlg.FileName);
                         break;
                 }
             }
