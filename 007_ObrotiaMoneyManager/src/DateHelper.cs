@@ -86,9 +86,8 @@ namespace Obrotia.MoneyManager
 
                 case DateRange.CurrentYear:
                     minDate = now.AddDays(-now.DayOfYear + 1);
-                    // Unlike the other cases, this end is December 31 rather than January 1 of the
-                    // next year.
-                    maxDate = minDate.AddYears(1).AddDays(-1);
+                    // Like the other cases, this end is January 1 of the next year.
+                    maxDate = minDate.AddYears(1);
                     break;
 
                 case DateRange.PreviousWeek:

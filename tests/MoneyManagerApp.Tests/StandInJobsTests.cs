@@ -121,6 +121,18 @@ namespace MoneyManagerApp.Tests
                 DataGridView grid = Field<GridControl>(viewer, "grdTransactions").Controls.OfType<DataGridView>().Single();
                 string[] shown = grid.Rows.Cast<DataGridViewRow>().Where(r => r.Visible).Select(r => ((Transaction)r.DataBoundItem).PayeeName).ToArray();
                 Assert.Equal(new[] { "Employer" }, shown);
+
+                // An entry of December 31 at noon counts to the current year.
+                DALManager.AddEditTransaction(new Transaction
+                {
+                    TransactionType = TransactionType.Payment, AccountID = account.ID, PayeeID = NewPayee("Florist").ID, CategoryID = household.ID,
+                    Amount = -5, Date = new DateTime(DateTime.Today.Year, 12, 31, 12, 0, 0), CurrencyCode = "USD"
+                });
+                viewer.RefreshData();
+                Field<ComboBoxEdit>(viewer, "cboRange").SelectedIndex = (int)DateRange.CurrentYear;
+                Field<TextEdit>(viewer, "txtSearch").Text = "Florist";
+                Application.DoEvents();
+                Assert.Contains(grid.Rows.Cast<DataGridViewRow>(), r => r.Visible && ((Transaction)r.DataBoundItem).PayeeName == "Florist");
             }
         }
 
