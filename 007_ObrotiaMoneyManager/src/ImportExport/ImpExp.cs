@@ -277,9 +277,9 @@ namespace Obrotia.MoneyManager.ImportExport
                         // edited in the grid.
                         Profile profile = profiles.Find(p => p.Name == importEntry.OrginalName);
 
-                        // An entry whose proposed name equals the active profile's name ends the
-                        // step here and shows the refusal on the result tab.
-                        if (profile != null && DBManager.Instance.Profile != null && DBManager.Instance.Profile.Name == importEntry.Name)
+                        // A selected entry whose proposed name equals the active profile's name ends
+                        // the step here and shows the refusal on the result tab.
+                        if (importEntry.Selected && profile != null && DBManager.Instance.Profile != null && DBManager.Instance.Profile.Name == importEntry.Name)
                         {
                             pictureBox_Op.Image = Resources.Gnome_Process_Stop_64;
                             labelControl_Completed.Text = Config.Language.GetTranslation("Import.ProfileOverride", "You try to override the current profile. This is not possible. Please use the import/export in the profile manager.");
