@@ -61,6 +61,11 @@ namespace Obrotia.MoneyManager
                 error.SetError(txtName, Config.Language.GetTranslation("Account.NameExists", "An account with this name still exists!"));
                 return false;
             }
+            if (txtBalance != null && !(dtpDate.EditValue is DateTime))
+            {
+                error.SetError(dtpDate, Config.Language.GetTranslation("ManageAccount.NoDate", "Please enter a date!"));
+                return false;
+            }
             account.AccountType = cboType.SelectedItem.ToString();
             account.Name = txtName.Text;
             account.Number = txtNumber.Text;

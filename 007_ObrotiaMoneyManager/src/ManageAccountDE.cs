@@ -175,6 +175,13 @@ namespace Obrotia.MoneyManager
 				return;
 			}
 
+			// A new account books its opening balance on this date, so it must be set.
+			if ((this.account == null || this.account.ID == Guid.Empty.ToString()) && !(this.dtpDate.EditValue is DateTime))
+			{
+                this.dxErrorProvider.SetError(this.dtpDate, Config.Language.GetTranslation("ManageAccount.NoDate", "Please enter a date!"));
+				return;
+			}
+
 			// Names must be unique with exact, case-sensitive comparison. The account being edited
 			// is excluded by ID. A new account has the empty ID, so every existing name counts.
 			foreach (Account tmpAcc in DALManager.GetAllAccounts())
