@@ -371,9 +371,9 @@ namespace Obrotia.MoneyManager
                 return Config.Language.GetTranslation("WeekDays.Daily", "Daily");
             }
 
-            // A weekend or work-day match returns at once, so any single days set alongside it are
-            // not listed.
-            if ((days & WeekDays.WeekendDays) == WeekDays.WeekendDays)
+            // The weekend or work-day wording is used only when exactly those days are set;
+            // otherwise each day is listed.
+            if (days == WeekDays.WeekendDays)
             {
                 StringBuilder day1 = new StringBuilder();
                 if (on)
@@ -384,7 +384,7 @@ namespace Obrotia.MoneyManager
                 return day1.ToString();
             }
 
-            if ((days & WeekDays.WorkDays) == WeekDays.WorkDays)
+            if (days == WeekDays.WorkDays)
             {
                 StringBuilder day2 = new StringBuilder();
                 if (on)
