@@ -32,8 +32,8 @@ namespace Obrotia.MoneyManager {
       InitializeComponent();
       this.transactionType = transactionType;
 
-      // A null ID becomes the empty GUID, which marks a new entry for the checks below.
-      if (transactionID == null)
+      // A null or empty ID becomes the empty GUID, which marks a new entry for the checks below.
+      if (string.IsNullOrEmpty(transactionID))
         transactionID = Guid.Empty.ToString();
       this.transactionID = transactionID;
 
