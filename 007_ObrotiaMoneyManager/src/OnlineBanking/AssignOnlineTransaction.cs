@@ -339,7 +339,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
 							if (!string.IsNullOrEmpty(this.comboBoxEdit_SubCategory.Text) && this.comboBoxEdit_SubCategory.Text != newAdd)
 							{
 								// check if exist
-								SubCategory s = DALManager.GetAllSubCategories().Find(delegate(SubCategory c) { return c.Name == this.comboBoxEdit_SubCategory.Text; });
+								SubCategory s = DALManager.GetAllSubCategories().Find(delegate(SubCategory c) { return c.Name == this.comboBoxEdit_SubCategory.Text && c.CategoryID == biltem.ID; });
 								if (s != null)
 								{
 									bm.SubCategoryID = s.ID;
@@ -510,12 +510,12 @@ namespace Obrotia.MoneyManager.OnlineBanking
 			{
 				if (comboBoxEdit_Category.Properties.Items.Count > 0 && !String.IsNullOrEmpty(t.CategoryId))
 				{
-					// The foreach casts every item to Category, including the trailing "new"
-					// string. If no category matches first, reaching that string throws
-					// InvalidCastException. The same holds for Payee below.
-					foreach (Category c in comboBoxEdit_Category.Properties.Items)
+					// The loop skips the trailing "new" string and compares only Category items.
+					// The same holds for Payee below.
+					foreach (Object co in comboBoxEdit_Category.Properties.Items)
 					{
-						if (c.ID == t.CategoryId)
+						Category c = co as Category;
+						if (c != null && c.ID == t.CategoryId)
 						{
 							this.comboBoxEdit_Category.SelectedItem = c;
 							// also set sub category
@@ -540,9 +540,10 @@ namespace Obrotia.MoneyManager.OnlineBanking
 				}
 				if (comboBoxEdit_User.Properties.Items.Count > 0 && !String.IsNullOrEmpty(t.UserId))
 				{
-					foreach (Payee p in comboBoxEdit_User.Properties.Items)
+					foreach (Object po in comboBoxEdit_User.Properties.Items)
 					{
-						if (p.ID == t.UserId)
+						Payee p = po as Payee;
+						if (p != null && p.ID == t.UserId)
 						{
 							this.comboBoxEdit_User.SelectedItem = p;
 							break;
