@@ -438,7 +438,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                     fromDate = new SwiftDate(s);
                 }
 
-                String CustID = acctInfo.CustID;
+                String CustID = acctInfo != null ? acctInfo.CustID : null;
                 FinAcctMvmtsSpecifiedPeriod finOrder = acctMvmtsBuilder.Build(bankaccount, false, fromDate, toDate, 0, null);
                 FinScriptSendOrder.Execute(parent, contact, finOrder, CustID);
 
@@ -852,6 +852,15 @@ namespace Obrotia.MoneyManager.OnlineBanking
 
         private void backgroundWorker1_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {
+            if (e.Error != null)
+            {
+                working = false;
+                xtraTabControl_Final.SelectedTabPage = xtraTabPage_Error;
+                wizardControl.FinishText = "Beenden";
+                wizardControl.SelectedPage = completionWizardPage;
+                labelControl_ErrorFinal.Text = "Beim Import ist ein Fehler aufgetreten:\r\n" + e.Error.Message;
+                return;
+            }
             // The balance check runs only when the range ends today. Statements ending earlier
             // have a closing balance that cannot match today's account total. The dates are
             // compared by their short date strings, so only the day counts.
@@ -2001,6 +2010,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
             // backgroundWorker1
             // 
             backgroundWorker1.WorkerReportsProgress = true;
+            backgroundWorker1.WorkerSupportsCancellation = true;
             backgroundWorker1.DoWork += new System.ComponentModel.DoWorkEventHandler(backgroundWorker1_DoWork);
             backgroundWorker1.ProgressChanged += new System.ComponentModel.ProgressChangedEventHandler(backgroundWorker1_ProgressChanged);
             backgroundWorker1.RunWorkerCompleted += new System.ComponentModel.RunWorkerCompletedEventHandler(backgroundWorker1_RunWorkerCompleted);
