@@ -778,14 +778,15 @@ namespace Obrotia.MoneyManager.OnlineBanking
                         {
                             if (t.Type == TemplateType.Verwendungszweck && (t.Content.ToLower() == textEdit_VZweck.Text.ToLower()))
                             {
-                                if (t.Transfer || radioGroup_Selection.SelectedIndex == 2)
+                                string selection = radioGroup_Selection.Properties.Items[radioGroup_Selection.SelectedIndex].Description;
+                                if (t.Transfer || selection == "Kontotransfer")
                                 {
                                     dxErrorProvider1.SetError(textEdit_VZweck, "Es exitiert bereits eine Vorlage mit diesem Verwendungszweck!");
                                     return;
                                 }
                                 else
                                 {
-                                    if ((t.Income && radioGroup_Selection.SelectedIndex == 0) || (!t.Income && radioGroup_Selection.SelectedIndex == 1))
+                                    if ((t.Income && selection == "Einnahme") || (!t.Income && selection == "Ausgabe"))
                                     {
                                         dxErrorProvider1.SetError(textEdit_VZweck, "Es exitiert bereits eine Vorlage mit diesem Verwendungszweck!");
                                         return;
