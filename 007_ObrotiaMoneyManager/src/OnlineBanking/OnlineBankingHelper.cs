@@ -652,6 +652,10 @@ namespace Obrotia.MoneyManager.OnlineBanking
                 {
                     transaction.PayeeID = template.AccountId;
                     BO.Account destination = DALManager.GetAccount(template.AccountId);
+                    if (destination == null)
+                    {
+                        return null;
+                    }
                     double amount2 = calculateAmount2(account, destination, transaction.Amount);
                     // Amount2 carries the opposite sign in the target account's currency.
                     transaction.Amount2 = -amount2;
