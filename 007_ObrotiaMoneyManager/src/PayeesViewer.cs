@@ -79,6 +79,10 @@ namespace Obrotia.MoneyManager
       // Selected row handles follow the view's sort and filter order. They must be mapped back to
       // the data source index before indexing payees. Only the first selected row is used.
       int index = gvPayees.GetDataSourceRowIndex(gvPayees.GetSelectedRows()[0]);
+      if (index < 0)
+      {
+        return;
+      }
       ManagePayee dialog = new ManagePayee(payees[index].ID);
       if (dialog.ShowDialog() == DialogResult.OK)
       {
@@ -105,6 +109,10 @@ namespace Obrotia.MoneyManager
       // The index is resolved again after the dialog. It relies on payees not having been reloaded
       // meanwhile.
       int index = gvPayees.GetDataSourceRowIndex(gvPayees.GetSelectedRows()[0]);
+      if (index < 0)
+      {
+        return;
+      }
       DALManager.DeletePayee(payees[index].ID);
       // Reloading keeps payees and the grid indexes in step with the stored data.
       RefreshData();
