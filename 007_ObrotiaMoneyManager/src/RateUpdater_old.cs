@@ -41,10 +41,10 @@ namespace Obrotia.MoneyManager
           {
             using (StreamReader reader = new StreamReader(stream))
             {
-              // Peek returns -1 at end of stream, which ends the loop.
-              while (reader.Peek() > 0)
+              // ReadLine returns null at end of stream, which ends the loop.
+              string line;
+              while ((line = reader.ReadLine()) != null)
               {
-                string line = reader.ReadLine();
                 try
                 {
                   // Takes the 3 characters after a 4-character prefix. For example,
