@@ -75,7 +75,11 @@ namespace Obrotia.MoneyManager
             // The selected row handle is a view position, so it is mapped to a data source index
             // before indexing the list. This only works while repeatingTransactions is the same
             // list bound to bsRepeatingTransactions, so both must be replaced together.
-            RepeatingTransaction booking = this.repeatingTransactions[this.gvBookings.GetDataSourceRowIndex(this.gvBookings.GetSelectedRows()[0])];
+            int index = this.gvBookings.GetDataSourceRowIndex(this.gvBookings.GetSelectedRows()[0]);
+
+            if (index < 0) return;
+
+            RepeatingTransaction booking = this.repeatingTransactions[index];
 
             ManageRepeatingTransactions form = new ManageRepeatingTransactions(booking.ID);
 
@@ -89,7 +93,11 @@ namespace Obrotia.MoneyManager
         {
             if (this.gvBookings.SelectedRowsCount == 0) return;
 
-            RepeatingTransaction booking = this.repeatingTransactions[this.gvBookings.GetDataSourceRowIndex(this.gvBookings.GetSelectedRows()[0])];
+            int index = this.gvBookings.GetDataSourceRowIndex(this.gvBookings.GetSelectedRows()[0]);
+
+            if (index < 0) return;
+
+            RepeatingTransaction booking = this.repeatingTransactions[index];
 
             string message = Config.Language.GetTranslation("RepeatingTransactionsViewer.ConfirmDelete", "Are you sure you want to delete this repeating transaction?");
 
@@ -205,7 +213,8 @@ namespace Obrotia.MoneyManager
             info.Duration = recurrence.Duration;
             info.Month = recurrence.Month;
             info.Periodicity = recurrence.Periodicity;
-            info.OccurrenceCount = 1;
+            info.OccurrenceCount = recurrence.OccurrenceCount;
+            info.End = recurrence.End;
             info.WeekOfMonth = recurrence.WeekOfMonth;
 
             int ndx = 0;
