@@ -946,6 +946,10 @@ namespace Obrotia.MoneyManager
                 {
                     int handle = gvTransactions.GetSelectedRows()[0];
                     Transaction row = (Transaction)gvTransactions.GetRow(handle);
+                    if (row == null)
+                    {
+                        return;
+                    }
 
                     // make sure we don't delete the opening a new year transactions
                     if (row.CategoryName == CategoryTranslation.getAccountTranslation() && row.SubCategoryName == CategoryTranslation.getOpeningTranslation())
@@ -994,6 +998,10 @@ namespace Obrotia.MoneyManager
                     foreach (int handle in selectedRows)
                     {
                         Transaction row = (Transaction)gvTransactions.GetRow(handle);
+                        if (row == null)
+                        {
+                            continue;
+                        }
                         // make sure we don't delete the opening a new year transactions
                         if (row.CategoryName == CategoryTranslation.getAccountTranslation() && row.SubCategoryName == CategoryTranslation.getOpeningTranslation())
                         {
