@@ -174,6 +174,10 @@ namespace Obrotia.MoneyManager.Wizard
                 //check profile name
                 if (textEdit_ProfileName.Text.Length>0)
                 {
+                if (!new Regex(@"^[\w\s]+$", RegexOptions.Singleline).IsMatch(textEdit_ProfileName.Text))
+                {
+                    dxErrorProvider1.SetError(textEdit_ProfileName, Config.Language.GetTranslation("CreateProfile.SpecialCharacters", "Special characters are not allowed!"));
+                }
                 // check profile name exist
                 foreach (Profile prof in DBManager.Instance.Profiles)
                 {
@@ -482,6 +486,12 @@ namespace Obrotia.MoneyManager.Wizard
                 // Reset before DialogResult is set, so StartWizard_FormClosing does not cancel the
                 // close.
                 running = false;
+            }
+            if (e.Error != null)
+            {
+                XtraMessageBox.Show(e.Error.Message);
+                DialogResult = DialogResult.Cancel;
+                return;
             }
             // The form is hidden while the follow-up wizard runs modally. Setting DialogResult
             // after that wizard returns closes this form with OK.
