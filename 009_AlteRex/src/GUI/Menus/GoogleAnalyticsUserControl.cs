@@ -193,6 +193,9 @@ namespace AlteRex.GUI.Menus {
             if(disposing && (this.components != null)) {
                 this.components.Dispose();
             }
+            if(disposing && (this.timerCheckForBackups != null)) {
+                this.timerCheckForBackups.Dispose();
+            }
             base.Dispose(disposing);
         }
 
