@@ -34,13 +34,13 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			}
 
 			ApplicationType = gat;
+			LocalizeFromDesigner();
 			picLogo.Image = LogoProvider.GetLogo(gat);
 			lblAppname.Text = EnumHelper.GetGoogleApplicationTypeEnumName(gat);
 
-			// Subscribing before LocalizeFromDesigner runs means lblAppname ends up with the
-			// localized designer entry, not the enum name set above.
+			// LocalizeFromDesigner runs before the enum name is set, so lblAppname keeps the
+			// enum name set above.
 			AgsTaskManager.SettingChanged += SettingStatusChanged;
-			LocalizeFromDesigner();
 		}
 
 		public int PercentSecured
@@ -98,6 +98,7 @@ namespace AlteRex.GUI.UserControls.GoogleApplications
 			}
 			// An empty map gives 0% instead of dividing by zero.
 			int setToPresetPercent = actionsStatusMapping.Count > 0 ? (countSecured * 100) / actionsStatusMapping.Count : 0;
+			percentSecured = setToPresetPercent;
 			DisplayPercent(setToPresetPercent);
 		}
 
