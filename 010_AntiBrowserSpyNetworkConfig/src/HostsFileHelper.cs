@@ -33,7 +33,7 @@ namespace AntiBrowserSpy_NetworkConfig
             {
                 // Multiline lets the pattern match on any line; an entry already present, with any
                 // whitespace between fields, is not appended twice.
-                if (!Regex.IsMatch(content, regex, RegexOptions.Multiline))
+                if (!Regex.IsMatch(content, "^[ \\t]*" + regex, RegexOptions.Multiline))
                 {                 
                     // Each missing entry gets its own CRLF first, so it never joins the last
                     // existing line.
@@ -92,11 +92,11 @@ namespace AntiBrowserSpy_NetworkConfig
 
             foreach (var searchPattern in EntryRegexesToRealEntries.Keys)
             {
-                if (Regex.IsMatch(content, searchPattern, RegexOptions.Multiline))
+                if (Regex.IsMatch(content, "^[ \\t]*" + searchPattern, RegexOptions.Multiline))
                 {
                     // Only the matched text is removed; the line breaks around it stay and are
                     // trimmed below only at the end.
-                    content = Regex.Replace(content, searchPattern, "");
+                    content = Regex.Replace(content, "^[ \\t]*" + searchPattern, "", RegexOptions.Multiline);
                 }
             }
 

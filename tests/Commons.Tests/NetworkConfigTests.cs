@@ -37,6 +37,12 @@ namespace Commons.Tests
             Assert.Equal("127.0.0.1 localhost", File.ReadAllText(hosts));
             Assert.Equal(FileAttributes.ReadOnly, File.GetAttributes(hosts) & FileAttributes.ReadOnly);
             File.SetAttributes(hosts, FileAttributes.Normal);
+
+            File.WriteAllText(hosts, "# 127.0.0.1 google-analytics.com");
+            Run("-disable", hosts);
+            Assert.Equal("# 127.0.0.1 google-analytics.com\r\n127.0.0.1 www.google-analytics.com\r\n127.0.0.1 google-analytics.com", File.ReadAllText(hosts));
+            Run("-enable", hosts);
+            Assert.Equal("# 127.0.0.1 google-analytics.com", File.ReadAllText(hosts));
         }
 
         [Fact]
