@@ -18,6 +18,7 @@ namespace Commons.GUI {
     private static Thread _ssThread;
     private bool isCloseing;
     private static bool _isBeta;
+    private static volatile bool _closeRequested;
 
     private System.ComponentModel.IContainer components = null;
     private System.Windows.Forms.PictureBox pictureBoxStandardCleaner;
@@ -102,14 +103,16 @@ namespace Commons.GUI {
     }
 
     /// <summary>
-    /// Does nothing before the splash form exists. Otherwise it only sets the flag and restarts the
-    /// timer, so the next tick closes the form on the splash thread.
+    /// Before the splash form exists it only records the request. Otherwise it sets the flag and restarts the
+    /// timer on the splash thread, so the next tick closes the form on the splash thread.
     /// </summary>
     public static void CloseForm() {
+      _closeRequested = true;
       if(_ssForm == null)
         return;
       _ssForm.isCloseing = true;
-      _ssForm.timerForm.Enabled = true;
+      if(_ssForm.IsHandleCreated)
+        _ssForm.BeginInvoke(new MethodInvoker(() => _ssForm.timerForm.Enabled = true));
     }
 
     public static void ShowSplashScreen() {
@@ -122,6 +125,7 @@ namespace Commons.GUI {
 
       // The splash runs its own message loop on this thread. As a background thread it never keeps
       // the process alive.
+      _closeRequested = false;
       _ssThread = new Thread(new ThreadStart(ShowForm));
       _ssThread.IsBackground = true;
       _ssThread.Start();
@@ -180,6 +184,8 @@ namespace Commons.GUI {
             // 
             this.timerForm.Interval = 12;
             this.timerForm.Tick += new System.EventHandler((object o, EventArgs ea) => {
+                if (_closeRequested)
+                    isCloseing = true;
                 double currentOpacity = this.Opacity;
 
                 if (currentOpacity >= .95 && !isCloseing)
