@@ -1,7 +1,9 @@
 using System;
+using System.IO;
 using AbCommons.Enums;
 using Commons.DataManager;
 using Commons.Encryption;
+using Commons.SettingsClasses;
 using Commons.StaticSettingsKeeper;
 using Xunit;
 
@@ -42,6 +44,20 @@ namespace Commons.Tests
             Settings.Sk.SetEntry("startup_datetime", DateTime.Now.AddYears(1));
             Assert.Equal(999, Crypt.DaysSinceInstallation());
             Settings.Sk.RemoveEntry("startup_datetime");
+        }
+
+        [Fact]
+        public void GoogleRadarSettingsShowTracesByDefaultAndASetterKeepsTheOtherStoredFlags()
+        {
+            string file = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) + @"\Google Radar\GoogleRadarStartup.bin";
+            if (File.Exists(file))
+                File.Delete(file);
+            Assert.True(GoogleRadarSettings.ShowTracesFound);
+            Assert.True(GoogleRadarSettings.ShowTracesDeleted);
+
+            File.WriteAllLines(file, new[] { "True", "False", "False" });
+            GoogleRadarSettings.StartAtLogon = true;
+            Assert.Equal(new[] { "True", "False", "True" }, File.ReadAllLines(file));
         }
     }
 }

@@ -186,9 +186,9 @@ namespace Commons.SettingsClasses
     {
         private static readonly object myLock = new object();
 
-        private static bool showTracesDeleted;
-        private static bool showTracesFound;
-        private static bool startAtLogon;
+        private static bool showTracesDeleted = true;
+        private static bool showTracesFound = true;
+        private static bool startAtLogon = false;
  
         // Constructor
         private GoogleRadarSettings()
@@ -206,6 +206,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                readData();
                 startAtLogon = value;
                 saveData();
             }
@@ -220,6 +221,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                readData();
                 showTracesFound = value;
                 saveData();
             }
@@ -234,6 +236,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                readData();
                 showTracesDeleted = value;
                 saveData();
             }

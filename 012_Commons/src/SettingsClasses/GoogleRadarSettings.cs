@@ -41,6 +41,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                loadValues();
                 start_at_logon = value;
                 saveValues();
             }
@@ -55,6 +56,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                loadValues();
                 show_traces_found = value;
                 saveValues();
             }
@@ -69,6 +71,7 @@ namespace Commons.SettingsClasses
             }
             set
             {
+                loadValues();
                 show_removed_cookies = value;
                 saveValues();
             }
