@@ -140,7 +140,7 @@ namespace Commons.EnvironmentClasses
         /// </summary>
         public string GetValue()
         {
-            RegistryKey Sub = GetHive(TopPath).OpenSubKey(GetKeyPath(TopPath), true);
+            RegistryKey Sub = GetHive(TopPath).OpenSubKey(GetKeyPath(TopPath), false);
 
 
             if (Sub == null)

@@ -116,7 +116,7 @@ namespace Commons.EnvironmentClasses
         /// </summary>
         public string GetValue()
         {
-            RegistryKey subKey = GetRootKeyFromPath(this.path).OpenSubKey(GetSubKeyFromPath(this.path), true);
+            RegistryKey subKey = GetRootKeyFromPath(this.path).OpenSubKey(GetSubKeyFromPath(this.path), false);
             if (subKey == null)
             {
                 throw new ArgumentException("The registry path " + this.FriendlyPath + " could not be found!");
