@@ -21,13 +21,14 @@ namespace Commons.GUI
         /// starts.
         /// </summary>
         private static bool isBetaVersion = false;
+        private static volatile bool ms_closeRequested = false;
 
 
         public SplashScreen()
         {
             InitializeComponent();
-            // This is a process-wide setting. CloseForm changes kapan and timer3 from a thread
-            // other than the splash thread.
+            // This is a process-wide setting. CloseForm marshals its changes to kapan and timer3
+            // onto the splash thread.
             Control.CheckForIllegalCrossThreadCalls = false;
             // Starts the fade-in. Each 12 ms tick adds 0.03 to Opacity, starting from 0.01, and
             // the timer stops at 0.95 or above. That takes about 32 ticks, roughly 0.4 s.
@@ -86,9 +87,17 @@ namespace Commons.GUI
         private static void ShowForm()
         {
             ms_frmSplash = new SplashScreen();
+            SplashScreen frm = ms_frmSplash;
+            frm.Shown += (s, e) => { if (ms_closeRequested) frm.StartFadeOut(); };
             // Runs the splash's own message loop on the splash thread. The call returns when the
             // timer closes the form.
             Application.Run(ms_frmSplash);
+        }
+
+        private void StartFadeOut()
+        {
+            kapan = true;
+            timer3.Enabled = true;
         }
 
         protected override void Dispose(bool disposing)
@@ -107,12 +116,14 @@ namespace Commons.GUI
         /// </summary>
         public static void CloseForm()
         {
-            if (ms_frmSplash == null)
+            ms_closeRequested = true;
+            SplashScreen frm = ms_frmSplash;
+            if (frm == null)
                 return;
             // Only starts the fade-out and returns at once. Each tick subtracts 0.03, and the form
             // closes at 0.05 or below.
-            ms_frmSplash.kapan = true;
-            ms_frmSplash.timer3.Enabled = true;
+            if (frm.IsHandleCreated)
+                frm.BeginInvoke(new MethodInvoker(frm.StartFadeOut));
         }
 
         /// <summary>
@@ -128,6 +139,7 @@ namespace Commons.GUI
             Thread oThread = new Thread(new ThreadStart(SplashScreen.ShowForm));
             // Background, so the splash thread never keeps the process alive.
             oThread.IsBackground = true;
+            ms_closeRequested = false;
             ms_oThread = oThread;
             ms_oThread.Start();
         }
