@@ -110,10 +110,6 @@ namespace SchedulingPlugin.GUI.Controls
                 // browser boxes are still enabled or disabled to match.
                 schedulingEnabledCheck.Checked = value.ScheduleEnabled;
 
-                // Skipped while the constructor runs, so loading a stored point does not write it
-                // straight back.
-                if (!initializing) timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
-
                 // After this, browserTypes and the timing point's BrowserTypes are the same list,
                 // so later AlterBrowserType calls also change what SaveTimingPoint stores.
                 if (value.BrowserTypes != null)
@@ -124,6 +120,10 @@ namespace SchedulingPlugin.GUI.Controls
                 {
                     value.BrowserTypes = this.browserTypes;
                 }
+
+                // Skipped while the constructor runs, so loading a stored point does not write it
+                // straight back.
+                if (!initializing) timingPoint.SaveTimingPoint(schedulingOption.Title, schedulingEnabledCheck.Checked, browserTypes);
 
                 // This only ever checks boxes. A box that is already checked stays checked even if
                 // its browser is absent from the list.
@@ -276,7 +276,7 @@ namespace SchedulingPlugin.GUI.Controls
             {
                 browserTypes.Add(type);
             }
-            else if (browserTypes.Contains(type))
+            else if (!add && browserTypes.Contains(type))
             {
                 browserTypes.Remove(type);
             }
