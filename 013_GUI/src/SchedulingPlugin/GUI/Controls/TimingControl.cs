@@ -48,6 +48,7 @@ namespace SchedulingPlugin.GUI.Controls
             }
 
             comboEvent.Enabled = caseSystemEvent.Checked;            
+            TimingPointString();
         }
 
         private void caseWeekly_CheckedChanged(object sender, EventArgs e)
@@ -80,16 +81,22 @@ namespace SchedulingPlugin.GUI.Controls
             // are on.
             minutesInterval.Enabled = minutes.Checked && caseBooking.Checked;
             hoursInterval.Enabled   = hours.Checked   && caseBooking.Checked;
+
+            TimingPointString();
         }
 
         private void minutes_CheckedChanged(object sender, EventArgs e)
         {
             minutesInterval.Enabled = minutes.Checked;
+
+            TimingPointString();
         }
 
         private void hours_CheckedChanged(object sender, EventArgs e)
         {
             hoursInterval.Enabled = hours.Checked;
+
+            TimingPointString();
         }
 
         private void comboEvent_SelectedIndexChanged(object sender, EventArgs e)
@@ -151,8 +158,8 @@ namespace SchedulingPlugin.GUI.Controls
             Logic.DataManager.Timing.TimingPoint point = new SchedulingPlugin.Logic.DataManager.Timing.TimingPoint();
             string s = string.Empty;
 
-            // Zero stands for an unused unit, so an unchecked hours or minutes box contributes no
-            // interval.
+            // Zero stands for an unused unit, so an unchecked hours or minutes box, or one with no
+            // interval chosen, contributes no interval.
             point.MinutesInterval = 0;
             point.HoursInterval   = 0;
 
@@ -162,7 +169,7 @@ namespace SchedulingPlugin.GUI.Controls
                 {
                     s = Lang.Instance.TimingPointString1;
 
-                    if (hours.Checked)
+                    if (hours.Checked && hoursInterval.Text.Length > 0)
                     {
                         // The selected item text must parse as a whole number in Int16 range, or
                         // Convert throws.
@@ -170,13 +177,13 @@ namespace SchedulingPlugin.GUI.Controls
 
                         s += hoursInterval.Text + Lang.Instance.TimingPointString2;
 
-                        if (minutes.Checked)
+                        if (minutes.Checked && minutesInterval.Text.Length > 0)
                         {
                             s += Lang.Instance.TimingPointString7;
                         }
                     }
 
-                    if (minutes.Checked)
+                    if (minutes.Checked && minutesInterval.Text.Length > 0)
                     {
                         point.MinutesInterval = Convert.ToInt16(minutesInterval.Text);
 
@@ -188,7 +195,7 @@ namespace SchedulingPlugin.GUI.Controls
             List<DayOfWeek> days = new List<DayOfWeek>();
             point.Days = days;
 
-            bool bWeekdays = (
+            bool bWeekdays = caseWeekly.Checked && (
                 checkMonday.Checked    ||
                 checkTuesday.Checked   ||
                 checkWednesday.Checked ||
@@ -207,7 +214,7 @@ namespace SchedulingPlugin.GUI.Controls
             }
 
             // Days are always added Monday to Sunday, whatever order they were ticked in.
-            if (checkMonday.Checked)
+            if (caseWeekly.Checked && checkMonday.Checked)
             {
                 days.Add(DayOfWeek.Monday);
                 s2 += Lang.Instance.TimingPointString3;
@@ -226,7 +233,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
 
-            if (checkTuesday.Checked)
+            if (caseWeekly.Checked && checkTuesday.Checked)
             {
                 days.Add(DayOfWeek.Tuesday);
                 s2 += Lang.Instance.TimingPointString4;
@@ -241,7 +248,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
 
-            if (checkWednesday.Checked)
+            if (caseWeekly.Checked && checkWednesday.Checked)
             {
                 days.Add(DayOfWeek.Wednesday);
                 s2 += Lang.Instance.TimingPointString6;
@@ -255,7 +262,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
 
-            if (checkThursday.Checked)
+            if (caseWeekly.Checked && checkThursday.Checked)
             {
                 days.Add(DayOfWeek.Thursday);
                 s2 += Lang.Instance.TimingPointString13;
@@ -268,7 +275,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
 
-            if (checkFriday.Checked)
+            if (caseWeekly.Checked && checkFriday.Checked)
             {
                 days.Add(DayOfWeek.Friday);
                 s2 += Lang.Instance.TimingPointString10;
@@ -280,7 +287,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
 
-            if (checkSaturday.Checked)
+            if (caseWeekly.Checked && checkSaturday.Checked)
             {
                 days.Add(DayOfWeek.Saturday);
                 s2 += Lang.Instance.TimingPointString11;
@@ -291,7 +298,7 @@ namespace SchedulingPlugin.GUI.Controls
                 }
             }
             
-            if (checkSunday.Checked)
+            if (caseWeekly.Checked && checkSunday.Checked)
             {
                 days.Add(DayOfWeek.Sunday);
                 s2 += Lang.Instance.TimingPointString12;
