@@ -47,11 +47,11 @@ namespace Atalasoft.Imaging.Codec.IppJpeg
             {
                 // A new array is built on every call, so callers cannot alter the encoder's own
                 // list.
-                PixelFormat[] pixelFormats = new PixelFormat[5];
+                PixelFormat[] pixelFormats = new PixelFormat[4];
                 pixelFormats[0] = PixelFormat.Pixel8bppGrayscale;
-                pixelFormats[2] = PixelFormat.Pixel24bppBgr;
-                pixelFormats[3] = PixelFormat.Pixel32bppBgra;
-                pixelFormats[4] = PixelFormat.Pixel32bppCmyk;
+                pixelFormats[1] = PixelFormat.Pixel24bppBgr;
+                pixelFormats[2] = PixelFormat.Pixel32bppBgra;
+                pixelFormats[3] = PixelFormat.Pixel32bppCmyk;
                 return pixelFormats;
             }
         }
