@@ -46,12 +46,14 @@ sealed class BackupSchedulingOption : SchedulingOption
                 return browserSelection;
             }
 
-            string isencrypted = Commons.StaticSettingsKeeper.Settings.Sk.GetEntry(CommonPluginSettings.encryptasbackup.key).Value;
+            AbSettingsKeeper.SettingEntry encryptEntry = Commons.StaticSettingsKeeper.Settings.Sk.GetEntry(CommonPluginSettings.encryptasbackup.key);
+            string isencrypted = encryptEntry != null ? encryptEntry.Value : string.Empty;
             if (isencrypted.Length > 0)
             {
                 isencrypted = Crypt.DecryptMessage(isencrypted, CommonPluginSettings.encryptasbackup.key); //decrypt value only when not empty
             }
-            string encryptionPassword = Commons.StaticSettingsKeeper.Settings.Sk.GetEntry(CommonPluginSettings.encryptpassword.key).Value;
+            AbSettingsKeeper.SettingEntry passwordEntry = Commons.StaticSettingsKeeper.Settings.Sk.GetEntry(CommonPluginSettings.encryptpassword.key);
+            string encryptionPassword = passwordEntry != null ? passwordEntry.Value : string.Empty;
 
             // Parts are not zero-padded, so month 3, day 7, hour 9 and minute 5 give
             // "...\Y-3-7-9-5\", and two runs within the same minute write to one folder.
