@@ -82,15 +82,15 @@ namespace BrowserBackupPlugin.GUI.Controls
             // Every icon is set on each call, so an icon lit by an earlier call is dimmed again
             // when its flag is false.
             this.EnableBrowserIcon(BrowserType.IE, ieEnabled);
-            this.EnableBrowserIcon(BrowserType.Chrome, fireFoxEnabled);
-            this.EnableBrowserIcon(BrowserType.Safari, mayThonEnabled);
-            this.EnableBrowserIcon(BrowserType.Opera, safariEnabled);
-            this.EnableBrowserIcon(BrowserType.FireFox, chromeEnabled);
+            this.EnableBrowserIcon(BrowserType.Chrome, chromeEnabled);
+            this.EnableBrowserIcon(BrowserType.Safari, safariEnabled);
+            this.EnableBrowserIcon(BrowserType.Opera, operaBrowserEnabled);
+            this.EnableBrowserIcon(BrowserType.FireFox, fireFoxEnabled);
             // FireFox and GreenBrowser both set the same Firefox icon, so this later call decides
             // its final state.
-            this.EnableBrowserIcon(BrowserType.GreenBrowser, chromeEnabled);
-            this.EnableBrowserIcon(BrowserType.Maxthon, otherBrowserEnabled);
-            this.EnableBrowserIcon(BrowserType.UnKown, operaBrowserEnabled);
+            this.EnableBrowserIcon(BrowserType.GreenBrowser, fireFoxEnabled);
+            this.EnableBrowserIcon(BrowserType.Maxthon, mayThonEnabled);
+            this.EnableBrowserIcon(BrowserType.UnKown, otherBrowserEnabled);
         }
     }
 }
