@@ -71,8 +71,8 @@ internal sealed class ObleNorBrowserBackup : basic
     }
 
     /// <summary>
-    /// In backup mode, settings are copied right after bookmarks. Exceptions are logged, and an
-    /// empty string is returned in every case.
+    /// In backup mode, settings are copied right after bookmarks. Exceptions are logged. In backup mode
+    /// the text returned by CopySettings is passed on; otherwise an empty string is returned.
     /// </summary>
     public override string CopyBookMarks(bool toBackup, string pathIntern)
     {
@@ -81,8 +81,7 @@ internal sealed class ObleNorBrowserBackup : basic
             if (toBackup == true)
             {
                 base.CopyBookMarks(toBackup, pathIntern);
-                CopySettings(toBackup, pathIntern);
-                return string.Empty;
+                return CopySettings(toBackup, pathIntern);
             }
             else
             {
