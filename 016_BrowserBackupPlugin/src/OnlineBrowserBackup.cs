@@ -76,9 +76,7 @@ internal sealed class OnlineBrowserBackup : basic
             {
                 // No directory creation neccessary ObleNor only reads files!
                 base.CopyBookMarks(export, importpath);
-                CopySettings(export, importpath);
-
-                return string.Empty;
+                return CopySettings(export, importpath);
             }
             Check_BrowserOpen();
             return string.Empty;
