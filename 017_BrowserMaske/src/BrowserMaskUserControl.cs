@@ -82,13 +82,14 @@ namespace BrowserMaske
                 _browserObserver = new BrowserObserver();
                 _browserObserver.BrowserClosedDetected += BrowserClosedDetected;
                 _browserObserver.BrowserRunningDetected += BrowserRunningDetected;
-                _browserObserver.Start();
 
                 _browserSettingsChanger = new BrowserSettingsChanger();
+                _browserSettingsChanger.Active = _active;
                 // The settings changer listens to the same observer, so it reacts to the start and
                 // close events that this panel shows.
                 _browserSettingsChanger.RegisterEvents(_browserObserver);
                 _browserSettingsChanger.BrowserAnonymized += BrowserAnonymized;
+                _browserObserver.Start();
 
                 // This is subscribed last, so a language change can only hit a panel whose
                 // observer already exists.

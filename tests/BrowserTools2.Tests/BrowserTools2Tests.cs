@@ -50,6 +50,40 @@ namespace BrowserTools2.Tests
             Assert.False(chrome.IsAnonymized());
         }
 
+        // 017: the watch panel switched off before it shows (045's window does so while the mask is off) leaves a running
+        // browser's user agent as it is; a copy of sleep named chrome plays the browser.
+        [Fact]
+        public void MaskPanelSwitchedOffLeavesARunningBrowserAlone()
+        {
+            var chrome = BrowserLibs.DataManager.StaticDataManager.ChromeUserAgentAnonymizer;
+            chrome.Anonymize(false);
+            string browser = Path.Combine(Home, "chrome");
+            File.Copy("/bin/sleep", browser, true);
+            using (var host = new System.Windows.Forms.Form())
+            {
+                var panel = new BrowserMaske.BrowserMaskUserControl { Active = false };
+                host.Controls.Add(panel);
+                host.Show();
+                var label = (DevExpress.XtraEditors.LabelControl)typeof(BrowserMaske.BrowserMaskUserControl)
+                    .GetField("lblRunningCH", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(panel);
+                string notRunning = label.Text;
+                Func<int, Func<bool>, bool> within = (seconds, done) =>
+                {
+                    for (DateTime end = DateTime.Now.AddSeconds(seconds); !done() && DateTime.Now < end; System.Threading.Thread.Sleep(50))
+                        System.Windows.Forms.Application.DoEvents();
+                    return done();
+                };
+                using (var process = System.Diagnostics.Process.Start(browser, "60"))
+                {
+                    Assert.True(within(10, () => label.Text != notRunning));
+                    bool anonymized = within(1, chrome.IsAnonymized);
+                    process.Kill();
+                    Assert.True(within(10, () => label.Text == notRunning));
+                    Assert.False(anonymized);
+                }
+            }
+        }
+
         /// <summary>
         /// The radar's look for traces, made once more where Mono's process list lost a process that ended while
         /// it was read (in the program the observer's tick logs that, and the next closed browser looks again).
