@@ -149,7 +149,7 @@ namespace RalreVex.PrinterPlusPlus.SilentInstaller
             try
             {
                 string installPath;
-                if (WindowsVersionHelper.Version == WindowsVersion.Windows7 && !WindowsVersionHelper.is64bit())
+                if (WindowsVersionHelper.is64bit())
                 {
                     installPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), PrinterName);
                 }
