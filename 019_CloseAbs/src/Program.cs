@@ -31,9 +31,9 @@ namespace CloseAbs
                     }
                     try
                     {
-                        if(IsActive(processName))
+                        if(IsActive(System.IO.Path.GetFileNameWithoutExtension(processName)))
                         {
-                            ExitProcess(processName);
+                            ExitProcess(System.IO.Path.GetFileNameWithoutExtension(processName));
                             Thread.Sleep(500);
                         }else
                         {
