@@ -12,10 +12,15 @@ namespace CalneVex
 
             NamedIpcChannel.Instance.RegisterIpcChannel(ipcClientChannel);
 
-            var service = (IService)Activator.GetObject(typeof(IService), $"ipc://{applicationName}/Service");
-            service.Operation(message);
-
-            NamedIpcChannel.Instance.UnregisterIpcChannel(ipcClientChannel);
+            try
+            {
+                var service = (IService)Activator.GetObject(typeof(IService), $"ipc://{applicationName}/Service");
+                service.Operation(message);
+            }
+            finally
+            {
+                NamedIpcChannel.Instance.UnregisterIpcChannel(ipcClientChannel);
+            }
         }
 
         [Obsolete("The port value doesn't get used in the method body, therefore I created a method without this")]
@@ -25,10 +30,15 @@ namespace CalneVex
 
             NamedIpcChannel.Instance.RegisterIpcChannel(ipcClientChannel);
 
-            var service = (IService)Activator.GetObject(typeof(IService), $"ipc://{applicationName}/Service");
-            service.Operation(message);
-
-            NamedIpcChannel.Instance.UnregisterIpcChannel(ipcClientChannel);
+            try
+            {
+                var service = (IService)Activator.GetObject(typeof(IService), $"ipc://{applicationName}/Service");
+                service.Operation(message);
+            }
+            finally
+            {
+                NamedIpcChannel.Instance.UnregisterIpcChannel(ipcClientChannel);
+            }
         }
     }
 }

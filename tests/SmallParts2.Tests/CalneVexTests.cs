@@ -15,6 +15,18 @@ namespace SmallParts2.Tests
             MessageSender.SendMessage("SmallParts2Tests", "activate");
         }
 
+        // A send to a program that is not running fails; the sender's next send must still work.
+        private static void SendToProgramNotRunning()
+        {
+            try
+            {
+                MessageSender.SendMessage("SmallParts2TestsNotRunning", "activate");
+            }
+            catch (Exception)
+            {
+            }
+        }
+
         [Fact]
         public void SentMessageReachesTheReceiversHandler()
         {
@@ -24,6 +36,7 @@ namespace SmallParts2.Tests
             var sender = AppDomain.CreateDomain("sender", null, AppDomain.CurrentDomain.SetupInformation);
             try
             {
+                sender.DoCallBack(SendToProgramNotRunning);
                 sender.DoCallBack(Send);
             }
             finally
