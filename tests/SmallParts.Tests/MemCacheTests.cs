@@ -1,4 +1,6 @@
+using System;
 using System.Threading;
+using System.Threading.Tasks;
 using Ralvenor.VoyagerLibrary.Core.Common.InMemoryCaching;
 using Xunit;
 
@@ -20,6 +22,42 @@ namespace SmallParts.Tests
             Thread.Sleep(1500);
             cache.ManualScavenge();
             Assert.Null(cache.GetData("key"));
+        }
+
+        /// <summary>
+        /// Reads the cache's status when told of a scavenge, a while after the scavenge began.
+        /// </summary>
+        private class StatusReader : IMemCacheManagerNotification
+        {
+            public readonly ManualResetEventSlim Scavenging = new ManualResetEventSlim();
+
+            public void OnInvalidatedData(object sender, EventArgs args)
+            {
+            }
+
+            public void OnScavenged(object sender, EventArgs args)
+            {
+                Scavenging.Set();
+                Thread.Sleep(500);
+                _ = ((MemCacheManager)sender).StatusInformation;
+            }
+        }
+
+        [Fact]
+        public void StopsScavengingWhileAScavengeStillNeedsTheCache()
+        {
+            var cache = new MemCacheManager();
+            cache.Initialize(new MemCacheManagerConfiguration { BackgroundScavengerIntervalSeconds = 3600 });
+            cache.StartScavenge();
+            var listener = new StatusReader();
+            cache.RegisterNotification(listener);
+
+            new Thread(cache.ManualScavenge) { IsBackground = true }.Start();
+            Assert.True(listener.Scavenging.Wait(10000));
+
+            Assert.True(Task.Run(cache.StopScavenge).Wait(10000));
+            Assert.False(cache.IsScavengeRunning);
+            cache.Dispose();
         }
     }
 }

@@ -158,21 +158,23 @@ namespace Ralvenor.VoyagerLibrary.Core.Common.InMemoryCaching
         {
             checkThrowIsDisposed();
 
+            Timer? scavenger;
             lock (_thisLock)
             {
-                if (_backgroundScavengerTimer is not null)
-                {
-                    // Waits in 100 ms steps for a running scavenge to finish before the timer is
-                    // disposed.
-                    while (IsScavengeRunning)
-                    {
-                        Thread.Sleep(100);
-                    }
+                scavenger = _backgroundScavengerTimer;
+                _backgroundScavengerTimer = null;
+            }
 
-                    var scavenger = _backgroundScavengerTimer;
-                    _backgroundScavengerTimer = null;
-                    scavenger.Dispose();
+            if (scavenger is not null)
+            {
+                // Waits in 100 ms steps for a running scavenge to finish before the timer is
+                // disposed.
+                while (IsScavengeRunning)
+                {
+                    Thread.Sleep(100);
                 }
+
+                scavenger.Dispose();
             }
         }
 
