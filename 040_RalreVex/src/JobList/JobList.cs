@@ -68,7 +68,11 @@ namespace RalreVex.JobList
 		{
             panelPlaceHolder.Visible = (jobInfoList.Count > 0) ? false : true;                
             List<JobListItem> tempList = new List<JobListItem>();
+            Control[] oldItems = new Control[this.xtraScrollableControl1.Controls.Count];
+            this.xtraScrollableControl1.Controls.CopyTo(oldItems, 0);
             this.xtraScrollableControl1.Controls.Clear();
+            foreach (Control oldItem in oldItems)
+                if (oldItem is JobListItem) oldItem.Dispose();
             // Position in the caller's list, kept by the item even after sorting changes the
             // display order.
             int i = 0;
