@@ -138,6 +138,8 @@ namespace RalreVex.Tests
         public void JobListShowsTheJobsOfJobManager()
         {
             JobManager.JobList = new List<JobInfo> { Job("First", 1), Job("Second", 3) };
+            // A page without its file has no thumbnail; the others keep their own.
+            File.Delete(JobManager.JobList[1].JobPages[0].FileName);
             using (JobList.JobList list = new JobList.JobList())
             {
                 list.UpdateJobInfoData(JobManager.JobList);
@@ -145,6 +147,7 @@ namespace RalreVex.Tests
                 List<JobListItem> items = All(list).OfType<JobListItem>().ToList();
                 Assert.Equal(new[] { "Second", "First" }, items.Select(i => i.JobInfo.documentTitle));
                 Assert.Contains(All(items[0]), c => c.Text == "Pages: 3");
+                Assert.Equal(new[] { 0, 1 }, All(items[0]).OfType<ListView>().Single().Items.Cast<ListViewItem>().Select(p => p.ImageIndex));
             }
         }
 

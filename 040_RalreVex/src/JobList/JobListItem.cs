@@ -184,6 +184,11 @@ namespace RalreVex.JobList
                 ListViewItem dragToItem = (ListViewItem)e.Data.GetData(
                     typeof(ListViewItem));
 
+                if (dragToItem == null)
+                {
+                    return;
+                }
+
                 int dragFromIndex = dragToItem.Index;
 
                 if (blockList != null)
@@ -299,6 +304,9 @@ namespace RalreVex.JobList
             {
                 this.listPages.BeginUpdate();
 
+                this.listPages.Items.Clear();
+                pageImages.Images.Clear();
+
                 //build new list with all shown pages of the document
                 for (int i = 0; i < jobPageList.Count; i++)
                 {
@@ -322,7 +330,7 @@ namespace RalreVex.JobList
                                                 AbFlexTrans.LanguageManager.Instance.GetTranslation("JobListItem.listViewItem.Text", "Seite"),
                                                 (jobPage.pageIndex + 1));
 
-                    newItem.ImageIndex = i;
+                    newItem.ImageIndex = pageImages.Images.Count - 1;
 
                     this.listPages.Items.Add(newItem);
                 }
