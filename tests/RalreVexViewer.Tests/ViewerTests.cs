@@ -94,6 +94,11 @@ namespace RalreVex.Tests
             FormModel form = reloaded.GetForm("Invoice");
             Assert.Equal(new[] { "Invoice" }, reloaded.FormList.Select(f => f.FormName));
             Assert.Equal(File.ReadAllBytes(job.GetEmfNameByPage(0, false, IntPtr.Zero)), File.ReadAllBytes(form.FullFileName));
+
+            // A form list that can't be read leaves the stored forms on disk.
+            File.WriteAllText(Constants.FormFolder + "formlist.xml", "<ArrayOfFormModel><FormModel>");
+            new FormManager();
+            Assert.True(File.Exists(form.FullFileName));
         }
 
         [Fact]

@@ -111,13 +111,16 @@ namespace RalreVex.Letterhead
                 {
                     formList = (List<FormModel>)o;
                 }
+                else if (File.Exists(Constants.FormFolder + "formlist.xml"))
+                    return;
             }
             catch (Exception e)
             {
                 Logger.LogError("RalreVex.Letterhead.FormManager.SaveFormList", "Could not serialize Formlist." + e.Message, e.StackTrace);
+                return;
             }
             // Drop entries with missing files first, then delete files no entry refers to. If the
-            // list could not be read it is empty here, so every .emf in the folder is deleted.
+            // list could not be read, nothing is pruned and no file is deleted.
             CheckForExistingFormFiles();
 
             DeleteFilesThatAreNotInList();
