@@ -151,6 +151,7 @@ namespace RalreVex
                     this.m_ctrlSize.EditValue = oSt.FooterSize;
                     break;
             }
+            _isPaint = true;
         }
         #region Painting
         /// <summary>
@@ -194,8 +195,8 @@ namespace RalreVex
                     nWatX = (recPrintArea.Width - (int)(System.Math.Sin(System.Math.PI / 3) * sizeW.Width)) / 2;
                     break;
                 case 2: //right
-                    // Same bitmap 300 wide and text 200 wide: 300 - 86 - 20 = 194.
-                    nWatX = recPrintArea.Width - (int)(System.Math.Sin(System.Math.PI / 3) * sizeW.Width / 2) - 20;
+                    // Same bitmap 300 wide and text 200 wide: 300 - 173 - 20 = 107.
+                    nWatX = recPrintArea.Width - (int)(System.Math.Sin(System.Math.PI / 3) * sizeW.Width) - 20;
                     break;
                 default:
                     break;

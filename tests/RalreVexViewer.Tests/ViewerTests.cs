@@ -78,9 +78,14 @@ namespace RalreVex.Tests
                 editor.m_ctrlSize = new BarEditItem();
                 ((DevExpress.XtraEditors.RadioGroup)editor.Controls["RG_Stationery"]).EditValue = 2;
                 editor.Controls["TB_EditTextStationery"].Text = "Page <page>";
+                // Header, then the watermark with the same text: the first edit of the watermark is stored too.
+                ((DevExpress.XtraEditors.RadioGroup)editor.Controls["RG_Stationery"]).EditValue = 0;
+                ((DevExpress.XtraEditors.RadioGroup)editor.Controls["RG_Stationery"]).EditValue = 1;
+                editor.Controls["TB_EditTextStationery"].Text = "Draft";
             }
 
             Assert.Equal("Page <page>", ((StationeryModel)new StationeryManager().stationeryForms[0]).Footer);
+            Assert.Equal("Draft", ((StationeryModel)new StationeryManager().stationeryForms[0]).Watermark);
         }
 
         [Fact]
