@@ -245,8 +245,11 @@ namespace RalreVex
 		/// </summary>
 		public void DrawPageDemo(Graphics g, Rectangle rect)
 		{
-			Bitmap b = new Bitmap(RalreVex.Properties.Resources.StationeryDemo);
-			g.DrawImage(b, rect);
+			using (Image res = RalreVex.Properties.Resources.StationeryDemo)
+			using (Bitmap b = new Bitmap(res))
+			{
+				g.DrawImage(b, rect);
+			}
 		}
 
 		public void DrawPageNumbers(Graphics g, Rectangle rect1, Rectangle rect2)
