@@ -68,7 +68,11 @@ namespace RalreVex
 				List.RemoveAt(index);
 				Number--;
 				reg.SetValue("Number", Number);
-				reg.DeleteKey(false, index.ToString(), false);
+				reg.DeleteKey(false, Number.ToString(), false);
+				for (int i = index; i < Number; i++)
+				{
+					RegStationery(i);
+				}
 			}
 		}
 
@@ -204,9 +208,10 @@ namespace RalreVex
 					_number = (int)reg.GetValue("Number");
 					string[] subKeys = reg.GetSubKeyNames();
 					StationeryModel s = new StationeryModel();
+					Array.Sort(subKeys, delegate(string a, string b) { return a.Length != b.Length ? a.Length.CompareTo(b.Length) : string.CompareOrdinal(a, b); });
 					for (int i = 0; i < _number; i++)
 					{
-						// Position i in the lists is the i-th name returned by GetSubKeyNames,
+						// Position i in the lists is the i-th subkey name in numeric order,
 						// which need not equal the key's own name.
 						reg.OpenKeyFromCurrentKey(subKeys[i], true);
 						s.Footer = (string)reg.GetValue("Footer");
