@@ -103,7 +103,7 @@ namespace RalreVex.Environment.Helper
 
         public string GetValue()
         {
-            RegistryKey subKey = GetRootKey(_Path).OpenSubKey(GetPath(_Path), true);
+            RegistryKey subKey = GetRootKey(_Path).OpenSubKey(GetPath(_Path), false);
             if (subKey == null) throw new ArgumentException("Key not found '" + FriendlyPath + "'");
             // A missing value yields an empty string; non-string data comes back as its ToString
             // text.
