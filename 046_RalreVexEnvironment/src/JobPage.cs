@@ -56,6 +56,11 @@ namespace RalreVex.Environment
                     Logger.LogError("RalreVex.Environment.JobPage.get_GetPreviewImage()", str, "");
                     throw;
                 }
+                finally
+                {
+                    if (emfImage != null)
+                        emfImage.Dispose();
+                }
                 return null;
             }
         }
