@@ -245,11 +245,11 @@ namespace SendPrintJob
 			IniData.resolution = resolution;
 			IniData.sizeInMM = new Size(pageWidth, pageHeight);
 			// Pixel sizes are scaled by resolution/100, e.g. 300 dpi gives 3, so 2480 pixels
-			// become 826. Below 100 dpi the integer division is 0, and 300 is used instead of
+			// become 826. Below 100 dpi the integer division is 0, and 1 is used instead of
 			// dividing by zero.
 			int divider = IniData.resolution / 100;
 			if (divider == 0)
-				divider = 300;
+				divider = 1;
 
 			int pageWidthPixel = 0;
 			int pageHeightPixel = 0;
