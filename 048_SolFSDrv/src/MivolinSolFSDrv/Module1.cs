@@ -38,8 +38,8 @@ namespace MivolinSolFSDrv
             // PStorage is dereferenced only after the checks above pass, so a null or foreign
             // handle never reaches DosDeviceName.
             Result = ConvertIOResult(Result);
-            if (Result == 0)
-                SolFSGetLinkDestination(PStorage->DosDeviceName, LinkName, 1, DestinationBuffer, DestinationBufferSize);
+            if ((Result == 0) && (SolFSGetLinkDestination(PStorage->DosDeviceName, LinkName, 1, DestinationBuffer, DestinationBufferSize) == 0))
+                Result = (Int32)GetLastError();
 
             return ConvertIOResult(Result);
         }
