@@ -1479,7 +1479,10 @@ internal partial class Module1
         R = ConvertIOResult(Result);
         if ((R)== 0)
         {
-            KSolFSCreateLink((int)(S->VolumeHandle), LinkName, DestinationName);
+            if (((KSolFSCreateLink((int)(S->VolumeHandle), LinkName, DestinationName)) == 0))
+            {
+                R = (int)GetLastError();
+            }
         }
         return ConvertIOResult(R);
     }
