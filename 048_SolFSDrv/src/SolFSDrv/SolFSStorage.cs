@@ -164,7 +164,7 @@ public static int StorageCurHash = 1;
         CheckClosed();
         CheckNotActive();
 
-        CheckAndRepair(m_FileName, 0, (int)m_PageSize, m_StoragePassword);
+        CheckAndRepair(m_FileName, Flags, (int)m_PageSize, m_StoragePassword);
     }
 
     /// <summary>
@@ -1090,8 +1090,8 @@ public static int StorageCurHash = 1;
                 m_Logo = (string) value.Clone();
             else
                 m_Logo = String.Empty;
-            if (m_Active)
-                CheckActive();
+            if (!m_Active)
+                return;
             string t = m_Logo;
             if (t != null && t.Length > 0)
                 logoP = (char*) (void*) Marshal.StringToBSTR(m_Logo);
