@@ -170,7 +170,7 @@ namespace Galvira.FinTS.Admin
 					aContact.SecurityProcVersion = 2;
 
 				// May have options appended to SecurityMediaID
-				int iQuesMarkIndex = sSecurityMediaID.IndexOf ("?");
+				int iQuesMarkIndex = sSecurityMediaID != null ? sSecurityMediaID.IndexOf ("?") : -1;
 				if (iQuesMarkIndex >= 0)
 					{
 					string sBiosOptions = sSecurityMediaID.Substring (iQuesMarkIndex + 1);
