@@ -4,6 +4,7 @@ using System.Net;
 using System.Net.Sockets;
 using FinTSBank;
 using Galvira.FinTS;
+using Galvira.FinTS.Admin;
 using Galvira.FinTS.Online;
 using Xunit;
 
@@ -56,6 +57,14 @@ namespace GalviraFinTS.Tests
             Assert.Equal(m_aBank.Url, aLoaded.CommAddress);
             Assert.NotNull(aLoaded.UPD.FindAccount("1234567890"));
             Directory.Delete(sFolder, true);
+        }
+
+        [Fact]
+        public void PinTanAddressMustBeHttpsBeyondThisMachine()
+        {
+            Assert.Equal(FinCommService.Null, FinAdmin.DetectCommService("http://bank.example/fints"));
+            Assert.Equal(FinCommService.Https, FinAdmin.DetectCommService("https://bank.example/fints"));
+            Assert.Equal(FinCommService.Https, FinAdmin.DetectCommService(m_aBank.Url));
         }
     }
 }

@@ -963,7 +963,7 @@ namespace Galvira.FinTS.Admin
 				{
 					Uri s_Url = new Uri (sCommAddress);
 					
-					if (s_Url.Scheme == Uri.UriSchemeHttps  ||  s_Url.Scheme == Uri.UriSchemeHttp)
+					if (s_Url.Scheme == Uri.UriSchemeHttps  ||  (s_Url.Scheme == Uri.UriSchemeHttp  &&  s_Url.IsLoopback))
 					{
 						return FinCommService.Https;
 					}
