@@ -254,9 +254,9 @@ namespace Galvira.FinTS.Admin
 
 				m_aInfoLabel.Text = null;
 
-				// Next is allowed with both keys in state New, so OnPanelNext can raise them to
-				// active without submitting or making a letter.
-				aWiz.NextEnabled = (m_aCipKey != null && m_aAuthKey != null);
+				// Next stays off while a key is missing or New, so the keys have to be submitted
+				// before moving on.
+				aWiz.NextEnabled = false;
 
 			}
 			else if (m_aCipKey.KeyState == FinSecureKeyState.Passive ||
