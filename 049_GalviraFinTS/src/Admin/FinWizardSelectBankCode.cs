@@ -169,7 +169,7 @@ public class FinWizardSelectBankCode : FinWizardPanel
 	
 	// Only the length is checked here; a non-digit code of length 8 still gets a lookup, while the
 	// Next button stays disabled.
-	if (sBankCode.Length == 8)
+	if (sBankCode != null && sBankCode.Length == 8)
 	{
 	    if (m_aBanksFile != null)
 	    {
@@ -218,7 +218,7 @@ public class FinWizardSelectBankCode : FinWizardPanel
 	}
 
 	string sBankCode = FinUtil.TrimBankCode(m_aBankCodeTextBox.Text);
-	aWiz.NextEnabled = (sBankCode.Length == 8  && FinUtil.IsDigits(sBankCode));
+	aWiz.NextEnabled = (sBankCode != null && sBankCode.Length == 8  && FinUtil.IsDigits(sBankCode));
     }
     
 //========================================================================
