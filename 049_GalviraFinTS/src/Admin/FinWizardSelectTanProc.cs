@@ -172,8 +172,9 @@ namespace Galvira.FinTS.Admin
 			}
 
 			// An unknown or missing stored procedure falls back to the first entry. An empty list
-			// makes setting index 0 throw.
-			m_aTanProcComboBox.SelectedIndex = 0;
+			// leaves nothing selected.
+			if (m_aTanProcComboBox.Items.Count > 0)
+				m_aTanProcComboBox.SelectedIndex = 0;
 		}
 
 		/// <summary>
