@@ -365,7 +365,7 @@ namespace Galvira.FinTS.Banks {
       int nBanksCount = m_vBanks.Count;
 
   #region Our outerloop is endless!
-      for(int n = nBankBeginIndex; n >= 0; n++) {     // End of array, when a new bank is found
+      for(int n = nBankBeginIndex; n >= 0; n--) {     // Start of array, when a new bank is found
 
         if(_HasPredecessor(n) == false) {
           break;
@@ -770,6 +770,7 @@ namespace Galvira.FinTS.Banks {
             String sString = anEncoding.GetString(vBuffer, 4, nSize - 4);
 
             m_vStrings.Add(nObjectID, sString);
+            if(nObjectID > m_nMaxStringID) { m_nMaxStringID = nObjectID; }
             break;
 
           case FinBanksRecordTag.Bank:
@@ -792,6 +793,7 @@ namespace Galvira.FinTS.Banks {
             // layout in both versions.
             aServer.Decode(vBuffer, 0, nSize, nBankDataFileVersion);
             m_vServers.Add(aServer.ServerID, aServer);
+            if(aServer.ServerID > m_nMaxServerID) { m_nMaxServerID = aServer.ServerID; }
             
             break;
           }
