@@ -134,8 +134,10 @@ namespace Galvira.FinTS
 
 			// Ends the last partial line with CRLF before passing the data to the base stream.
 			if (m_nGauge > 0) {
-				m_vbBuffer[m_nGauge++] = (byte)'\r';
-				m_vbBuffer[m_nGauge++] = (byte)'\n';
+				if (m_nGauge % (Base64LineChars + 2) != 0) {
+					m_vbBuffer[m_nGauge++] = (byte)'\r';
+					m_vbBuffer[m_nGauge++] = (byte)'\n';
+				}
 
 				m_nActualSize += m_nGauge;
 				m_aBaseStream.Write(m_vbBuffer, 0, m_nGauge);
