@@ -486,7 +486,11 @@ namespace Galvira.FinTS
 				aBytes[nOffset+i] = (byte) ((nMsgSize % 10) + (byte)'0');
 				nMsgSize /= 10;
 				if( nMsgSize == 0 )
+				{
+					for( int j = i - 1; j >= 10; j-- )
+						aBytes[nOffset+j] = (byte)'0';
 					break;
+				}
 			}
 
 		}
