@@ -225,7 +225,10 @@ namespace Galvira.FinTS
                 // An empty element is answered directly as string.Empty. If the element is absent,
                 // null is returned and the reader does not move.
                 if (aXmlReader.IsEmptyElement)
+                {
                     sValue = string.Empty;
+                    aXmlReader.Read();
+                }
                 else
                     sValue = aXmlReader.ReadElementString();
             }

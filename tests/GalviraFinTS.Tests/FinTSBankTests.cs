@@ -66,5 +66,15 @@ namespace GalviraFinTS.Tests
             Assert.Equal(FinCommService.Https, FinAdmin.DetectCommService("https://bank.example/fints"));
             Assert.Equal(FinCommService.Https, FinAdmin.DetectCommService(m_aBank.Url));
         }
+
+        [Fact]
+        public void TanInfoWithEmptyFieldLoadsBack()
+        {
+            FinTanInfo aInfo = new FinTanInfo { OrderRef = "4711", TanListNumber = "", BEN = "42" };
+            FinTanInfo aLoaded = new FinTanInfo();
+            aLoaded.LoadXml(aInfo.SaveXml());
+            Assert.Equal("", aLoaded.TanListNumber);
+            Assert.Equal("42", aLoaded.BEN);
+        }
     }
 }
