@@ -117,7 +117,8 @@ namespace Galvira.FinTS
                 else
                 {
                     m_sPayeePayerName1 = sName.Substring(0, MaxLineLength).Trim();
-                    m_sPayeePayerName2 = sName.Substring(MaxLineLength).Trim();
+                    m_sPayeePayerName2 = sName.Substring(MaxLineLength,
+                        Math.Min(MaxLineLength, sName.Length - MaxLineLength)).Trim();
                 }
             }
         }
