@@ -379,7 +379,17 @@ namespace Galvira.FinTS
         /// <returns>true if the signature verified OK, or false if the signature is invalid.</returns>
         protected override bool OnVerify(FinContact aContact, FinSecureKey aKey, FinOperationMode nOpMode, FinHash nHash, byte[] vbHash, byte[] vbSignature)
         {
-            return true;
+            byte[] vbMac = _Mac(vbHash);
+            if (vbSignature == null || vbSignature.Length != vbMac.Length)
+            {
+                return false;
+            }
+            int nDiff = 0;
+            for (int i = 0; i < vbMac.Length; i++)
+            {
+                nDiff |= vbMac[i] ^ vbSignature[i];
+            }
+            return nDiff == 0;
         }
 
         /// <summary>
