@@ -121,7 +121,7 @@ namespace Galvira.FinTS
 			// The data field is the 10 serial digits packed into 5 bytes, then 3 blanks, then the
 			// PIN padded with blanks to 8 bytes, 16 bytes in all. The padding assumes a PIN of at
 			// most 8 characters, which matches OnGetPassphraseMaxLength.
-			Byte[] bPin		= Encoding.GetEncoding(1252).GetBytes(sPin);
+			Byte[] bPin		= Encoding.GetEncoding(1252).GetBytes(sPin ?? String.Empty);
 			Byte[] bFill	= new Byte[]{0x20,0x20,0x20,0x20,0x20,0x20,0x20,0x20};	// blanks
 			
 			CardCommandAPDU CmdAPDU = new CardCommandAPDU(0, 0x24, 0, 0x90);
