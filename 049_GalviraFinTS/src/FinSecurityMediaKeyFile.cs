@@ -316,7 +316,8 @@ namespace Galvira.FinTS
 			else
 			{
 				// On failure, drop whatever a partial load may have added so that no contacts or
-				// keys from a rejected passphrase stay in memory. The state is left unchanged.
+				// keys from a rejected passphrase stay in memory. The state falls back to Selected.
+				m_nState = FinSecurityMediaState.Selected;
 				m_vContacts.Clear();
 				m_vKeys.Clear();
 			}
