@@ -210,7 +210,7 @@ namespace Galvira.FinTS {
          aContact["BankName"] = sBankName;
          aContact.CountryCode = sCountryCode;
          aContact.BankCode = sBankCode;
-         aContact.UserID = sUserName;
+         aContact.UserID = sUserID;
          aContact.SetCommService( FinCommService.TcpIp, sCommAddr, null );
          AddContact(aContact);
 
