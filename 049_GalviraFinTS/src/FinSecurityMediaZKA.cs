@@ -693,7 +693,7 @@ namespace Galvira.FinTS
 			}
 
 			// secure channel key numbers
-			byte[]		fidl = new byte[12];
+			byte[]		fidl = new byte[ aContact["ZKA_SigKeyNumber"] != null ? 18 : 12 ];
 			int			nAuteKeyNumber = aContact.GetInteger( "ZKA_AutKeyNumber",  aContact.SecurityProcVersion );
 			int			nAuteKeyVersion = aContact.GetInteger( "ZKA_AutKeyVersion", 1 );
 			int			nCipherKeyNumber = aContact.GetInteger( "ZKA_CipKeyNumber",  aContact.SecurityProcVersion );
@@ -703,6 +703,11 @@ namespace Galvira.FinTS
 			InsertInteger( fidl, 3,  3, nAuteKeyVersion );
 			InsertInteger( fidl, 6,  3, nCipherKeyNumber );
 			InsertInteger( fidl, 9,  3, nCipherKeyVersion );
+			if( fidl.Length >= 18 )
+			{
+				InsertInteger( fidl, 12, 3, aContact.GetInteger( "ZKA_SigKeyNumber",  0 ) );
+				InsertInteger( fidl, 15, 3, aContact.GetInteger( "ZKA_SigKeyVersion", 1 ) );
+			}
 			// The resolved defaults are written back to the contact, so later reads of the contact
 			// see the same values that were stored on the card.
 			aContact.SetInteger(    "ZKA_AutKeyNumber",  nAuteKeyNumber );
@@ -761,7 +766,7 @@ namespace Galvira.FinTS
 			if( vbExponent.Length > vbModulus.Length )
 				throw new FinSecurityException( FinSecurityExceptionCode.SmartCardFailure, "Invalid public key data!" );
 
-			FinSecureKey	aKey = new FinSecureKey( vbModulus, (byte[]) null );
+			FinSecureKey	aKey = new FinSecureKey( vbModulus, vbExponent );
 			aKey.KeyType = nKeyType;
 			aKey.KeyID   = (int) nUsageAlg;
 
