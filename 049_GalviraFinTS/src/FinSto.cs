@@ -134,10 +134,14 @@ public override void ReadXml( XmlReader aXmlReader )
 	// Details must come before Interruption; a reversed order would skip the details.
 	if (aXmlReader.IsStartElement("StandingOrder_Details"))
 	{
+		bool bEmpty = aXmlReader.IsEmptyElement;
 		aXmlReader.ReadStartElement();
 		m_aDetails = new FinStoDetails();
-		m_aDetails.ReadXml(aXmlReader);
-		aXmlReader.ReadEndElement();
+		if (!bEmpty)
+		{
+			m_aDetails.ReadXml(aXmlReader);
+			aXmlReader.ReadEndElement();
+		}
 	}
 	
 	if(aXmlReader.IsStartElement("Interruption"))
