@@ -298,9 +298,10 @@ namespace Galvira.FinTS
                         // moved DEG or GD while being written.
                         if (xmlElement.Name != "gdg")
                         {
-                            // Directly under the segment, each child is a whole DEG, so the next
-                            // one starts at GD 1. Inside a deg or gdg, only the GD position moves.
-                            if (xmlSyntax.Name == "seg")
+                            // Directly under the segment, or in a gdg directly under it, each child
+                            // is a whole DEG, so the next one starts at GD 1. Otherwise only the GD
+                            // position moves.
+                            if (xmlSyntax.Name == "seg" || (xmlSyntax.Name == "gdg" && xmlSyntax.ParentNode.Name == "seg"))
                             {
                                 nDEG++;
                                 nGD = 1;
@@ -315,7 +316,7 @@ namespace Galvira.FinTS
                     // Short-circuit the instance when it doesn't exist.
                     if (aNodeList.Count == 0)
                     {
-                        if (xmlSyntax.Name == "seg")
+                        if (xmlSyntax.Name == "seg" || (xmlSyntax.Name == "gdg" && xmlSyntax.ParentNode.Name == "seg"))
                         {
                             nDEG++;
                             nGD = 1;
@@ -1053,11 +1054,11 @@ namespace Galvira.FinTS
             foreach (FinTransmogrifier tr in m_aSegmentTagMap.Values)
             {
                 string sSegmentTag = tr.SegmentTag;
-                if (sSegmentTag.StartsWith(sOrderTag) && sSegmentTag.EndsWith("_Req"))
+                if (sSegmentTag.StartsWith(sOrderTag) && (sSegmentTag.EndsWith("_Req") || sSegmentTag.Contains("_Req_")))
                     return tr.SegmentType;
             }
 
-            // Null when no tag both starts with the order tag plus "_" and ends with "_Req".
+            // Null when no tag both starts with the order tag plus "_" and is a "_Req" tag.
             return null;
         }
 
