@@ -228,6 +228,12 @@ namespace Galvira.FinTS.Forms
 			if ((m_nState & (FinDocketState.Running | FinDocketState.Cancelled)) == 0)
 				throw new InvalidOperationException();
 
+			if (InvokeRequired)
+			{
+				Invoke(new MethodInvoker(Finish));
+				return;
+			}
+
 			_Append(FinDocketIcon.Info, "Klicken Sie jetzt auf [Schließen]");
 			_SwitchToState(FinDocketState.Finished);
 		}
