@@ -224,7 +224,7 @@ namespace Galvira.FinTS {
                 }
 
                 // Amount in cents; the record field takes whole cents. Example: 12.345 becomes
-                // 1234.5, then 1234 once cast to int.
+                // 1234.5, then 1234 once cast to long.
                 kValue = dAbsValue * 100;
             }
 
@@ -279,9 +279,8 @@ namespace Galvira.FinTS {
             _AppendNum (aRemitt.OrderingCustAcct.BankCode, 8);
             _AppendNum (aRemitt.OrderingCustAcct.AcctNo, 10);
 
-            // The cast to int drops fractional cents and overflows for amounts above int.MaxValue
-            // cents; a negative result makes _AppendNum throw.
-            _AppendNum ((int)(kValue), 11);
+            // The cast to long drops fractional cents; a negative result makes _AppendNum throw.
+            _AppendNum ((long)(kValue), 11);
 
             _AppendAlpha (null, 3);
 

@@ -6,6 +6,7 @@ using FinTSBank;
 using Galvira.FinTS;
 using Galvira.FinTS.Admin;
 using Galvira.FinTS.Online;
+using Galvira.Swift;
 using Xunit;
 
 namespace GalviraFinTS.Tests
@@ -75,6 +76,16 @@ namespace GalviraFinTS.Tests
             aLoaded.LoadXml(aInfo.SaveXml());
             Assert.Equal("", aLoaded.TanListNumber);
             Assert.Equal("42", aLoaded.BEN);
+        }
+
+        [Fact]
+        public void DtausTakesAmountAboveIntCents()
+        {
+            FinAcct aOwn = new FinAcct("1234567890", "280", "12345678") { HolderName = "Test" };
+            FinAcct aPayee = new FinAcct("9876543210", "280", "12345678");
+            FinRemitt aRemitt = new FinRemitt(aOwn, aPayee, "Payee", new SwiftAmt(25000000.00m, "EUR"), "51");
+            string sDta = FinDtaBuilder.GenerateDTAUS(aRemitt, FinDtaBase.DtausType.CustomerCredit).ToString();
+            Assert.Contains("02500000000", sDta);
         }
     }
 }
