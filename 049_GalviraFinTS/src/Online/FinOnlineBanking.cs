@@ -1029,6 +1029,7 @@ namespace Galvira.FinTS.Online
                     nOnlineBankingResult = _InitBankKeys(aContact);
                     if (nOnlineBankingResult != FinOnlineBankingResult.Success)
                     {
+                        _DisposeDialog();
                         return nOnlineBankingResult;
                     }
 
@@ -1103,6 +1104,7 @@ namespace Galvira.FinTS.Online
                     switch (nInitMsgResult)
                     {
                     case FinMessageResult.Success:
+                        nOnlineBankingResult = FinOnlineBankingResult.Failed;
                         // The bank still has no customer system ID for this contact even after the
                         // SyncCustSysID pass, so another pass would get the same answer and the loop
                         // stops.
