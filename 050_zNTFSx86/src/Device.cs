@@ -8,10 +8,10 @@ namespace zNTFS.x86
     /// </summary>
     unsafe private void FreeDevice()
     {
-      ntfs_device* ExpressionURI0 = m_device;
-      if (ExpressionURI0 != null)
+      ntfs_device* device = m_device;
+      if (device != null)
       {
-        ntfs_device* pszURL = ExpressionURI0;
+        ntfs_device* pszURL = device;
         // The device is torn down before its memory is deleted, so the pointer must stay valid
         // through both calls.
         NTFS_x86.DestroyDevice(pszURL);
@@ -50,10 +50,10 @@ namespace zNTFS.x86
 
     unsafe private void ReleaseDevice()
     {
-      ntfs_device* ExpressionURI0 = m_device;
-      if (ExpressionURI0 != null)
+      ntfs_device* device = m_device;
+      if (device != null)
       {
-        ntfs_device* pszURL = ExpressionURI0;
+        ntfs_device* pszURL = device;
         NTFS_x86.DestroyDevice(pszURL);
         NTFS_x86.delete(pszURL);
         this.m_device = null;
@@ -62,16 +62,16 @@ namespace zNTFS.x86
 
     [System.Runtime.ExceptionServices.HandleProcessCorruptedStateExceptions]
     protected virtual unsafe void Dispose([System.Runtime.InteropServices.MarshalAs(
-      System.Runtime.InteropServices.UnmanagedType.U1)] bool s)
+      System.Runtime.InteropServices.UnmanagedType.U1)] bool disposing)
     {
       // Both branches run the same teardown; this one frees inline and returns instead of calling
       // ReleaseDevice.
-      if (s)
+      if (disposing)
       {
-        ntfs_device* ExpressionURI0 = m_device;
-        if (ExpressionURI0 != null)
+        ntfs_device* device = m_device;
+        if (device != null)
         {
-          ntfs_device* pszURL = ExpressionURI0;
+          ntfs_device* pszURL = device;
           NTFS_x86.DestroyDevice(pszURL);
           NTFS_x86.delete(pszURL);
           // Clearing the field makes a repeated Dispose a no-op rather than a second free.
