@@ -11,11 +11,10 @@ namespace zNTFS.x86
       ntfs_device* device = m_device;
       if (device != null)
       {
-        ntfs_device* pszURL = device;
         // The device is torn down before its memory is deleted, so the pointer must stay valid
         // through both calls.
-        NTFS_x86.DestroyDevice(pszURL);
-        NTFS_x86.delete(pszURL);
+        NTFS_x86.DestroyDevice(device);
+        NTFS_x86.delete(device);
         this.m_device = null;
       }
     }
@@ -53,9 +52,8 @@ namespace zNTFS.x86
       ntfs_device* device = m_device;
       if (device != null)
       {
-        ntfs_device* pszURL = device;
-        NTFS_x86.DestroyDevice(pszURL);
-        NTFS_x86.delete(pszURL);
+        NTFS_x86.DestroyDevice(device);
+        NTFS_x86.delete(device);
         this.m_device = null;
       }
     }
@@ -71,9 +69,8 @@ namespace zNTFS.x86
         ntfs_device* device = m_device;
         if (device != null)
         {
-          ntfs_device* pszURL = device;
-          NTFS_x86.DestroyDevice(pszURL);
-          NTFS_x86.delete(pszURL);
+          NTFS_x86.DestroyDevice(device);
+          NTFS_x86.delete(device);
           // Clearing the field makes a repeated Dispose a no-op rather than a second free.
           this.m_device = null;
         }
