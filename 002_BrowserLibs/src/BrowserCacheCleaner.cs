@@ -37,7 +37,7 @@ internal sealed class BrowserCacheCleaner : ICleanDownloadList,CleanupPlugin.Log
 
     bool CleanupPlugin.Logic.HelperClasses.Interfaces.ICleanCache.CleanNeeded()
     {
-        double muspace = 0;
+        double space = 0;
 
         string temp = System.Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData);
 
@@ -50,7 +50,7 @@ internal sealed class BrowserCacheCleaner : ICleanDownloadList,CleanupPlugin.Log
             string[] fds = System.IO.Directory.GetDirectories(folder);
             foreach (string d in fds)
             {
-                muspace += muGetFolderSize(d);
+                space += GetFolderSize(d);
             }
 
             string[] files = System.IO.Directory.GetFiles(folder);
@@ -59,7 +59,7 @@ internal sealed class BrowserCacheCleaner : ICleanDownloadList,CleanupPlugin.Log
                 try
                 {
                     var f = new System.IO.FileInfo(file);
-                    muspace += f.Length;
+                    space += f.Length;
                 }
                 catch(Exception e)
                 {
@@ -68,7 +68,7 @@ internal sealed class BrowserCacheCleaner : ICleanDownloadList,CleanupPlugin.Log
             }
         }
         // The cache counts as needing a clean only when it is larger than 524288 bytes (512 KiB).
-        return (muspace > 524288);
+        return (space > 524288);
     }
 
 
@@ -76,13 +76,13 @@ internal sealed class BrowserCacheCleaner : ICleanDownloadList,CleanupPlugin.Log
     /// Recursive total size in bytes; an unreadable file is logged and skipped, but a folder that
     /// cannot be listed throws.
     /// </summary>
-    private static double muGetFolderSize(string path)
+    private static double GetFolderSize(string path)
     {
         double size = 0;
         string[] dirs = System.IO.Directory.GetDirectories(path);
         foreach (string temp in dirs)
         {
-           size += muGetFolderSize(temp);
+           size += GetFolderSize(temp);
         }
 
         string[] files = System.IO.Directory.GetFiles(path);

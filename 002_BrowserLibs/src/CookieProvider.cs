@@ -15,15 +15,15 @@ using BrowserLibs.DataManager.Cookies;
 /// </summary>
 internal sealed class CookieProvider : ICookieProvider
 {
-    private readonly List<CookieListItem> mucookieList = new List<CookieListItem>();
+    private readonly List<CookieListItem> cookieList = new List<CookieListItem>();
 
-    private readonly List<CookieListItem> mucookieListProtected = new List<CookieListItem>();
+    private readonly List<CookieListItem> cookieListProtected = new List<CookieListItem>();
 
     public CookieProvider()
     {
     }
 
-    public List<CookieListItem> Cookies { get { return mucookieList; } }
+    public List<CookieListItem> Cookies { get { return cookieList; } }
 
     /// <summary>
     /// Rewrites the file keeping comments, blank lines and protected entries, so every unprotected
@@ -78,8 +78,8 @@ internal sealed class CookieProvider : ICookieProvider
 
     public void RefreshCookiesList()
     {
-        mucookieList.Clear();
-        mucookieListProtected.Clear();
+        cookieList.Clear();
+        cookieListProtected.Clear();
 
         List<StreamReader> readers = StaticFileFinder.OpenFile("%appdata%", @"\Macromedia\Flash Player\macromedia.com\support\flashplayer\sys\settings.sol");
 
@@ -110,16 +110,16 @@ internal sealed class CookieProvider : ICookieProvider
                 bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(checker);
                 if (!keep)
                 {
-                    mucookieList.Add(checker);
+                    cookieList.Add(checker);
                 }
                 else
                 {
-                    mucookieListProtected.Add(checker);
+                    cookieListProtected.Add(checker);
                 }
             }
-            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, mucookieList);
-            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, true, mucookieListProtected);
-            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(mucookieList, mucookieListProtected, BrowserType.INTERNET_EXPLORER);
+            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, cookieList);
+            BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, true, cookieListProtected);
+            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(cookieList, cookieListProtected, BrowserType.INTERNET_EXPLORER);
         }
     }
 
@@ -127,13 +127,13 @@ internal sealed class CookieProvider : ICookieProvider
     {
         RefreshCookiesList();
 
-        return mucookieList.Count > 0;
+        return cookieList.Count > 0;
     }
 
     public bool PrefCookiesCleanNeeded()
     {
         RefreshCookiesList();
-        foreach (CookieListItem temp in mucookieList)
+        foreach (CookieListItem temp in cookieList)
         {
             if (temp.CookieSource.ToLower().Contains("www.google.com"))
             {
@@ -148,7 +148,7 @@ internal sealed class CookieProvider : ICookieProvider
     {
         var cookiestoDelete = new List<CookieListItem>();
         RefreshCookiesList();
-        foreach (CookieListItem temp in mucookieList)
+        foreach (CookieListItem temp in cookieList)
         {
             if (temp.CookieSource.ToLower().Contains("www.google.com"))
             {

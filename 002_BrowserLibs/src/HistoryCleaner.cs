@@ -19,18 +19,18 @@ internal sealed class HistoryCleaner : IHistoryProvider
     /// Static, so once any instance has cleaned, CleanNeeded on every instance reports false for
     /// the rest of the process.
     /// </summary>
-    private static bool mucleaningHappend = false;
+    private static bool cleaningHappend = false;
 
-    private readonly ArrayList muhistoryEntries;
+    private readonly ArrayList historyEntries;
 
     public HistoryCleaner()
     {
-        muhistoryEntries = new ArrayList();
+        historyEntries = new ArrayList();
     }
 
     public void RefreshHistoryEntries()
     {
-        muhistoryEntries.Clear();
+        historyEntries.Clear();
     }
 
     public void DeleteHistroy()
@@ -41,7 +41,7 @@ internal sealed class HistoryCleaner : IHistoryProvider
 
         // Paths that still exist after deletion are collected in s and stored below, so
         // CleanNeeded can ignore them instead of reporting a clean is needed forever.
-        MurecursiveDeleteHistory(path,s);
+        RecursiveDeleteHistory(path,s);
 
         // Builds a ';'-separated list; for example, files "a" and "b" give "a;b", and an empty
         // list gives an empty string.
@@ -60,12 +60,12 @@ internal sealed class HistoryCleaner : IHistoryProvider
         
         BrowserLibs.Cleanup.EventManager.StaticActionsHub.DeleteHistry(true, BrowserType.UNKNOWN_BROWSER_TYPE);
         RefreshHistoryEntries();
-        mucleaningHappend = true;
+        cleaningHappend = true;
     }
 
     public bool CleanNeeded()
     {
-        if (mucleaningHappend)
+        if (cleaningHappend)
         {
             return false;
         }
@@ -81,21 +81,21 @@ internal sealed class HistoryCleaner : IHistoryProvider
             string[] temp = list.Split(';');
             s.AddRange(temp);
         }
-        return MurecursiveDoHistoryExist(path,s);
+        return RecursiveDoHistoryExist(path,s);
     }
 
     /// <summary>
     /// Deletes depth-first and appends every file that still exists after polling to s; any
     /// exception stops the walk for this folder only and is logged.
     /// </summary>
-    private static void MurecursiveDeleteHistory(string path, ICollection<string> s)
+    private static void RecursiveDeleteHistory(string path, ICollection<string> s)
     {
         try
         {
             string[] folders = System.IO.Directory.GetDirectories(path);
             foreach (string temp in folders)
             {
-                MurecursiveDeleteHistory(temp,s);
+                RecursiveDeleteHistory(temp,s);
             }
 
             string[] files = System.IO.Directory.GetFiles(path);
@@ -142,14 +142,14 @@ internal sealed class HistoryCleaner : IHistoryProvider
     /// Returns true as soon as a jump-list file is found that is not in the skip list s; an
     /// exception in a folder counts as "nothing found" there.
     /// </summary>
-    private static bool MurecursiveDoHistoryExist(string path, ICollection<string> s)
+    private static bool RecursiveDoHistoryExist(string path, ICollection<string> s)
     {
         try
         {
             string[] folders = System.IO.Directory.GetDirectories(path);
             foreach (string temp in folders)
             {
-                if (MurecursiveDoHistoryExist(temp, s))
+                if (RecursiveDoHistoryExist(temp, s))
                 {
                     return true;
                 }

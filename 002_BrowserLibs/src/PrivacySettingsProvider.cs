@@ -30,7 +30,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     {
         try
         {
-            string fileContents = MuObtainCurrentSettingsFileContents();
+            string fileContents = ObtainCurrentSettingsFileContents();
             var reg = new Regex(@"\s*user_pref\s*\(\s*""signon.rememberSignons""\s*,\s*false\s*\)\s*;");
             var disableReg = new Regex(@"\s*#.*user_pref\s*\(\s*""signon.rememberSignons""\s*,\s*false\s*\)\s*;");
 
@@ -58,8 +58,8 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
 
             // When no profile is found, settingsFilePath comes back empty and the write below is
             // skipped.
-            string fileContents = MuObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
-            MuaddSetting(ref fileContents, LookupStrings.dr(1413621973), @"\s*#.*user_pref\s*\(\s*""signon.rememberSignons""\s*,\s*false\s*\)\s*;", LookupStrings.dr(1413621952), enabled, LookupStrings.dr(1413621988), LookupStrings.dr(1413621904));
+            string fileContents = ObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
+            AddSetting(ref fileContents, LookupStrings.dr(1413621973), @"\s*#.*user_pref\s*\(\s*""signon.rememberSignons""\s*,\s*false\s*\)\s*;", LookupStrings.dr(1413621952), enabled, LookupStrings.dr(1413621988), LookupStrings.dr(1413621904));
 
             lock(locker)
             {
@@ -79,7 +79,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     {
         try
         {
-            string fileContents = MuObtainCurrentSettingsFileContents();
+            string fileContents = ObtainCurrentSettingsFileContents();
             if (string.IsNullOrEmpty(fileContents))
             {
                 return false;
@@ -112,8 +112,8 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             string settingsFilePath = string.Empty;
             Encoding enc = Encoding.UTF8;
 
-            string fileContents = MuObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
-            MuaddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""browser.safebrowsing.enabled""\s*,\s*true\s*\)\s*;", LookupStrings.dr(1413625716), enabled, LookupStrings.dr(1413625618), LookupStrings.dr(1413625654));
+            string fileContents = ObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
+            AddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""browser.safebrowsing.enabled""\s*,\s*true\s*\)\s*;", LookupStrings.dr(1413625716), enabled, LookupStrings.dr(1413625618), LookupStrings.dr(1413625654));
 
             lock (locker)
             {
@@ -133,7 +133,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     {
         try
         {
-            string fileContents = MuObtainCurrentSettingsFileContents();
+            string fileContents = ObtainCurrentSettingsFileContents();
             if (string.IsNullOrEmpty(fileContents))
             {
                 return AbsBoolean.False;
@@ -168,16 +168,16 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             string settingsFilePath = string.Empty;
             Encoding enc = Encoding.UTF8;
 
-            string fileContents = MuObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
-            // Strips earlier speed tweaks first so that the MuaddSetting calls below start from a
+            string fileContents = ObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
+            // Strips earlier speed tweaks first so that the AddSetting calls below start from a
             // known state.
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""network.buffer.cache.size""\s*,\s*0\s*\)\s*;", string.Empty);
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""reader.parse-on-load.enabled""\s*,\s*false\s*\)\s*;", string.Empty);
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""media.cache_size""\s*,\s*0\s*\)\s*;", string.Empty);
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""nglayout.initialpaint.delay""\s*,\s*0\s*\)\s*;", string.Empty);
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""content.interrupt.parsing""\s*,\s*false\s*\)\s*;", string.Empty);
-            MuaddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""network.buffer.cache.size""\s*,\s*0\s*\)\s*;", LookupStrings.dr(1413625591), enabled, LookupStrings.dr(1413625495), LookupStrings.dr(1413625528));
-            MuaddSetting(ref fileContents, LookupStrings.dr(1413625505), LookupStrings.dr(1413625164), LookupStrings.dr(1413625191), enabled, LookupStrings.dr(1413625146), LookupStrings.dr(1413625307));
+            AddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""network.buffer.cache.size""\s*,\s*0\s*\)\s*;", LookupStrings.dr(1413625591), enabled, LookupStrings.dr(1413625495), LookupStrings.dr(1413625528));
+            AddSetting(ref fileContents, LookupStrings.dr(1413625505), LookupStrings.dr(1413625164), LookupStrings.dr(1413625191), enabled, LookupStrings.dr(1413625146), LookupStrings.dr(1413625307));
             var fileFinder = BrowserType.FIREFOX_3;
             bool numericVersion = true;
             // Passed to BrowserFinder together with numericVersion; the first branch runs when it
@@ -185,8 +185,8 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             int[] specificVersion = {10,60};
             if(BrowserFinder.IsBrowserVersionInstalled(fileFinder,numericVersion,specificVersion))
             {
-                MuaddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
-                MuaddSetting(ref fileContents, LookupStrings.dr(1413621973), LookupStrings.dr(1413624950), LookupStrings.dr(1413624834), enabled, LookupStrings.dr(1413625038), LookupStrings.dr(1413625062));
+                AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
+                AddSetting(ref fileContents, LookupStrings.dr(1413621973), LookupStrings.dr(1413624950), LookupStrings.dr(1413624834), enabled, LookupStrings.dr(1413625038), LookupStrings.dr(1413625062));
             }
             else
             {
@@ -195,12 +195,12 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
                 int[] specificVersion2 = { 10, 50 };
                 if (BrowserFinder.IsBrowserVersionInstalled(fileFinder2,numericVersion2,specificVersion2))
                 {
-                    MuaddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
-                    MuaddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625022), LookupStrings.dr(1413624661), enabled, LookupStrings.dr(1413624694), LookupStrings.dr(1413624694));
+                    AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
+                    AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625022), LookupStrings.dr(1413624661), enabled, LookupStrings.dr(1413624694), LookupStrings.dr(1413624694));
                 }
                 else
                 {
-                    MuaddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625022), LookupStrings.dr(1413624661), enabled, LookupStrings.dr(1413624601), LookupStrings.dr(1413624694));
+                    AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625022), LookupStrings.dr(1413624661), enabled, LookupStrings.dr(1413624601), LookupStrings.dr(1413624694));
                 }
             }
             lock (locker)
@@ -221,7 +221,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     {
         try
         {
-            string fileContents = MuObtainCurrentSettingsFileContents();
+            string fileContents = ObtainCurrentSettingsFileContents();
             var reg = new Regex(@"\s*user_pref\s*\(\s*""network.http.sendRefererHeader""\s*,\s*0\s*\)\s*;");
             // The disabled pattern accepts any single digit after a '#', not only 0.
             var disabledReg = new Regex(@"\s*#\s*user_pref\s*\(\s*""network.http.sendRefererHeader""\s*,\s*\d\s*\)\s*;");
@@ -253,9 +253,9 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             string settingsFilePath = string.Empty;
             Encoding enc = Encoding.UTF8;
 
-            string fileContents = MuObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
+            string fileContents = ObtainCurrentSettingsFileContents(out userDirPath, out settingsFilePath, out enc);
 
-            MuaddSetting(ref fileContents, LookupStrings.dr(1413621973),
+            AddSetting(ref fileContents, LookupStrings.dr(1413621973),
                          @"\s*user_pref\s*\(\s*""network.http.sendRefererHeader""\s*,\s*0\s*\)\s*;",
                          @"\s*#\s*user_pref\s*\(\s*""network.http.sendRefererHeader""\s*,\s*\d\s*\)\s*;", enabled,
                          LookupStrings.dr(1413624828), LookupStrings.dr(1413624804));
@@ -278,14 +278,14 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     /// Replaces the first entry that matches name with the enabled or disabled value; if the entry
     /// is missing, it is appended first and then looked up again.
     /// </summary>
-    private static void MuaddSetting(ref string fileContents, string name, string enabledPattern, string disabledPattern, bool value, string enabledValue, string disabledValue)
+    private static void AddSetting(ref string fileContents, string name, string enabledPattern, string disabledPattern, bool value, string enabledValue, string disabledValue)
     {
-        string oldsetting = MuobtainSettingStringFromFileContents(fileContents, name);
+        string oldsetting = ObtainSettingStringFromFileContents(fileContents, name);
 
         if(string.IsNullOrEmpty(oldsetting))
         {
             fileContents = fileContents + '\n' + name + LookupStrings.dr(1413622104);
-            oldsetting = MuobtainSettingStringFromFileContents(fileContents, name);
+            oldsetting = ObtainSettingStringFromFileContents(fileContents, name);
             if(string.IsNullOrEmpty(oldsetting))
             {
                 // The appended line could not be found again, so nothing is changed for this
@@ -300,14 +300,14 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
         var oldEReg = new Regex(enabledPattern);
         var oldDReg = new Regex(disabledPattern);
 
-        bool mutemp1 = oldEReg.IsMatch(oldsetting);
-        bool mutemp3 = mutemp1 || oldDReg.IsMatch(oldsetting);
+        bool enabledMatches = oldEReg.IsMatch(oldsetting);
+        bool mutemp3 = enabledMatches || oldDReg.IsMatch(oldsetting);
 
         if(mutemp3)
         {
             // Replaces whichever pattern matched, using its regex text as the search pattern, with
             // the value text.
-            String s = mutemp1 ? oldEReg.ToString() : oldDReg.ToString();
+            String s = enabledMatches ? oldEReg.ToString() : oldDReg.ToString();
             string mutemp4 = value ? enabledValue : disabledValue;
             newsetting = Regex.Replace(newsetting, s, mutemp4);
         }
@@ -322,7 +322,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
     }
 
 
-    private static string MuobtainSettingStringFromFileContents(string s, string name)
+    private static string ObtainSettingStringFromFileContents(string s, string name)
     {
         // Escapes only parentheses in name; any other regex metacharacters in name keep their
         // special meaning.
@@ -335,7 +335,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
         return string.Empty;
     }
 
-    private static string muobtainCurrentFireFoxUserDir()
+    private static string ObtainCurrentFireFoxUserDir()
     {
         string path = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
         string profilePath = System.IO.Path.Combine(path, @"Mozilla\Firefox");
@@ -354,26 +354,26 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
         throw new Exception(errorMessage + userDirs.Count);
     }
 
-    private static string MuObtainCurrentSettingsFileContents()
+    private static string ObtainCurrentSettingsFileContents()
     {
         string temp1 = string.Empty;
         string temp2 = string.Empty;
         Encoding temp3 = Encoding.UTF8;
-        return MuObtainCurrentSettingsFileContents(out temp1, out temp2, out temp3);
+        return ObtainCurrentSettingsFileContents(out temp1, out temp2, out temp3);
     }
 
     /// <summary>
     /// Tries the "%appdata%" root first and then a second root; if both fail, it returns empty
     /// output, so callers skip writing.
     /// </summary>
-    private static string MuObtainCurrentSettingsFileContents(out string userDirPath, out string settingsFilePath, out Encoding enc)
+    private static string ObtainCurrentSettingsFileContents(out string userDirPath, out string settingsFilePath, out Encoding enc)
     {
         lock(locker)
         {
             StreamReader reader;
             try
             {
-                string path = muobtainCurrentFireFoxUserDir();
+                string path = ObtainCurrentFireFoxUserDir();
                 userDirPath = "%appdata%";
                 settingsFilePath = System.IO.Path.Combine(path, "user.js");
                 reader = StaticDataManager.OpenSettingsFileNoWildcard("%appdata%", settingsFilePath);
@@ -382,7 +382,7 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             {
                 try
                 {
-                    string path = muobtainCurrentFireFoxUserDir();
+                    string path = ObtainCurrentFireFoxUserDir();
                     userDirPath = LookupStrings.dr(1413638763);
                     settingsFilePath = System.IO.Path.Combine(path, "user.js");
                     reader = StaticDataManager.OpenSettingsFileNoWildcard(LookupStrings.dr(1413638763), settingsFilePath);

@@ -26,8 +26,8 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
             var dirs = EnvironmentHelper.GetSilverlightStorageDirs();
             foreach (string temp in dirs)
             {
-                bool muexists = parentFolderMuexists(temp);
-                if (!muexists)
+                bool exists = MarkerFilesExist(temp);
+                if (!exists)
                 {
                     // Enabled as soon as one storage root has any folder that lacks the marker.
                     return true;
@@ -44,7 +44,7 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
             var dirs = EnvironmentHelper.GetSilverlightStorageDirs();
             foreach (string temp in dirs)
             {
-                List<string> applicationStorageDirs = muobtainApplicationStorageDirs(temp);
+                List<string> applicationStorageDirs = ObtainApplicationStorageDirs(temp);
 
                 foreach (string applicationStorageDir in applicationStorageDirs)
                 {
@@ -72,7 +72,7 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
             var dirs = EnvironmentHelper.GetSilverlightStorageDirs();
             foreach (string temp in dirs)
             {
-                List<string> applicationStorageDirs = muobtainApplicationStorageDirs(temp);
+                List<string> applicationStorageDirs = ObtainApplicationStorageDirs(temp);
 
                 foreach (string applicationStorageDir in applicationStorageDirs)
                 {
@@ -101,9 +101,9 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
         return dirs.Count > 0;
     }
 
-    private static bool parentFolderMuexists(string path)
+    private static bool MarkerFilesExist(string path)
     {
-        List<string> applicationStorageDirs = muobtainApplicationStorageDirs(path);
+        List<string> applicationStorageDirs = ObtainApplicationStorageDirs(path);
         foreach (string applicationStorageDir in applicationStorageDirs)
         {
             string f = Path.Combine(applicationStorageDir, LookupStrings.dr(1413624089));
@@ -121,9 +121,9 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
     /// Collects the regex matches from every nested folder path, without duplicates; with no match,
     /// the root itself is used.
     /// </summary>
-    private static List<string> muobtainApplicationStorageDirs(string path)
+    private static List<string> ObtainApplicationStorageDirs(string path)
     {
-        List<string> folders = muobtainApplicationStorageDirs2(path);
+        List<string> folders = ObtainAllSubdirs(path);
 
         var reg = new Regex(LookupStrings.dr(1413624114));
         var l = new List<string>();
@@ -164,17 +164,17 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
         return l;
     }
 
-    private static List<string> muobtainApplicationStorageDirs2(string path)
+    private static List<string> ObtainAllSubdirs(string path)
     {
         var parentDirs = new List<string>();
-        return muobtainApplicationStorageDirs2(path, parentDirs);
+        return ObtainAllSubdirs(path, parentDirs);
     }
 
     /// <summary>
     /// parentDirs stops a path from being visited twice; finally adds path even when listing its
     /// subfolders fails.
     /// </summary>
-    private static List<string> muobtainApplicationStorageDirs2(string path, ICollection<string> parentDirs)
+    private static List<string> ObtainAllSubdirs(string path, ICollection<string> parentDirs)
     {
         var folders = new List<string>();
         if (parentDirs.Contains(path))
@@ -190,7 +190,7 @@ internal sealed class SilverlightStorageSettings : ISilverlightSettingChanger
             {
                 try
                 {
-                    folders.AddRange(muobtainApplicationStorageDirs2(directory, parentDirs));
+                    folders.AddRange(ObtainAllSubdirs(directory, parentDirs));
                 }
                 catch (Exception e)
                 {
