@@ -178,22 +178,16 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
             fileContents = Regex.Replace(fileContents, @"user_pref\s*\(\s*""content.interrupt.parsing""\s*,\s*false\s*\)\s*;", string.Empty);
             AddSetting(ref fileContents, LookupStrings.dr(1413621973), @"user_pref\s*\(\s*""network.buffer.cache.size""\s*,\s*0\s*\)\s*;", LookupStrings.dr(1413625591), enabled, LookupStrings.dr(1413625495), LookupStrings.dr(1413625528));
             AddSetting(ref fileContents, LookupStrings.dr(1413625505), LookupStrings.dr(1413625164), LookupStrings.dr(1413625191), enabled, LookupStrings.dr(1413625146), LookupStrings.dr(1413625307));
-            var fileFinder = BrowserType.FIREFOX_3;
-            bool numericVersion = true;
-            // Passed to BrowserFinder together with numericVersion; the first branch runs when it
-            // matches {10,60}, otherwise {10,50} is tried.
-            int[] specificVersion = {10,60};
-            if(BrowserFinder.IsBrowserVersionInstalled(fileFinder,numericVersion,specificVersion))
+            // The first branch runs when Firefox {10,60} or higher is installed, otherwise {10,50}
+            // is tried.
+            if(BrowserFinder.IsBrowserVersionInstalled(BrowserType.FIREFOX_3, true, 10, 60))
             {
                 AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
                 AddSetting(ref fileContents, LookupStrings.dr(1413621973), LookupStrings.dr(1413624950), LookupStrings.dr(1413624834), enabled, LookupStrings.dr(1413625038), LookupStrings.dr(1413625062));
             }
             else
             {
-                var fileFinder2 = BrowserType.FIREFOX_3;
-                bool numericVersion2 = true;
-                int[] specificVersion2 = { 10, 50 };
-                if (BrowserFinder.IsBrowserVersionInstalled(fileFinder2,numericVersion2,specificVersion2))
+                if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.FIREFOX_3, true, 10, 50))
                 {
                     AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625322), LookupStrings.dr(1413625220), enabled, LookupStrings.dr(1413625254), LookupStrings.dr(1413624910));
                     AddSetting(ref fileContents, LookupStrings.dr(1413625332), LookupStrings.dr(1413625022), LookupStrings.dr(1413624661), enabled, LookupStrings.dr(1413624694), LookupStrings.dr(1413624694));
@@ -301,15 +295,13 @@ internal sealed class PrivacySettingsProvider : IBrowsingTurboSetter,IPhishingAp
         var oldDReg = new Regex(disabledPattern);
 
         bool enabledMatches = oldEReg.IsMatch(oldsetting);
-        bool mutemp3 = enabledMatches || oldDReg.IsMatch(oldsetting);
 
-        if(mutemp3)
+        if(enabledMatches || oldDReg.IsMatch(oldsetting))
         {
             // Replaces whichever pattern matched, using its regex text as the search pattern, with
             // the value text.
             String s = enabledMatches ? oldEReg.ToString() : oldDReg.ToString();
-            string mutemp4 = value ? enabledValue : disabledValue;
-            newsetting = Regex.Replace(newsetting, s, mutemp4);
+            newsetting = Regex.Replace(newsetting, s, value ? enabledValue : disabledValue);
         }
         else
         {
