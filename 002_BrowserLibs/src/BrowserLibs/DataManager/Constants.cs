@@ -14,11 +14,11 @@ namespace BrowserLibs.DataManager
         public const string LOCALAPPDATA_VISTA = "Local";
 
         // Opera's prefs.ini: the password manager (Wand) switch in [User Prefs].
-        public const string OP_PREMIUM_FILE = "APPDATA";
+        public const string OP_WAND_FILE = "APPDATA";
         public const string OP_TAG_USERPREFS = "[User Prefs]";
-        public const string OP_TAG_PREMIUM = "Enable Wand";
-        public const string OP_VALUE_PREMIUMON = "Enable Wand=1";
-        public const string OP_VALUE_PREMIUMOFF = "Enable Wand=0";
+        public const string OP_TAG_WAND = "Enable Wand";
+        public const string OP_VALUE_WANDON = "Enable Wand=1";
+        public const string OP_VALUE_WANDOFF = "Enable Wand=0";
 
         // The exported Internet Explorer registry file the IE-style changer edits.
         public const string IE_REGISTRY_KEY_FILE_NAME = "ie_settings.reg";
