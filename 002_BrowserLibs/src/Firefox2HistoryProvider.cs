@@ -93,14 +93,14 @@ internal sealed class Firefox2HistoryProvider : IHistoryProvider
     {
         try
         {
-            string fyPath = PlacesFilePath;
+            string placesPath = PlacesFilePath;
 
-            if (!File.Exists(fyPath))
+            if (!File.Exists(placesPath))
             {
                 return;
             }
 
-            string connectionString = @"Data Source=" + fyPath;
+            string connectionString = @"Data Source=" + placesPath;
 
             using (SQLiteConnection connection = new SQLiteConnection(connectionString))
             {
@@ -180,14 +180,14 @@ internal sealed class Firefox2HistoryProvider : IHistoryProvider
     {
         try
         {
-            string fyPath = PlacesFilePath;
+            string placesPath = PlacesFilePath;
 
-            if (!File.Exists(fyPath))
+            if (!File.Exists(placesPath))
             {
                 return false;
             }
 
-            string connectionString = @"Data Source=" + fyPath;
+            string connectionString = @"Data Source=" + placesPath;
             using (SQLiteConnection connection = new SQLiteConnection(connectionString))
             {
                 using (SQLiteCommand cmd = new

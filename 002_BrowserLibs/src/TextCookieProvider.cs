@@ -19,7 +19,7 @@ using System.Text;
 internal sealed class TextCookieProvider : ICookieProvider
 {
     private readonly List<CookieListItem> cookies = new List<CookieListItem>();
-    private readonly List<CookieListItem> cookiesThatWillNotBeCle = new List<CookieListItem>();
+    private readonly List<CookieListItem> protectedCookies = new List<CookieListItem>();
     private bool deleted;
 
     #region UI display helper methods
@@ -131,7 +131,7 @@ internal sealed class TextCookieProvider : ICookieProvider
     public void RefreshCookiesList()
     {
         cookies.Clear();
-        cookiesThatWillNotBeCle.Clear();
+        protectedCookies.Clear();
 
         List<StreamReader> openFile = StaticFileFinder.OpenFile("Cookies", ".txt");
 
@@ -188,7 +188,7 @@ internal sealed class TextCookieProvider : ICookieProvider
                 }
                 else
                 {
-                    cookiesThatWillNotBeCle.Add(ret);
+                    protectedCookies.Add(ret);
                 }
             }
             catch (System.Exception excEx)
@@ -199,8 +199,8 @@ internal sealed class TextCookieProvider : ICookieProvider
 
         // False marks the deletable list and true the protected one.
         StaticActionsHub.RefreshCookieList(BrowserType.CHROME, false, cookies);
-        StaticActionsHub.RefreshCookieList(BrowserType.CHROME, true, cookiesThatWillNotBeCle);
-        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.CHROME);
+        StaticActionsHub.RefreshCookieList(BrowserType.CHROME, true, protectedCookies);
+        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, protectedCookies, BrowserType.CHROME);
 	}
 
     /// <inheritdoc />

@@ -25,7 +25,7 @@ internal sealed class XmlCookieProvider : ICookieProvider
     /// lists are cleared at the start of each refresh.
     /// </summary>
     private readonly List<CookieListItem> cookies = new List<CookieListItem>();
-    private readonly List<CookieListItem> cookiesThatWillNotBeCle = new List<CookieListItem>();
+    private readonly List<CookieListItem> protectedCookies = new List<CookieListItem>();
     /// <summary>
     /// Set after a delete and never reset here, so CleanNeeded reports false for the rest of this
     /// instance's life.
@@ -124,7 +124,7 @@ internal sealed class XmlCookieProvider : ICookieProvider
     public void RefreshCookiesList()
     {
         cookies.Clear();
-        cookiesThatWillNotBeCle.Clear();
+        protectedCookies.Clear();
         string cookieFilePath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) +
                                       @"\Opera\Cookies4.xml";
 
@@ -184,7 +184,7 @@ internal sealed class XmlCookieProvider : ICookieProvider
                 }
                 else
                 {
-                    cookiesThatWillNotBeCle.Add(ret);
+                    protectedCookies.Add(ret);
                 }
             }
         }
@@ -192,8 +192,8 @@ internal sealed class XmlCookieProvider : ICookieProvider
         // False marks the deletable list and true the protected one. Both are sent before
         // DeleteNonExistantProtectedCookies receives them.
         StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, false, cookies);
-        StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, true, cookiesThatWillNotBeCle);
-        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, cookiesThatWillNotBeCle, BrowserType.SAFARI);
+        StaticActionsHub.RefreshCookieList(BrowserType.SAFARI, true, protectedCookies);
+        CookieDataManager.DeleteNonExistantProtectedCookies(cookies, protectedCookies, BrowserType.SAFARI);
     }
 
     /// <inheritdoc />
