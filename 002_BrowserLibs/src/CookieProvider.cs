@@ -61,9 +61,8 @@ internal sealed class CookieProvider : ICookieProvider
             string cookieName = domain[0];
             var cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.INTERNET_EXPLORER);
             cuItem.CookiePath = browserName + '@' + cookieName;
-            CookieListItem checker = cuItem;
 
-            bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(checker);
+            bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(cuItem);
             if (keep)
             {
                 buff += s2 + '\n';
@@ -105,16 +104,15 @@ internal sealed class CookieProvider : ICookieProvider
                 string cookieName = domain[0];
                 CookieListItem cuItem = new CookieListItem(browserName + '@' + cookieName, BrowserType.INTERNET_EXPLORER);
                 cuItem.CookiePath = browserName + '@' + cookieName;
-                CookieListItem checker = cuItem;
 
-                bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(checker);
+                bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(cuItem);
                 if (!keep)
                 {
-                    cookieList.Add(checker);
+                    cookieList.Add(cuItem);
                 }
                 else
                 {
-                    cookieListProtected.Add(checker);
+                    cookieListProtected.Add(cuItem);
                 }
             }
             BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, cookieList);
