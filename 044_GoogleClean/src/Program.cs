@@ -91,8 +91,6 @@ namespace GoogleClean
 						return;
 					}
 
-					String affiliate = VersionInfo.VersionInfo.Affiliate;
-
 					String affiFromSettings = StaticSettingsKeeper.Settings.Sk.GetValue("Affiliate", VersionInfo.VersionInfo.Affiliate);
 					// A non-empty affiliate value in the settings replaces the compiled-in one.
 					VersionInfo.VersionInfo.Affiliate = !String.IsNullOrEmpty(affiFromSettings) ? affiFromSettings : VersionInfo.VersionInfo.Affiliate;
