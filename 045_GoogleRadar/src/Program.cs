@@ -154,25 +154,25 @@ namespace GoogleRadar
                 {
                     // The second argument is used only when the first is a recognised switch.
                     // Otherwise the application starts normally and ignores it.
-                    string url = args[1];
+                    string userName = args[1];
                     
                     // Unlike the one-argument forms, the two-argument switches have no catch, so a
                     // failure here reaches the runtime unhandled.
                     if (args[0].Equals("-install"))
                     {
                         /*
-                         * the url is the application to execute 
+                         * the second argument is the user the logon task runs as
                          */
-                        SchedulerHelper.SetGoogleRadarStatup(true, url);
+                        SchedulerHelper.SetGoogleRadarStatup(true, userName);
                         return;
                     }
 
                     if (args[0].Equals("-uninstall"))
                     {
                         /*
-                         * the url is the application to execute when generating uninstall
+                         * the second argument is the user the logon task was set up for
                          */
-                        SchedulerHelper.SetGoogleRadarStatup(false, url);
+                        SchedulerHelper.SetGoogleRadarStatup(false, userName);
                         return;
                     }
                 }
