@@ -27,10 +27,10 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
 
         public void CleanBrowserCache()
         {
-            string myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
+            string appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
             // Every profile folder below this root is searched, so a machine with several Firefox
             // profiles gets all of them cleaned.
-            string profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+            string profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
             List<string> cacheFolders = StaticFileFinder.RecursivelyFindPathName(profileDir, "Cache");
 
             foreach (string cacheFolder in cacheFolders)
@@ -65,9 +65,9 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
             // cache deletion above is never undone or interrupted.
             try
             {
-                string myDocsDir2 = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-                string profileDir2 = myDocsDir2 + "\\Mozilla\\Firefox\\Profiles\\";
-                string sendTabToDevicesDir = UserProfileFinder.GetMozillaProfileDir();
+                string appDataDir2 = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+                string profileDir2 = appDataDir2 + "\\Mozilla\\Firefox\\Profiles\\";
+                string currentProfileDir = UserProfileFinder.GetMozillaProfileDir();
 
                 IList<string> prefFileList = StaticFileFinder.RecursivelyFindPathName(profileDir2, "content-prefs.sqlite");
                 foreach (string filePath in prefFileList)
@@ -82,14 +82,14 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 DeleteMozillaDir("bookmarkbackups");
 
                 // Remove Firefox log files
-                string[] dirToSearch = Directory.GetFiles(sendTabToDevicesDir);
+                string[] dirToSearch = Directory.GetFiles(currentProfileDir);
                 foreach (string fileName in dirToSearch)
                 {
                     if (fileName.EndsWith(".log")) StaticDataManager.DeleteFile(fileName);
                 }
 
                 // remove session store files
-                dirToSearch = Directory.GetFiles(sendTabToDevicesDir);
+                dirToSearch = Directory.GetFiles(currentProfileDir);
                 foreach (string fileName in dirToSearch)
                 {
                     FileInfo fi = new FileInfo(fileName);
@@ -107,8 +107,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
 
         private static void DeleteMozillaDir(string directory)
         {
-            string myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-            string profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+            string appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+            string profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
             List<string> mozDir = StaticFileFinder.RecursivelyFindPathName(profileDir, directory);
 
             foreach (string dir in mozDir)
@@ -125,8 +125,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         bool ICleanCache.CleanNeeded()
         {
             double cacheSize = 0;
-            string myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
-            string profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+            string appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
+            string profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
             List<string> cacheFolders = StaticFileFinder.RecursivelyFindPathName(profileDir, "Cache");
 
             foreach (string cacheFolder in cacheFolders)
@@ -152,9 +152,9 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 }
             }
 
-            string myDocsDir2 = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-            string profileDir2 = myDocsDir2 + "\\Mozilla\\Firefox\\Profiles\\";
-            string sendTabToDeviceDir = UserProfileFinder.GetMozillaProfileDir();
+            string appDataDir2 = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+            string profileDir2 = appDataDir2 + "\\Mozilla\\Firefox\\Profiles\\";
+            string currentProfileDir = UserProfileFinder.GetMozillaProfileDir();
 
             IList<string> prefFileList = StaticFileFinder.RecursivelyFindPathName(profileDir2, "content-prefs.sqlite");
             // Existence alone counts here, independent of file size, matching CleanBrowserCache,
@@ -172,14 +172,14 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
                 return true;
 
             // Firefox log files
-            string[] dirToSearch = Directory.Exists(sendTabToDeviceDir) ? Directory.GetFiles(sendTabToDeviceDir) : new string[0];
+            string[] dirToSearch = Directory.Exists(currentProfileDir) ? Directory.GetFiles(currentProfileDir) : new string[0];
             foreach (string fileName in dirToSearch)
             {
                 if (fileName.EndsWith(".log")) return true;
             }
 
             // session store files
-            dirToSearch = Directory.Exists(sendTabToDeviceDir) ? Directory.GetFiles(sendTabToDeviceDir) : new string[0];
+            dirToSearch = Directory.Exists(currentProfileDir) ? Directory.GetFiles(currentProfileDir) : new string[0];
             foreach (string fileName in dirToSearch)
             {
                 FileInfo fi = new FileInfo(fileName);
@@ -230,8 +230,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         /// </summary>
         public void CleanOfflineContent()
         {
-            string myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
-            string profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+            string appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
+            string profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
             List<string> cacheFolders = StaticFileFinder.RecursivelyFindPathName(profileDir, "OfflineCache");
 
             foreach (string cacheFolder in cacheFolders)
@@ -264,8 +264,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         bool ICleanOfflineContent.CleanNeeded()
         {
             double cacheSize = 0;
-            string myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
-            string profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+            string appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
+            string profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
             List<string> cacheFolders = StaticFileFinder.RecursivelyFindPathName(profileDir, "OfflineCache");
 
             foreach (string cacheFolder in cacheFolders)
@@ -309,8 +309,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
             {
                 try
                 {
-                    var myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-                    var profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+                    var appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+                    var profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
                     var downloadFileFinder = StaticFileFinder.RecursivelyFindPathName(
                         profileDir,
                         "downloads.sqlite"
@@ -348,8 +348,8 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
         {
             lock (_syncRootCleanDownloadList)
             {
-                var myDocsDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
-                var profileDir = myDocsDir + "\\Mozilla\\Firefox\\Profiles\\";
+                var appDataDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
+                var profileDir = appDataDir + "\\Mozilla\\Firefox\\Profiles\\";
                 var downloadFileFinder = StaticFileFinder.RecursivelyFindPathName(profileDir, "downloads.sqlite");
                 // With no downloads.sqlite anywhere the result is false, and a leftover
                 // downloads.rdf is then not considered.
