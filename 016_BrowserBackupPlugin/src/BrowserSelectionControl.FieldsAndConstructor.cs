@@ -168,7 +168,7 @@ internal sealed partial class BrowserSelectionControl : PluginMenuControl
         // that browser is installed.
         if (BrowserFinder.IsBrowserVersionInstalled(BrowserType.TELEKOM))
         {
-            iePage.Image = (Image)Commons.Properties.Resources.ie_logo_tkom_small;
+            iePage.Image = Commons.Properties.Resources.ie_logo_tkom_small;
         }
         // Runs last so browser data loads after tabs are set and the temp folders exist.
         this.LoadBrowserData();
