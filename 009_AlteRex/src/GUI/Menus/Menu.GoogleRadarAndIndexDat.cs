@@ -179,7 +179,6 @@ namespace AlteRex.GUI.Menus
             AbSettingsKeeper.SettingEntry setting = Commons.StaticSettingsKeeper.Settings.Sk.GetEntry("IndexDatCheckboxState");
             if (setting == null) { CheckIndexDatCheckboxes(true); return; }
 
-            string boolString = setting.Value;
             if (setting.Value.Equals("true"))
             {
                 CheckIndexDatCheckboxes(true);
