@@ -10,7 +10,7 @@ namespace BrowserMaskPlugin.GUI
 {
     public partial class RightMenu : DevExpress.XtraEditors.XtraUserControl
     {
-        private int _timerinerval;
+        private int _timerInterval;
         private string _browserMaskNotRunningStr;
         private string _browserMaskIsRunningStr;
 
@@ -104,13 +104,13 @@ namespace BrowserMaskPlugin.GUI
         #region Status
 
         /// <summary>
-        /// The timer starts before Interval is read, so _timerinerval holds the designer value of
+        /// The timer starts before Interval is read, so _timerInterval holds the designer value of
         /// 1000 ms.
         /// </summary>
         private void RightMenu_Load(object sender, EventArgs e)
         {
             timerWatchRunningBrowserMask.Start();
-            _timerinerval = timerWatchRunningBrowserMask.Interval;
+            _timerInterval = timerWatchRunningBrowserMask.Interval;
             Localize();
         }
 
@@ -177,9 +177,9 @@ namespace BrowserMaskPlugin.GUI
             // Start and stop set the interval to 10000 ms so that the timer does not overwrite the
             // busy indicators while the tool is still starting or shutting down. The first tick
             // after that puts back the designer interval (1000 ms) captured on load.
-            if (timerWatchRunningBrowserMask.Interval > _timerinerval)
+            if (timerWatchRunningBrowserMask.Interval > _timerInterval)
             {
-                SetTimerInterval(_timerinerval);
+                SetTimerInterval(_timerInterval);
             }
         }
         #endregion
