@@ -301,10 +301,6 @@ namespace EmailOpenViewProEMLextension
 			e.DrawBackground();
 
 			int top;
-			Rectangle rect1 = e.Bounds;
-			int width = rect1.Width;
-			Rectangle rect2 = e.Bounds;
-			int height = rect2.Height;
 			top = e.Bounds.Top;
 
 			// Create icon on the fly because we use the filename to differentiate between menu items:
