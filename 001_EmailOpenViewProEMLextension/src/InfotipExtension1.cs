@@ -29,27 +29,27 @@ namespace EmailOpenViewProEMLextension
 			string subject="";
 			string date="";
 			StreamReader sr = File.OpenText(TargetFile);
-			string address;
+			string line;
 			while ((sr.Peek()>-1))
 			{
-				address = sr.ReadLine();
-				if (address.ToLower().StartsWith("from:"))
+				line = sr.ReadLine();
+				if (line.ToLower().StartsWith("from:"))
 				{
-					from = address;
+					from = line;
 				}
-				if (address.ToLower().StartsWith("to:"))
+				if (line.ToLower().StartsWith("to:"))
 				{
-					to = address;
+					to = line;
 				}
-				if (address.ToLower().StartsWith("subject:"))
+				if (line.ToLower().StartsWith("subject:"))
 				{
-					subject = address;
+					subject = line;
 				}
-				if(address.ToLower().StartsWith("date:"))
+				if(line.ToLower().StartsWith("date:"))
 				{
-					date = address;
+					date = line;
 				}
-				if(address.Trim().Length==0)
+				if(line.Trim().Length==0)
 				{
 					break;
 				}
