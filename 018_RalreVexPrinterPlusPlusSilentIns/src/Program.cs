@@ -161,13 +161,13 @@ namespace RalreVex.PrinterPlusPlus.SilentInstaller
                 // Both spellings are killed because GetProcessesByName expects the name without
                 // ".exe"; the running helper would keep its files in use while the MSI removes
                 // them.
-                foreach (var redMon in Process.GetProcessesByName("PrinterPlusPlus_CP"))
+                foreach (var helperProcess in Process.GetProcessesByName("PrinterPlusPlus_CP"))
                 {
-                    redMon.Kill();
+                    helperProcess.Kill();
                 }
-                foreach (var redMon in Process.GetProcessesByName("PrinterPlusPlus_CP.exe"))
+                foreach (var helperProcess in Process.GetProcessesByName("PrinterPlusPlus_CP.exe"))
                 {
-                    redMon.Kill();
+                    helperProcess.Kill();
                 }
 
                 var sub = Registry.LocalMachine.OpenSubKey(@"SYSTEM\CurrentControlSet\Control\Print\Monitors");
