@@ -66,7 +66,7 @@ namespace CalneVex
                     return _channels[applicationName];
                 }
 
-                const string users = "S-1-5-2";
+                const string network = "S-1-5-2";
 
                 var administratorsSid =
                     new SecurityIdentifier(WellKnownSidType.BuiltinAdministratorsSid,
@@ -78,13 +78,13 @@ namespace CalneVex
                     new SecurityIdentifier(WellKnownSidType.BuiltinUsersSid, null);
                 var guestsSid =
                     new SecurityIdentifier(WellKnownSidType.BuiltinGuestsSid, null);
-                var anonymousSid = new SecurityIdentifier(users);
+                var networkSid = new SecurityIdentifier(network);
 
                 var dacl = new DiscretionaryAcl(false, false, 1);
 
                 // deny network access
                 dacl.AddAccess(AccessControlType.Deny,
-                    anonymousSid, -1,
+                    networkSid, -1,
                     InheritanceFlags.None,
                     PropagationFlags.None);
 
