@@ -12,15 +12,15 @@ namespace RalreVex.Environment.Helper
         /// Blocks until acquired. Dispose must run on this same thread, because a mutex belongs to
         /// the thread that took it.
         /// </summary>
-        private Mutex semaphore;
+        private Mutex mutex;
         /// <summary>
         /// Constructor
         /// </summary>
         /// <param name="m">The mutex to wrap</param>
         public MutexLock(Mutex m)
         {
-            semaphore = m;
-            semaphore.WaitOne();
+            mutex = m;
+            mutex.WaitOne();
         }
 
         /// <summary>
@@ -28,7 +28,7 @@ namespace RalreVex.Environment.Helper
         /// </summary>
         public void Dispose()
         {
-            semaphore.ReleaseMutex();
+            mutex.ReleaseMutex();
         }
     }
 }
