@@ -17,7 +17,7 @@ namespace RalreVex.Environment
         private static EventHandler actualizedEventHandler;
         private static JobInfo selectedJobInfo;
         private static List<JobInfo> jobList;
-        private static Thread MyThread;
+        private static Thread monitorThread;
         private static string lastSavePath;
         #endregion
 
@@ -225,13 +225,13 @@ namespace RalreVex.Environment
         }
         public static void StartMonitoringSpoolFolder()
         {
-            MyThread = new Thread(new ParameterizedThreadStart(MonitorSpoolFolder));
-            MyThread.Start();
+            monitorThread = new Thread(new ParameterizedThreadStart(MonitorSpoolFolder));
+            monitorThread.Start();
         }
         public static void StopListeningForPrintJobs()
         {
-            if (MyThread != null)
-                MyThread.Abort();
+            if (monitorThread != null)
+                monitorThread.Abort();
         }
         #endregion
 
@@ -499,9 +499,9 @@ namespace RalreVex.Environment
                     using (ZipOutputStream zipOutputStream = new ZipOutputStream(File.Create(fileName)))
                     {
                         zipOutputStream.SetLevel(5);
-                        List<JobInfo> job = new List<JobInfo>(JobList);
+                        List<JobInfo> jobs = new List<JobInfo>(JobList);
                         int i = 0;
-                        foreach (JobInfo jobInfo in job)
+                        foreach (JobInfo jobInfo in jobs)
                         {
                             AddFileToZipStream(zipOutputStream, jobInfo.FileName);
                             WriteFileToZipStream(zipOutputStream, jobInfo.FileName);
@@ -560,7 +560,7 @@ namespace RalreVex.Environment
 
         public static void DeleteAllJobs()
         {
-            using (MutexLock lock2 = new MutexLock(Constants.monitorMutex))
+            using (MutexLock mutex = new MutexLock(Constants.monitorMutex))
             {
                 SelectedJobInfo = null;
                 foreach (JobInfo jobInfo in jobList)
