@@ -110,7 +110,7 @@ namespace RalreVex.Environment
                 {
                     if (!page.isDeleted)
                     {
-                        returnValue.Add((JobPage)page);
+                        returnValue.Add(page);
                     }
                 }
                 return returnValue;

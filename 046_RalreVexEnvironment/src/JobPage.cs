@@ -37,8 +37,6 @@ namespace RalreVex.Environment
                 {
                     if (File.Exists(FileName))
                     {
-                        Image.GetThumbnailImageAbort myCallback = new Image.GetThumbnailImageAbort(ThumbnailCallback);
-                        
                         emfImage = EMFManager.FromFile(this.FileName);
                         
                         // Drawn into a bitmap: Mono's GDI+ makes no thumbnail of a metafile.
@@ -51,8 +49,7 @@ namespace RalreVex.Environment
                 }
                 catch (Exception)
                 {
-                    string str = "";
-                    str = String.Format("FileName: {0}, IsImageEmpty: {1}, IsPreviewImageEmpty: {2}", FileName ?? "null", emfImage == null ? "null" : "no", previewImage == null ? "null" : "no");
+                    string str = String.Format("FileName: {0}, IsImageEmpty: {1}, IsPreviewImageEmpty: {2}", FileName ?? "null", emfImage == null ? "null" : "no", previewImage == null ? "null" : "no");
                     Logger.LogError("RalreVex.Environment.JobPage.get_GetPreviewImage()", str, "");
                     throw;
                 }
