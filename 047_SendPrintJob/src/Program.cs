@@ -346,14 +346,14 @@ namespace SendPrintJob
 			// protects none of its pages.
 			foreach (string cpsFile in Directory.GetFiles(Constants.PrintJobFolder, "*.cps"))
 			{
-				object sz = SerializationHelper.Deserialize(typeof(JobInfo), cpsFile);
-				if (sz != null)
+				object obj = SerializationHelper.Deserialize(typeof(JobInfo), cpsFile);
+				if (obj != null)
 				{				
-					JobInfo jo = (JobInfo)sz;
-					foreach (JobPage jpage in jo.jobPageList)
+					JobInfo job = (JobInfo)obj;
+					foreach (JobPage jobPage in job.jobPageList)
 					{
-						filesNotToDelete.Add(jpage.fileName);
-						filesNotToDelete.Add("NoImg" + jpage.fileName);
+						filesNotToDelete.Add(jobPage.fileName);
+						filesNotToDelete.Add("NoImg" + jobPage.fileName);
 					}
 				}
 			}
