@@ -16,7 +16,7 @@ namespace AbFlexTransEditor
 
             // The form is created only after the rendering defaults, since that call fails once
             // any window exists.
-            Form1 f = new Form1();
+            EditorForm f = new EditorForm();
             f.SetDesktopLocation(0, 0);
             f.Location = new System.Drawing.Point(0, 0);
             // Manual makes the form keep the top-left location set above instead of letting

@@ -77,7 +77,7 @@ namespace InHouseLibs.Tests
             bool[] boxesShowTheirText = null;
             RunMain("AbFlexTransEditor", "AbFlexTransEditor.Program", new[] { "default" }, forms =>
             {
-                Form editor = forms.OfType<AbFlexTransEditor.Form1>().SingleOrDefault();
+                Form editor = forms.OfType<AbFlexTransEditor.EditorForm>().SingleOrDefault();
                 if (editor == null)
                     return false;
                 rows = All(editor).OfType<DataGridView>().Single().Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow)

@@ -10,7 +10,7 @@ namespace AbFlexTransEditor
     /// <summary>
     /// Editor of one AbFlexTrans language file: its name and culture and the text of each key beside the default (English) text.
     /// </summary>
-    public class Form1 : Form
+    public class EditorForm : Form
     {
         private readonly ToolStripTextBox txtName = new ToolStripTextBox();
         private readonly ToolStripTextBox txtCulture = new ToolStripTextBox();
@@ -18,7 +18,7 @@ namespace AbFlexTransEditor
         private readonly DataGridView grid = new DataGridView();
         private string fileName;
 
-        public Form1()
+        public EditorForm()
         {
             Text = "AbFlexTrans Editor";
             Width = 800;
