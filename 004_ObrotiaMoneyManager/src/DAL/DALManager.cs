@@ -149,8 +149,9 @@ namespace Obrotia.MoneyManager.DAL
                 foreach (Transaction t in all)
                 {
                     // Account and payee names, and the currency code, are only set when the owning
-                    // account is found. A transaction of an unknown account keeps a null
-                    // CurrencyCode and is therefore left unconverted below.
+                    // account is found. A transaction of an unknown account keeps the empty
+                    // CurrencyCode it was created with, which has no rate, and is therefore left
+                    // unconverted below.
                     Account account = GetAccount(t.AccountID);
                     if (account != null)
                     {
