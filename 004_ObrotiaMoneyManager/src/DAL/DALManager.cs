@@ -31,7 +31,7 @@ namespace Obrotia.MoneyManager.DAL
         static DALManager()
         {
             //Only load the db when it is known
-            //Needed for android upgrade (#21907)
+            //Needed for android upgrade
             if (!string.IsNullOrEmpty(DBManager.Instance.ConnectionString))
             {
                 LoadDB();
@@ -143,7 +143,7 @@ namespace Obrotia.MoneyManager.DAL
 
             // get all transactions
             List<Transaction> all = facade.GetAllTransactions();
-            //Fill bo with data necessary for widget and overview screen (Gitlab #17057)
+            //Fill bo with data necessary for widget and overview screen
             if (all != null)
             {
                 foreach (Transaction t in all)
@@ -196,7 +196,6 @@ namespace Obrotia.MoneyManager.DAL
                     t.AmountInDefaultCurrencyPositive = Math.Abs(t.AmountInDefaultCurrency);
                 }
 
-                // Fix for Gitlab #31512
                 // Also include transfers in the transaction list by duplicating and adapting them
                 List<Transaction> transferTransactions = new List<Transaction>();
                 // Mirrors are collected in a separate list and appended afterwards. Adding to the
@@ -297,7 +296,7 @@ namespace Obrotia.MoneyManager.DAL
             DataAccessLayer facade = new DataAccessLayer();
             // get bookings
             List<Booking> all = facade.GetAllBookings();
-            //Fill Bo with data necessary for widget (Gitlab #17057)
+            //Fill Bo with data necessary for widget
             foreach (Booking b in all)
             {
                 b.AccountName = facade.GetAccount(b.AccountID).Name;
@@ -367,7 +366,6 @@ namespace Obrotia.MoneyManager.DAL
         /// </summary>
         /// <param name="accountID">ID of the account</param>
         /// <returns>Account</returns>
-        /// Fix #13297 for android
         public static Account GetAccount(string accountID)
         {
             // get accounts
@@ -1029,7 +1027,6 @@ namespace Obrotia.MoneyManager.DAL
             }
             //Modify the Date so that the indvidual transaction will be only returned once
             //(so that repeating transactions and transactions with the same date get sorted correctly).
-            //See Gitlab #19892
 
             //when hours, minutes and seconds are 0 the date has no time information
             if (transaction.Date.Hour == 0 && transaction.Date.Minute == 0 && transaction.Date.Second == 0)
