@@ -163,7 +163,7 @@ namespace MoneyManagerApp.Tests
         public void StatementLineMatchingAPurposeTemplateIsAssignedAutomatically()
         {
             Category household = DALManager.GetAllCategories().Find(c => c.Name == "Household");
-            DALManager.AddEdiobleNorTamplate(new OnlineBankingTemplate
+            DALManager.AddEditOnlineTemplate(new OnlineBankingTemplate
             {
                 Type = TemplateType.Verwendungszweck, Content = "rent", Exact = false, Income = false, CategoryId = household.ID, AccountId = account.ID
             });

@@ -1564,11 +1564,11 @@ namespace Obrotia.MoneyManager.DAL
         /// Add or edit a Online Banking
         /// </summary>
         /// <param name="template">Online Banking to add or edit</param>
-        public static void AddEdiobleNorTamplate(OnlineBankingTemplate template)
+        public static void AddEditOnlineTemplate(OnlineBankingTemplate template)
         {
             // save template to database
             DataAccessLayer facade = new DataAccessLayer();
-            facade.AddEdiobleNorTemplate(template);
+            facade.AddEditOnlineTemplate(template);
         }
         #endregion
     }

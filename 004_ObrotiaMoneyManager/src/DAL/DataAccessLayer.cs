@@ -1121,7 +1121,7 @@ namespace Obrotia.MoneyManager.DAL
         /// Adds a tamplate to the database or edits a tamplate in the database.
         /// </summary>
         /// <param name="template">The template.</param>
-        public void AddEdiobleNorTemplate(OnlineBankingTemplate template)
+        public void AddEditOnlineTemplate(OnlineBankingTemplate template)
         {
             string command = "UPDATE OnlineTemplates SET Content = @Content, Type = @Type, Exact = @Exact, Transfer = @Transfer, Income = @Income, Memo = @Memo, AccountID = @AccountID, UserID = @UserID, CategoryID = @CategoryID, SubCategoryID = @SubCategoryID WHERE ID=@ID";
 

@@ -900,7 +900,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
                 }
             }
 
-            DALManager.AddEdiobleNorTamplate(template);
+            DALManager.AddEditOnlineTemplate(template);
             DialogResult = DialogResult.OK;
         }
 
