@@ -21,18 +21,18 @@ namespace Obrotia.MoneyManager
 
       try
       {
-        StringBuilder sqlRateBuilder = new StringBuilder();
+        StringBuilder symbolBuilder = new StringBuilder();
 
         for (int i = 0; i < codes.Count; i++)
         {
           // Each code becomes a symbol such as "USDEUR=X".
-          sqlRateBuilder.AppendFormat(updateParam, currency, codes[i]);
+          symbolBuilder.AppendFormat(updateParam, currency, codes[i]);
           // Adds '+' only between symbols, so there is no trailing separator.
           if (i + 1 < codes.Count)
-            sqlRateBuilder.Append("+");
+            symbolBuilder.Append("+");
         }
 
-        string rateUrl = string.Format(updateUrl, sqlRateBuilder.ToString());
+        string rateUrl = string.Format(updateUrl, symbolBuilder.ToString());
 
         WebRequest request = WebRequest.Create(rateUrl);
         using (WebResponse response = request.GetResponse())
