@@ -593,10 +593,10 @@ namespace Obrotia.MoneyManager
                 amount2 = Convert.ToDouble(txtAmount2.EditValue);
             }
 
-            double amount4 = 0.0d;
+            double amount0 = 0.0d;
             if (txtAmount0.EditValue != null)
             {
-                amount4 = Convert.ToDouble(txtAmount0.EditValue);
+                amount0 = Convert.ToDouble(txtAmount0.EditValue);
             }
 
             if (transactionType == TransactionType.Transfer && amount1 == 0.0d)
@@ -613,7 +613,7 @@ namespace Obrotia.MoneyManager
 
             if (transactionType == TransactionType.Deposit || transactionType == TransactionType.Payment)
             {
-                if (amount4 == 0.0d)
+                if (amount0 == 0.0d)
                 {
                     this.error.SetError(txtAmount0, Config.Language.GetTranslation("Transaction.AmountError", "Please enter a value greater than zero!"));
                     error = true;
