@@ -192,8 +192,7 @@ namespace Obrotia.MoneyManager.BO
 			{
 				if (!string.IsNullOrEmpty(currency))
 				{
-					string s = value.ToString() + " " + currency;
-					return s;
+					return value.ToString() + " " + currency;
 				}
 
 				return value.ToString();

@@ -58,8 +58,7 @@ namespace Obrotia.MoneyManager.BO
 		{
 			get
 			{
-				string s = Config.Language.GetTranslation(transactionType.ToString(), transactionType.ToString());
-				return s;
+				return Config.Language.GetTranslation(transactionType.ToString(), transactionType.ToString());
 			}
 		}
 

@@ -831,8 +831,7 @@ namespace Obrotia.MoneyManager.DAL
             // The opening entry is found by the localized opening name of its subcategory, so it
             // depends on the current translation matching the stored subcategory name.
             SubCategory cat = GetAllSubCategories().Find(delegate(SubCategory s) { return s.Name == CategoryTranslation.getOpeningTranslation(); });
-            Transaction trans = GetAllTransactions(account).Find(delegate(Transaction p) { return p.SubCategoryID == cat.ID && p.AccountID == accountID; });
-            return trans;
+            return GetAllTransactions(account).Find(delegate(Transaction p) { return p.SubCategoryID == cat.ID && p.AccountID == accountID; });
         }
 
         /// <summary>

@@ -665,8 +665,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
             // Integer truncation: step 3 of total 8 gives 37.5, which becomes 37. Total is a
             // double, so the division is never integer division.
             double y = (((step)/total)*100);
-            int value = (int) y;
-            return value;
+            return (int) y;
         }
 
         private void backgroundWorker_Read_ProgressChanged(object sender, ProgressChangedEventArgs e)

@@ -398,8 +398,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
             sb.Append(value);
             sb.Append(kenn);
             sb.Append("    ");
-            String result = sb.ToString();
-            return result;
+            return sb.ToString();
         }
 
         /// <summary>
@@ -474,8 +473,7 @@ namespace Obrotia.MoneyManager.OnlineBanking
 
             public int Count()
             {
-                int value = bank.Count + vzweckexact.Count + vzweck.Count;
-                return value;
+                return bank.Count + vzweckexact.Count + vzweck.Count;
             }
 
             public void clear()
