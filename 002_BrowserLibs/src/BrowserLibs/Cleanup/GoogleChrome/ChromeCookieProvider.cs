@@ -110,17 +110,17 @@ namespace BrowserLibs.Cleanup.GoogleChrome
 					{
 						string host = ci.Host;
 						string path = ci.Path;
-						string name = ci.CookieSource.Substring(0, ci.CookieSource.Length - (host ?? string.Empty).Length - 1);
 
 						//create a query string
 
 						SQLiteCommand cleanupCommand = cookiesDb.CreateCommand();
 						cleanupCommand.CommandType = System.Data.CommandType.Text;
-						cleanupCommand.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path AND name = @name";
-						// Rows are deleted by host, path and name, so only the matched cookie goes.
+						cleanupCommand.CommandText = "DELETE FROM cookies WHERE host_key = @host AND path = @path AND creation_utc = @creation";
+						// Rows are matched on host, path and creation time (CookiePath), so only the
+						// selected cookie is removed.
 						cleanupCommand.Parameters.AddWithValue("@host", host ?? string.Empty);
-						cleanupCommand.Parameters.AddWithValue("@name", name);
 						cleanupCommand.Parameters.AddWithValue("@path", path ?? string.Empty);
+						cleanupCommand.Parameters.AddWithValue("@creation", ci.CookiePath);
 
 						cleanupCommand.ExecuteNonQuery();
 					}
