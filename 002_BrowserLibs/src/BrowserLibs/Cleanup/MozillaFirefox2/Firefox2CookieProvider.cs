@@ -101,7 +101,7 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 CookieListItem cookie = new CookieListItem(domain + '@' + issuer,BrowserType.FIREFOX_2);
                 cookie.CookiePath = domain + '@' + issuer;
                 bool cookieProtected = CookieDataManager.IsCookieProtected(cookie);
-                if (cookieProtected || (cookiesDeleteList != null && !IsInDeleteList(cookiesDeleteList, cookie.CookiePath)))
+                if (cookieProtected || (cookiesDeleteList != null && !cookiesDeleteList.Exists(item => item.CookiePath == cookie.CookiePath)))
                 {
                     // Protected cookie lines and lines not in the given list are written back; a null list
                     // keeps only the protected ones.
@@ -241,18 +241,6 @@ namespace BrowserLibs.Cleanup.MozillaFirefox2
                 }
             }
             DeleteCookiesList(googleCookies);
-        }
-
-        private static bool IsInDeleteList(List<CookieListItem> cookiesDeleteList, string cookiePath)
-        {
-            foreach (CookieListItem item in cookiesDeleteList)
-            {
-                if (item.CookiePath == cookiePath)
-                {
-                    return true;
-                }
-            }
-            return false;
         }
     }
 }
