@@ -167,7 +167,6 @@ namespace EmailOpenViewProEMLextension
 			psi.RedirectStandardOutput = true;
 			Process proc = Process.Start(psi);
 
-			string result = "";
 			ThreadPool.QueueUserWorkItem(delegate(object state)
 			{
 				// Read the standard output of the spawned process:
@@ -178,7 +177,7 @@ namespace EmailOpenViewProEMLextension
 				proc.Dispose();
 			});
 
-			return result;
+			return string.Empty;
 		}
 
 		protected override bool OnExecuteMenuItem(ExecuteItemEventArgs e)
