@@ -1522,7 +1522,7 @@ Module CDTYPES
 	End Function
 	
 	Public Function cdSTITCH_NUM_IMAGE_H(ByRef d As Short) As Short
-		Return CShort((d And cdSTITCH_CONFIG_MASK_ORIENTATION) / 256)
+		Return CShort((d >> 8) And &HFF)
 	End Function
 	
 	Public Function cdSTITCH_NUM_IMAGE_V(ByRef d As Short) As Short
@@ -1531,7 +1531,7 @@ Module CDTYPES
 	End Function
 	
 	Public Function cdSTITCH_POSITION_H(ByRef d As Short) As Short
-		Return CShort(d / 256)
+		Return CShort((d >> 8) And &HFF)
 	End Function
 	
 	Public Function cdSTITCH_POSITION_V(ByRef d As Short) As Short
