@@ -358,7 +358,7 @@ ByVal lpFileName As String) As Integer
                     oItem = tmpCollect.Item(tmpCollect.count)
                     oItem = Nothing
                 End If
-                fMain.pubImages.ImgCollection.Remove(tmpCollect.count)
+                tmpCollect.Remove(tmpCollect.count)
             End While
         Else
             tmpCollect.RemoveAll()
@@ -452,7 +452,7 @@ ByVal lpFileName As String) As Integer
     End Sub
 
     Public Sub dpImageAdd(ByRef dpCollection As Collection, ByRef oAdd As Object, ByRef sKey As String)
-        dpCollection.Add(sKey, oAdd)
+        dpCollection.Add(oAdd, sKey)
     End Sub
 
 
@@ -653,7 +653,13 @@ ByVal lpFileName As String) As Integer
         If sFolder = "" OrElse Not Directory.Exists(sFolder) Then
             sName = Path.GetTempFileName
         Else
-            sName = Path.Combine(sFolder, Path.GetFileName(Path.GetTempFileName))
+            Dim sSysTemp As String = Path.GetTempFileName
+            sName = Path.Combine(sFolder, Path.GetFileName(sSysTemp))
+            Try
+                File.Delete(sSysTemp)
+            Catch ex2 As Exception
+                ex = ex2
+            End Try
         End If
 
         If sSuffix = "" Then
@@ -819,8 +825,8 @@ ByVal lpFileName As String) As Integer
         ' minus branch subtracts 5 hours, giving 08:45:10, and "+0200" adds 2 hours. Any
         ' failure returns Now without logging.
         Dim IPTCTime As String, IPTCRaw As String
-        ' The rebuilt text is month-day-year and CDate reads it with the current culture.
-        ' Under a day-first culture, "07-04-2012" becomes 7 April.
+        ' The rebuilt text is month-day-year and is read with the invariant culture, so
+        ' "07-04-2012" is 4 July whatever the system culture.
         Try
             'IPTC is accessed in the same order as in 
             'year first, then month, then day
@@ -835,7 +841,7 @@ ByVal lpFileName As String) As Integer
             End If
 
             'put the whole thing together
-            Dim formattedDate As Date = CDate(IPTCRaw)
+            Dim formattedDate As Date = Date.Parse(IPTCRaw, Globalization.CultureInfo.InvariantCulture)
 
             'adjust for the time zone info, if there is any
             'time zone info is always an offset to a zero GMT time
@@ -1273,7 +1279,7 @@ ByVal lpFileName As String) As Integer
 
     Public Function dpColor(ByVal iRed As Short, ByVal iGreen As Short, ByVal iBlue As Short) As UInt32
         Dim tColor As Color
-        Color.FromArgb(CInt(iRed), CInt(iGreen), CInt(iBlue), 0)
+        tColor = Color.FromArgb(0, CInt(iRed), CInt(iGreen), CInt(iBlue))
         Return Convert.ToUInt32(tColor.ToArgb)
 
     End Function
@@ -1303,7 +1309,7 @@ ByVal lpFileName As String) As Integer
                     Do Until sCur = "" OrElse sCur = sLast
                         If Directory.Exists(sCur) Then
                             Try
-                                File.SetAttributes(sCur, File.GetAttributes(sCur) Xor FileAttributes.ReadOnly)
+                                File.SetAttributes(sCur, File.GetAttributes(sCur) And Not FileAttributes.ReadOnly)
                             Catch ex1 As Exception
                                 dpEx(ex1, "Unable to turn off read-only for: " & sCur, False)
                             End Try
@@ -1311,6 +1317,7 @@ ByVal lpFileName As String) As Integer
                         sLast = sCur
                         sCur = Path.GetDirectoryName(sCur)
                     Loop
+                    Directory.CreateDirectory(sPath)
                 Catch ewhoops As Exception
                     dpEx(ewhoops, "Can not create entire path: " & sPath & ". Perhaps the volume is not mounted?")
                     Return False
