@@ -115,7 +115,7 @@ Public Class DataExport
 
             If Not pic Is Nothing Then Return pic
             If alreadyCreated.Contains(DP.LPath.GetFullPath(path)) Then
-                CType(esession, DevExpress.Xpo.UnitOfWork).CommitChanges()
+                If TypeOf esession Is DevExpress.Xpo.UnitOfWork Then CType(esession, DevExpress.Xpo.UnitOfWork).CommitChanges()
                 pic = esession.GetObjectByKey(Of eImage)(DP.LPath.GetFullPath(path))
                 Return pic
             End If
@@ -556,7 +556,10 @@ Public Class DataExport
             ' Deduplicated by lowercased name, so keywords that differ only in case are exported
             ' once.
             Dim eKey As eKeyword = eSession.FindObject(Of eKeyword) _
-                        (New DevExpress.Data.Filtering.BinaryOperator("CanonicalName", LCase(currKey.KeywordName)))
+                        (New DevExpress.Data.Filtering.BinaryOperator( _
+                            New DevExpress.Data.Filtering.FunctionOperator(DevExpress.Data.Filtering.FunctionOperatorType.Lower, New DevExpress.Data.Filtering.OperandProperty("Name")), _
+                            New DevExpress.Data.Filtering.OperandValue(LCase(currKey.KeywordName)), _
+                            DevExpress.Data.Filtering.BinaryOperatorType.Equal))
             If eKey Is Nothing Then
                 Try
                     Dim exKeyword As New eKeyword(eSession, currKey.KeywordName, currKey.ParentKeyword, currKey.FullPath)

@@ -317,4 +317,17 @@ Public Class CatalogJobTests
         Assert.Equal("server", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl.jpg")))
         Assert.Equal("trip", File.ReadAllText(Path.Combine(sServer, "Birds", "Owl_1.jpg")))
     End Sub
+
+    ' Catalog > Export a second time in one run still writes the catalog's images.
+    <Fact>
+    Public Sub SecondCatalogExportStillCarriesTheImages()
+        ShowMain()
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = NewJpeg(NewFolder(), "Heron.jpg")
+        meta.FileTitle = "Heron.jpg"
+        meta.Save()
+        DataExport.ExportClassToXML("Catalog")
+        Assert.Empty(LicenceAndImageTests.Answering(Sub() DataExport.ExportClassToXML("Catalog")))
+        Assert.Contains(meta.FullPath, File.ReadAllText(DataExport.ExportPath("Catalog")))
+    End Sub
 End Class
