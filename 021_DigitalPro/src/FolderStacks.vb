@@ -43,6 +43,7 @@ Public Class FolderStacks
 
     Private mvar_StackFile As String
     Private mvar_FolderPath As String
+    Private mvar_LoadFailed As Boolean
     ''' <summary>
     ''' Carries stack entries from the source image to the destination after a move or copy. Folders
     ''' are matched by exact, case-sensitive string equality; a folder that isn't loaded is read
@@ -197,6 +198,7 @@ Public Class FolderStacks
             StackTopFileArray.Sort()
             HiddenFileArray.Sort()
         Catch ex As Exception
+            mvar_LoadFailed = True
             dpEx(ex, "Failed to create image stack", False)
         End Try
         dpLog("Finished creating Stacks for: " & FolderPath, "", False)
@@ -243,6 +245,8 @@ Public Class FolderStacks
         Dim myserializer As XmlSerializer
         Dim fStream As StreamWriter
         Dim fInfo As FileInfo
+        ' A file that could not be read is kept as it is on disk.
+        If mvar_LoadFailed Then Return
         Try
             ' Opening a hidden file for overwrite throws UnauthorizedAccessException. The Hidden
             ' flag is cleared first and set again after writing.
@@ -251,7 +255,7 @@ Public Class FolderStacks
                 fInfo.Attributes = fInfo.Attributes And (Not FileAttributes.Hidden)
             End If
 
-            ' This always writes the file, even when no stacks are left.
+            ' This writes the file even when no stacks are left.
             fStream = New StreamWriter(mvar_StackFile)
 
             Try

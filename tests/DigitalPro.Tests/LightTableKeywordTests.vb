@@ -28,3 +28,23 @@ Public Class LightTableKeywordTests
         Assert.Contains("Gull", meta.Keywords.Cast(Of imageDB.Keyword).Select(Function(k) k.KeywordName))
     End Sub
 End Class
+
+' Light table jobs: stacks kept in a folder's dpinfo.xml, the image browser and the keyword tree dialog.
+<Collection("Catalog")>
+Public Class LightTableJobTests
+    Public Sub New()
+        CatalogTests.Open()
+    End Sub
+
+    ' A stack file cut short (a write that never finished) stays as it is when a new stack is added in its folder.
+    <Fact>
+    Public Sub StackFileThatCannotBeReadIsNotOverwritten()
+        Dim sFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
+        Dim sFile As String = Path.Combine(sFolder, "dpinfo.xml")
+        Dim sText As String = "<?xml version=""1.0""?><dpFolderInfo><Version>1</Version><StackArray><ImageStack><TopImageName>a.jpg</TopImageName>"
+        File.WriteAllText(sFile, sText)
+        Dim stacks As New FolderStacks(sFolder)
+        stacks.Add(New ImageStack With {.TopImageName = "b.jpg"})
+        Assert.Equal(sText, File.ReadAllText(sFile))
+    End Sub
+End Class
