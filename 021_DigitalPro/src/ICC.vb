@@ -750,6 +750,7 @@ Module ICC
                 ' The temporary .icm file is written into the image's own folder.
                 sTemp = DP.dpTempFile("icm", IO.Path.GetDirectoryName(estruct.FullPath))
                 cProfile.Save(sTemp)
+                iLen = CInt(New IO.FileInfo(sTemp).Length)
                 If iLen <> 0 Then
                     Return sTemp
                 Else
