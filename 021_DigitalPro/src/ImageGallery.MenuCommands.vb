@@ -289,7 +289,7 @@ Partial Public Class ImageGallery
 #Region " Rotate Images "
     Private Sub btnRotateLeft_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnRotateLeft.ItemClick, btnRotateRight.ItemClick, subRotate.ItemClick
         Try
-            ' A Tag of 0 means no rotation and is ignored. Errors are swallowed, and the
+            ' A Tag of 0 means no rotation and is ignored. Errors are reported, and the
             ' Finally block always restores the cursor.
             If CInt(e.Item.Tag) <> 0 Then
                 Dim iRotation As Integer = CInt(e.Item.Tag)
@@ -297,6 +297,7 @@ Partial Public Class ImageGallery
                 fMain.pubImages.RotateSelected(iRotation)
             End If
         Catch ex As Exception
+            dpEx(ex, "Failed to rotate selected images", True)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -381,9 +382,9 @@ btnImageEditBatch5.ItemClick, btnImageEditBatch6.ItemClick, btnImageEditRawEdito
                 bRAW = True
             End If
 
-            ' Every tag of 15 and above sets batch mode. Tag 12 opens editor 2 as RAW without
+            ' Tags 15 to 20 set batch mode. Tag 12 opens editor 2 as RAW without
             ' batch. Tag 17 opens editor 3 in batch mode, and not as RAW unless Shift is held.
-            If CInt(btn.Tag) >= 15 Then
+            If CInt(btn.Tag) >= 15 AndAlso CInt(btn.Tag) <= 20 Then
                 bBatch = True
             Else
                 bBatch = False
@@ -490,8 +491,13 @@ btnImageEditBatch5.ItemClick, btnImageEditBatch6.ItemClick, btnImageEditRawEdito
         Dim menu As BarItem = DirectCast(sender, BarItem)
         ' Ampersands are removed so the mnemonic marker is not drawn as a character.
         Dim text As String = menu.Caption.Replace("&", "") & " menu"
-        e.Graphics.DrawString(text, New Font("Verdana", 11, FontStyle.Bold), New SolidBrush(Color.White), textBounds, style)
+        Using textFont As New Font("Verdana", 11, FontStyle.Bold), textBrush As New SolidBrush(Color.White)
+            e.Graphics.DrawString(text, textFont, textBrush, textBounds, style)
+        End Using
         e.Graphics.ResetTransform()
+        brush.Dispose()
+        shaddeBrush.Dispose()
+        style.Dispose()
         e.Handled = True
     End Sub
 #End Region
@@ -635,7 +641,7 @@ btnImageEditBatch5.ItemClick, btnImageEditBatch6.ItemClick, btnImageEditRawEdito
                     checkFirst = True
                 End If
             Else
-                If ImgList.IsCellVisible(ImgList.CellTotal) Then
+                If ImgList.IsCellVisible(ImgList.CellTotal - 1) Then
                     checkFirst = True
                 End If
             End If
