@@ -437,13 +437,13 @@ Partial Public Class ImageGallery
                             Dim btnBar As New DevExpress.XtraBars.BarButtonItem
                             Try
                                 ' Each priority item's Tag holds its priority number. The matching
-                                ' item is pressed and the search stops.
+                                ' item is pressed and every other item is released.
                                 If CInt(mBar.Tag) = IMG.Meta.Priority Then
                                     btnBar = CType(mBar, DevExpress.XtraBars.BarButtonItem)
                                     btnBar.Down = True
-                                    Exit For
 
                                 Else
+                                    btnBar = CType(mBar, DevExpress.XtraBars.BarButtonItem)
                                     btnBar.Down = False
 
                                 End If
