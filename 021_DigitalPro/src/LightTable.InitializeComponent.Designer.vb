@@ -598,7 +598,7 @@ Partial Class LightTable
         Me.btnEditEditor1.Caption = "Editor 1"
         Me.btnEditEditor1.CategoryGuid = New System.Guid("37fd761e-d7fb-4230-b65f-6b1cc3f70210")
         Me.btnEditEditor1.Id = 33
-        Me.btnEditEditor1.ItemShortcut = New DevExpress.XtraBars.BarShortcut((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.E))
+        Me.btnEditEditor1.ItemShortcut = DevExpress.XtraBars.BarShortcut.Empty
         Me.btnEditEditor1.Name = "btnEditEditor1"
         Me.btnEditEditor1.Tag = "1"
         '
@@ -607,7 +607,7 @@ Partial Class LightTable
         Me.btnEditEditor2.Caption = "Editor 2"
         Me.btnEditEditor2.CategoryGuid = New System.Guid("37fd761e-d7fb-4230-b65f-6b1cc3f70210")
         Me.btnEditEditor2.Id = 34
-        Me.btnEditEditor2.ItemShortcut = New DevExpress.XtraBars.BarShortcut((System.Windows.Forms.Keys.Control Or (System.Windows.Forms.Keys.Shift Or System.Windows.Forms.Keys.E)))
+        Me.btnEditEditor2.ItemShortcut = DevExpress.XtraBars.BarShortcut.Empty
         Me.btnEditEditor2.Name = "btnEditEditor2"
         Me.btnEditEditor2.Tag = "2"
         '
