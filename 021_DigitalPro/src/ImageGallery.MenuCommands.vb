@@ -68,7 +68,7 @@ Partial Public Class ImageGallery
                                     btn.Down = True
                                     Exit For
                                 Else
-                                    btn.Down = False
+                                    CType(PriItem, BarButtonItem).Down = False
                                 End If
                             Catch ex As Exception
                                 ' Can't find default button

@@ -77,7 +77,7 @@ Partial Public Class LightTable
                                     U.Down = True
                                     Exit For
                                 Else
-                                    U.Down = False
+                                    CType(Itm, BarButtonItem).Down = False
                                 End If
                             Catch ex As Exception
                                 dpLog("Unable to set default menu item in image popup", "", True)
@@ -220,6 +220,7 @@ Partial Public Class LightTable
                         bEnable = False
                     End If
                 End If
+                frm.Dispose()
             End If
             If bEnable Then
                 resCode.fMain.pubImages.DisplayPriority(False)
@@ -255,6 +256,7 @@ Partial Public Class LightTable
             ' failure.
             Exit Sub
         Catch ex As Exception
+            dpEx(ex, "Failed to rotate selected images", True)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -330,8 +332,8 @@ Partial Public Class LightTable
             If bShiftRaw Then
                 bRawEdit = True
             End If
-            ' Tags 21 and 22 are also at least 15, so they open in batch mode as well as RAW.
-            If CType(U.Tag, System.Int32) >= 15 Then
+            ' Tags 15-20 open in batch mode. Tags 21 and 22 open in RAW mode only.
+            If CType(U.Tag, System.Int32) >= 15 AndAlso CType(U.Tag, System.Int32) <= 20 Then
                 bBatchMode = True
             Else
                 bBatchMode = False
@@ -375,6 +377,7 @@ Partial Public Class LightTable
             resCode.fMain.fBatchCaption = New frmBatchCaption
             resCode.fMain.fBatchCaption.init()
             resCode.fMain.fBatchCaption.ShowDialog()
+            resCode.fMain.fBatchCaption.Dispose()
         Else
             XtraMessageBox.Show("Batch captioning is only available in the Pro Edition. Please see your " & SPLicense.AppName & " reseller to upgrade.", "Upgrade", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -402,11 +405,13 @@ Partial Public Class LightTable
         Dim Brush1 As _
         New SolidBrush(Color.Blue)
         e.Graphics.FillRectangle(Brush1, e.Bounds)
+        Brush1.Dispose()
 
         ' Create a linear gradient brush.
         Dim linGrBrush As _
             New Drawing2D.LinearGradientBrush(e.Bounds, Color.FromArgb(0, 0, 0, 0), Color.Blue, Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(linGrBrush, e.Bounds)
+        linGrBrush.Dispose()
 
         Dim sf As StringFormat = New StringFormat
         sf.Alignment = StringAlignment.Near
@@ -425,7 +430,10 @@ Partial Public Class LightTable
         Dim Itm As BarItem = CType(sender, BarItem)
         Dim s As String = Itm.Caption.Replace("&", "") & " menu"
 
-        e.Graphics.DrawString(s, New Font("Verdana", 11, FontStyle.Bold), New SolidBrush(Color.White), mainRect, sf)
+        Using fnt As New Font("Verdana", 11, FontStyle.Bold), whiteBrush As New SolidBrush(Color.White)
+            e.Graphics.DrawString(s, fnt, whiteBrush, mainRect, sf)
+        End Using
+        sf.Dispose()
         ' Resetting the transform keeps the rotation out of later drawing on the same Graphics.
         e.Graphics.ResetTransform()
         ' Handled stops the default bar painting from drawing over this.
@@ -557,7 +565,7 @@ Partial Public Class LightTable
             Dim CellIsVisible As Boolean = False
             If Direction = "Up" AndAlso ImgList.IsCellVisible(0) Then
                 CellIsVisible = True
-            ElseIf Direction <> "Up" AndAlso ImgList.IsCellVisible(ImgList.CellTotal) Then
+            ElseIf Direction <> "Up" AndAlso ImgList.IsCellVisible(ImgList.CellTotal - 1) Then
                 CellIsVisible = True
             End If
             Dim rowCount As Int64 = 0
@@ -637,6 +645,7 @@ Partial Public Class LightTable
             KeywordEdited = True
         Catch ex As Exception
             dpEx(ex, "Failed to assign keyword", False)
+            Throw
         End Try
     End Sub
 
