@@ -41,7 +41,7 @@ Class ModifiedDateComparer
         End If
 
         If TypeOf info1 Is DirectoryInfo OrElse TypeOf info2 Is DirectoryInfo Then
-            dpLog("Asked to compare directories", DirectCast(info1, DirectoryInfo).FullName, False)
+            dpLog("Asked to compare directories", If(TypeOf info1 Is DirectoryInfo, DirectCast(info1, DirectoryInfo), DirectCast(info2, DirectoryInfo)).FullName, False)
             Return 0
         End If
 
