@@ -54,6 +54,7 @@ Partial Public Class clImage
 
         Dim aProfile As Atalasoft.Imaging.ColorManagement.ColorProfile = Nothing
         Dim newImage As New dpWorkspace
+        Dim bProcessed As Boolean = False
         Dim CreateICCInfo As New dpImaging.DisplayInfo()
         CreateICCInfo.outputType = "File"
 
@@ -221,6 +222,11 @@ Partial Public Class clImage
                     Canvas.DrawText(aTransform.sWatermark, aPoint, aFont, aFill)
 
                     DP.dpLog("Processimage After DrawText for: ", sToName, False)
+
+                    gHiRes.Dispose()
+                    aFont.Dispose()
+                    Dim canvasDisposable As IDisposable = TryCast(CObj(Canvas), IDisposable)
+                    If Not canvasDisposable Is Nothing Then canvasDisposable.Dispose()
 
                 Catch ex As Exception
                     If Not ex.InnerException Is Nothing Then
@@ -392,7 +398,11 @@ Partial Public Class clImage
                 Return ""
             End Try
 
+            bProcessed = True
+
         Finally
+
+            If Not bProcessed Then newImage.Dispose()
 
         End Try
 
@@ -461,6 +471,7 @@ Partial Public Class clImage
 
                 Catch ex As Exception
                     DP.dpEx(ex, "Failed to save processed TIFF", False)
+                    Return ""
                 Finally
                     If Not streamRead Is Nothing Then streamRead.Close()
                     If Not streamWrite Is Nothing Then streamWrite.Close()
@@ -483,6 +494,7 @@ Partial Public Class clImage
                         newImage.Image.Save(sToName, New Atalasoft.Imaging.Codec.JpegEncoder, Nothing)
                     Catch ex2 As Exception
                         DP.dpEx(ex2, "Unable to save image to: " & sToName, True)
+                        Return ""
                     End Try
 
                 End Try
@@ -563,7 +575,7 @@ Partial Public Class clImage
                                 ' Long data is copied back to bytes at 4 bytes per value. For
                                 ' example, 10 values give 40 bytes copied.
                                 Dim myBytes() As UInt32 = myTIFFTAG.Data
-                                Dim binaryData(myBytes.Length * 4) As Byte
+                                Dim binaryData(myBytes.Length * 4 - 1) As Byte
                                 Buffer.BlockCopy(myBytes, 0, binaryData, 0, myBytes.Length * 4)
                                 Dim myValue As IptcCollection
                                 myValue = IPTC_TIFFParser.ParseFromByteArray(binaryData)
