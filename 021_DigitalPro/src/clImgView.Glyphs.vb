@@ -74,16 +74,18 @@ Partial Friend Class clImgView
 
                 ' Exactly one of the EXIF and no-EXIF icons is painted whenever metadata exists;
                 ' the no-EXIF icon also appears when the EXIF setting is off.
-                If dpAppSettings.bGlyphEXIF AndAlso tmpImage.IsCataloged = True Then
+                If dpAppSettings.bGlyphEXIF AndAlso Meta.HasEXIF = True Then
                     PaintGlyph(myGeneration, iCell, GlyphNumber.glyph_exif, 1)
                 Else
                     PaintGlyph(myGeneration, iCell, GlyphNumber.glyph_no_exif, 1)
                 End If
 
                 If dpAppSettings.bGlyphXMP = True AndAlso _
-                    (Meta.XMP.XMPFileDateUTC <> Nothing OrElse _
-                    Meta.XMP.XMPSegmentDate <> Nothing) Then _
+                    Meta.XMP.XMPFileDateUTC <> Nothing Then _
                     PaintGlyph(myGeneration, iCell, GlyphNumber.glyph_xmp_sidecar, 1)
+                If dpAppSettings.bGlyphXMP = True AndAlso _
+                    Meta.XMP.XMPSegmentDate <> Nothing Then _
+                    PaintGlyph(myGeneration, iCell, GlyphNumber.glyph_xmp_segment, 1)
 
                 If dpAppSettings.bGlyphIPTC = True Then PaintGlyph(myGeneration, iCell, GlyphNumber.glyph_iptc, 1)
 
@@ -149,11 +151,11 @@ Partial Friend Class clImgView
         Try
             If ImgList.InvokeRequired Then
 
-                ' Static locals are set up once per instance, and the parameter array is reused
-                ' and overwritten on every call.
+                ' Static locals are set up once per instance, and each call builds its own
+                ' parameter array.
                 Static _type As Type = ImgList.GetType
                 Static _methodInfo As Reflection.MethodInfo = _type.GetMethod("SetCellGlyph")
-                Static _params() As Object = New Object(_methodInfo.GetParameters.Length - 1) {}
+                Dim _params() As Object = New Object(_methodInfo.GetParameters.Length - 1) {}
 
                 ' The order is cell, on/off, and then the glyph twice, the same as the direct call
                 ' below.
@@ -412,7 +414,10 @@ Partial Friend Class clImgView
                 ' Mapping OK to Yes lets both modes share the check below.
                 If rtn = DialogResult.OK Then rtn = DialogResult.Yes
 
-                If rtn = DialogResult.Cancel Then Return False
+                If rtn = DialogResult.Cancel Then
+                    tmpDel.Dispose()
+                    Return False
+                End If
 
                 If tmpDel.radioViewAndFile.Checked = True Then
                     bFlagAsCataloged = True
@@ -502,6 +507,7 @@ Partial Friend Class clImgView
 
                         dpLog("Delete Selected: After DELETE FILE", "", False)
 
+                        If displayMode = "Folder" OrElse bFlagAsCataloged Then
                         imgEntry.DeleteSideCars(bRecycle)
 
                         If dpAppSettings.bJPEGRaw = True Then
@@ -519,6 +525,7 @@ Partial Friend Class clImgView
                                 End If
                                 dpLog("Delete Selected: After DELETE/RECYCLE RAW", "", False)
                             End If
+                        End If
                         End If
 
                     Else

@@ -186,4 +186,25 @@ Public Class LicenceAndImageTests
                      ExifTool("-s3 -Compression -Make -DateTimeOriginal -Keywords", sOut))
     End Sub
 
+    ' Deleting a found image with the dialog's default, removal from the view only, leaves its file and sidecar on disk.
+    <Fact>
+    Public Sub RemovingAFoundImageFromTheViewKeepsItsFiles()
+        Dim sFile As String = ShowCameraJpeg()
+        Dim sSidecar As String = Path.ChangeExtension(sFile, ".lzn")
+        File.WriteAllText(sSidecar, "edits")
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = sFile
+        meta.Save()
+        resCode.fMain.pubImages.DisplayImages(New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile)), "Search", "Image Finder")
+        For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(50) : Next
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        Using t As New Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub() Application.OpenForms.OfType(Of dpConfirmDelete).ToList.ForEach(Sub(f) f.btnOkay.PerformClick())
+            t.Start()
+            resCode.fMain.pubImages.DeleteSelected(False)
+        End Using
+        Assert.True(File.Exists(sFile))
+        Assert.True(File.Exists(sSidecar))
+    End Sub
+
 End Class
