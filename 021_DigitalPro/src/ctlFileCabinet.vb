@@ -43,10 +43,9 @@ Public Class ctlFileCabinet
                 ' new name does not clear an earlier list.
                 If IO.File.Exists(FilePath) Then
                     'Load list of drives from file
-                    Dim s As IO.TextReader
-                    s = New IO.StreamReader(FilePath)
-                    CustomDriveList = x.Deserialize(s)
-                    s.Close()
+                    Using s As IO.TextReader = New IO.StreamReader(FilePath)
+                        CustomDriveList = x.Deserialize(s)
+                    End Using
                 End If
             Catch ex As Exception
                 dpEx(ex, "Error reading Custom Filing Preferences", False)
@@ -126,10 +125,10 @@ Public Class ctlFileCabinet
             ' replacing the Desktop root set here.
             Case MODE_FAVORITES
                 folderTree.SetSpecialFolderAsRoot(LogicNP.FolderViewControl.SpecialFolders.Desktop)
-                If dpUtil.Files.DirectoryPathOkay(Me.folderDesktop) Then Me.folderTree.SelectNode(Me.folderDesktop, True)
 
                 'Enable customization options
                 Me.ShowCustomized(Me.folderTree, True) 'Show based on customization list
+                If dpUtil.Files.DirectoryPathOkay(Me.folderFavorites) Then Me.folderTree.SelectNode(Me.folderFavorites, True)
             ' If the cabinet location is missing, the tree shows the Desktop but currentMode is
             ' still stored as MODE_FC.
             Case MODE_FC 'File Cabinet
@@ -178,19 +177,13 @@ Public Class ctlFileCabinet
 
 
     Private Sub ctlFileCabinet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Click
-        DevExpress.XtraEditors.XtraMessageBox.Show("Click")
-        If Me.folderTree.ShowCheckBoxes Then
-            Me.folderTree.ShowCheckBoxes = False
-        Else
-            Me.folderTree.ShowCheckBoxes = True
-        End If
     End Sub
 #End Region
 
 #Region "FolderTree"
     ''' <summary>
-    ''' Once a selected node has a path, the Finally block cancels every shell command, so only
-    ''' "delete" does anything. With no selected path the method exits before the Try and the
+    ''' Once a selected node has a path, the "delete" command is cancelled and handled here; other
+    ''' shell commands run as usual. With no selected path the method exits before the Try and the
     ''' command is not cancelled.
     ''' </summary>
     Private Sub folderTree_BeforeShellCommandExecute(ByVal sender As Object, ByVal e As LogicNP.FolderViewControl.BeforeShellCommandExecuteEventArgs) Handles folderTree.BeforeShellCommandExecute
@@ -205,6 +198,7 @@ Public Class ctlFileCabinet
                 'Delete Logic
                 Select Case e.CommandStr
                     Case "delete"
+                        e.Cancel = True
                         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                         If dpUtil.Files.DirectoryPathOkay(sFolder) Then
                             ' The folder goes to the Recycle Bin with the shell dialogs shown. If
@@ -221,7 +215,6 @@ Public Class ctlFileCabinet
             Catch ex As Exception
                 dpEx(ex, "Unable to delete folder: " & sFolder, False)
             Finally
-                e.Cancel = True
                 System.Windows.Forms.Cursor.Current = Cursors.Default
             End Try
         End With
@@ -307,8 +300,8 @@ Public Class ctlFileCabinet
                 Case Me.GenerateThumbnailsCaption
                     CreateThumbnails(e.Node.Path, True)
                 Case Me.FileHereCaption
-                    ' This passes no target path and no files, unlike a drop, which passes both.
-                    CType(Me.ParentForm, frmMain).LaunchFrmFileDialog("", Nothing)
+                    ' This passes the clicked folder as the target and no files, unlike a drop, which passes both.
+                    CType(Me.ParentForm, frmMain).LaunchFrmFileDialog(e.Node.Path, Nothing)
                 Case Me.PrintSFLCaption
                     dpOffice.officePrintSFL(e.Node.Path)
                 Case Me.ValidateFolderCaption
@@ -428,6 +421,7 @@ Public Class ctlFileCabinet
                         System.IO.Directory.Move(Folder, IO.Path.Combine(fPath, System.IO.Path.GetFileName(Folder)))
                     Catch ex As Exception
                         dpEx(ex, "Unable to move directory: " & Folder & " to: " & fPath, True)
+                        Continue For
                     End Try
 
                     'Update all image records

@@ -201,4 +201,32 @@ Public Class MainWindowJobTests
         Assert.Equal("server", File.ReadAllText(Path.Combine(sServer, "Birds", "Heron.jpg")))
     End Sub
 
+    ' A folder dropped on the File Cabinet where the target already holds a folder of that name is not moved, and its
+    ' images keep their catalog paths.
+    <Fact>
+    Public Sub FailedFolderMoveKeepsTheCatalogPaths()
+        LicenceAndImageTests.StartMain()
+        Dim sFolder As String = NewFolder("Trip"), sTarget As String = NewFolder("Archive")
+        Directory.CreateDirectory(Path.Combine(sTarget, "Trip"))
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.SetFullPath(NewJpeg(sFolder, "Gull.jpg", Color.Gray))
+        meta.Save()
+        Dim tree As LogicNP.FolderViewControl.FolderView = resCode.fMain.ctlFileImages.folderTree
+        tree.RootFolder = Path.GetDirectoryName(sTarget)
+        Assert.True(tree.SelectNode(sTarget, True))
+        Dim data As New DataObject(DataFormats.FileDrop, New String() {sFolder})
+        ' Yes to the move; the error box that follows is closed.
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                               If box Is Nothing Then Exit Sub
+                               Dim yes As Button = box.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                               If yes IsNot Nothing Then yes.PerformClick() Else box.Close()
+                           End Sub
+        t.Start()
+        GetType(ctlFileCabinet).GetMethod("FolderTree_FolderViewDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(resCode.fMain.ctlFileImages, {tree, New LogicNP.FolderViewControl.FolderViewDragDropEventArgs(data, tree.SelectedNode)})
+        t.Stop()
+        Assert.Equal(1, Catalogued(Path.Combine(sFolder, "Gull.jpg")))
+    End Sub
+
 End Class
