@@ -194,7 +194,7 @@ Public Class frmImageGallery
     Private Sub DrawImage(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.Ribbon.GalleryItemCustomDrawEventArgs) Handles GalleryControlGallery1.CustomDrawItemImage, GalleryControlGallery2.CustomDrawItemImage
         Dim nCellWidth As Integer
         Dim nCellHeight As Integer
-        Dim cOK As Cursor = System.Windows.Forms.Cursor.Current
+        Dim cOK As Cursor = resCode.fMain.Cursor
         Dim bIgnorePIV As Boolean = False
         Dim pivImage As dpWorkspace = Nothing
         Dim bTooLateNotDrawn As Boolean = False
@@ -296,6 +296,8 @@ Public Class frmImageGallery
                                     If RequiresRedraw = False Then
                                         ImgGal.RotateBitmap(NewImage, True, Nothing, True)
                                     End If
+                                    nCellWidth = e.Bounds.Width
+                                    nCellHeight = e.Bounds.Height
                                     dpImaging.BitmapSizeToFit(NewImage, nCellWidth, nCellHeight, True, True, dpImaging.imageType.dp_image_thumb_any, "")
                                     bIgnorePIV = False
                                 Else

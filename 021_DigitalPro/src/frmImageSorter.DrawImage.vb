@@ -16,20 +16,20 @@ Partial Public Class frmImageSorter
 
         Dim cellWidth As Integer
         Dim cellHeight As Integer
-        Dim pWait As Cursor = Cursor.Current  'Save the original cursor
+        Dim pWait As Cursor = resCode.fMain.Cursor  'Save the original cursor
         Dim bDone As Boolean = False
         Dim bmp As dpWorkspace = Nothing
         Dim bStoppingThumbnails As Boolean = False
         Dim bDraw As Boolean
         Dim lError As Integer
 
-        bmp = New dpWorkspace
 
         Dim bSuccess As Boolean
         Dim ithumb As clImage
         ' Drawn is set only once a valid image has been assigned, so a tile whose load failed is
         ' tried again on its next draw.
         If CType(e.Item, dpGalleryItem).Drawn Then Return
+        bmp = New dpWorkspace
         Try
             ithumb = CType(e.Item, dpGalleryItem).ourImage
             If ithumb Is Nothing Then Return
@@ -103,6 +103,8 @@ Partial Public Class frmImageSorter
                                 If dpImaging.IsValid(bmp.Image) Then
                                     If Not bSuccess Then ithumb.RotateBitmap(bmp, True, Nothing, True)
 
+                                    cellWidth = e.Bounds.Width
+                                    cellHeight = e.Bounds.Height
                                     dpImaging.BitmapSizeToFit(bmp, cellWidth, cellHeight, True, True, dpImaging.imageType.dp_image_thumb_any, "")
                                     bDraw = False
                                 Else
@@ -142,12 +144,19 @@ Partial Public Class frmImageSorter
                     CType(e.Item, dpGalleryItem).Drawn = True
                     bmp.Image.Dispose()
                     bmp.Dispose()
+                    bmp = Nothing
                 End If
             End If
         Catch ex As Exception
             DP.dpEx(ex, "Getting bitmap handle", False)
             ' On failure the rating text is not set, so the tile keeps its previous description.
             Return
+        Finally
+            If bmp IsNot Nothing Then
+                If bmp.Image IsNot Nothing Then bmp.Image.Dispose()
+                bmp.Dispose()
+                bmp = Nothing
+            End If
         End Try
 
 

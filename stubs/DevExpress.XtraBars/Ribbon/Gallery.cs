@@ -31,8 +31,9 @@ namespace DevExpress.XtraBars.Ribbon
     public delegate void GalleryItemCustomDrawEventHandler(object sender, GalleryItemCustomDrawEventArgs e);
     public class GalleryItemCustomDrawEventArgs : EventArgs
     {
-        public GalleryItemCustomDrawEventArgs(GalleryItem item, Graphics graphics, Rectangle bounds) { Item = item; }
+        public GalleryItemCustomDrawEventArgs(GalleryItem item, Graphics graphics, Rectangle bounds) { Item = item; Bounds = bounds; }
         public GalleryItem Item { get; }
+        public Rectangle Bounds { get; }
         public bool Handled { get; set; }
     }
 
