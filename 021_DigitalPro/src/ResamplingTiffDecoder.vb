@@ -22,7 +22,7 @@ Friend Class ResamplingTiffDecoder
         ' Static, so the Adobe RGB profile is fetched once per decoder instance and reused for
         ' every conversion.
         Static dos2adobe As ColorProfile = dpWorkspace.AdobeRGB
-        Dim dos As AtalaImage
+        Dim dos As AtalaImage = Nothing
         Try
             dos = MyBase.ReadScaled(stream, frameIndex, scaleFactor, progress)
             If dos Is Nothing Then
@@ -45,6 +45,9 @@ Friend Class ResamplingTiffDecoder
             Return dos
         Catch ex As Exception
             dpEx(ex, "Failed to readscaled image", False)
+            If dos IsNot Nothing Then
+                Return dos
+            End If
             Try
                 ' The fallback returns the scaled image in whatever pixel format the base reader
                 ' gives, without conversion.
@@ -69,7 +72,14 @@ Friend Class ResamplingTiffDecoder
         End If
         ' The format check has moved the stream position, so rewind before reading the image info.
         fs.Seek(0, SeekOrigin.Begin)
-        Dim ii As ImageInfo = GetImageInfo(fs, frame)
+        Dim ii As ImageInfo = Nothing
+        Try
+            ii = GetImageInfo(fs, frame)
+        Catch iie As Exception
+            dpEx(iie, "Failed to read image info for file: " & filename, False)
+            fs.Close()
+            Return Nothing
+        End Try
         'FIRST, LETS CHECK TO SEE IF WE CAN HANDLE READING THIS IN FULL!
         ' IF NOT - GO TO THE REGION READER
         '--------------------------RESIZE THE IMAGE IF IT IS HUGE--------------------
@@ -164,6 +174,8 @@ Friend Class ResamplingTiffDecoder
                 If (rowOffset + height) > ii.Size.Height Then
                     height = ii.Size.Height - rowOffset
                     sourceSize = New Size(width, height)
+                    size = New Size(CInt(width * ratio), CInt(height * ratio))
+                    resamplingComand = New ResampleCommand(size, ResampleMethod.Hamming)
                 End If
                 ' Rewind before every region read so each read starts from the beginning of the
                 ' stream, not where the last strip ended.
