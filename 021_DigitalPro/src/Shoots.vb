@@ -31,7 +31,7 @@ Public Module Shoots
                     foo = Nothing
                     For Each link As DevExpress.XtraNavBar.NavBarItemLink In group.ItemLinks
                         ' Captions are matched ignoring case, as Windows folder names are.
-                        If LCase(link.Item.Caption) = LCase(inDir2.Name) Then
+                        If LCase(link.Item.Caption) = LCase(Path.GetFileNameWithoutExtension(inDir2.FullName)) Then
                             foo = link.Item
                             Exit For
                         End If

@@ -330,4 +330,13 @@ Public Class CatalogJobTests
         Assert.Empty(LicenceAndImageTests.Answering(Sub() DataExport.ExportClassToXML("Catalog")))
         Assert.Contains(meta.FullPath, File.ReadAllText(DataExport.ExportPath("Catalog")))
     End Sub
+
+    ' A new shoot named like one already there (a name with a dot, as a date gives) loads into that shoot.
+    <Fact>
+    Public Sub ShootWithADotInItsNameIsFoundAgain()
+        LicenceAndImageTests.StartMain()
+        DP.dpAppSettings.sShootDir = NewFolder()
+        Dim shoot As DevExpress.XtraNavBar.NavBarItem = Shoots.AddShoot("2026.05.04 Cliffs", False)
+        Assert.Same(shoot, Shoots.AddShoot("2026.05.04 Cliffs", False))
+    End Sub
 End Class
