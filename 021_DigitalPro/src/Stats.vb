@@ -125,7 +125,7 @@ Friend Class Stats
 	Public Sub ImageSubmit(ByRef bUpdate As Boolean)
 		NSubmitted = NSubmitted + 1
 		If bUpdate Then
-			If fMain.fStats.Visible = True Then fMain.fStats.Text = Str(NSubmitted)
+			If fMain.fStats.Visible = True Then fMain.fStats.lblNSubmitted.Text = Str(NSubmitted)
 		End If
 		' A submitted image also counts as an active submission image, and the same bUpdate flag
 		' controls that refresh.
