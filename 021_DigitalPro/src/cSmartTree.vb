@@ -83,9 +83,11 @@ Public Class cSmartTree
         End Set
     End Property
     Private Sub btnAddFolder_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnAddFolder.ItemClick
-        ' This saves before prompting. When the parent is a dialog frmTree, SaveChanges closes
-        ' that form first.
-        SaveChanges()
+        ' This saves before prompting. When the parent is a dialog frmTree, the save is skipped
+        ' so that form stays open.
+        If Not (TypeOf Me.ParentForm Is frmTree AndAlso CType(Me.ParentForm, frmTree).IsDialog) Then
+            SaveChanges()
+        End If
 
         Dim tTitle As String = "New Node"
 
@@ -125,7 +127,9 @@ Public Class cSmartTree
 
         ' This outer handler also catches failures raised by SaveChanges.
         Try
-            SaveChanges()
+            If Not (TypeOf Me.ParentForm Is frmTree AndAlso CType(Me.ParentForm, frmTree).IsDialog) Then
+                SaveChanges()
+            End If
 
             Dim tCat As Object = Nothing
             Dim tCatID As String = Nothing

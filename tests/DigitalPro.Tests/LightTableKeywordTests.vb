@@ -47,4 +47,26 @@ Public Class LightTableJobTests
         stacks.Add(New ImageStack With {.TopImageName = "b.jpg"})
         Assert.Equal(sText, File.ReadAllText(sFile))
     End Sub
+
+    ' Adding a keyword group or a keyword in the dialog tree (the IPTC editor's Assign) leaves the dialog open.
+    <Fact>
+    Public Sub KeywordDialogStaysOpenWhenAddingAKeyword()
+        Dim treeForm As New frmTree With {.IsDialog = True}
+        treeForm.cTree.Init(New XPCollection(GetType(imageDB.Keyword)), "Keywords")
+        treeForm.Show()
+        ' Cancels the name prompt, and no other form's Cancel.
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.Text = "New Keyword Name" Then f.Controls.OfType(Of Button).Single(Function(b) b.Text = "Cancel").PerformClick() : Exit For
+                               Next
+                           End Sub
+        t.Start()
+        treeForm.cTree.btnAddNode.PerformClick()
+        Assert.False(treeForm.IsDisposed)
+        treeForm.cTree.btnAddFolder.PerformClick()
+        Assert.False(treeForm.IsDisposed)
+        t.Stop()
+        treeForm.Close()
+    End Sub
 End Class
