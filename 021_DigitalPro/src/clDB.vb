@@ -467,12 +467,13 @@ Class clDB
             Dim tmpPriority As imageDB.Priority
 
             Using priorities As New DevExpress.Xpo.XPCollection(GetType(imageDB.Priority))
-                ' All ten priorities 0 to 9 are written whenever fewer than ten rows exist. The
-                ' existing rows are not consulted. The count goes through the default-session
+                ' Whenever fewer than ten rows exist, each value 0 to 9 that has no row yet is
+                ' written. The count goes through the default-session
                 ' collection, not dbSession.
                 If priorities.Count < 10 Then
                     tmpPriority = New imageDB.Priority(DP.DPDB.dbSession)
                     For i = 0 To 9
+                        If dbSession.FindObject(GetType(imageDB.Priority), New BinaryOperator("Value", i, BinaryOperatorType.Equal)) IsNot Nothing Then Continue For
                         tmpPriority.Value = i
                         Select Case i
                             Case 0
@@ -513,6 +514,7 @@ Class clDB
                             tmpPriority.Save()
                             tmpPriority = New imageDB.Priority(DP.DPDB.dbSession)
                         Catch ex As Exception
+                            DP.dpEx(ex, "Error creating priorities", True)
                         End Try
                     Next
                 End If
@@ -783,12 +785,14 @@ Class clDB
             'We can't destroy all sessions otherwise we will lose the main one too, so find 
             'sessions that aren't the main session and remove them
             Dim removeIndex As Integer
-            For removeIndex = 1 To allSessions.Count
-                If allSessions.Item(removeIndex) Is pSession Then
-                    allSessions.Remove(removeIndex)
-                    Exit For
-                End If
-            Next
+            SyncLock allSessions
+                For removeIndex = 1 To allSessions.Count
+                    If allSessions.Item(removeIndex) Is pSession Then
+                        allSessions.Remove(removeIndex)
+                        Exit For
+                    End If
+                Next
+            End SyncLock
             mvar_Session = dbOpen()
         Catch ex As Exception
             DP.dpEx(ex, "Failed to close old db session", False)
@@ -801,9 +805,11 @@ Class clDB
     ''' catalog file. The sessions stay in allSessions and mvar_Session is not cleared.
     ''' </summary>
     Private Sub dbClose()
-        For Each xSession As DevExpress.Xpo.Session In allSessions
-            xSession.Disconnect()
-        Next
+        SyncLock allSessions
+            For Each xSession As DevExpress.Xpo.Session In allSessions
+                xSession.Disconnect()
+            Next
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -818,6 +824,7 @@ Class clDB
         Dim xConnectionProvider As DevExpress.Xpo.DB.IDataStore = Nothing
         Dim x As DevExpress.Xpo.Session
 
+        SyncLock allSessions
         Try
             DP.dpLog("Opening Catalog Database: ", dbFilePath(""), True)
             ' With this set, a reference to a row that no longer exists loads as Nothing instead
@@ -912,6 +919,7 @@ Class clDB
             DP.dpEx(ex, "Failed to connect to DB, Major error indicating a problem with your catalog file.", True)
             Return Nothing
         End Try
+        End SyncLock
     End Function
 
     Private Function myConnectionString(Optional ByVal pSession As DevExpress.Xpo.Session = Nothing) As String
@@ -1006,6 +1014,7 @@ Class clDB
                                     Lastlevel0 = ImportFile(0)
                                     Lastlevel1 = ImportFile(1)
                                     levelIndex = 1
+                                    PrevLevel = levelIndex
                                 End If
                             End If
                             ' Parent tracking across lines. On a deeper line, the previous line's
@@ -1178,9 +1187,11 @@ Class clDB
                     File.Copy(fOpenDialog.FileName, dbFilePath(""), True)
                     ' The objects loaded so far are the old catalog's: the sessions forget them, and
                     ' the images on show load their records from the restored catalog when next used.
-                    For Each xSession As DevExpress.Xpo.Session In allSessions
-                        xSession.DropIdentityMap()
-                    Next
+                    SyncLock allSessions
+                        For Each xSession As DevExpress.Xpo.Session In allSessions
+                            xSession.DropIdentityMap()
+                        Next
+                    End SyncLock
                     For Each img As clImage In resCode.fMain.pubImages.ImgCollection
                         img.Meta = Nothing
                     Next
@@ -1245,8 +1256,8 @@ NormalReturn:
     End Function
 
     ''' <summary>
-    ''' Returns the existing category whose FullPath matches sFull, or creates it. Like is used, so
-    ''' % or _ in sFull act as wildcards. Objects marked deleted are included in the lookup. Only
+    ''' Returns the existing category whose FullPath matches sFull, ignoring case, or creates it.
+    ''' Objects marked deleted are included in the lookup. Only
     ''' the Save is serialized on CategorySaveLock. A failed save is logged and the unsaved object
     ''' is still returned.
     ''' </summary>
@@ -1260,7 +1271,9 @@ NormalReturn:
             Category =
                 DirectCast(
                     dbSession.FindObject(GetType(imageDB.Category),
-                                         New BinaryOperator("FullPath", DBString(sFull), BinaryOperatorType.Like), True),
+                                         New BinaryOperator(New FunctionOperator(FunctionOperatorType.Upper, New OperandProperty("FullPath")),
+                                                            New FunctionOperator(FunctionOperatorType.Upper, New OperandValue(DBString(sFull))),
+                                                            BinaryOperatorType.Equal), True),
                     imageDB.Category)
             If Category Is Nothing Then
                 newCategory = New imageDB.Category(DP.DPDB.dbSession, DBString(sName), DBString(sFull))
@@ -1308,8 +1321,9 @@ NormalReturn:
                 Keyword =
                     DirectCast(
                         dbSession.FindObject(GetType(imageDB.Keyword),
-                                             New BinaryOperator("KeywordName", DBString(sName),
-                                                                BinaryOperatorType.Like), True), imageDB.Keyword)
+                                             New BinaryOperator(New FunctionOperator(FunctionOperatorType.Upper, New OperandProperty("KeywordName")),
+                                                                New FunctionOperator(FunctionOperatorType.Upper, New OperandValue(DBString(sName))),
+                                                                BinaryOperatorType.Equal), True), imageDB.Keyword)
                 If Keyword Is Nothing Then
                     ' Path rules: a missing path becomes "". A path no longer than the parent is
                     ' rebuilt as parent\name, e.g. "Eagle" under "Birds" with path "" gives

@@ -48,6 +48,19 @@ namespace DevExpress.Data.Filtering
         public BinaryOperatorType OperatorType { get; set; }
     }
 
+    public enum FunctionOperatorType { Upper, Lower }
+
+    public class FunctionOperator : CriteriaOperator
+    {
+        public FunctionOperator(FunctionOperatorType type, params CriteriaOperator[] operands)
+        {
+            OperatorType = type;
+            Operands.AddRange(operands);
+        }
+        public FunctionOperatorType OperatorType { get; set; }
+        public CriteriaOperatorCollection Operands { get; } = new CriteriaOperatorCollection();
+    }
+
     public enum GroupOperatorType { And, Or }
 
     public class GroupOperator : CriteriaOperator
@@ -118,6 +131,10 @@ namespace DevExpress.Data.Filtering
                 case ContainsOperator k:
                     var coll = DevExpress.Xpo.Metadata.XPClassInfo.GetPathValue(obj, k.CollectionProperty.PropertyName) as IEnumerable;
                     return coll != null && coll.Cast<object>().Any(e => Fit(k.Condition, e));
+                case FunctionOperator f:
+                    var text = Eval(f.Operands[0], obj) as string;
+                    if (text == null) return null;
+                    return f.OperatorType == FunctionOperatorType.Upper ? text.ToUpperInvariant() : text.ToLowerInvariant();
                 case BinaryOperator b:
                     var l = Eval(b.LeftOperand, obj);
                     var r = Eval(b.RightOperand, obj);
@@ -187,6 +204,7 @@ namespace DevExpress.Data.Filtering
                 case NullOperator n: return Of(n.Operand) + " Is Null";
                 case UnaryOperator u: return u.OperatorType == UnaryOperatorType.IsNull ? Of(u.Operand) + " Is Null" : "Not (" + Of(u.Operand) + ")";
                 case ContainsOperator k: return Of(k.CollectionProperty) + "[" + Of(k.Condition) + "]";
+                case FunctionOperator f: return f.OperatorType + "(" + string.Join(", ", f.Operands.Select(Of)) + ")";
                 case BinaryOperator b:
                     return Of(b.LeftOperand) + " " + Ops[(int)b.OperatorType] + " " + Of(b.RightOperand);
             }

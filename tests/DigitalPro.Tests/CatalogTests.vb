@@ -52,4 +52,13 @@ Public Class CatalogTests
         finder.btnCancel.PerformClick()
         Assert.True(finder.IsDisposed)
     End Sub
+
+    ' A keyword or category whose name holds "_" is made even where an existing one fits that name as a pattern.
+    <Fact>
+    Public Sub UnderscoreNamesAreNotMatchedAsPatterns()
+        DP.DPDB.CreateKeyword("Red Fox", "Red Fox", Nothing)
+        Assert.Equal("Red_Fox", DP.DPDB.CreateKeyword("Red_Fox", "Red_Fox", Nothing).KeywordName)
+        DP.DPDB.CreateCategory("Sea Birds", "Sea Birds", "0")
+        Assert.Equal("Sea_Birds", DP.DPDB.CreateCategory("Sea_Birds", "Sea_Birds", "0").CategoryName)
+    End Sub
 End Class
