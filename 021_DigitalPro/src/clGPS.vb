@@ -95,7 +95,7 @@ Friend Class clGPS
 
                 Catch ex As Exception
 
-                  ' An unparsable start time skips this pair without advancing lastLine.
+                  ' An unparsable start time skips this pair; lastLine still advances.
                   bParseException = True
 
                 End Try
@@ -144,8 +144,8 @@ Friend Class clGPS
 
                   End If
 
-                  lastLine = curLine
                 End If
+                lastLine = curLine
 
               End If
 
@@ -164,6 +164,10 @@ Friend Class clGPS
       Catch ex As Exception
 
         DP.dpEx(ex, "Failure reading Track Log", True)
+
+      Finally
+
+        sReader.Close()
 
       End Try
 
