@@ -201,11 +201,13 @@ Friend Class clICache
 
                     If Not dpImaging.IsValid(ctlImage.Image) Then
                         dpLog("Failed to clone image tImage in BackCacheImage", "", True)
+                        ctlImage.Dispose()
                         Return False
                     End If
 
                 Else
 
+                    ctlImage.Dispose()
                     Return False
 
                 End If
@@ -214,6 +216,7 @@ Friend Class clICache
                 'Failed to clone image for caching
                 dpEx(ex, "Failed to clone image for caching", False)
 
+                ctlImage.Dispose()
                 Return False
             End Try
 
@@ -293,7 +296,11 @@ Friend Class clICache
         Next
 
         If bFoundOne Then
-            DeleteImage(oldestCache.CachedPath)
+            Try
+                If System.IO.File.Exists(oldestCache.CachedPath) Then System.IO.File.Delete(oldestCache.CachedPath)
+            Catch ex As Exception
+                dpEx(ex, "Failure deleting oldest cache file: " & oldestCache.CachedPath, False)
+            End Try
             ' sName is the hashtable key: the lowercased file name set through CachedPath.
             PreviewCache.Remove(oldestCache.sName)
         End If
@@ -347,11 +354,11 @@ Friend Class clICache
                     cacheObj.iQuality = iQuality
                 Case Else           'Determine the resolution of the file based on it's size
                     Select Case ctlImage.Image.Height
-                        Case -199
+                        Case Is <= 199
                             cacheObj.iQuality = imageType.dp_image_thumb_any
-                        Case -399
+                        Case Is <= 399
                             cacheObj.iQuality = imageType.dp_image_thumb_large
-                        Case -2399
+                        Case Is <= 2399
                             cacheObj.iQuality = imageType.dp_image_half
                         Case Else
                             cacheObj.iQuality = imageType.dp_image_full
@@ -553,18 +560,18 @@ Friend Class clICache
 
         sCachePath = cachePath(sFrom)
 
-        cacheObj = PreviewCache.Item(LCase(System.IO.Path.GetFileName(cachePath(sCachePath))))
+        cacheObj = PreviewCache.Item(LCase(System.IO.Path.GetFileName(sCachePath)))
         If cacheObj IsNot Nothing Then
             cached = CType(cacheObj, CacheElement)
 
             'Reset file name in internal memory
-            PreviewCache.Remove(LCase(sCachePath))
+            PreviewCache.Remove(LCase(System.IO.Path.GetFileName(sCachePath)))
             ' Setting CachedPath recomputes sName, which becomes the key used by the Add below.
             cached.CachedPath = cachePath(sTo)
 
             'Re-insert into hash
             Try
-                cacheObj = PreviewCache.Item(System.IO.Path.GetFileName(cachePath(sTo)))
+                cacheObj = PreviewCache.Item(LCase(System.IO.Path.GetFileName(cachePath(sTo))))
                 If cacheObj IsNot Nothing Then
                     'Remove the old one
                     Try
@@ -573,6 +580,9 @@ Friend Class clICache
                         dpEx(ex, "Failed to remove old cache entry for: " & sTo, False)
                     End Try
                 End If
+                ' The cached file takes the new name too, so the moved entry points at a file.
+                If System.IO.File.Exists(cachePath(sTo)) Then System.IO.File.Delete(cachePath(sTo))
+                If System.IO.File.Exists(sCachePath) Then System.IO.File.Move(sCachePath, cachePath(sTo))
                 PreviewCache.Add(cached.sName, cached)
 
             Catch ex As Exception
@@ -620,8 +630,8 @@ Friend Class clICache
                     backSetStatus("", "Deleting preview for: " & oFileInfo.FullName, "", False, False)
                     Try
                         oFileInfo.Delete()
-                        If PreviewCache.Item(System.IO.Path.GetFileName(cachePath(oFileInfo.FullName))) IsNot Nothing Then
-                            PreviewCache.Remove(System.IO.Path.GetFileName(cachePath(oFileInfo.FullName)))
+                        If PreviewCache.Item(LCase(oFileInfo.Name)) IsNot Nothing Then
+                            PreviewCache.Remove(LCase(oFileInfo.Name))
                         End If
                     Catch ex As Exception
                         dpEx(ex, "Failed to delete preview for: " & oFileInfo.FullName, False)

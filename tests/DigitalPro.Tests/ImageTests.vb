@@ -87,4 +87,20 @@ Public Class ImageTests
         Assert.Equal("Eagle at dawn", ctl.txtIPTCCaption.Text)
     End Sub
 
+    ' A moved image takes its cached preview along: the cache serves it under the new name.
+    <Fact>
+    Public Sub CachedPreviewFollowsAMovedImage()
+        LicenceAndImageTests.StartMain()
+        Dim sFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "Shoot " & Guid.NewGuid.ToString("N"))).FullName
+        Dim sImage As String = Path.Combine(sFolder, "Heron.jpg"), sMoved As String = Path.Combine(sFolder, "Moved.jpg")
+        File.Move(MakeJpeg(), sImage)
+        Dim ws As New dpWorkspace
+        ws.Load(sImage)
+        Assert.True(dpImaging.pubCache.BackCacheImage(sImage, ws, dpImaging.imageFileType.dp_image_file_JPEG, True, dpImaging.imageType.dp_image_large))
+        Dim img As New clImage
+        img.Init(sImage)
+        Assert.Equal(0, img.MoveFile(sMoved, False, False))
+        Assert.True(dpImaging.pubCache.BackRetrieveImage(sMoved, New dpWorkspace, Nothing, dpImaging.imageType.dp_image_large, False))
+    End Sub
+
 End Class
