@@ -246,7 +246,17 @@ Partial Public Class clImage
         DeleteBibble(bRecycle)
         DeleteRSE(bRecycle)
         DeleteLightZone(bRecycle)
+        DeleteSidecarFile(HasDXO())
+        DeleteSidecarFile(HasDOP())
     End Function
+
+    Private Sub DeleteSidecarFile(ByVal sFileName As String)
+        Try
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+        Catch ex As Exception
+            dpEx(ex, "Error deleting sidecar file: " + sFileName)
+        End Try
+    End Sub
 
     ''' <summary>
     ''' Each Move function logs its own errors, so one failing sidecar does not stop the rest. No
@@ -578,7 +588,7 @@ Partial Public Class clImage
             'Turn Turbo on if possible
             bOnOff = False
             ' Turbo is not blocked here, so any stale TurboOff flag is cleared.
-            If Meta.HasEXIF = True Then Meta.EXIF.TurboOff = 0
+            If Not Meta Is Nothing AndAlso Meta.HasEXIF = True Then Meta.EXIF.TurboOff = 0
         End If
 
         Return bOnOff
