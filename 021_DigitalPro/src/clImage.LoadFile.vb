@@ -282,10 +282,10 @@ Partial Public Class clImage
                         If LCase(Right(System.IO.Path.GetExtension(sFullPath), 3)) = "jpg" OrElse LCase(Right(System.IO.Path.GetExtension(sFullPath), 3)) = "ofl" Then
                             ' Make is matched on its first five characters after upper-casing.
                             ' Canon JPEG also needs Model to start with "CANON EOS".
-                            If tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "NIKON" Then
+                            If tmpMeta IsNot Nothing AndAlso tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "NIKON" Then
                                 dpLog("Setting Nikon JPEG for image: " & sFullPath, "", tmpLoadLarge)
                                 tmpInfo.imageIsType = dpImaging.imageFileType.dp_image_file_NikonJPEG
-                            ElseIf tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "CANON" AndAlso UCase(Left(tmpMeta.EXIF.Model, 9)) = "CANON EOS" Then
+                            ElseIf tmpMeta IsNot Nothing AndAlso tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "CANON" AndAlso UCase(Left(tmpMeta.EXIF.Model, 9)) = "CANON EOS" Then
 
                                 tmpInfo.imageIsType = dpImaging.imageFileType.dp_image_file_CanonJPEG
                             Else
@@ -295,7 +295,7 @@ Partial Public Class clImage
                             End If
 
                         ElseIf LCase(Right(System.IO.Path.GetExtension(sFullPath), 3)) = "tif" Then
-                            If tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "NIKON" Then
+                            If tmpMeta IsNot Nothing AndAlso tmpMeta.HasEXIF AndAlso UCase(Left(tmpMeta.EXIF.Make, 5)) = "NIKON" Then
                                 tmpInfo.imageIsType = dpImaging.imageFileType.dp_image_file_NikonTIFF
                             Else
                                 tmpInfo.imageIsType = dpImaging.imageFileType.dp_image_file_TIF
@@ -336,7 +336,7 @@ Partial Public Class clImage
 
                             ' DNG files also decode at half scale unless full or actual size was
                             ' asked for.
-                            If iPreview <> dpImaging.imageType.dp_image_full AndAlso iPreview <> dpImaging.imageType.dp_image_actual AndAlso dpIsDNG(tmpMeta.FullPath) Then
+                            If iPreview <> dpImaging.imageType.dp_image_full AndAlso iPreview <> dpImaging.imageType.dp_image_actual AndAlso dpIsDNG(If(tmpMeta Is Nothing, sFullPath, tmpMeta.FullPath)) Then
                                 rawScaleFactor = Atalasoft.Imaging.Codec.JpegScaleFactor.Half
                                 imgControl.Quality = dpImageQuality.Normal
                             ElseIf iPreview = dpImaging.imageType.dp_image_full OrElse iPreview = dpImaging.imageType.dp_image_actual Then
