@@ -540,6 +540,7 @@ Partial Public Class clImage
                 sFullPath = sTmpStr
                 DP.dpLog("Delete Selected: After Recycling File: ", sFullPath, False)
             End If
+            Return True
         Catch ex As Exception
             DP.dpEx(ex, "Failure deleting: " & sFullPath, False)
         End Try
@@ -594,6 +595,7 @@ Partial Public Class clImage
             If ThumbBits IsNot Nothing Then
                 'Actually clone this so it is in memory
                 pThumbBits = ThumbBits.Clone
+                ThumbBits.Dispose()
             End If
         Catch ex As Exception
             DP.dpEx(ex, "Error in thumbnail callback", False)
@@ -650,6 +652,7 @@ Partial Public Class clImage
 
             End If
 
+            Return True
         Catch ex As Exception
             DP.dpEx(ex, "Failure in XMP Write file", False)
         End Try
