@@ -13,6 +13,7 @@ Partial Public Class clImage
 
 
 #Region "Declares"
+    Private Shared ReadOnly PreviewInUseLock As New Object
 #End Region
 
 #Region "Property"
@@ -246,10 +247,11 @@ Partial Public Class clImage
             Try
                 If Not ForcePreview AndAlso Not bLoadedPreview AndAlso IsDNG(sFullPath) Then
 
-                    imgControl.LoadThumbnail(Me)
-                    bDidRotate = True
-                    bLoadedPreview = True
-                    bPreviewNeeded = False
+                    If imgControl.LoadThumbnail(Me) Then
+                        bDidRotate = True
+                        bLoadedPreview = True
+                        bPreviewNeeded = False
+                    End If
 
                 End If
             Catch ex As Exception
@@ -263,11 +265,12 @@ Partial Public Class clImage
 
             If Quality = imageType.dp_image_thumb_any AndAlso Not ForcePreview AndAlso Not bLoadedPreview AndAlso dpIsNEF(sFullPath) AndAlso DP.dpAppSettings.UseJPEGStamps Then
                 Try
-                    imgControl.LoadThumbnail(Me)
-                    bDidRotate = True
+                    If imgControl.LoadThumbnail(Me) Then
+                        bDidRotate = True
 
-                    bLoadedPreview = True
-                    bPreviewNeeded = False
+                        bLoadedPreview = True
+                        bPreviewNeeded = False
+                    End If
                 Catch ex As Exception
                     dpLog("Failed to load NEF Thumbnail for: " & sFullPath, ex.ToString, True)
 
@@ -446,6 +449,7 @@ Partial Public Class clImage
                         End If
 
                     Catch ex As Exception
+                        dpEx(ex, "Failed to load thumbnail for: " & sFullPath, False)
                     End Try
 
                     ' ----------- STEP #5 Check to see if we loaded something.  If no FAIL
@@ -569,7 +573,14 @@ Partial Public Class clImage
 
                             ' If another save of this same preview path is in progress, this one
                             ' is skipped. The image is still displayed, just not written.
-                            If (Not DP.PreviewInUse = sPreview) Then
+                            Dim bOwnPreview As Boolean = False
+                            SyncLock PreviewInUseLock
+                                If Not DP.PreviewInUse = sPreview Then
+                                    DP.PreviewInUse = sPreview
+                                    bOwnPreview = True
+                                End If
+                            End SyncLock
+                            If bOwnPreview Then
 
                                 Try
 
