@@ -243,6 +243,7 @@ Partial Public Class clImage
               End If
 
               ImageMetaData.PSTags.Add(newPSR)
+              CType(Encoder, Atalasoft.Imaging.Codec.PsdEncoder).PhotoshopResources = ImageMetaData.PSTags
             End If
           End If
         End If
@@ -315,6 +316,7 @@ Partial Public Class clImage
       ImageMetaData = Nothing
     End If
 
+    Return True
   End Function
 
   ''' <summary>
@@ -404,9 +406,9 @@ Friend Class comparePriority
         Exit Function
       End If
 
-      ' Two images at priority 10 are ordered only by title, ahead of the checks that push 0 and
-      ' 10 to the end.
-      If img1.Meta.SortPriority = 10 And img2.Meta.SortPriority = 10 Then
+      ' Two images that are each at priority 0 or 10 are ordered only by title, ahead of the checks
+      ' that push 0 and 10 to the end.
+      If (img1.Meta.SortPriority = 0 OrElse img1.Meta.SortPriority = 10) AndAlso (img2.Meta.SortPriority = 0 OrElse img2.Meta.SortPriority = 10) Then
         Compare = CompareNames(img1, img2)
         Exit Function
       End If
@@ -442,8 +444,10 @@ Friend Class comparePriority
   Private Function CompareNames(ByVal image1 As clImage, ByVal image2 As clImage) As Integer
     If LCase(image1.Meta.FileTitle) < LCase(image2.Meta.FileTitle) Then
       Return -1
-    Else
+    ElseIf LCase(image1.Meta.FileTitle) > LCase(image2.Meta.FileTitle) Then
       Return 1
+    Else
+      Return 0
     End If
   End Function
 End Class
