@@ -398,7 +398,7 @@ Partial Public Class clImage
           Dim bSuccess2 As Boolean = Me.MoveImageFile(RawFileLoc, sNewRaw, bCopy, wImage)
           Dim tImage As New clImage
           tImage.Init(RawFileLoc, Nothing, True)
-          If DPDB.LoadImageMetaData(DPDB.dbSession, tImage, True) = 1 Then
+          If bSuccess2 AndAlso DPDB.LoadImageMetaData(DPDB.dbSession, tImage, True) = 1 Then
             If Not tImage.Meta Is Nothing Then
               ' On copy, any record already at the new raw path is deleted before the source
               ' record is copied, so only the copy remains. On move, the record itself is
