@@ -157,6 +157,8 @@ Partial Friend Class clImgView
                                 End If
                             End If
                         Catch exErr As Exception
+                            bNeedsLoad = True
+                            DP.dpEx(exErr, "Preparing thumbnail for: " & tmpImage.sFullPath, False)
                         Finally
                             ' Restores the cursor saved above whatever happened in the load steps.
                             resCode.fMain.Cursor = oldCursor
@@ -204,6 +206,7 @@ Partial Friend Class clImgView
                                     handle = HBitmap(cPreLoadedImage)
                                     cPreLoadedImage.Image.Dispose()
                                     cPreLoadedImage.Dispose()
+                                    cPreLoadedImage = Nothing
                                 End If
                             Catch exErr As Exception
 
@@ -274,6 +277,11 @@ Partial Friend Class clImgView
 
         Catch exErr As Exception
             DP.dpEx(exErr, "Setting Cell #: " & Str(cell), True)
+        Finally
+            If cPreLoadedImage IsNot Nothing Then
+                If IsValid(cPreLoadedImage.Image) Then cPreLoadedImage.Image.Dispose()
+                cPreLoadedImage.Dispose()
+            End If
         End Try
 
     End Function
