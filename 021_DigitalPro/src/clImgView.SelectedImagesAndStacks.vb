@@ -147,12 +147,14 @@ Partial Friend Class clImgView
                 ' cell's own bitmap is wrapped, and if the cell has none the loop ends, leaving
                 ' later selected images unrotated.
                 If PreviewFileName <> "" AndAlso System.IO.File.Exists(PreviewFileName) Then
+                    ThisWS = New dpWorkspace
                     Dim AtalaError As Integer = ThisWS.Load(PreviewFileName, JpegScaleFactor.None)
-                    ' Zero from Load means the preview loaded; any other value only shows a
-                    ' message.
+                    ' Zero from Load means the preview loaded; any other value shows a
+                    ' message and the image is skipped.
                     If AtalaError = Nothing Then
                     Else
                         XtraMessageBox.Show("Unable to load preview to rotate image")
+                        Continue For
                     End If
                 Else
                     SyncLock (fMain.pubImages.ImgList)
@@ -198,7 +200,7 @@ Partial Friend Class clImgView
                     If PreviewFileName <> "" Then
                         ThisWS.Save(PreviewFileName, New JpegEncoder(40))
                     End If
-                    ' The rotation tag is only recomputed for 90 and -90. Turning right from 270
+                    ' The rotation tag is only recomputed for 90, -90 and 180. Turning right from 270
                     ' or -90, or left from 90 or -270, resets it to 0. Otherwise it moves by 90,
                     ' e.g. 180 turned right becomes 270 and 0 turned left becomes -90.
                     Select Case degrees
@@ -216,6 +218,8 @@ Partial Friend Class clImgView
                             Else
                                 NewTag = New System.Text.StringBuilder(Str(ThisImage.Meta.Rotation - 90))
                             End If
+                        Case 180
+                            NewTag = New System.Text.StringBuilder(Str((ThisImage.Meta.Rotation + 180) Mod 360))
                     End Select
                     ThisImage.WriteTag(2, Val(NewTag.ToString), "", True, False)
                 Catch Excep As Exception
@@ -524,6 +528,9 @@ Partial Friend Class clImgView
                         sHoldCamera = ThisImage.Meta.EXIF.Model
                         HoldDate = ThisImage.Meta.CaptureDate
                     Else
+                        If Hold.Count > 1 Then
+                            StackImageCollection(Hold, True, "")
+                        End If
                         Hold = New DP.dpImages
                         Hold.Add(ThisImage)
                         holdMode = "OtherImages"
