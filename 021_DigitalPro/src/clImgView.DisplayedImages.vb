@@ -151,7 +151,7 @@ Partial Class clImgView
                 End Try
 
                 'Increment sequence until we find one that is available
-                While FilePrefixInUse(sPath, NewPrefix & Format(iStart, New String("0", iDigits)))
+                While FilePrefixInUse(IO.Path.GetDirectoryName(sFile), NewPrefix & Format(iStart, New String("0", iDigits)))
                     iStart += 1
                 End While
                 Try
@@ -426,7 +426,7 @@ bottom:
             Try
                 ' Priority filter 0 means no filtering. With a filter of 3, priorities 3 and up
                 ' are kept and 2 is dropped; images without metadata are always kept.
-                If imageFile.Meta Is Nothing OrElse (iPriorityFilter <> 0 AndAlso imageFile.Meta.Priority < iPriorityFilter) Then
+                If imageFile.Meta Is Nothing OrElse (bFiltered AndAlso iPriorityFilter <> 0 AndAlso imageFile.Meta.Priority < iPriorityFilter) Then
                     'Images below the priority filter are left out; images without metadata are still included
                     If imageFile.Meta Is Nothing Then cImages.Add(imageFile)
                 Else
@@ -448,7 +448,7 @@ bottom:
             Try
                 ' A SortedList throws on a second entry with the same full path; the catch logs it
                 ' and the first image stays.
-                If finalImage.Meta Is Nothing OrElse (iPriorityFilter <> 0 AndAlso finalImage.Meta.Priority < iPriorityFilter) Then
+                If finalImage.Meta Is Nothing OrElse (bFiltered AndAlso iPriorityFilter <> 0 AndAlso finalImage.Meta.Priority < iPriorityFilter) Then
                     'Images below the priority filter are left out; images without metadata are still included
                     If finalImage.Meta Is Nothing Then cImages.Add(finalImage.sFullPath, finalImage)
                 Else
@@ -469,7 +469,7 @@ bottom:
                 Return i
             End If
         Next
-        Return Nothing
+        Return -1
     End Function
 
     ''' <summary>
@@ -518,6 +518,7 @@ bottom:
 
             fMain.SetCaptions("Collection", leftCaption & ", " & centerCaption, "")
             DisplayCollection(cImgs, 0, True)
+            Return True
         Catch ex As Exception
             DP.dpEx(ex, "Failed to display images")
         End Try
