@@ -51,10 +51,15 @@ Public Class clXMP
 
     ''' <summary>
     ''' dc:creator is written as a plain element when missing. photoshop:Credit is also read here as
-    ''' the last fallback for the byline, and it is the Provider scheme's own tag.
+    ''' the last fallback for the byline, and it is the Provider scheme's own tag. The byline is
+    ''' written through XMP_CreatorWrite_Scheme, which leaves photoshop:Credit alone.
     ''' </summary>
     Private XMP_Creator_Scheme As New XMP_Tag_Scheme( _
                                                   New String() {"dc:creator/*[1]", "dc:creator", "photoshop:Credit"}, _
+                                                  "dc:creator", _
+                                                  "")
+    Private XMP_CreatorWrite_Scheme As New XMP_Tag_Scheme( _
+                                                  New String() {"dc:creator/*[1]", "dc:creator"}, _
                                                   "dc:creator", _
                                                   "")
     Private XMP_CreatorJobTitle_Scheme As New XMP_Tag_Scheme( _
@@ -457,10 +462,10 @@ Public Class clXMP
 
                 Stash(xmlDoc, XMP_RightsUsageTerms_Scheme, .XMP.RightsUsageTerms)
             End With
-            ' Scenes and subject codes pass eMeta.XMP as InObject. Stash adds list items only when
+            ' Scenes and subject codes pass eMeta as InObject. Stash adds list items only when
             ' InObject is an ImageMetaData.
-            Stash(xmlDoc, XMP_Scene_Scheme, eMeta.Scenes, GetType(imageDB.Scene), eMeta.XMP)
-            Stash(xmlDoc, XMP_SubjectCode_Scheme, eMeta.SubjectCodes, GetType(imageDB.SubjectCode), eMeta.XMP)
+            Stash(xmlDoc, XMP_Scene_Scheme, eMeta.Scenes, GetType(imageDB.Scene), eMeta)
+            Stash(xmlDoc, XMP_SubjectCode_Scheme, eMeta.SubjectCodes, GetType(imageDB.SubjectCode), eMeta)
 
             'DocumentID
             Stash(xmlDoc, XMP_DocumentID_Scheme, eMeta.XMP.DocumentID)
@@ -479,9 +484,8 @@ Public Class clXMP
                         eMeta.XMP.InstanceID = DocGUID
                     End If
                 Else
-                    ' A digitalpro:DocumentID, when present, replaces the DigImageGUID value just
-                    ' read into DocumentID.
-                    Stash(xmlDoc, XMP_DP_DocumentID_Scheme, eMeta.XMP.DocumentID)
+                    ' A digitalpro:DocumentID, when present, is read into DP_DocumentID.
+                    Stash(xmlDoc, XMP_DP_DocumentID_Scheme, eMeta.XMP.DP_DocumentID)
                     If eMeta.XMP.DP_DocumentID Is Nothing OrElse eMeta.XMP.DP_DocumentID = "" Then eMeta.XMP.DP_DocumentID = eMeta.XMP.DocumentID
                     Stash(xmlDoc, XMP_InstanceID_Scheme, eMeta.XMP.InstanceID)
                     If eMeta.XMP.InstanceID Is Nothing OrElse eMeta.XMP.InstanceID = "" Then eMeta.XMP.InstanceID = MakeUUID()
@@ -675,7 +679,7 @@ Public Class clXMP
 
                 PutBack(xmlDoc, XMP_Rights_Scheme, .IPTC.Copyright)
 
-                PutBack(xmlDoc, XMP_Creator_Scheme, .IPTC.Byline)
+                PutBack(xmlDoc, XMP_CreatorWrite_Scheme, .IPTC.Byline)
                 PutBack(xmlDoc, XMP_CreatorJobTitle_Scheme, .IPTC.ByTitle)
 
                 PutBack(xmlDoc, XMP_Description_Scheme, .IPTC.Caption)
@@ -1118,18 +1122,19 @@ Public Class clXMP
 
     ''' <summary>
     ''' Expects the layout YYYY-MM-DDThh:mm:ss with fixed character positions. Month, day and year
-    ''' are rearranged into month-day-year order for CDate, which parses with the current culture.
-    ''' Any parse failure returns Now instead of throwing.
+    ''' are rearranged into month-day-year order and parsed with the invariant culture. Other
+    ''' layouts are parsed as a whole; if that also fails, the error goes to the caller, so Stash
+    ''' logs it and leaves the stored date as it was.
     ''' </summary>
     Public Shared Function XMPDatetoDate(ByVal inputDate As String, Optional ByVal returnUTC As Boolean = False) As DateTime
         Dim ReturnDate As DateTime
         'returnUTC hasn't been implemented properly
         Try
-            ' A date-only value produces " ::" for the time part. CDate then fails, and Now is
-            ' returned.
+            ' A date-only value produces " ::" for the time part. The parse then fails, and the
+            ' value is parsed as a whole below.
             Dim myDate As String = Mid(inputDate, 6, 2) & "-" & Mid(inputDate, 9, 2) & "-" & Mid(inputDate, 1, 4)
             myDate = myDate & " " & Mid(inputDate, 12, 2) & ":" & Mid(inputDate, 15, 2) & ":" & Mid(inputDate, 18, 2)
-            ReturnDate = CDate(myDate)
+            ReturnDate = DateTime.Parse(myDate, System.Globalization.CultureInfo.InvariantCulture)
 
             If returnUTC Then
                 'Convert it to the UTC Date
@@ -1148,7 +1153,9 @@ Public Class clXMP
             Return ReturnDate
 
         Catch ex As Exception
-            Return Now
+            Dim parsedDate As DateTime
+            If DateTime.TryParse(inputDate, System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, parsedDate) Then Return parsedDate
+            Throw
         End Try
 
     End Function

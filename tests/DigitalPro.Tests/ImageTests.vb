@@ -103,4 +103,25 @@ Public Class ImageTests
         Assert.True(dpImaging.pubCache.BackRetrieveImage(sMoved, New dpWorkspace, Nothing, dpImaging.imageType.dp_image_large, False))
     End Sub
 
+    ' XMP with a credit line, a scene and a date-only capture date: all are read, and a byline written back goes to
+    ' dc:creator beside the credit.
+    <Fact>
+    Public Sub XmpReadsScenesAndDatesAndKeepsBylineBesideCredit()
+        Dim doc As New Xml.XmlDocument
+        doc.LoadXml("<x:xmpmeta xmlns:x=""adobe:ns:meta/""><rdf:RDF xmlns:rdf=""http://www.w3.org/1999/02/22-rdf-syntax-ns#"">" &
+                    "<rdf:Description xmlns:photoshop=""http://ns.adobe.com/photoshop/1.0/"" xmlns:exif=""http://ns.adobe.com/exif/1.0/"" photoshop:Credit=""Agency"" exif:DateTimeOriginal=""2010-05-17"" />" &
+                    "<rdf:Description xmlns:Iptc4xmpCore=""http://iptc.org/std/Iptc4xmpCore/1.0/xmlns/""><Iptc4xmpCore:Scene><rdf:Bag><rdf:li>011900</rdf:li></rdf:Bag></Iptc4xmpCore:Scene></rdf:Description></rdf:RDF></x:xmpmeta>")
+        Dim xmp As New clXMP
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        xmp.LoadIntoMeta(meta, doc)
+        Assert.Equal({"011900"}, meta.Scenes.Cast(Of imageDB.Scene).Select(Function(sc) sc.SceneName))
+        Assert.Equal(#5/17/2010#, meta.CaptureDate)
+        meta.IPTC.Byline = "Jane Doe"
+        xmp.WriteToXMP(meta, doc)
+        Dim back As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        xmp.LoadIntoMeta(back, doc)
+        Assert.Equal("Jane Doe", back.IPTC.Byline)
+        Assert.Equal("Agency", back.IPTC.Credit)
+    End Sub
+
 End Class
