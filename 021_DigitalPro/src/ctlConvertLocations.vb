@@ -80,14 +80,24 @@ Public Class ctlConvertLocations
                 ' with AddSubmission.
                 If ctlSubmissions.SelectedIndex >= 0 Then
                     Dim tGroups As DevExpress.XtraNavBar.NavBarGroup = fMain.cProjects.Groups.Item(fMain.DP_GROUP_SUBMISSIONS)
-                    ' The combo's index is used as an index into the group's links. This holds
-                    ' only while Init fills the combo from those links in the same order.
-                    Dim tItem As DevExpress.XtraNavBar.NavBarItemLink = tGroups.ItemLinks.Item(ctlSubmissions.SelectedIndex)
+                    ' The combo's index counts only the links with a caption, in the same order
+                    ' that Init adds them, so links without a caption are skipped here too.
+                    Dim tItem As DevExpress.XtraNavBar.NavBarItemLink = Nothing
+                    Dim iLink As Integer = -1
+                    For Each tLink As DevExpress.XtraNavBar.NavBarItemLink In tGroups.ItemLinks
+                        If Not tLink.Item.Caption Is Nothing Then
+                            iLink += 1
+                            If iLink = ctlSubmissions.SelectedIndex Then
+                                tItem = tLink
+                                Exit For
+                            End If
+                        End If
+                    Next
                     Dim tFolder As dpFolder
                     tFolder = CType(fMain.folderCache(tItem.Item.Tag), DigitalPro.dpFolder)
                     tDest = tFolder.sPathName
                 Else
-                    If Submissions.getSubmissionsDir() = "" Then
+                    If sSubDir = "" Then
                         DevExpress.XtraEditors.XtraMessageBox.Show("Please type in a name for your new submission")
                         Return ""
                     End If
@@ -127,7 +137,8 @@ Public Class ctlConvertLocations
             End If
             Return tDest
         Catch exc As Exception
-            Return tDest
+            dpEx(exc, "Error getting destination folder", True)
+            Return ""
         End Try
 
     End Function
@@ -189,11 +200,11 @@ Public Class ctlConvertLocations
     Private Sub ctlConvertLocations_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Not Me.DesignMode Then
-            DP.GetDefault(radioDestination, "Submission")
             If Not dpUtil.FC.Location Is Nothing Then DP.GetDefault(txtFolderName, dpUtil.FC.Location)
             DP.GetDefault(txtSubFolder, "Converted")
             DP.GetDefault(cmbRawSubmit, "")
             DP.GetDefault(ctlSubmissions, "")
+            DP.GetDefault(radioDestination, "Submission")
         End If
 
     End Sub
