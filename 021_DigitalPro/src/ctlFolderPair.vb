@@ -55,8 +55,8 @@ Public Class ctlFolderPair
                 Dim dbFolder As imageDB.DPCatalogFolder
 
                 ' Runs after the paths load, so it looks up whatever folder 1 now shows. It
-                ' matches FolderPath with Like against the full form of that text.
-                dbFolder = CType(DP.DPDB.dbSession.FindObject(GetType(imageDB.DPCatalogFolder), New DevExpress.Data.Filtering.BinaryOperator("FolderPath", DP.LPath.GetFullPath(Me.txtFolder1Location.Text), DevExpress.Data.Filtering.BinaryOperatorType.Like), False), imageDB.DPCatalogFolder)
+                ' matches FolderPath exactly against the full form of that text.
+                dbFolder = CType(DP.DPDB.dbSession.FindObject(GetType(imageDB.DPCatalogFolder), New DevExpress.Data.Filtering.BinaryOperator("FolderPath", DP.LPath.GetFullPath(Me.txtFolder1Location.Text), DevExpress.Data.Filtering.BinaryOperatorType.Equal), False), imageDB.DPCatalogFolder)
 
                 ' A missing catalog row and an unset LastValidatedTime both read as never
                 ' validated.
