@@ -78,7 +78,7 @@ Partial Public Class ctlIPTCEditor
 
                     If Me.Controls.Item(inx).TabIndex = NewTab And Me.Controls.Item(inx).TabIndex < 20 Then
                         If TypeOf Me.Controls.Item(inx) Is System.Windows.Forms.Label Or TypeOf Me.Controls.Item(inx) Is System.Windows.Forms.TextBox Then
-                            Me.EditControl(Me.Controls.Item(inx), Me.txtEdit.Text)
+                            Me.Controls.Item(inx).Focus()
                         Else
                             Me.Controls.Item(inx).Focus()
                         End If
@@ -296,6 +296,7 @@ HandleIt:
                             sAddTerm = dControl.Text
                         Else
                             DevExpress.XtraEditors.XtraMessageBox.Show("Please enter a term or phrase you want to add to the list.")
+                            Exit Sub
                         End If
                     End If
                     Dim iTemp As Integer
@@ -418,6 +419,7 @@ HandleIt:
 
             Else
                 mImage = New clImage
+                initialEStruct = New DigitalPro.imageDB.ImageMetaStruct(DP.DPDB.dbSession)
             End If
 
 
@@ -452,7 +454,7 @@ HandleIt:
 
                 ' Use XMP data that is already loaded; otherwise try to load it. No tree is built
                 ' when neither succeeds.
-                If Not pImage.Meta.XMP.RawData Is Nothing OrElse pImage.LoadXMP(False) Then
+                If Not pImage.Meta Is Nothing AndAlso (Not pImage.Meta.XMP.RawData Is Nothing OrElse pImage.LoadXMP(False)) Then
 
                     Dim rNode As DevExpress.XtraTreeList.Nodes.TreeListNode
                     rNode = Nothing
