@@ -40,13 +40,14 @@ Partial Public Class ctlIPTCEditor
 
             ' In batch mode the date control is left alone. Otherwise the IPTC creation date wins,
             ' and the EXIF date is used only when there is no IPTC date.
-            If bBatch = False Then
+            If bBatch = False AndAlso Not newEstruct Is Nothing Then
                 If newEstruct.IPTC.Creation_Date <> "" Then
                     sDate = dpMakeDateFromIPTC(newEstruct.IPTC.Creation_Date, newEstruct.IPTC.Creation_Time)
                     ctlIPTCDateTime.DateTime = sDate
                     ctlIPTCDateTime.Visible = True
                 ElseIf newEstruct.HasEXIF AndAlso newEstruct.EXIF.DateTime <> "" Then
                     ctlIPTCDateTime.DateTime = dpMakeDate(newEstruct.EXIF.DateTime, Date.MinValue, Nothing)
+                    ctlIPTCDateTime.Visible = True
                 Else
                     ctlIPTCDateTime.Visible = False
                 End If
