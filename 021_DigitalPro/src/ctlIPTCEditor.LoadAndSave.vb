@@ -123,9 +123,9 @@ Partial Public Class ctlIPTCEditor
             Dim Response As DialogResult = IPTCFileOpen.ShowDialog()
             If Response = DialogResult.OK Then
                 If Not IPTCFileOpen.FileName = "" And (System.IO.File.Exists(IPTCFileOpen.FileName) = True) Then
-                    Dim fileType As String = IO.Path.GetExtension(IPTCFileOpen.FileName)
-                    ' The extension match is case sensitive, so a file named with ".IPTC" or
-                    ' ".XMP" is opened without loading anything.
+                    Dim fileType As String = IO.Path.GetExtension(IPTCFileOpen.FileName).ToLowerInvariant()
+                    ' The extension is lowered first, so a file named with ".IPTC" or
+                    ' ".XMP" loads the same way.
                     If fileType = ".iptc" Then
                         LoadFromFile(IPTCFileOpen.FileName)
 
@@ -136,6 +136,7 @@ Partial Public Class ctlIPTCEditor
                 End If
             End If
         Catch ex As Exception
+            DP.dpEx(ex, "Failed to load IPTC template", False)
         End Try
     End Sub
 
@@ -152,7 +153,7 @@ Partial Public Class ctlIPTCEditor
 
             Dim Response As DialogResult = IPTCFileSave.ShowDialog
             If Response = DialogResult.OK Then
-                Dim fileType As String = IO.Path.GetExtension(IPTCFileSave.FileName)
+                Dim fileType As String = IO.Path.GetExtension(IPTCFileSave.FileName).ToLowerInvariant()
                 ' The filter offers only .xmp, but a typed name ending in .iptc still reaches the
                 ' legacy writer. Any other extension closes the dialog without saving.
                 If fileType = ".iptc" Then
@@ -164,7 +165,7 @@ Partial Public Class ctlIPTCEditor
                 End If
             End If
         Catch ex As Exception
-
+            DP.dpEx(ex, "Failed to save IPTC template", False)
         End Try
     End Sub
 
@@ -300,6 +301,8 @@ Partial Public Class ctlIPTCEditor
             ' CStr is used because the ListBox holds items typed as Object.
             iniKeySet(sFileName, "IPTC_Info", "Keyword" + I.ToString, CStr(lstIPTCKeywords.Items(I)))
         Next
+        ' An empty key after the last keyword ends the list when the template is read back.
+        iniKeySet(sFileName, "IPTC_Info", "Keyword" + lstIPTCKeywords.Items.Count.ToString, "")
     End Function
 
 #End Region
@@ -435,9 +438,9 @@ Partial Public Class ctlIPTCEditor
                                 Dim attrCol(1) As Object
                                 attrCol(0) = "Attribute: " & attr.Name
                                 attrCol(1) = attr.InnerXml
-                                ' Attributes are appended under nodeParent, so they appear as
-                                ' siblings of their element, not as its children.
-                                treeXMP.AppendNode(attrCol, nodeParent)
+                                ' Attributes are appended under newParent, so they appear as
+                                ' children of their element.
+                                treeXMP.AppendNode(attrCol, newParent)
 
                             Next
                         End If
