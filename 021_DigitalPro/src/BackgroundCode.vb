@@ -2981,7 +2981,7 @@ LeaveLoop:
                                 ' The folder record is found by its full path. A new one is
                                 ' created the first time, later runs refresh its write times, and
                                 ' LastListedDate is set on every run.
-                                cFolder = CType(DP.DPDB.dbSession.FindObject(GetType(imageDB.DPCatalogFolder), New BinaryOperator("FolderPath", DP.LPath.GetFullPath(fBackDir.FullName), BinaryOperatorType.Like), False), imageDB.DPCatalogFolder)
+                                cFolder = CType(DP.DPDB.dbSession.FindObject(GetType(imageDB.DPCatalogFolder), New BinaryOperator("FolderPath", DP.LPath.GetFullPath(fBackDir.FullName), BinaryOperatorType.Equal), False), imageDB.DPCatalogFolder)
                                 If cFolder Is Nothing Then
                                     'Folder does not exist yet. 
                                     cFolder = New imageDB.DPCatalogFolder(DP.DPDB.dbSession, fBackDir, True)

@@ -506,6 +506,7 @@ Friend Class dpFolder
 
                 If KillMe Then Return Nothing
 
+                pImage = Nothing
                 Dim fReplicaPath As String = Nothing
                 Dim bCopy As Boolean = False
                 Dim bSuspect As Boolean = False
@@ -600,7 +601,7 @@ Friend Class dpFolder
                                     ' edit and re-checksummed.
                                     If pImage.Meta.FileModifiedLocal <= pImage.Meta.CheckSum.CheckSumDate AndAlso _
                                         pImage.Meta.FileModifiedLocal = fImage.LastWriteTime AndAlso _
-                                        pImage.Meta.FileModifiedUTC = pImage.Meta.FileModifiedUTC Then
+                                        pImage.Meta.FileModifiedUTC = fImage.LastWriteTimeUtc Then
 
                                         'The file has not been modified and the checksum is BAD so fail it!
 
@@ -682,6 +683,7 @@ Friend Class dpFolder
                                     n.LastWriteTime = fImage.LastWriteTime
                                     n.LastWriteTimeUtc = fImage.LastWriteTimeUtc
                                     pImage.Meta.ReplicateDate = Now
+                                    pImage.MetaSave(True)
                                 End If
                                 vData.pCopied = vData.pCopied + 1
                                 vData.LogResults(String.Format("Replicated: {0} to: {1}", fImage.FullName, fReplicaPath))
@@ -713,6 +715,7 @@ Friend Class dpFolder
                                     vData.pCopied = vData.pCopied + 1
                                     If Not pImage Is Nothing AndAlso Not pImage.Meta Is Nothing Then
                                         pImage.Meta.ReplicateDate = Now
+                                        pImage.MetaSave(True)
                                     End If
                                     vData.LogResults(String.Format("Updated Replica for: {0} to: {1}", fImage.FullName, fReplicaPath))
                                 End If
@@ -802,10 +805,10 @@ Friend Class dpFolder
 
             ' Set Validated State for last Validated Date
             Dim pFolder As DPCatalogFolder
-            ' The folder record is looked up by full path with a Like match. The timestamps are
+            ' The folder record is looked up by full path with an exact match. The timestamps are
             ' only set here on an existing record; a new one gets whatever its constructor sets.
             pFolder = DPDB.dbSession.FindObject(GetType(DPCatalogFolder), _
-                    New BinaryOperator("FolderPath", LPath.GetFullPath(Me.Folder.FullName), BinaryOperatorType.Like), False)
+                    New BinaryOperator("FolderPath", LPath.GetFullPath(Me.Folder.FullName), BinaryOperatorType.Equal), False)
             If pFolder Is Nothing Then
                 pFolder = New DPCatalogFolder(DPDB.dbSession, Me.Folder, True)
             Else
