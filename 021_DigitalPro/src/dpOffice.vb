@@ -27,13 +27,25 @@ Friend Module dpOffice
             oDoc.Activate()
             oDoc.ActiveWindow.Visible = True
             oDoc.ActiveWindow.View.Type = Word.WdViewType.wdNormalView
-            If Not Directory.Exists(sFolder) Then XtraMessageBox.Show("Folder: " & sFolder & " not found.")
+            If Not Directory.Exists(sFolder) Then
+                XtraMessageBox.Show("Folder: " & sFolder & " not found.")
+                DirectCast(oWord, Word._Application).Quit(False)
+                oWord = Nothing
+                Exit Sub
+            End If
             bPrintFilingData = False
             result = XtraMessageBox.Show("Do you want to include Filing Prefix and Number Information?", "Print Filing Data?", MessageBoxButtons.YesNo)
             If result = DialogResult.Yes Then bPrintFilingData = True
             officePrintTree(oDoc, sFolder, 0, False, True, 2, bPrintFilingData)
         Catch ex As Exception
             DP.dpEx(ex, "Creating SFL", True)
+            If oWord IsNot Nothing Then
+                Try
+                    DirectCast(oWord, Word._Application).Quit(False)
+                Catch
+                End Try
+                oWord = Nothing
+            End If
             MsgBox("Error creating Stock File List. Make sure a current version of Microsoft Word is installed to display the generated list.", MsgBoxStyle.Exclamation)
         End Try
     End Sub

@@ -13,10 +13,17 @@ namespace Microsoft.Office.Interop.Word
     public enum WdViewType { wdNormalView = 1 }
     public enum WdParagraphAlignment { wdAlignParagraphLeft = 0, wdAlignParagraphCenter = 1 }
 
+    public interface _Application
+    {
+        void Quit(object SaveChanges = null);
+    }
+
     [ProgId("Word.Application")]
-    public class Application
+    public class Application : _Application
     {
         public Documents Documents { get; } = new Documents();
+        // No Word process runs here, so there is nothing to end.
+        public void Quit(object SaveChanges = null) { }
     }
 
     public class Documents
