@@ -49,37 +49,37 @@ Friend Class dpRaw
             Dim e As Char = mvar_NEFD1.Chars(p)
             ' Each segment adds a rising offset to the entry at p. Here entry 127 is 32 + CInt(62
             ' / (123 / 51)) = 32 + 26 = 58.
-            For i = p + 1 To p + 1 + 123
+            For i = p + 1 To p + 123
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (123 / 51))), 1)
             Next
 
             p = p + 123
             e = mvar_NEFD1.Chars(p)
-            For i = p + 1 To p + 1 + 125
+            For i = p + 1 To p + 125
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (125 / 36))), 1)
             Next
 
             p = p + 125
             e = mvar_NEFD1.Chars(p)
-            For i = p + 1 To p + 1 + 132
+            For i = p + 1 To p + 132
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (132 / 23))), 1)
             Next
 
             p = p + 132
             e = NEFD1.Chars(p)
-            For i = p + 1 To p + 1 + 272
+            For i = p + 1 To p + 272
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (272 / 34))), 1)
             Next
 
             p = p + 272
             e = mvar_NEFD1.Chars(p)
-            For i = p + 1 To p + 1 + 431
+            For i = p + 1 To p + 431
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (431 / 36))), 1)
             Next
 
             p = p + 431
             e = mvar_NEFD1.Chars(p)
-            For i = p + 1 To p + 1 + 648
+            For i = p + 1 To p + 648
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(e) + CInt((i - p) / (648 / 21))), 1)
             Next
 
