@@ -15,7 +15,7 @@ Friend Class FC
     Private Const FC_DEFAULT_LOCATION As String = "c:\photos"
 
     Friend Shared Function CreateNewFolder(ByVal bEdit As Boolean) As Boolean
-        resCode.fMain.ctlFileImages.folderTree.CreateNewFolder(True)
+        Return resCode.fMain.ctlFileImages.folderTree.CreateNewFolder(bEdit) IsNot Nothing
     End Function
 
     'Multi - is an evil global when true the base location is whatever drives are in the system
