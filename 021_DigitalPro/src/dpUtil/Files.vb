@@ -37,9 +37,8 @@ Friend Class Files
             Dim fileInfo As New System.IO.FileInfo(Path)
             Try
                 ' Adds 1 ms and drops sub-millisecond ticks, e.g. 10:15:30.4567 becomes
-                ' 10:15:30.457. At .999 the millisecond argument becomes 1000 and the constructor
-                ' throws; the catch then returns the time unchanged.
-                Dim newDate As Date = New Date(fileInfo.LastWriteTimeUtc.Year, fileInfo.LastWriteTimeUtc.Month, fileInfo.LastWriteTimeUtc.Day, fileInfo.LastWriteTimeUtc.Hour, fileInfo.LastWriteTimeUtc.Minute, fileInfo.LastWriteTimeUtc.Second, fileInfo.LastWriteTimeUtc.Millisecond + 1)
+                ' 10:15:30.457. At .999 the time rolls over into the next second.
+                Dim newDate As Date = New Date(fileInfo.LastWriteTimeUtc.Year, fileInfo.LastWriteTimeUtc.Month, fileInfo.LastWriteTimeUtc.Day, fileInfo.LastWriteTimeUtc.Hour, fileInfo.LastWriteTimeUtc.Minute, fileInfo.LastWriteTimeUtc.Second, fileInfo.LastWriteTimeUtc.Millisecond).AddMilliseconds(1)
 
                 fileInfo.LastWriteTimeUtc = newDate
                 Return newDate
