@@ -74,7 +74,7 @@ Namespace dpUtil
 
                 ' A second start without arguments shows a notice and ends this process. The
                 ' running copy is not brought forward.
-                If Not prevProcesses Is Nothing AndAlso args.Length = 0 Then
+                If Not prevProcesses Is Nothing AndAlso runArgs.Trim() = "" Then
                     Dim result As DialogResult = New DialogResult()
 
                     result = XtraMessageBox.Show("There is already another instance of DigitalPro running. Do you wish to switch to it?", _
@@ -103,8 +103,10 @@ Namespace dpUtil
                                     End If
                                     ' Both message parameters carry the code of the drive
                                     ' argument's first character, so "E:" sends 69 twice. A
-                                    ' missing argument throws and reaches the catch below.
-                                    winCode.SendMessage(pHandle, &H8064, Asc(args(1)(0)), Asc(args(1)(0)))
+                                    ' missing or empty argument sends nothing.
+                                    If aDriveLetter <> "" Then
+                                        winCode.SendMessage(pHandle, &H8064, Asc(aDriveLetter(0)), Asc(aDriveLetter(0)))
+                                    End If
 
                                 Else
                                     If TraceLoadCard Then
@@ -210,8 +212,8 @@ Namespace dpUtil
 
                                     If True Then
                                         ' Builds units(n) = 2^n for n from 0 to 25, one bit per
-                                        ' letter A to Z. The mask must equal one entry exactly, so
-                                        ' mask 16 gives "E", but a mask with several bits set
+                                        ' letter A to Z. The lowest bit set in the mask names the
+                                        ' drive, so mask 16 gives "E"; a mask with no bit in range
                                         ' leaves "(unknown)".
                                         curUnit = 1
                                         units(0) = &H1
@@ -221,7 +223,7 @@ Namespace dpUtil
                                         Next ndx
                                         uName = "(unknown)"
                                         For ndx = 0 To 25
-                                            If units(ndx) = .UnitMask Then
+                                            If (units(ndx) And .UnitMask) <> 0 Then
                                                 uName = Chr(ndx + Asc("A"))
                                                 Exit For
                                             End If
