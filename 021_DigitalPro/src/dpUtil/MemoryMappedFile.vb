@@ -14,7 +14,7 @@ Namespace dpUtil
         Private intPtrFileHandle As IntPtr
 
         Private Structure SECURITY_ATTRIBUTES
-            Const nLength As Integer = 12
+            Dim nLength As Integer
             Dim lpSecurityDescriptor As Integer
             Dim bInheritHandle As Integer
         End Structure
@@ -55,6 +55,7 @@ Namespace dpUtil
                     MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 Dim SecurityAttributes As New SECURITY_ATTRIBUTES()
+                SecurityAttributes.nLength = Marshal.SizeOf(GetType(SECURITY_ATTRIBUTES))
 
                 ' A handle of -1 backs the mapping with the page file instead of a disk file. The
                 ' size is 0 high and 1024 low bytes.
