@@ -13,6 +13,7 @@ Class ShellBalloon
     Private m_BalloonText As String
     Private m_BalloonTitle As String
     Private Shared HandlerOkay As Boolean = False
+    Private Shared ImagesLoaded As Boolean = False
 
     Private Const SHELL_LOADCARD_ICON As Integer = 0
     Private Const SHELL_VALIDATEIMAGES_ICON As Integer = 1
@@ -31,8 +32,10 @@ Class ShellBalloon
             If Not HandlerOkay Then
                 Select Case m_BalloonType
                     Case "LoadCard"
+                        RemoveHandler NotifyIcon.Click, AddressOf NotifyIconClickHandler
                         AddHandler NotifyIcon.Click, AddressOf NotifyIconClickHandler
                     Case "ValidateImages"
+                        RemoveHandler NotifyIcon.BalloonUserClick, AddressOf NotifyIconClickHandler
                         AddHandler NotifyIcon.BalloonUserClick, AddressOf NotifyIconClickHandler
                 End Select
             End If
@@ -41,12 +44,15 @@ Class ShellBalloon
         End Try
         Try
             ' Images are added in this order so that indices 0 and 1 match the icon constants.
-            ' Later constructions append more copies after them and leave those indices unchanged.
-            Dim rm As New System.Resources.ResourceManager("DigitalPro.ResourceImages", System.Reflection.Assembly.GetExecutingAssembly)
-            Dim bmLoadCard As System.Drawing.Bitmap = CType(rm.GetObject("LoadCard_Bitmap"), System.Drawing.Bitmap)
-            NotifyIcon.ImageList.Add(bmLoadCard)
-            Dim bmValidateImages As System.Drawing.Bitmap = CType(rm.GetObject("ValidateImages_Bitmap"), System.Drawing.Bitmap)
-            NotifyIcon.ImageList.Add(bmValidateImages)
+            ' They are loaded once and shared by later constructions.
+            If Not ImagesLoaded Then
+                Dim rm As New System.Resources.ResourceManager("DigitalPro.ResourceImages", System.Reflection.Assembly.GetExecutingAssembly)
+                Dim bmLoadCard As System.Drawing.Bitmap = CType(rm.GetObject("LoadCard_Bitmap"), System.Drawing.Bitmap)
+                NotifyIcon.ImageList.Add(bmLoadCard)
+                Dim bmValidateImages As System.Drawing.Bitmap = CType(rm.GetObject("ValidateImages_Bitmap"), System.Drawing.Bitmap)
+                NotifyIcon.ImageList.Add(bmValidateImages)
+                ImagesLoaded = True
+            End If
         Catch ex As Exception
             'this is the only source of bubbles at this point so if it fails we just get no bubbles'
             DP.dpEx(ex, "Failed to initialized shell notify Balloon", False)
