@@ -34,7 +34,7 @@ Friend Class dpHelp
     End Sub
 
     Public Shared Sub showSearch(ByVal ParentControl As System.Windows.Forms.Control)
-        Windows.Forms.Help.ShowHelp(ParentControl, HelpFileName, HelpNavigator.Index)
+        Windows.Forms.Help.ShowHelp(ParentControl, HelpFileName, HelpNavigator.Find, "")
     End Sub
 
 End Class
