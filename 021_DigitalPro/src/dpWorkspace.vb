@@ -98,10 +98,12 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
             Select Case Image.PixelFormat
                 Case AtalaImaging.PixelFormat.Pixel32bppCmyk, AtalaImaging.PixelFormat.Pixel16bppGrayscale, AtalaImaging.PixelFormat.Pixel8bppGrayscale, AtalaImaging.PixelFormat.Pixel16bppGrayscaleAlpha, AtalaImaging.PixelFormat.Pixel1bppIndexed, AtalaImaging.PixelFormat.Pixel4bppIndexed, AtalaImaging.PixelFormat.Pixel48bppBgr, AtalaImaging.PixelFormat.Pixel8bppIndexed
 
-                    ' This clears the profile on the workspace's own Image before the format
-                    ' change, not just on the copy.
-                    Image.ColorProfile = Nothing
-                    cloneimage = Image.GetChangedPixelFormat(AtalaImaging.PixelFormat.Pixel24bppBgr).Clone
+                    ' This clears the profile on a copy of the workspace's Image before the
+                    ' format change, so the workspace's own Image keeps its profile.
+                    Dim profileFree As AtalaImaging.AtalaImage = CType(Image.Clone, AtalaImaging.AtalaImage)
+                    profileFree.ColorProfile = Nothing
+                    cloneimage = profileFree.GetChangedPixelFormat(AtalaImaging.PixelFormat.Pixel24bppBgr)
+                    profileFree.Dispose()
                 Case Else
                     cloneimage = Image.Clone
             End Select
@@ -129,6 +131,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
             DP.dpLog("End Workspace", "", False)
         Catch ex As Exception
             DP.dpEx(ex, "Failed to create image workspace for NEF file.", False)
+            Throw
 
         Finally
             ' delete the hbitmap
@@ -229,8 +232,9 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                             End If
 
                             ' new code to try to open
-                            Dim pbm As New System.Drawing.Bitmap(sFileName)
-                            Image = Atalasoft.Imaging.AtalaImage.FromBitmap(pbm)
+                            Using pbm As New System.Drawing.Bitmap(sFileName)
+                                Image = Atalasoft.Imaging.AtalaImage.FromBitmap(pbm)
+                            End Using
                             OpenTIFF = 0
                             Exit Function
                         Catch ex2 As Exception
@@ -241,6 +245,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                     End Try
                 Catch ex As Exception
                     DP.dpEx(ex, "Failed using TIFF/NEF reader on: " & sFileName, False)
+                    OpenTIFF = -119
                 Finally
                     If Not sr Is Nothing Then
                         sr.Close()
@@ -614,8 +619,8 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
 
         DP.dpLog("Middle JPEG have: " & System.GC.GetTotalMemory(False) & " bytes allocated.", "", False)
         ' A missing profile, or one of Unknown class, gets a default: file names starting with "_"
-        ' are tagged Adobe RGB and all others sRGB. AssignSRGB(False) keeps any existing profile,
-        ' so an Unknown-class profile is replaced only on the "_" path.
+        ' are tagged Adobe RGB and all others sRGB. AssignSRGB(True) replaces any existing profile,
+        ' so an Unknown-class profile is replaced on either path.
         If OpenJPEG Then
             If Image.ColorProfile Is Nothing OrElse Image.ColorProfile.Class = ProfileClass.Unknown Then
                 ' need to assign a profile
@@ -625,7 +630,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                         Image.ColorProfile = dpWorkspace.AdobeRGB
 
                     Else
-                        AssignSRGB(False)
+                        AssignSRGB(True)
 
                     End If
                 Catch ex As Exception
@@ -671,6 +676,8 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
 
                     Catch ex As Exception
                         DP.dpEx(ex, "Failed to read TIFF thumbnail using library for file: " & tImage.sFullPath, False)
+                        LoadThumbnail = False
+                        Exit Function
                     End Try
                 Else
                     ' MEDIA
@@ -886,6 +893,8 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
 
                                 pbmV = ico.ToBitmap
                                 Image = Atalasoft.Imaging.AtalaImage.FromBitmap(pbmV)
+                                pbmV.Dispose()
+                                ico.Dispose()
                                 bTIFF = True
 
                                 LoadThumbnail = bTIFF
@@ -1010,8 +1019,10 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
                                             Case 8
                                                 Me.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Transforms.RotateCommand(-90))
 
-                                            Case 2, 6
-                                                Me.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Transforms.RotateCommand(0))
+                                            Case 6
+                                                Me.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Transforms.RotateCommand(90))
+                                            Case 3
+                                                Me.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Transforms.RotateCommand(180))
                                         End Select
                                     End If
                                 End If
@@ -2476,7 +2487,7 @@ Public Class dpWorkspace : Inherits Atalasoft.Imaging.Workspace
 
 
                 Catch exe As Exception
-                    DP.dpEx(ex, "Converting image to 24-bit", False)
+                    DP.dpEx(exe, "Converting image to 24-bit", False)
                 End Try
             End Try
         End If

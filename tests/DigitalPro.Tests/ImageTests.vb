@@ -124,4 +124,30 @@ Public Class ImageTests
         Assert.Equal("Agency", back.IPTC.Credit)
     End Sub
 
+    ' A camera held upright writes EXIF orientation 6 (turn clockwise to view): its thumbnail is shown upright.
+    <Fact>
+    Public Sub ThumbnailIsTurnedByItsExifOrientation()
+        Dim thumb As Byte() = JpegBytes(160, 120), main As Byte() = JpegBytes(640, 480)
+        Dim tiff As New MemoryStream, w As New BinaryWriter(tiff)
+        w.Write(New Byte() {&H49, &H49, 42, 0}) : w.Write(8)
+        w.Write(CShort(1)) : Entry(w, 274, 3, 1, 6) : w.Write(26)
+        w.Write(CShort(2)) : Entry(w, 513, 4, 1, 56) : Entry(w, 514, 4, 1, thumb.Length) : w.Write(0)
+        w.Write(thumb)
+        Dim n As Integer = CInt(tiff.Length) + 8
+        Dim sPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
+        Using f As New FileStream(sPath, FileMode.Create)
+            f.Write(main, 0, 2)
+            f.Write(New Byte() {&HFF, &HE1, CByte(n >> 8), CByte(n And 255)}, 0, 4)
+            f.Write(System.Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar), 0, 6)
+            tiff.WriteTo(f)
+            f.Write(main, 2, main.Length - 2)
+        End Using
+        Dim img As New clImage
+        img.Init(sPath)
+        Dim ws As New dpWorkspace
+        Assert.True(ws.LoadThumbnail(img))
+        Assert.Equal(120, ws.Image.Width)
+        Assert.Equal(160, ws.Image.Height)
+    End Sub
+
 End Class
