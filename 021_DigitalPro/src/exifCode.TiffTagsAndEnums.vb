@@ -88,8 +88,8 @@ Partial Public Module exifCode
 
         Public Sub CopyTo(ByVal tags() As TiffTagExtended, ByVal index As Integer)
             Dim i As Integer
-            For i = index To Me.Count - 1
-                tags(i) = CType(InnerList(i + index), TiffTagExtended)
+            For i = 0 To Me.Count - 1
+                tags(i + index) = CType(InnerList(i), TiffTagExtended)
             Next i
         End Sub
         Public Sub Add(ByVal tag As TiffTagExtended)
