@@ -68,9 +68,16 @@ Partial Public Module exifCode
                         eStruct.EXIF.ShutterSpeed.Numerator = 1
                         ' The tag holds an APEX value, and the shutter becomes 1 over 2 to that
                         ' power. For example, 7/1 gives 2^7 = 128, which is stored as 1/128 s. A
+                        ' zero or negative value is stored as whole seconds, so -3/1 gives 8/1 s. A
                         ' zero denominator or an out-of-range power makes CInt throw, and the
                         ' Catch then leaves 0/1.
-                        eStruct.EXIF.ShutterSpeed.Denominator = CInt(Math.Pow(2, eTemp37377.Numerator / eTemp37377.Denominator))
+                        Dim dApex As Double = eTemp37377.Numerator / eTemp37377.Denominator
+                        If dApex > 0 Then
+                            eStruct.EXIF.ShutterSpeed.Denominator = CInt(Math.Pow(2, dApex))
+                        Else
+                            eStruct.EXIF.ShutterSpeed.Numerator = CInt(Math.Pow(2, -dApex))
+                            eStruct.EXIF.ShutterSpeed.Denominator = 1
+                        End If
                     Catch ex As Exception
                         eStruct.EXIF.ShutterSpeed.Numerator = 0
                         eStruct.EXIF.ShutterSpeed.Denominator = 1
@@ -258,14 +265,16 @@ Partial Public Module exifCode
                     Dim iExifOrient As Short
                     l = exifShort(ctlEXIF, ifd, iExifOrient, -1)
                     eStruct.EXIF.Orientation = iExifOrient '       Camera setting if any
-                    ' The raw code is always kept in Orientation. Only 8, 2 and 6 produce a
-                    ' non-zero Rotation, and 3, 5, 7 and unknown codes fall back to 0.
+                    ' The raw code is always kept in Orientation. Only 8, 6 and 3 produce a
+                    ' non-zero Rotation, and 2, 5, 7 and unknown codes fall back to 0.
                     Select Case iExifOrient
                         Case &H8S
                             eStruct.Rotation = 90
-                        Case &H2S, &H6S
+                        Case &H6S
                             eStruct.Rotation = 270
-                        Case &H0S, &H1S
+                        Case &H3S
+                            eStruct.Rotation = 180
+                        Case &H0S, &H1S, &H2S
                             eStruct.Rotation = 0
                         Case Else
                             eStruct.Rotation = 0
