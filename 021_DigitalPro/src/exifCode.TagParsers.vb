@@ -391,29 +391,31 @@ Partial Public Module exifCode
     Private Function exifGPSNumber(ByRef ctlEXIF As DPEXIFCtrl, ByRef ifd As IFD_Type, ByRef lArray As GPSInfo) As Integer
 
         Dim lBytes(8) As Byte
+        Dim byteOrder As Short
+        byteOrder = ctlEXIF.GetTagByteOrder
 
         ' Six longs form three rationals: degrees, minutes and seconds. The byte-order argument is
-        ' a fixed 1 here, not taken from GetTagByteOrder. 24 = 6 x 4 bytes.
-        lArray.Degrees.Numerator = ctlEXIF.GetTagDataLong(0, 1)
-        lArray.Degrees.Denominator = ctlEXIF.GetTagDataLong(1, 1)
-        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, 1)
-        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, 1)
-        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, 1)
-        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, 1)
+        ' taken from GetTagByteOrder. 24 = 6 x 4 bytes.
+        lArray.Degrees.Numerator = ctlEXIF.GetTagDataLong(0, byteOrder)
+        lArray.Degrees.Denominator = ctlEXIF.GetTagDataLong(1, byteOrder)
+        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, byteOrder)
+        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, byteOrder)
+        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, byteOrder)
+        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, byteOrder)
 
         Return 24
 
     End Function
     Private Function exifGPSTime(ByRef ctlEXIF As DPEXIFCtrl, ByRef ifd As IFD_Type, ByRef lArray As GPSTime) As Integer
 
-        ' Same layout as exifGPSNumber: hours, minutes and seconds as rationals, with a fixed
-        ' byte-order argument of 1.
-        lArray.Hours.Numerator = ctlEXIF.GetTagDataLong(0, 1)
-        lArray.Hours.Denominator = ctlEXIF.GetTagDataLong(1, 1)
-        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, 1)
-        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, 1)
-        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, 1)
-        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, 1)
+        ' Same layout as exifGPSNumber: hours, minutes and seconds as rationals, in the tag's byte
+        ' order.
+        lArray.Hours.Numerator = ctlEXIF.GetTagDataLong(0, ctlEXIF.GetTagByteOrder)
+        lArray.Hours.Denominator = ctlEXIF.GetTagDataLong(1, ctlEXIF.GetTagByteOrder)
+        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, ctlEXIF.GetTagByteOrder)
+        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, ctlEXIF.GetTagByteOrder)
+        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, ctlEXIF.GetTagByteOrder)
+        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, ctlEXIF.GetTagByteOrder)
 
         Return 24
 
@@ -431,8 +433,8 @@ Partial Public Module exifCode
         tmp = ctlEXIF.GetTagDataVBString()
         ' Strings over 1,000,000 characters are replaced by an empty string rather than stored.
         If Len(tmp) > 1000000 Then
-            tmp = ""
             dpLog("Found really long exif string, with: ", Len(tmp).ToString, True)
+            tmp = ""
         End If
         ' Chr(255) bytes become Chr(0). VB Trim strips only spaces, so these nulls stay in the
         ' result.

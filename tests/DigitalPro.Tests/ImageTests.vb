@@ -150,4 +150,18 @@ Public Class ImageTests
         Assert.Equal(160, ws.Image.Height)
     End Sub
 
+    ' The EXIF of MakeJpeg is in Intel byte order, as most cameras write it: a GPS position, an upside-down shot and an
+    ' 8 s exposure (APEX -3) are read as they are.
+    <Fact>
+    Public Sub GpsOrientationAndLongExposureAreRead()
+        Dim sFile As String = MakeJpeg()
+        Process.Start(New ProcessStartInfo("exiftool", "-overwrite_original -GPSLatitudeRef=N -GPSLatitude=48.1234 -Orientation#=3 -ShutterSpeedValue=8 """ & sFile & """") With {.UseShellExecute = False}).WaitForExit()
+        Dim img As New clImage
+        img.Init(sFile)
+        Assert.Equal(0, exifCode.exifLoad(img, Nothing, False))
+        Assert.Equal(48.1234, img.Meta.GPS.GPSLatitude, 3)
+        Assert.Equal(180, img.Meta.Rotation)
+        Assert.Equal("8/1", img.Meta.EXIF.ShutterSpeed.Numerator & "/" & img.Meta.EXIF.ShutterSpeed.Denominator)
+    End Sub
+
 End Class
