@@ -401,9 +401,9 @@ Partial Public Module exifCode
         ' &HFFFFFF00 is -256, which as a Short is the mask &HFF00.
         sFirstHalf = &HFFFFFF00
 
-        sOne = (sIn And sHalf) * &H100
+        sOne = (sIn And sHalf) << 8
 
-        sSecond = (sIn And sFirstHalf) \ &H100
+        sSecond = ((sIn And sFirstHalf) \ &H100) And &HFF
         swapEXIFShortBytes = sOne + sSecond
 
     End Function
@@ -533,7 +533,7 @@ Partial Public Module exifCode
             End If
         ElseIf (rOne > 10000 AndAlso rTwo < -10000) OrElse (rOne < -10000 AndAlso rTwo > 10000) Then
             'remove zeros between only if the remaining is one
-            If Math.Abs(rOne) - Math.Abs(rTwo) < 10 Then
+            If Math.Abs(Math.Abs(rOne) - Math.Abs(rTwo)) < 10 Then
                 rOne = -1
                 rTwo = 1
             End If
@@ -645,7 +645,7 @@ Partial Public Module exifCode
         'geo tag to google search..
         'q=Latitude+["N"|"S"],Longitude+["E"|"W"]
 
-        sPath &= Math.Abs(eMeta.GPS.GPSLatitude).ToString
+        sPath &= Math.Abs(eMeta.GPS.GPSLatitude).ToString(Globalization.CultureInfo.InvariantCulture)
         ' References are trimmed and compared in any case. Anything other than "s" gives N, and
         ' anything other than "w" gives E.
         If LCase(Trim(eMeta.GPS.sGPSLatRef)) = "s" Then
@@ -653,7 +653,7 @@ Partial Public Module exifCode
         Else
             sPath &= "N,"
         End If
-        sPath &= Math.Abs(eMeta.GPS.GPSLongitude).ToString
+        sPath &= Math.Abs(eMeta.GPS.GPSLongitude).ToString(Globalization.CultureInfo.InvariantCulture)
         If LCase(Trim(eMeta.GPS.sGPSLongRef)) = "w" Then
             sPath &= "W"
         Else
