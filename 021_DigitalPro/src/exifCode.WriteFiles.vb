@@ -69,7 +69,7 @@ Partial Public Module exifCode
             If oldEStruct.XMP.RawData Is Nothing Then oldEStruct.LoadXMP(tempFileName, tempFileName, False)
             If Not oldEStruct.XMP.RawData Is Nothing Then m_Xmp = oldEStruct.XMP.RawData Else m_Xmp = XMP.XMPSeed
             ' Now write back new data
-            XMP.WriteToXMP(oldEStruct, m_Xmp)
+            XMP.WriteToXMP(newEstruct, m_Xmp)
 
             ' Write JPG Files...
             If dpIsJPG(fname) Then
@@ -131,6 +131,7 @@ Partial Public Module exifCode
                                 ' read-only.
                                 foInfo.Attributes = FileAttributes.Normal
                                 File.Copy(orgFileName, fname, True)
+                                oldEStruct.UpdateFileDate(bSafe)
                                 File.SetAttributes(orgFileName, FileAttributes.Normal)
                             Catch ex1 As Exception
                                 dpError("Failed to reset read-only attributes and write image file: " & fname)
@@ -154,6 +155,9 @@ Partial Public Module exifCode
         Catch ex As Exception
             ' Any other failure is logged, and the function returns its default of False.
             dpEx(ex, "Error writing XMP Data to File")
+        Finally
+            If File.Exists(tempFileName) Then File.Delete(tempFileName)
+            If File.Exists(orgFileName) Then File.Delete(orgFileName)
         End Try
 
     End Function
@@ -237,7 +241,10 @@ Partial Public Module exifCode
                 Dim iptCapImage As FileInfo = New FileInfo(sFileName)
                 Dim iptCaptionedImageName = New FileInfo(tempFullName)
                 If iptCaptionedImageName.Length < (0.9 * iptCapImage.Length) Then
-                    dpLog("Panic: Created Runt captioned file from: " & sFileName) : Return False
+                    dpLog("Panic: Created Runt captioned file from: " & sFileName)
+                    ctlEXIF.Close()
+                    If File.Exists(tempFullName) Then File.Delete(tempFullName)
+                    Return False
                 End If
 
                 ' The control is closed before the file times are set and the copy is made.
@@ -526,7 +533,7 @@ Partial Public Module exifCode
                 Dim ctlEXIF As DPEXIFLib.DPEXIFCtrl = Nothing
                 exifResult = exifLoad(evImage, tb, wInit, ctlEXIF)
 
-                If exifResult = 0 Then 'Unable to open file, or not exif image.
+                If exifResult = 0 Then 'The file was read.
                     If formatList.Contains(LCase(evImage.Meta.EXIF.Model)) Then Return True
                     Return False
                 End If
