@@ -12,6 +12,7 @@ Partial Public Module exifCode
         Dim lNumberOfTagsSet As Integer
         Dim i As Integer
         Dim dtDataTime As Date
+        IPTCWriteTags = True
 
 
         ' we need to set some default values New values.
@@ -36,6 +37,7 @@ Partial Public Module exifCode
                 UpdateString(oldEStruct.IPTC.Category, newEStruct.IPTC.Category, bBatchAdd, bUpdate)
             Catch ex As Exception
                 dpEx(ex, "Failure setting initial IPTC tags", True)
+                IPTCWriteTags = False
             End Try
             ' ***************** Special Instructions
             Try
@@ -43,6 +45,7 @@ Partial Public Module exifCode
                 UpdateString(oldEStruct.IPTC.Special_Instructions, newEStruct.IPTC.Special_Instructions, bBatchAdd, bUpdate)
             Catch ex As Exception
                 dpEx(ex, "Failure setting Special instruction tag", True)
+                IPTCWriteTags = False
             End Try
 
             ' ********************* Date & Time
@@ -72,6 +75,7 @@ Partial Public Module exifCode
                 End If
             Catch ex As Exception
                 dpEx(ex, "Failure date & time IPTC tags", True)
+                IPTCWriteTags = False
             End Try
             Try
                 ' *************** new stuff for V6
@@ -103,6 +107,7 @@ Partial Public Module exifCode
                 UpdateString(oldEStruct.IPTC.Caption_Writer, newEStruct.IPTC.Caption_Writer, bBatchAdd, bUpdate)
             Catch ex As Exception
                 dpEx(ex, "Failure setting user supplied IPTC tags", True)
+                IPTCWriteTags = False
             End Try
             ' XMP values
             ' only need to update them if we sync them
@@ -128,6 +133,7 @@ Partial Public Module exifCode
             IPTCUpdateCategories(mod_ctlexif, newEStruct, bBatchAdd, bSync, bUpdate, oldEStruct)
         Catch ex As Exception
             dpEx(ex, "Failure updating Keywords and Categories IPTC tags", True)
+            IPTCWriteTags = False
         End Try
 
     End Function
