@@ -561,8 +561,8 @@ Partial Public Module exifCode
 
     ''' <summary>
     ''' Unlike exifReadTags this loop has no item cap and stops only when IPTCNextTag returns False.
-    ''' ltType is never set, so IPTCParseTag always receives 0. Exceptions end the pass silently,
-    ''' keeping tags already read.
+    ''' ltType is never set, so IPTCParseTag always receives 0. An exception is logged and ends the
+    ''' pass, keeping tags already read.
     ''' </summary>
     Private Function IPTCReadTags(ByRef ctlEXIF As DPEXIFCtrl, ByRef ifd As IFD_Type, ByRef eStruct As imageDB.ImageMetaData, ByRef txtMisc As TextBox) As Boolean
 
@@ -588,6 +588,7 @@ Partial Public Module exifCode
             End While
 
         Catch e As Exception
+            dpEx(e, "Failure to read IPTC tags for image: " & eStruct.FullPath, False)
         End Try
 
     End Function
