@@ -145,12 +145,12 @@ Module fileCode
     If f1Time.Date < f2Time.Date Then
       Return False
     End If
-    ' Within the same day, hours one apart are not decided here and fall through to the minute
-    ' test, so 11:20 against 10:40 returns False because 20 < 40.
-    If f1Time.Hour > f2Time.Hour + 1 Then
+    ' Within the same day, a different hour decides the result before the minute test, so 11:20
+    ' against 10:40 returns True.
+    If f1Time.Hour > f2Time.Hour Then
       Return True
     End If
-    If f1Time.Hour < f2Time.Hour - 1 Then
+    If f1Time.Hour < f2Time.Hour Then
       Return False
     End If
     If f1Time.Minute > f2Time.Minute Then
