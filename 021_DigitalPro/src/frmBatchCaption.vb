@@ -124,6 +124,7 @@ Friend Class frmBatchCaption
                 ' With Maximum equal to the image count, each image moves the bar one step; 40
                 ' images give 40 steps.
                 progStatus.Properties.Maximum = iNumImages
+                progStatus.Position = 0
                 progStatus.Properties.ShowTitle = True
 
                 For Each img As clImage In imgBatchCollection
