@@ -172,7 +172,7 @@ Partial Public Class frmCopyright
     Private Sub btnOkay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOkay.Click
 
         ' True forces a fresh query. The loop below reuses that same collection through False.
-        If Me.needSubmission(True) Is Nothing Then MsgBox("No images meet the criteria for submission") : Exit Sub
+        If Me.needSubmission(True) Is Nothing OrElse Me.needSubmission(False).Count = 0 Then MsgBox("No images meet the criteria for submission") : Exit Sub
 
         Dim SubmissionTitle$
         If txtSubmissionName.Text <> "" Then
@@ -301,6 +301,11 @@ Partial Public Class frmCopyright
             MsgBox("Finished Creating Copyright Upload Files", MsgBoxStyle.Information)
 
         Catch ex As Exception
+            dpEx(ex, "Failed to create copyright submission files")
+        Finally
+            If Not sw Is Nothing Then sw.Close()
+            If Not logFile Is Nothing Then logFile.Close()
+            If Not fsZipFile Is Nothing Then fsZipFile.Close()
         End Try
 
     End Sub
