@@ -35,8 +35,6 @@ Partial Friend Class frmEvent
         Me.lookOrganizationDB.Properties.Columns.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("OrganizationName", 25, "Organization Name"))
         Me.lookOrganizationDB.Properties.Columns.Add(New DevExpress.XtraEditors.Controls.LookUpColumnInfo("ContactName", 35, "Contact Name"))
 
-        Me.lookOrganizationDB.Properties.PopulateColumns()
-
         Me.dateEvent.Value = Now
     End Sub
 
@@ -67,9 +65,9 @@ Partial Friend Class frmEvent
 
     Private Sub btnCustomer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCustomer.Click
         Try
-            Dim dlg As New frmCustomer
-
-            dlg.ShowDialog()
+            Using dlg As New frmCustomer
+                dlg.ShowDialog()
+            End Using
             ' Reload so that customers added in the dialog appear in the lookup.
             Me.CustomerList.Reload()
         Catch ex As Exception
