@@ -118,7 +118,7 @@ Friend Class frmFileDialog
             Catch exp As Exception
                 dpEx(exp, "reading File Dialog Settings", True)
             Finally
-                _optMoveCopy_0.Checked = True
+                If Not _optMoveCopy_1.Checked Then _optMoveCopy_0.Checked = True
             End Try
 
             'Get/Set the destination directory options
@@ -250,12 +250,12 @@ Friend Class frmFileDialog
             If lSequenceNumberLength = 0 Then
                 lSequenceNumberLength = 4
             End If
-            txtFilingCode.Text = lPrefixBuilder.ToString()
 
             ' Read before the prefix is written to txtFilingCode. That control's TextChanged
             ' handler checks optRenamePrefix, and the three rename options share RadioGroupIndex
             ' 8, so the pattern choice would already be cleared by then.
             Dim bIsFilingIdSelected As Boolean = optRenamePattern.Checked
+            txtFilingCode.Text = lPrefixBuilder.ToString()
             ' A stored prefix other than the default selects prefix mode. Otherwise the earlier
             ' pattern or none choice is kept.
             If lPrefixBuilder IsNot Nothing AndAlso lPrefixBuilder.ToString <> DP_DEFAULT_IMAGE_PREFIX AndAlso lPrefixBuilder.ToString() <> "" Then
@@ -334,6 +334,7 @@ Friend Class frmFileDialog
         ' pattern.
         If sDest = "" Then
             XtraMessageBox.Show("No destination selected. Please select an appropriate filing destination.", "Destination", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 

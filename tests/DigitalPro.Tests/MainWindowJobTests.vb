@@ -229,4 +229,23 @@ Public Class MainWindowJobTests
         Assert.Equal(1, Catalogued(Path.Combine(sFolder, "Gull.jpg")))
     End Sub
 
+    ' File > File Images set to copy and to rename by pattern, closed and opened again: it still copies and renames by
+    ' pattern.
+    <Fact>
+    Public Sub FilingDialogKeepsCopyAndPatternWhenOpenedAgain()
+        LicenceAndImageTests.StartMain()
+        Dim sFile As String = NewJpeg(NewFolder("Card"), "Red.jpg", Color.Red)
+        Dim dlg As New frmFileDialog
+        Assert.True(dlg.Init("", New ArrayList From {sFile}))
+        dlg._optMoveCopy_1.Checked = True
+        dlg.optRenamePattern.Checked = True
+        dlg.Show()
+        dlg.Close()
+        Dim again As New frmFileDialog
+        Assert.True(again.Init("", New ArrayList From {sFile}))
+        Assert.True(again._optMoveCopy_1.Checked)
+        Assert.True(again.optRenamePattern.Checked)
+        again.Dispose()
+    End Sub
+
 End Class
