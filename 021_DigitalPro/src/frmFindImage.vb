@@ -464,7 +464,7 @@ Partial Friend Class frmFindImage
                 ' The limit and the displayable properties are set before the collection is
                 ' counted or bound below.
                 cImages.TopReturnedObjects = MaxImages
-                cImages.DisplayableProperties = "FileTitle;CaptureDate;FullPath;Priority;EXIF.Make;EXIF.Model;EXIF.Tone;EXIF.WB;IPTC.Caption;IPTC.City;IPTC.State"
+                cImages.DisplayableProperties = "FileTitle;CaptureDate;FullPath;Priority;EXIF.Make;EXIF.Model;EXIF.Tone;EXIF.WB;EXIF.ISO;EXIF.FocalLengthInteger;IPTC.Caption;IPTC.City;IPTC.State;IPTC.Country_0;XMP.Location"
             Catch ex As Exception
                 DP.dpEx(ex, "Error issuing query", True)
             End Try
