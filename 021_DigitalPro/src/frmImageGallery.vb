@@ -77,13 +77,13 @@ Public Class frmImageGallery
                             ' The bitmap is copied before the workspace is disposed in the Finally
                             ' block.
                             Dim newItem As New dpGalleryItem( _
-                            NewImage.Image.ToBitmap(), i.sTitle, i.Meta.EXIF.Model)
+                            NewImage.Image.ToBitmap(), i.sTitle, If(i.Meta IsNot Nothing, i.Meta.EXIF.Model, ""))
                             newItem.ourImage = i
                             g1.Items.Add(newItem)
 
                         Else
                             Dim newItem As New dpGalleryItem( _
-                            Nothing, i.sTitle, i.Meta.EXIF.Model)
+                            Nothing, i.sTitle, If(i.Meta IsNot Nothing, i.Meta.EXIF.Model, ""))
                             newItem.ourImage = i
                             g1.Items.Add(newItem)
 
@@ -203,6 +203,7 @@ Public Class frmImageGallery
         ' Once a bitmap has been assigned below, Drawn stays set and later paints skip all
         ' loading, so an item that failed to load keeps retrying on each paint.
         If CType(e.Item, dpGalleryItem).Drawn = True Then
+            NewImage.Dispose()
             Return
         End If
 
@@ -347,11 +348,16 @@ Public Class frmImageGallery
                     CType(e.Item, dpGalleryItem).Drawn = True
                     NewImage.Image.Dispose()
                     NewImage.Dispose()
+                    NewImage = Nothing
                 End If
             End If
         Catch ex As Exception
             DP.dpEx(ex, "Getting bitmap handle", False)
             Return
+        Finally
+            If NewImage IsNot Nothing Then
+                NewImage.Dispose()
+            End If
         End Try
 
         DP.dpLog("SETCELL AFTER GOT HBITMAP: ", ImgGal.sFullPath, False)

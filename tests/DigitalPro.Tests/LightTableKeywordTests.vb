@@ -69,4 +69,19 @@ Public Class LightTableJobTests
         t.Stop()
         treeForm.Close()
     End Sub
+
+    ' The image browser shows an image whose catalog data isn't loaded.
+    <Fact>
+    Public Sub ImageBrowserShowsAnImageWithoutCatalogData()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".jpg")
+        Using bmp As New Drawing.Bitmap(64, 48)
+            bmp.Save(sFile, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim img As New clImage
+        img.Init(sFile)
+        Dim browser As New frmImageGallery
+        browser.Init(New SortedList From {{"0", img}})
+        Assert.Equal(1, browser.galImages.Gallery.Groups(0).Items.Count)
+        browser.Close()
+    End Sub
 End Class
