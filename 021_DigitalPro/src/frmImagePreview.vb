@@ -114,7 +114,7 @@ Friend Class frmImagePreview
                         End If
                         ' Blocks the UI thread for at most dp_BACKGROUND_LOAD_DELAY (5000 ms);
                         ' False means the loader did not signal in time.
-                        bLoaded = BackgroundCode.zBackLoaded.WaitOne(dp_BACKGROUND_LOAD_DELAY, False)
+                        bLoaded = BackgroundCode.backGetImageCurrent() = tmpImage.sFullPath OrElse BackgroundCode.zBackLoaded.WaitOne(dp_BACKGROUND_LOAD_DELAY, False)
                         ' Reset again so the next display does not inherit this signal.
                         BackgroundCode.zBackLoaded.Reset()
                         If (dpIsTEST()) Then
@@ -316,7 +316,8 @@ Friend Class frmImagePreview
             End If
 
         Catch ex As Exception
-
+            DP.dpEx(ex, "Rotating preview image", False)
+            Exit Sub
         End Try
 
         Try
@@ -375,7 +376,7 @@ Friend Class frmImagePreview
             resCode.fMain.pubImages.RotateAllDisplayed(tmpImage, lAmount)
 
         Catch ex As Exception
-
+            DP.dpEx(ex, "Updating rotation of preview image", False)
         End Try
 
     End Sub
