@@ -306,7 +306,7 @@ Partial Friend Class frmImageProperties
             lblEXIFDescription.DataBindings.Clear()
             lblOrigDate.DataBindings.Clear()
 
-            If pImage.Meta.HasEXIF Then
+            If pImage.Meta IsNot Nothing AndAlso pImage.Meta.HasEXIF Then
 
                 SetLabel(lblEXIFArtist, pImage.Meta.EXIF.Artist)
                 SetLabel(lblEXIFCopyright, pImage.Meta.EXIF.Copyright)
@@ -467,7 +467,7 @@ Partial Friend Class frmImageProperties
 
             ' GPS errors are reported here without stopping the rest of the load.
             Try
-                If pImage.Meta.GPS.HasGPS Then
+                If pImage.Meta IsNot Nothing AndAlso pImage.Meta.GPS.HasGPS Then
                     With pImage.Meta
                         lblLongitude.Text = Format(.GPS.GPSLongitude, "####.###") & " degrees."
                         lblLatitude.Text = Format(.GPS.GPSLatitude, "####.###") & " degrees."
