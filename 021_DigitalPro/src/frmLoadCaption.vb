@@ -191,6 +191,7 @@ Partial Friend Class frmLoadCaption
                 ' no message shown.
                 If AM.init(CardPath) = True Then
                     DP.dpLog("opened Active Memory (for writing) on drive: ", CardPath, True)
+                    Try
                     If AM.WriteCard() Then
                         ' The cursor is reset before the message box so it does not show a wait
                         ' cursor. Finally resets it again on every path.
@@ -199,7 +200,9 @@ Partial Friend Class frmLoadCaption
                     Else
                         MsgBox("The card you have selected does not support Active Memory.")
                     End If
-                    AM.Close()
+                    Finally
+                        AM.Close()
+                    End Try
                 Else
                     DP.dpLog("unable to open Active Memory on drive: ", CardPath, True)
                 End If
