@@ -234,9 +234,9 @@ Partial Friend Class frmLoadCard
 
 #Region "Callback from BackgroundLoadCard"
     Private Function LoadImages(ByRef cfFileList As SortedList, ByVal sToDir As String, ByVal bCopy As Boolean) As Boolean
-        ' Re-entry guard. Exit Function here returns False, the Boolean default, without touching
-        ' the running load.
-        If dpLoadProcessing = True Then
+        ' Re-entry guard, also while the worker of an earlier call is still loading. Exit Function
+        ' here returns False, the Boolean default, without touching the running load.
+        If dpLoadProcessing = True OrElse BackgroundCode.BackgroundLoadCard.LoadingCard Then
             dpLog("Got a second device arrival while processing the first", "", True)
             Exit Function
         End If
@@ -438,7 +438,7 @@ Partial Friend Class frmLoadCard
         Finally
             ' This outer Finally resets dpLoadProcessing on every exit, including right after the
             ' worker thread is launched. The flag therefore covers only the setup done in this
-            ' method.
+            ' method; the running worker is seen through LoadingCard.
             dpLoadProcessing = False
             Me.Cursor = Cursors.Default
         End Try
@@ -459,6 +459,7 @@ Partial Friend Class frmLoadCard
     Private Sub DoneLoading(ByVal sText As String, ByVal Count As Integer)
         LCFinished = True
         dpLoadProcessing = False
+        Dim bWasCancelled As Boolean = bLoadCancel
         bLoadCancel = False
         BackgroundCode.BackgroundLoadCard.CancelLoad = False
 
@@ -489,7 +490,7 @@ Partial Friend Class frmLoadCard
             dpEx(ex, "Unable to print statistics", False)
         End Try
 
-        If Not bLoadCancel Then
+        If Not bWasCancelled Then
             Dim bFormattingOffered As Boolean = False
             Try
                 ' FormatCard reports whether formatting was offered. A failure here is logged and
