@@ -62,6 +62,7 @@ Partial Friend Class frmLoadCard
             If checkRoot = Path.GetPathRoot(Environment.SystemDirectory) Then
                 MsgBox("You have attempted to Load files from your System Drive. Please specify a different source and try again.", MsgBoxStyle.Exclamation, "Attempt to Load from your System Drive")
                 e.Cancel = True
+                Exit Sub
             End If
 
             ' Only the drive letter is stored, e.g. "E:\" is saved as "E".
