@@ -237,6 +237,8 @@ Partial Friend Class frmLoadCard
             Catch ex As Exception
                 ' Exceptions are logged and fall through to return False.
                 DP.dpEx(ex, "Failed to open drive for active memory", False)
+            Finally
+                ourAM.Close()
             End Try
         End If
         Return False
