@@ -459,7 +459,7 @@ Partial Class frmMain
         Me.btnHelpIndex.Caption = "Index..."
         Me.btnHelpIndex.CategoryGuid = New System.Guid("7b94475c-a6ea-4b87-b630-7a5ecdd415f5")
         Me.btnHelpIndex.Id = 260
-        Me.btnHelpIndex.ItemShortcut = New DevExpress.XtraBars.BarShortcut(System.Windows.Forms.Keys.F1)
+        Me.btnHelpIndex.ItemShortcut = New DevExpress.XtraBars.BarShortcut((System.Windows.Forms.Keys.Shift Or System.Windows.Forms.Keys.F1))
         Me.btnHelpIndex.Name = "btnHelpIndex"
         '
         'BarSubItem2
