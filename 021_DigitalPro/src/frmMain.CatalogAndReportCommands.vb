@@ -89,6 +89,9 @@ Partial Friend Class frmMain
     Friend Sub DisplayPropsForm(ByVal iTab As Integer)
         Try
             bBackgroundDisplay = False
+            If Not m_ImageProperties Is Nothing Then
+                m_ImageProperties.Dispose()
+            End If
             m_ImageProperties = New frmImageProperties
             Try
                 m_ImageProperties.Init()
@@ -343,12 +346,18 @@ Partial Friend Class frmMain
                             Dim deletekw As imageDB.Keyword
                             ' Count down because entries are removed by index inside the loop,
                             ' and counting up would skip the item after each removal. A
-                            ' keyword on the image that is in arrKeywords stays and is dropped
+                            ' keyword on the image that is in arrKeywords stays unless unchecked, and is dropped
                             ' from arrKeywords so it is not added again; one that is not in
                             ' arrKeywords is removed from the image.
                             For count As Integer = (mySelectImg.Meta.Keywords.Count - 1) To 0 Step -1
                                 deletekw = CType(mySelectImg.Meta.Keywords.Object(count), imageDB.Keyword)
                                 If Not arrKeywords Is Nothing AndAlso arrKeywords.ContainsKey(deletekw.KeywordName) Then       ' Image has keyword, but it is already known, so it does not need to be added
+                                    Dim keptkw As imageDB.Keyword = arrKeywords.Item(deletekw.KeywordName)
+                                    If (keptkw.Checked = CheckState.Unchecked) Then
+                                        mySelectImg.Meta.Keywords.Remove(deletekw)
+                                        deletekw.Save()
+                                        bimageChange = True
+                                    End If
                                     arrKeywords.Remove(deletekw.KeywordName)
                                 Else            'this is a keyword to delete
                                     If Not arrKeywords Is Nothing Then
@@ -391,6 +400,12 @@ Partial Friend Class frmMain
                             For count As Integer = (mySelectImg.Meta.Categories.Count - 1) To 0 Step -1
                                 deletecat = CType(mySelectImg.Meta.Categories.Object(count), imageDB.Category)
                                 If Not arrCategories Is Nothing AndAlso arrCategories.ContainsKey(deletecat.FullPath) Then       ' Image has Category, but it is already known, so it does not need to be added
+                                    Dim keptcat As imageDB.Category = arrCategories.Item(deletecat.FullPath)
+                                    If (keptcat.Checked = CheckState.Unchecked) Then
+                                        mySelectImg.Meta.Categories.Remove(deletecat)
+                                        deletecat.Save()
+                                        bimageChange = True
+                                    End If
                                     arrCategories.Remove(deletecat.FullPath)
                                 Else        'This is a cat to delete
                                     If Not arrCategories Is Nothing Then
@@ -481,10 +496,9 @@ Partial Friend Class frmMain
                         Finally
                         End Try
                     Else
-                        ' On this path MetaSave runs only for keyword or category changes. A
-                        ' caption-only edit reaches the database only through the file-write
-                        ' path above.
-                        If (bUpdateCategoryChanged OrElse bUpdateKeywordsChanged) AndAlso bimageChange Then
+                        ' On this path MetaSave runs for any change to this image, so the
+                        ' database is updated even when the file is not written.
+                        If bimageChange Then
                             mySelectImg.MetaSave(True)
                         End If
                     End If
@@ -497,6 +511,9 @@ Partial Friend Class frmMain
                 ' the next focus loss.
                 If Not (g Is Nothing) Then
                     g.Dispose()
+                End If
+                If Not (f Is Nothing) Then
+                    f.Dispose()
                 End If
                 Cursor.Current = Cursors.Default
                 treeKeywords.Edited = False
@@ -609,7 +626,7 @@ Partial Friend Class frmMain
         Try
             DP.DPDB.ImportKeywords()
         Catch ex As Exception
-
+            dpEx(ex, "Failure importing keywords", True)
         Finally
             'refresh tree
             treeKeywords.RefreshTree(False)

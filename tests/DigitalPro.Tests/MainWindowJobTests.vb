@@ -248,4 +248,21 @@ Public Class MainWindowJobTests
         again.Dispose()
     End Sub
 
+    ' A caption typed in the light table's box reaches the catalog also with IPTC sync off, when no file is written.
+    <Fact>
+    Public Sub LightTableCaptionIsSavedWithoutIPTCSync()
+        Dim sFile As String = Path.Combine(ShowShoot(), "Blue.jpg")
+        resCode.fMain.pubImages.SelectCells(0, 1)
+        Dim bSync As Boolean = DP.dpAppSettings.bIPTCSync
+        DP.dpAppSettings.bIPTCSync = False
+        Try
+            resCode.fMain.cLightTable.editCaption.EditValue = "Heron at dawn"
+            resCode.fMain.SaveChanges()
+        Finally
+            DP.dpAppSettings.bIPTCSync = bSync
+        End Try
+        Dim image = New Session(XpoDefault.DataLayer).FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sFile))
+        Assert.Equal("Heron at dawn", image.IPTC.Caption)
+    End Sub
+
 End Class
