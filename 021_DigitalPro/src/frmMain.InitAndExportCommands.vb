@@ -554,12 +554,11 @@ Partial Class frmMain
         Dim barNum As DevExpress.XtraBars.BarEditItem = sender
         Try
             resCode.fMain.Cursor = Cursors.WaitCursor
-            ' For a date picked at midnight, the search runs from 00:00:01 that day to 00:00:01
+            ' For a date picked at midnight, the search runs from 00:00:00 that day to 00:00:00
             ' the next day. The two flags passed below decide whether each end of the range is
             ' included.
-            Dim startDate As Date = CDate(barNum.EditValue).AddSeconds(1)
+            Dim startDate As Date = CDate(barNum.EditValue)
             Dim endDate As Date = CDate(barNum.EditValue).AddDays(1)
-            endDate = endDate.AddSeconds(1)
             Dim imagesFound As XPCollection
             imagesFound = ImageFind.FindByDateRange(pubImages.imageCollection, startDate, True, endDate, False)
             resCode.fMain.Cursor = Cursors.Default

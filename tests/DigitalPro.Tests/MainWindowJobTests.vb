@@ -265,4 +265,20 @@ Public Class MainWindowJobTests
         Assert.Equal("Heron at dawn", image.IPTC.Caption)
     End Sub
 
+    ' Find by Date on a day shows the image taken at its midnight, and not the one taken at the next midnight.
+    <Fact>
+    Public Sub FindByDateShowsTheImagesOfThatDay()
+        Dim sShoot As String = ShowShoot()
+        Dim sBlue As String = Path.Combine(sShoot, "Blue.jpg"), sRed As String = Path.Combine(sShoot, "Red.jpg")
+        Dim session As Session = DP.DPDB.dbSession
+        Dim blue = session.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sBlue))
+        Dim red = session.FindObject(Of imageDB.ImageMetaData)(New BinaryOperator("FullPath", sRed))
+        blue.CaptureDate = #5/17/2010# : blue.Save()
+        red.CaptureDate = #5/18/2010# : red.Save()
+        resCode.fMain.pubImages.imageCollection = New XPCollection(session, GetType(imageDB.ImageMetaData), New GroupOperator(GroupOperatorType.Or, New BinaryOperator("FullPath", sBlue), New BinaryOperator("FullPath", sRed)))
+        resCode.fMain.btnFindByDate.EditValue = #5/17/2010#
+        Pump(1000)
+        Assert.Equal({sBlue}, resCode.fMain.pubImages.ImgCollection.Select(Function(i) i.sFullPath))
+    End Sub
+
 End Class
