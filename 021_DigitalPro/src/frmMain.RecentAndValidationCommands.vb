@@ -54,7 +54,7 @@ Partial Friend Class frmMain
             End If
 
             ' An image with no metadata is placed after one that has it.
-            If lClass1.Meta Is Nothing Then Return 1
+            If lClass1.Meta Is Nothing Then Return If(lClass2.Meta Is Nothing, 0, 1)
             If lClass2.Meta Is Nothing Then Return -1
 
             ' A later capture date makes x greater, which gives the ascending order.
