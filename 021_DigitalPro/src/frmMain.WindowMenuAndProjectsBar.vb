@@ -331,7 +331,7 @@ Partial Class frmMain
                                             "made when loading your digital film cards. Is it okay to delete backup folder: " & _
                                             folder.Name & ". You can change the interval in Tools->Options. " & _
                                             "Set it to 0 to turn off automatic deletion.", _
-                                            "DigitalPro Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNo, _
+                                            "DigitalPro Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNoCancel, _
                                             MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                                         If answer = DialogResult.Yes Then
                                             Try
