@@ -163,9 +163,13 @@ Partial Friend Class frmMain
         If IsInitializingDP Then Exit Sub
 
         Try
-            If comImagePreview.Image.Width <= 0 Then DevExpress.XtraEditors.XtraMessageBox.Show("Please show an image in the preview window first.")
+            If comImagePreview.Image.Width <= 0 Then
+                DevExpress.XtraEditors.XtraMessageBox.Show("Please show an image in the preview window first.")
+                Exit Sub
+            End If
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Please show an image in the preview window first.")
+            Exit Sub
         End Try
 
         ' The table sends 0–41 to 0, keeps 42–225 unchanged and sends 226–255 to 255. So 30
@@ -410,6 +414,7 @@ Partial Friend Class frmMain
                 If ResizeDlg.bShow Then
                     If ResizeDlg.ShowDialog(Me) = DialogResult.Cancel Then contin = False
                 End If
+                ResizeDlg.Dispose()
             End If
 
             If contin Then pubImages.DisplayPriority(False)
