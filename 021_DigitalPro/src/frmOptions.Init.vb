@@ -27,7 +27,7 @@ Partial Friend Class frmOptions
         Try
 
             Dim objtab As TabPage
-            For Each objtab In tbsOptions.TabPages
+            For Each objtab In tbsOptions.TabPages.Cast(Of TabPage).ToArray
                 ' CStr(Nothing) is "", so pages with no Tag count as ordinary and are shown. Only
                 ' tags exactly equal to "TEST" or "NEF" are hidden and disabled.
                 If CStr(objtab.Tag) <> "TEST" AndAlso CStr(objtab.Tag) <> "NEF" Then
@@ -35,7 +35,7 @@ Partial Friend Class frmOptions
                     objtab.Visible = True
                 Else
                     objtab.Enabled = False
-                    objtab.Visible = False
+                    tbsOptions.TabPages.Remove(objtab)
                 End If
             Next
 
