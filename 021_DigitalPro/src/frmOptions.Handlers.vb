@@ -132,7 +132,7 @@ Partial Friend Class frmOptions
 
         Try
             bInCall = True
-            Dim pr As imageDB.Priority = priorities(ind)
+            Dim pr As imageDB.Priority = TryCast(gridPriorities.GetRow(ind), imageDB.Priority)
             If Not pr Is Nothing Then
                 ' Commits the open editor's value into the bound Priority object before Save, so
                 ' the value just typed is the one written.
@@ -191,8 +191,7 @@ Partial Friend Class frmOptions
     ' simple button button press
     Private Sub editSplashImage_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles editSplashImage.ButtonClick
         Try
-            XtraMessageBox.Show("used to select based on button index!")
-            Select Case 0
+            Select Case e.Button.Index
                 Case 0
                     Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog
                     openFileDialog1.Filter = "Image Files|*.*;*.jpg;*.tif"
@@ -324,7 +323,7 @@ Partial Friend Class frmOptions
     Private Sub btnLTFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLTFont.Click
 
         Dim fd As New FontDialog
-        fd.ShowDialog(Me)
+        If fd.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         If fd.Font Is Nothing = False Then dpAppSettings.LTFont = fd.Font
 
