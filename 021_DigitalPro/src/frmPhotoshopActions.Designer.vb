@@ -74,7 +74,7 @@ Partial Class frmPhotoshopActions
         '
         'btnHelp
         '
-        Me.btnHelp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnHelp.DialogResult = System.Windows.Forms.DialogResult.None
         Me.btnHelp.Location = New System.Drawing.Point(243, 94)
         Me.btnHelp.Name = "btnHelp"
         Me.btnHelp.Size = New System.Drawing.Size(75, 23)
