@@ -47,9 +47,10 @@ Public Class frmPhotoshopActions
         For Each subAction As PSUtil.PS.ActionData In gotActions(i).Children
             cmbActions.Properties.Items.Add(subAction.Name)
         Next
-        ' This raises cmbActions_SelectedIndexChanged, so SelectedAction gets the first action
-        ' without user input.
+        ' This raises cmbActions_SelectedIndexChanged only when the shown action changes, so
+        ' SelectedAction is read back here: the first action, or "" for a set without actions.
         cmbActions.SelectedIndex = 0
+        SelectedAction = CStr(cmbActions.SelectedItem)
         cmbActions.Refresh()
 
     End Sub
