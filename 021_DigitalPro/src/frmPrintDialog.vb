@@ -16,6 +16,7 @@ Friend Class frmPrintDialog
     Private bAutoMargin As Boolean
     Private pPrintTemplate As clContactSheet.PrintTemplate
     Private PrintTemplateArray() As clContactSheet.PrintTemplate
+    Private TemplateIndexMap As New System.Collections.Generic.List(Of Integer)
     Private Const DP_PRINT_OPTIONS_IMAGE_NAME As Short = 0
     Private Const DP_PRINT_OPTIONS_IMAGE_DESCRIPTION As Short = 1
     Private Const DP_PRINT_OPTIONS_HEADER As Short = 2
@@ -51,6 +52,7 @@ Friend Class frmPrintDialog
             For Ind = LBound(PrintTemplateArray) To UBound(PrintTemplateArray)
                 If Not (PrintTemplateArray(Ind).Description Is Nothing) Then
                     lstTemplates.Items.Add(PrintTemplateArray(Ind).Description)
+                    TemplateIndexMap.Add(Ind)
                 End If
             Next Ind
             sDefaultPrinter = DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "Settings", "last_printer", "")
@@ -87,9 +89,8 @@ Friend Class frmPrintDialog
         If lstTemplates.SelectedIndex = -1 Then
             lstTemplates.SelectedIndex = 0
         End If
-        ' The list index is used directly as the array index, so list items and array entries must
-        ' stay in the same order.
-        printTemplate = PrintTemplateArray(lstTemplates.SelectedIndex)
+        ' The list index is mapped to the array index through TemplateIndexMap.
+        printTemplate = PrintTemplateArray(TemplateIndexMap(lstTemplates.SelectedIndex))
         If printTemplate.PrintPageTitle Then
             chkPrintHeaderFooter.CheckState = System.Windows.Forms.CheckState.Checked
         Else
@@ -119,7 +120,7 @@ Friend Class frmPrintDialog
         If lstTemplates.SelectedIndex = -1 Then
             If lstTemplates.Items.Count > 0 Then
                 lstTemplates.SelectedIndex = 0
-                printTemplate = PrintTemplateArray(lstTemplates.SelectedIndex)
+                printTemplate = PrintTemplateArray(TemplateIndexMap(lstTemplates.SelectedIndex))
             Else
                 DP.dpError("Unable to find any print templates!")
                 Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -127,25 +128,18 @@ Friend Class frmPrintDialog
             End If
         Else
             If lstTemplates.Items.Count > 0 Then
-                printTemplate = PrintTemplateArray(lstTemplates.SelectedIndex)
+                printTemplate = PrintTemplateArray(TemplateIndexMap(lstTemplates.SelectedIndex))
             Else
                 DP.dpError("Unable to find any print templates!")
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 Exit Sub
             End If
         End If
-        ' Any state other than Unchecked, including Indeterminate, switches a flag on. Flags are
-        ' only ever set to True here, so an unchecked box leaves whatever value the template
-        ' already holds.
-        If Not (chkPrintHeaderFooter.CheckState = System.Windows.Forms.CheckState.Unchecked) Then
-            printTemplate.bHeader = True
-        End If
-        If Not (chkPrintImageNames.CheckState = System.Windows.Forms.CheckState.Unchecked) Then
-            printTemplate.bImageNames = True
-        End If
-        If Not (chkPrintImageDescription.CheckState = System.Windows.Forms.CheckState.Unchecked) Then
-            printTemplate.bImageDescription = True
-        End If
+        ' Any state other than Unchecked, including Indeterminate, switches a flag on. An
+        ' unchecked box switches the flag off.
+        printTemplate.bHeader = Not (chkPrintHeaderFooter.CheckState = System.Windows.Forms.CheckState.Unchecked)
+        printTemplate.bImageNames = Not (chkPrintImageNames.CheckState = System.Windows.Forms.CheckState.Unchecked)
+        printTemplate.bImageDescription = Not (chkPrintImageDescription.CheckState = System.Windows.Forms.CheckState.Unchecked)
 
         pInfo.outputType = "Printer"
 

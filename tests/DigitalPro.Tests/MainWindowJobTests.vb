@@ -281,4 +281,32 @@ Public Class MainWindowJobTests
         Assert.Equal({sBlue}, resCode.fMain.pubImages.ImgCollection.Select(Function(i) i.sFullPath))
     End Sub
 
+    ' File > Print on the selected image, its name unticked and then ticked: the proof sheet shows the name only when
+    ' ticked.
+    <Fact>
+    Public Sub ProofSheetShowsTheImageNameOnlyWhenTicked()
+        LicenceAndImageTests.CopyTemplates()
+        ShowShoot()
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        Dim dlg As New frmPrintDialog
+        dlg.Show()
+        dlg.InitPrint()
+        Dim sText As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".txt")
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.OfType(Of DevExpress.XtraPrinting.Preview.PrintPreviewFormExBase).ToList
+                                   f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        For Each bTicked As Boolean In {False, True}
+            dlg.chkPrintImageNames.Checked = bTicked
+            dlg.OKButton.PerformClick()
+            dlg.ps.ExportToText(sText)
+            Assert.Equal(bTicked, File.ReadAllText(sText).Contains("Blue.jpg"))
+        Next
+        t.Dispose()
+        dlg.Dispose()
+    End Sub
+
 End Class
