@@ -22,12 +22,12 @@ Friend Class frmPrintReport
         Dim ctr As Integer = 0
         If Not dtFrom Is Nothing Then
             ctr = ctr + 1
-            ReDim Preserve crit(ctr)
+            ReDim Preserve crit(ctr - 1)
             crit(ctr - 1) = dtFrom
         End If
         If Not dtTo Is Nothing Then
             ctr = ctr + 1
-            ReDim Preserve crit(ctr)
+            ReDim Preserve crit(ctr - 1)
             crit(ctr - 1) = dtTo
         End If
 
