@@ -319,7 +319,9 @@ Friend Class frmReport
             dpImaging.BitmapSizeToFit(Me.tmpBox, rPictureBox.Width, rPictureBox.Height, False, True, dpImaging.imageType.dp_image_half, "") 'resize bitmap to fit
             Me.rPictureBox.Image = Me.tmpBox.Image.ToBitmap
         Else
-            Me.rPictureBox.Image = New Atalasoft.Imaging.AtalaImage(100, 100, Atalasoft.Imaging.PixelFormat.Pixel24bppBgr, Color.Transparent).ToBitmap
+            Using blankImage As New Atalasoft.Imaging.AtalaImage(100, 100, Atalasoft.Imaging.PixelFormat.Pixel24bppBgr, Color.Transparent)
+                Me.rPictureBox.Image = blankImage.ToBitmap
+            End Using
         End If
     End Sub
     Private Sub rShootingData_BeforePrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles rShootingData.BeforePrint
