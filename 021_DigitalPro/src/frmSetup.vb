@@ -126,10 +126,10 @@ Friend Class frmSetup
             If DPUtil.Files.DirectoryPathOkay(DPUtil.FC.Location) Then
                 .SelectedPath = DPUtil.FC.Location
             End If
-            ' ShowDialog's result is not checked. On cancel, SelectedPath keeps its preset, so an
-            ' existing current location is simply applied again.
-            .ShowDialog()
-            If System.IO.Directory.Exists(.SelectedPath) Then
+            ' On cancel, nothing is changed.
+            If .ShowDialog() <> DialogResult.OK Then
+                ' no folder chosen
+            ElseIf System.IO.Directory.Exists(.SelectedPath) Then
                 DPUtil.FC.Location = .SelectedPath
                 lblImageFolder.Text = .SelectedPath
             Else
@@ -196,6 +196,7 @@ Friend Class frmSetup
         End If
         ' For example, parent "D:\Pictures" and name "Photos" give "D:\Pictures\Photos".
         ' CreateDirectory leaves folders that already exist untouched.
+        Try
         ImageRoot = IO.Path.Combine(lblParentFolder.Text, strFolderName)
 
         'might as well create a root folder too...
@@ -209,12 +210,17 @@ Friend Class frmSetup
         If chkFolderReptiles.Checked Then Directory.CreateDirectory(IO.Path.Combine(ImageRoot, "Reptiles"))
         If chkFolderPlants.Checked Then Directory.CreateDirectory(IO.Path.Combine(ImageRoot, "Plants"))
         DPUtil.FC.Location = ImageRoot
+        Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show("Could not create image folder: " & strFolderName & vbCrLf & ex.Message)
+            e.Cancel = True
+        End Try
     End Sub
     Private Sub btnParentFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnParentFolder.Click
         Dim s As New FolderBrowserDialog()
         s.Description = "Choose parent folder in which you would like your image folder created."
-        s.ShowDialog()
-        If Directory.Exists(s.SelectedPath) Then
+        If s.ShowDialog() <> DialogResult.OK Then
+            s.Dispose()
+        ElseIf Directory.Exists(s.SelectedPath) Then
             lblParentFolder.Text = s.SelectedPath
             s.Dispose()
         Else
