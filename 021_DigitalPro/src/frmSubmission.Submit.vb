@@ -504,6 +504,8 @@ Partial Friend Class frmSubmission
 		
 		If SubmissionTemplateArray(i).bUsePhotoshop Then
 			Me.chkUsePhotoshop.CheckState = System.Windows.Forms.CheckState.Checked
+		Else
+			Me.chkUsePhotoshop.CheckState = System.Windows.Forms.CheckState.Unchecked
 		End If
 		lblPhotoshopAction.Text = SubmissionTemplateArray(i).PSRunActionSet & ", " & SubmissionTemplateArray(i).PSRunAction
 		If SubmissionTemplateArray(i).bDoPhotoshopAction Then
@@ -597,7 +599,7 @@ Partial Friend Class frmSubmission
 		' hold.
 		If Val(Me.txtSharpenAmount.Text) > 0 Then
 			GetSubmissionOld.lSharpenAmount = CInt(Val(Me.txtSharpenAmount.Text))
-			GetSubmissionOld.fSharpenRadius = CInt(Val(Me.txtSharpenRadius.Text))
+			GetSubmissionOld.fSharpenRadius = Val(Me.txtSharpenRadius.Text)
 			GetSubmissionOld.lSharpenThreshhold = CInt(Val(Me.txtSharpenThreshhold.Text))
 		Else
 			GetSubmissionOld.lSharpenAmount = 0
