@@ -82,6 +82,7 @@ Partial Friend Class frmSubmission
                 End With
             End If
         End With
+        ofrmWebGallery.Dispose()
     End Sub
 
     Private Sub frmSubmission_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -123,7 +124,7 @@ Partial Friend Class frmSubmission
                 .Color = p_WatermarkFontColor
                 .FontMustExist = True
                 If Not (p_WatermarkFont Is Nothing) Then
-                    lblWatermarkFont.Font = p_WatermarkFont
+                    .Font = p_WatermarkFont
                 End If
                 ' The stored font and colour change only on OK, so cancelling keeps the previous
                 ' choice.
@@ -187,6 +188,7 @@ Partial Friend Class frmSubmission
                 psRunActionSet = ofrmPhotoshopActions.SelectedActionSet
                 psRunAction = ofrmPhotoshopActions.SelectedAction
             End If
+            ofrmPhotoshopActions.Dispose()
         Catch ex As Exception
             dpEx(ex, "Failed to get Photoshop Action List", True)
         End Try
