@@ -300,8 +300,10 @@ Friend Class frmTravel
                 If rResult = System.Windows.Forms.DialogResult.Yes Then
                     'Ok, set the new Server location and disable ability to rename.
                     If System.IO.Directory.Exists(readFolder("Server")) = True Then
-                        DigitalPro.dpUtil.FC.Location = readFolder("Server")
+                        pServerFolder = readFolder("Server")
+                        DigitalPro.dpUtil.FC.Location = pServerFolder
                         resCode.fMain.SetFilingLocation(readFolder("Server"))
+                        pFCFolder = pServerFolder
                         lblFCServer.Visible = True
                         lblFCNotebook.Visible = False
                     Else
