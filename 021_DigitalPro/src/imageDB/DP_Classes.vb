@@ -478,24 +478,33 @@ Friend Class Priority
         End Sub
 #Region " Search pre-built queries "
         ''' <summary>
-        ''' Shared initializers run once, when the Search class is first used, so the cut-off is
-        ''' fixed at that moment and does not move while the program runs. For example, first use at
-        ''' 10:00 makes "Today" mean CaptureDate from 10:00 the day before, for the whole session.
-        ''' The window is the last 24 hours, not the calendar day.
+        ''' Each cut-off is worked out from Now whenever the query is read, so it moves with the
+        ''' clock. For example, a run at 10:00 makes "Today" mean CaptureDate from 10:00 the day
+        ''' before. The window is the last 24 hours, not the calendar day.
         ''' </summary>
-        Private Shared DB_QUERY_TODAY As String = _
-        "[CaptureDate] >= #" & CStr(Now().Subtract(New TimeSpan(1, 0, 0, 0))) & "#"
-        Private Shared DB_QUERY_THIS_WEEK As String = _
-        "[CaptureDate] >= #" & CStr(Now().Subtract(New TimeSpan(7, 0, 0, 0))) & "#"
+        Private Shared ReadOnly Property DB_QUERY_TODAY() As String
+            Get
+                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(1, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
+            End Get
+        End Property
+        Private Shared ReadOnly Property DB_QUERY_THIS_WEEK() As String
+            Get
+                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(7, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
+            End Get
+        End Property
         ''' <summary>
-        ''' "This Month" is a fixed 31 days back from that same moment, whatever the length of the
-        ''' current month.
+        ''' "This Month" is a fixed 31 days back from the moment the query is read, whatever the
+        ''' length of the current month.
         ''' </summary>
-        Private Shared DB_QUERY_THIS_MONTH As String = _
-        "[CaptureDate] >= #" & CStr(Now().Subtract(New TimeSpan(31, 0, 0, 0))) & "#"
+        Private Shared ReadOnly Property DB_QUERY_THIS_MONTH() As String
+            Get
+                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(31, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
+            End Get
+        End Property
 #End Region
         Friend Overloads Function Execute() As XPCollection
             Dim coll As XPCollection = Nothing
+            Dim sQuery As String = Query
             ' A stored Query always wins over the built-in names. Only a Query that is Nothing or
             ' empty falls back to Name.
             If Not Query Is Nothing AndAlso Not Query = "" Then
@@ -503,14 +512,14 @@ Friend Class Priority
                 ' Name is the key of this table, so each built-in name can exist at most once.
                 Select Case Name
                     Case "Today"
-                        ' The built-in text is written into the Query field itself. If this Search
-                        ' is saved afterwards, the cut-off date is stored with it, and later runs
-                        ' use that stored date instead of the name lookup.
-                        Query = DB_QUERY_TODAY
+                        ' The built-in text is kept in a local and not in the Query field, so
+                        ' saving this Search stores no cut-off date, and later runs use the name
+                        ' lookup again.
+                        sQuery = DB_QUERY_TODAY
                     Case "This Week"
-                        Query = DB_QUERY_THIS_WEEK
+                        sQuery = DB_QUERY_THIS_WEEK
                     Case "This Month"
-                        Query = DB_QUERY_THIS_MONTH
+                        sQuery = DB_QUERY_THIS_MONTH
                     Case Else
                         ' Any other name with no Query gives Nothing, the same result as a parse
                         ' failure, so callers must test the result.
@@ -521,13 +530,13 @@ Friend Class Priority
 
             Dim xoCriteria As DevExpress.Data.Filtering.CriteriaOperator
             Try
-                xoCriteria = DevExpress.Data.Filtering.CriteriaOperator.Parse(Query)
+                xoCriteria = DevExpress.Data.Filtering.CriteriaOperator.Parse(sQuery)
                 ' No session is passed, so the collection uses XPO's default session rather than
                 ' this object's Session.
                 coll = New XPCollection(GetType(ImageMetaData), xoCriteria)
             Catch E As Exception
                 ' Parse errors are logged and swallowed here, and nothing is thrown to the caller.
-                dpEx(E, "Failed to parse Criteria: " & Query, False)
+                dpEx(E, "Failed to parse Criteria: " & sQuery, False)
                 Return Nothing
             End Try
             Return coll
