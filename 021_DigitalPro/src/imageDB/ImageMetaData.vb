@@ -647,7 +647,7 @@ HasEXIF:
         End Function
 
         Friend Function WriteToFile(ByVal bBatch As Boolean, ByVal bSync As Boolean) As Boolean
-            exifCode.WriteMetaDataToFile(Me, bBatch, bSync)
+            Return exifCode.WriteMetaDataToFile(Me, bBatch, bSync)
         End Function
 
         ''' <summary>
@@ -811,7 +811,7 @@ HasEXIF:
         Friend Sub RemoveKeyword(ByRef cKeyword As Keyword, Optional ByVal bWrite As Boolean = True, Optional ByVal bSave As Boolean = True)
             ' Matches by KeywordName, not by FullPath as AddKeywordByName does. Each match is
             ' saved and the file rewritten.
-            For Each pKey As Keyword In Keywords
+            For Each pKey As Keyword In New System.Collections.ArrayList(Keywords)
                 If pKey.KeywordName = cKeyword.KeywordName Then
                     Keywords.Remove(DPDB.ThreadSafe(pKey, False))
                     If bSave Then
@@ -903,13 +903,14 @@ HasEXIF:
         ' This function will write all the keywords associated with an image to the image
         ' metadata
         Private Sub UpdateKeywordsInImage(ByVal tKeyword As Keyword)
-            Dim iExif As DPEXIFLib.DPEXIFCtrl
+            Dim iExif As DPEXIFLib.DPEXIFCtrl = Nothing
             Try
                 iExif = New DPEXIFLib.DPEXIFCtrlClass()
                 Dim bOpened As Integer
                 bOpened = iExif.Open(FullPath)
                 If bOpened = 0 Then
                     dpLog("Unable to open image: " & FullPath & " for changing keywords.", "", False)
+                    Exit Sub
                 End If
                 ' All of this record's keywords are written, so after a removal the removed
                 ' keyword drops out of the file.
@@ -917,6 +918,11 @@ HasEXIF:
                 exifCode.IPTCSaveFile(iExif, FullPath)
             Catch ex As Exception
                 DPEx(ex, "Failed to update Keywords in image: " & FullPath, False)
+            Finally
+                If Not iExif Is Nothing Then
+                    iExif.Close()
+                    FreeCOM(iExif)
+                End If
             End Try
         End Sub
 
