@@ -38,9 +38,9 @@ Public MustInherit Class DPBaseObject
         Try
             ' Assignments made while the record loads do not mark it dirty.
             If Not IsLoading Then
-                ' Is compares references, so boxed value types that are equal still count as a
-                ' change.
-                If Not oldV Is newV Then mvar_IsDirty = True
+                ' Equals compares values, so boxed value types or strings that are equal do not
+                ' count as a change.
+                If Not Object.Equals(oldV, newV) Then mvar_IsDirty = True
             End If
             MyBase.OnChanged(propName, oldV, newV)
         Catch ex As Exception
