@@ -13,18 +13,17 @@ Class ImageFind
     ''to be the general purpose filters that would appear often and are easy to setup.
 
     Shared Function FindDateToday(ByVal fromCollection As XPCollection) As XPCollection
-        Return FindByDateRange(fromCollection, New Date(Now.Year, Now.Month, Now.Day), True, New Date(Now.Year, Now.Month, Now.Day), True)
+        Return FindByDateRange(fromCollection, New Date(Now.Year, Now.Month, Now.Day), True, New Date(Now.Year, Now.Month, Now.Day).AddDays(1), False)
     End Function
     Shared Function FindDateYesterday(ByVal fromCollection As XPCollection) As XPCollection
         Dim StartDate As DateTime
         Dim EndDate As DateTime
 
-        ' This is exactly 24 hours before now, keeping the current time of day. Both bounds are
-        ' that same instant.
-        StartDate = New Date(Now.Ticks).AddDays(-1)
-        EndDate = StartDate
+        ' This runs from midnight yesterday up to, but not including, midnight today.
+        StartDate = New Date(Now.Year, Now.Month, Now.Day).AddDays(-1)
+        EndDate = StartDate.AddDays(1)
 
-        Return FindByDateRange(fromCollection, StartDate, True, EndDate, True)
+        Return FindByDateRange(fromCollection, StartDate, True, EndDate, False)
     End Function
     Shared Function FindDateThisWeek(ByVal fromCollection As XPCollection) As XPCollection
         Dim StartDate As DateTime
@@ -89,9 +88,8 @@ Class ImageFind
         Dim EndDate As DateTime
 
         EndDate = New Date(Now.Ticks)
-        ' Stepping back DayOfYear days lands on the last day of the previous year at the current
-        ' time. For example, Feb 3 at 10:00 has DayOfYear 34, which gives Dec 31 at 10:00.
-        StartDate = EndDate.AddDays(-1 * EndDate.DayOfYear)
+        ' The start is midnight on Jan 1 of the current year.
+        StartDate = New Date(EndDate.Year, 1, 1)
         EndDate = EndDate
 
         Return FindByDateRange(fromCollection, StartDate, True, EndDate, True)
@@ -102,12 +100,12 @@ Class ImageFind
         Dim EndDate As DateTime
 
         EndDate = New Date(Now.Ticks)
-        ' Both bounds keep the current time of day. The end is the same Dec 31 instant used by
-        ' FindDateThisYear, and the start is 365 days before it.
-        StartDate = EndDate.AddDays(-1 * (EndDate.DayOfYear + 365))
-        EndDate = EndDate.AddDays(-1 * EndDate.DayOfYear)
+        ' The window runs from midnight Jan 1 of the previous year up to, but not including,
+        ' midnight Jan 1 of the current year.
+        StartDate = New Date(EndDate.Year - 1, 1, 1)
+        EndDate = New Date(EndDate.Year, 1, 1)
 
-        Return FindByDateRange(fromCollection, StartDate, True, EndDate, True)
+        Return FindByDateRange(fromCollection, StartDate, True, EndDate, False)
     End Function
 
     Shared Function FindDateByImage(ByVal fromCollection As XPCollection, ByVal eData As imageDB.ImageMetaData, ByVal Tolerance As System.TimeSpan) As XPCollection
