@@ -148,26 +148,26 @@ Public Module offlineCode
                             'If user didn't resize image then do so otherwise it stays out to file at current scale
                             If al.Image.Width = 570 And al.Image.Height = 375 Then
                             Else
-                                ' Shrinks only when both sides exceed the preview size; with a 640
-                                ' x 480 preview, a 1000 x 400 image is saved at its loaded size.
-                                If (dpImaging.lWidth < al.Image.Width) AndAlso (dpImaging.lHeight < al.Image.Height) Then
+                                ' Shrinks when either side exceeds the preview size; with a 640
+                                ' x 480 preview, a 1000 x 400 image is reduced as well.
+                                If (dpImaging.lWidth < al.Image.Width) OrElse (dpImaging.lHeight < al.Image.Height) Then
                                     dpImaging.BackPreviewSize(al, dpImaging.lWidth, dpImaging.lHeight, False)
                                 End If
                             End If
 
                             Try
 
-                                ' Runs before al.Save writes the proxy, so the record is handed
-                                ' sProxyFile before that file is written.
-                                Dim AorigImage As DigitalPro.imageDB.ImageMetaData = DP.DPDB.findOriginalImage(myImage)
-                                If AorigImage IsNot Nothing Then
-                                    AorigImage.MoveTo(sProxyFile, True)
-                                End If
                                 Dim prevjpg As New JpegEncoder(offline_PROXY_QUALITY)
 
                                 ' Must precede al.Save, which writes through this same encoder.
                                 myImage.PreserveMetaData(prevjpg, True, Nothing, 0, False)
                                 al.Save(sProxyFile, prevjpg)
+                                ' Runs after al.Save writes the proxy, so the record is handed
+                                ' sProxyFile only once that file is written.
+                                Dim AorigImage As DigitalPro.imageDB.ImageMetaData = DP.DPDB.findOriginalImage(myImage)
+                                If AorigImage IsNot Nothing Then
+                                    AorigImage.MoveTo(sProxyFile, True)
+                                End If
                                 resCode.fMain.fOffline.lblStatus.Text = "Cataloging: " & myImage.sTitle
                                 ' The loop runs on the UI thread, so the label only repaints when
                                 ' forced here.
