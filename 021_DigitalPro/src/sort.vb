@@ -22,7 +22,7 @@ Class CreateDateComparer
         End If
         ' Directories are never ordered by this comparer. They report equal to every other entry.
         If TypeOf info1 Is IO.DirectoryInfo OrElse TypeOf info2 Is IO.DirectoryInfo Then
-            dpLog("Asked to compare Directories: " & CType(info1, IO.DirectoryInfo).FullName, "")
+            dpLog("Asked to compare Directories: " & CType(If(TypeOf info1 Is IO.DirectoryInfo, info1, info2), IO.DirectoryInfo).FullName, "")
             Return 0
         End If
         ' If we are comparing dates, we use the creation dates
