@@ -655,12 +655,15 @@ Public Module winCode
             ' setting in the user profile and broadcast the change, and a nonzero return means
             ' success.
             If SystemParametersInfo(CSIDL_FONTS, System.Convert.ToUInt16(0), wpFile, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE) <> 0 Then
+                SetWallpaper = True
             Else
                 DP.dpError("Failed to set Wallpaper")
             End If
         Else
             DP.dpError("Setting Wallpaper")
         End If
+        img.Dispose()
+        input.Image.Dispose()
         Windows.Forms.Cursor.Current = Cursors.Arrow
         Exit Function
 err_:
@@ -670,7 +673,7 @@ err_:
     End Function
 
     Public Function getDefaultPath(ByVal sPathType As String) As String
-        Dim result As Int32 = -1
+        Dim result As Int32 = 0
         ' Allocates a 260-character buffer, the usual MAX_PATH length, for the folder path
         ' written by SHGetFolderPath.
         Dim path As New String(" ", 260) 'used to allocate the length of the string
@@ -678,29 +681,30 @@ err_:
         Try
             Select Case sPathType
                 Case "My Documents"
-                    ' Returns immediately, so this result skips the NUL trimming further down.
-                    Call SHGetFolderPath(0, CSIDL_PERSONAL, 1, 0, path)
-                    getDefaultPath = path
-                    Exit Function
+                    ' The NUL trimming further down is applied to this result.
+                    path = New String(" ", 260)
+                    result = SHGetFolderPath(0, CSIDL_PERSONAL, 0, 0, path)
                 Case "Application Data"
-                    ' Returns immediately, so this result also skips the NUL trimming and the
-                    ' AppName suffix added further down.
-                    Call SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 1, 0, path)
-                    getDefaultPath = path
-                    Exit Function
+                    ' The NUL trimming and the AppName suffix further down are applied to
+                    ' this result.
+                    path = New String(" ", 260)
+                    result = SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 0, 0, path)
                 Case Is = "My Pictures"
                     Dim folderResult As Int32 = 0
+                    path = New String(" ", 260)
                     ' The fallback to the common documents folder runs only if the call
                     ' throws, for example when the entry point cannot be found. An error code
                     ' returned by SHGetFolderPath does not trigger it.
                     Try
                         ' A dwFlags value of 1 asks for the folder's default location rather
                         ' than its current location.
-                        folderResult = SHGetFolderPath(1, CSIDL_MYPICTURES, 1, 1, path)
+                        folderResult = SHGetFolderPath(1, CSIDL_MYPICTURES, 0, 1, path)
                     Catch ex As Exception
-                        folderResult = SHGetFolderPath(1, CSIDL_COMMON_DOCUMENTS, 1, 0, path)
+                        folderResult = SHGetFolderPath(1, CSIDL_COMMON_DOCUMENTS, 0, 0, path)
                     End Try
+                    result = folderResult
             End Select
+            Marshal.ThrowExceptionForHR(result)
             Try
                 path = Trim(path)
                 ' Trim removes only spaces, not the NUL that ends the text Windows wrote. For
