@@ -39,7 +39,7 @@ Partial Public Module exifCode
 
             Select Case lCode
 
-                Case 256  'image width
+                Case EXIF_TAG_IMAGEWIDTH  'image width
                     If dpIsDNG(eStruct.FullPath) AndAlso ifd = IFD_Type.IFD_NIKON_JPEG Then
                         If ctlEXIF.GetTagType = DPEXIFLib.ExifTagTye.TAG_SHORT Then  'V856
                             l = exifShort(ctlEXIF, ifd, iWidth, -1)   'iWidth,iHeight
@@ -49,7 +49,7 @@ Partial Public Module exifCode
                             l = exifLong(ctlEXIF, ifd, eStruct.Width)
                         End If
                     End If
-                Case 257   'image height
+                Case EXIF_TAG_IMAGELENGTH   'image height
                     If dpIsDNG(eStruct.FullPath) AndAlso ifd = IFD_Type.IFD_NIKON_JPEG Then
                         If ctlEXIF.GetTagType = DPEXIFLib.ExifTagTye.TAG_SHORT Then  'V856
                             l = exifShort(ctlEXIF, ifd, iHeight, -1)   'iWidth,iHeight
@@ -218,7 +218,7 @@ Partial Public Module exifCode
                     eStruct.EXIF.SerialNumberString = Left(Trim(txtTag28Serial), 32)
 
 
-                Case 27 ' hi speed crop
+                Case EXIF_TAG_NIKON_HI_SPEED_CROP ' hi speed crop
                     Dim iCrop As Short
                     l = exifShort(ctlEXIF, ifd, iCrop, -1)   'iWidth,iHeight
                     eStruct.EXIF.HiSpeedCrop = iCrop '       Camera setting if any
@@ -261,7 +261,7 @@ Partial Public Module exifCode
                     l = exifShort(ctlEXIF, ifd, iISO, -1)
                     eStruct.EXIF.ISO = iISO
 
-                Case 274   'orientation
+                Case EXIF_TAG_ORIENTATION   'orientation
                     Dim iExifOrient As Short
                     l = exifShort(ctlEXIF, ifd, iExifOrient, -1)
                     eStruct.EXIF.Orientation = iExifOrient '       Camera setting if any
@@ -299,11 +299,11 @@ Partial Public Module exifCode
 
                 Case EXIF_TAG_COPYRIGHT
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Copyright)
-                Case 315 'artist
+                Case EXIF_TAG_ARTIST 'artist
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Artist)
-                Case 270 'image description
+                Case EXIF_TAG_DESCRIPTION 'image description
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Description)
-                Case 3 'color mode
+                Case EXIF_TAG_NIKON_COLOR 'color mode
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Color)
                     ExifPrint("Image Color: " & eStruct.EXIF.Color, 0)
                 Case &H1ES 'color space
@@ -312,7 +312,7 @@ Partial Public Module exifCode
                 Case &H90S 'light source
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.LightSource)
                     ExifPrint("Image Lightsource: " & eStruct.EXIF.LightSource, 0)
-                Case 4 'quality
+                Case EXIF_TAG_NIKON_QUALITY 'quality
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Quality)
                     ExifPrint("Image Quality: " & eStruct.EXIF.Quality, 0)
                 Case &H22S 'dlight mode
@@ -321,23 +321,23 @@ Partial Public Module exifCode
                 Case &H81S 'tone comp
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Tone)
                     ExifPrint("Image Tone: " & eStruct.EXIF.Tone, 0)
-                Case 5 'white balance
+                Case EXIF_TAG_NIKON_WB 'white balance
                     l = exifString(ctlEXIF, ifd, WB_)
                     eStruct.EXIF.WB = WB_
                     ExifPrint("Image WB: " & eStruct.EXIF.WB, 0)
-                Case 11 'white balance adjustment
+                Case EXIF_TAG_NIKON_WB_ADJUST 'white balance adjustment
                     l = exifShort(ctlEXIF, ifd, eStruct.EXIF.WBAdj, -1)
                     ExifPrint("Image WB Adjustment: " & Str(eStruct.EXIF.WBAdj), 0)
-                Case 6 'image sharpening
+                Case EXIF_TAG_NIKON_SHARPEN 'image sharpening
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Sharpen)
                     ExifPrint("Image Sharpening: " & eStruct.EXIF.Sharpen, 0)
-                Case 7 'focus mode
+                Case EXIF_TAG_NIKON_FOCUS_MODE 'focus mode
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.FocusMode)
                     ExifPrint("Image focus mode: " & eStruct.EXIF.FocusMode, 0)
-                Case 8 'flash mode
+                Case EXIF_TAG_NIKON_FLASH_MODE 'flash mode
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.FlashMode)
                     ExifPrint("Image flash mode: " & eStruct.EXIF.FlashMode, 0)
-                Case 9 'flash setting
+                Case EXIF_TAG_NIKON_FLASH_SETTING 'flash setting
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.FlashSetting)
                     ExifPrint("Image flash setting: " & eStruct.EXIF.FlashSetting, 0)
 
@@ -348,19 +348,19 @@ Partial Public Module exifCode
                     l = exifAFSensor(ctlEXIF, ifd, eStruct.EXIF.AFPos, eStruct, "AFInfo2")
 
 
-                Case 271 ' camera make
+                Case EXIF_TAG_MAKE ' camera make
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Make)
                     ExifPrint("Camera Make: " & eStruct.EXIF.Make, 0)
-                Case 272  ' camera model
+                Case EXIF_TAG_MODEL  ' camera model
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.Model)
                     ExifPrint("Camera Model: " & eStruct.EXIF.Model, 0)
 
-                Case 282   'x resolution
-                Case 283   'y resolution
-                Case 296   'resolution unit
-                Case 305   'software
+                Case EXIF_TAG_XRES   'x resolution
+                Case EXIF_TAG_YRES   'y resolution
+                Case EXIF_TAG_RESUNIT   'resolution unit
+                Case EXIF_TAG_SOFTWARE   'software
                     l = exifString(ctlEXIF, ifd, eStruct.EXIF.CameraVersion)
-                Case 306   'modification time
+                Case EXIF_TAG_FILEDATE   'modification time
                     ' Tag 306 is not stored. Its text goes only to txtMisc, ending with LF then
                     ' CR.
                     txtMisc = "Tag: " & Str(lCode) & " " & exifOther(ctlEXIF, ifd, lType) & vbLf & vbCr
