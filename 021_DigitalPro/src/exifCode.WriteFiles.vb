@@ -34,7 +34,7 @@ Partial Public Module exifCode
         Dim ext As String
         Dim fname As String = oldEStruct.FullPath
         Dim tempFileName As String
-        Dim orgFileName As String
+        Dim captionedFileName As String
         Dim appMarkers As JpegMarkerCollection
         Dim encoder As ImageEncoder
         Dim newMarker As JpegMarker
@@ -53,8 +53,8 @@ Partial Public Module exifCode
         ' GetTempFileName creates an empty file. The second one is deleted at once so that only
         ' its unique name is kept as the target of CopyJpegWithNewMarkers.
         tempFileName = Path.GetTempFileName()
-        orgFileName = Path.GetTempFileName()
-        File.Delete(orgFileName)
+        captionedFileName = Path.GetTempFileName()
+        File.Delete(captionedFileName)
         Try
             iptcColl = Nothing
 
@@ -84,9 +84,9 @@ Partial Public Module exifCode
                 CType(encoder, JpegEncoder).IptcTags = iptcColl
                 If Not (m_Xmp Is Nothing) Then CType(encoder, JpegEncoder).Xmp = System.Text.Encoding.UTF8.GetBytes(m_Xmp.OuterXml.ToString)
 
-                ' The marked-up JPEG is written to orgFileName, and the temporary copy stays as
+                ' The marked-up JPEG is written to captionedFileName, and the temporary copy stays as
                 ' the source.
-                Try : CType(encoder, JpegEncoder).CopyJpegWithNewMarkers(tempFileName, orgFileName) : Catch ex As Exception : dpEx(ex, "Failed to copy temp file") : Return False : End Try
+                Try : CType(encoder, JpegEncoder).CopyJpegWithNewMarkers(tempFileName, captionedFileName) : Catch ex As Exception : dpEx(ex, "Failed to copy temp file") : Return False : End Try
             Else
                 ' Write PSD Files...
                 If dpIsPSD(fname) Then
@@ -96,10 +96,10 @@ Partial Public Module exifCode
                 End If
             End If
             Try
-            Catch ex As Exception : dpEx(ex, "Failed to save IPTC Tagged Temporary file: " & orgFileName & " for image: " & fname) : dpLog("Error saving IPTC Captioning Data for: " & fname) : Return False : End Try
+            Catch ex As Exception : dpEx(ex, "Failed to save IPTC Tagged Temporary file: " & captionedFileName & " for image: " & fname) : dpLog("Error saving IPTC Captioning Data for: " & fname) : Return False : End Try
 
             imageOrigInfo = New FileInfo(fname)
-            newCaptionedImage = New FileInfo(orgFileName)
+            newCaptionedImage = New FileInfo(captionedFileName)
 
             ' An output shorter than 90% of the original is taken as truncated, and the original
             ' is left untouched. For example, a 10,000,000-byte original needs an output of at
@@ -119,7 +119,7 @@ Partial Public Module exifCode
                 Try
                     Try
                         ' UpdateFileDate runs only after the copy succeeds.
-                        File.Copy(orgFileName, fname, True)
+                        File.Copy(captionedFileName, fname, True)
                         oldEStruct.UpdateFileDate(bSafe)
                     Catch ex As UnauthorizedAccessException
                         ' The user is asked before attributes are cleared. Answering No returns
@@ -130,26 +130,26 @@ Partial Public Module exifCode
                                 ' FileAttributes.Normal clears every attribute, not just
                                 ' read-only.
                                 foInfo.Attributes = FileAttributes.Normal
-                                File.Copy(orgFileName, fname, True)
+                                File.Copy(captionedFileName, fname, True)
                                 oldEStruct.UpdateFileDate(bSafe)
-                                File.SetAttributes(orgFileName, FileAttributes.Normal)
+                                File.SetAttributes(captionedFileName, FileAttributes.Normal)
                             Catch ex1 As Exception
                                 dpError("Failed to reset read-only attributes and write image file: " & fname)
-                                File.SetAttributes(orgFileName, FileAttributes.Normal)
+                                File.SetAttributes(captionedFileName, FileAttributes.Normal)
                                 Return False
                             End Try
 
                         Else
                             Return False
                         End If
-                    Catch ex As Exception : dpEx(ex, "Unable to copy: " & orgFileName & " to: " & fname & "adding IPTC.") : Return False : End Try
+                    Catch ex As Exception : dpEx(ex, "Unable to copy: " & captionedFileName & " to: " & fname & "adding IPTC.") : Return False : End Try
                     Return True
-                Catch ex As Exception : dpError("Writing IPTC info, Captioned image is in: " & orgFileName & ". Original is: " & fname & ". Error is: " & ex.ToString) : Return False
+                Catch ex As Exception : dpError("Writing IPTC info, Captioned image is in: " & captionedFileName & ". Original is: " & fname & ". Error is: " & ex.ToString) : Return False
                 Finally
                     ' This Finally runs on every exit from the copy stage, including the Return
                     ' True, so both temporary files are removed there.
                     If File.Exists(tempFileName) Then File.Delete(tempFileName)
-                    If File.Exists(orgFileName) Then File.Delete(orgFileName)
+                    If File.Exists(captionedFileName) Then File.Delete(captionedFileName)
                 End Try
             End If
         Catch ex As Exception
@@ -157,7 +157,7 @@ Partial Public Module exifCode
             dpEx(ex, "Error writing XMP Data to File")
         Finally
             If File.Exists(tempFileName) Then File.Delete(tempFileName)
-            If File.Exists(orgFileName) Then File.Delete(orgFileName)
+            If File.Exists(captionedFileName) Then File.Delete(captionedFileName)
         End Try
 
     End Function
