@@ -738,10 +738,8 @@ Module ICC
     '----<Summary>----
     Public Function iccJPEGProfile(ByRef estruct As imageDB.ImageMetaData) As String
         Dim iLen  As Integer
-        Dim Sbi   As System.Text.StringBuilder
         Dim sTemp As String
         Dim cProfile As ColorProfile
-        Sbi = New System.Text.StringBuilder(12000)
 
         Try
             ' Any failure here, including a file with no embedded profile, returns "".
