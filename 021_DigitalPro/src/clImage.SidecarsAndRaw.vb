@@ -162,21 +162,13 @@ Partial Public Class clImage
     ''' gives IMG_001.nef.dxo, not IMG_001.dxo.
     ''' </summary>
     Friend Function DXOFilePath() As String
-        Dim sLZNFileName As String
-
-        sLZNFileName = Me.sFullPath & ".dxo"
-
-        Return sLZNFileName
+        Return Me.sFullPath & ".dxo"
     End Function
     ''' <summary>
     ''' Appended to the whole file name as for DXO: IMG_001.nef gives IMG_001.nef.dop.
     ''' </summary>
     Friend Function DOPFilePath() As String
-        Dim sLZNFileName As String
-
-        sLZNFileName = Me.sFullPath & ".dop"
-
-        Return sLZNFileName
+        Return Me.sFullPath & ".dop"
     End Function
 
     Friend Function RSEFilePath() As String
