@@ -26,7 +26,7 @@ Partial Friend Class frmMain
     Private Sub btnLightTableCaption_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnLightTableCaptionApertureShutter.ItemClick, btnLightTableCaptionCamera.ItemClick, btnLightTableCaptionCaptureDate.ItemClick, btnLightTableCaptionCompensation.ItemClick, btnLightTableCaptionDateSize.ItemClick, btnLightTableCaptionTitle.ItemClick
         Dim i As Integer = 0
         Dim value As Boolean
-        If DirectCast(DirectCast(e.Item, DevExpress.XtraBars.BarLargeButtonItem).Down, Boolean) Then
+        If DirectCast(e.Item, DevExpress.XtraBars.BarLargeButtonItem).Down Then
             pubImages.ShowCaption(CStr(e.Item.Tag)) = True
         Else
             pubImages.ShowCaption(CStr(e.Item.Tag)) = False
@@ -52,7 +52,7 @@ Partial Friend Class frmMain
         If IsInitializingDP Then Exit Sub
 
         ' do this show against a picture box here
-        If DirectCast(btnShowHistogram, DevExpress.XtraBars.BarBaseButtonItem).Down Then
+        If btnShowHistogram.Down Then
             Try
                 showHist()
             Catch ex As Exception
@@ -111,7 +111,7 @@ Partial Friend Class frmMain
             fStats = New frmStats
         End If
 
-        If DirectCast(btnStatisticsWindow, DevExpress.XtraBars.BarBaseButtonItem).Down Then
+        If btnStatisticsWindow.Down Then
             fStats.Show()
         Else
             fStats.Hide()
@@ -141,7 +141,7 @@ Partial Friend Class frmMain
         If IsInitializingDP Then Exit Sub
 
         pubImages.ClearSelected()
-        If Not DirectCast(btnEditMooseMode, BarBaseButtonItem).Down Then
+        If Not btnEditMooseMode.Down Then
             resCode.fMain.cLightTable.ImgList.MooseMode = False
             resCode.fMain.Cursor = Cursors.Default
         Else
@@ -191,7 +191,7 @@ Partial Friend Class frmMain
         Static fv As AtalaImage
 
         Try
-            If Not DirectCast(resCode.fMain.btnShowPreviewwithonly4stopsofLight, BarBaseButtonItem).Down Then
+            If Not resCode.fMain.btnShowPreviewwithonly4stopsofLight.Down Then
                 If fv IsNot Nothing Then
                     comImagePreview.Image = fv
                     comImagePreview.Refresh()
@@ -408,7 +408,7 @@ Partial Friend Class frmMain
         Dim ResizeDlg As frmWarning
         Dim contin As Boolean = True
 
-        If DirectCast(btnShowMarked, DevExpress.XtraBars.BarBaseButtonItem).Down Then
+        If btnShowMarked.Down Then
             ResizeDlg = New frmWarning("ShowOnlyTagged")
             If Not ResizeDlg Is Nothing Then
                 If ResizeDlg.bShow Then
