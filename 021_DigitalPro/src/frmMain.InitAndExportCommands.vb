@@ -52,15 +52,15 @@ Partial Class frmMain
 
         '================================================================= Call a few basic initialization routines
         Try
-            Dim Foo As IntPtr
+            Dim viewerHandle As IntPtr
 
             ' The invisible form is created only once, so calling Init again keeps the existing
             ' instance.
             If fInvisible Is Nothing Then
                 fInvisible = New frmInvisible
-                ' Reading Handle forces WinForms to create the viewer's window handle now. Foo
-                ' exists only to make that read happen.
-                Foo = fInvisible.iconViewer.Handle
+                ' Reading Handle forces WinForms to create the viewer's window handle now.
+                ' viewerHandle exists only to make that read happen.
+                viewerHandle = fInvisible.iconViewer.Handle
             End If
         Catch ex As Exception
             dpEx(ex, "Unable to load Invisible form", False)
