@@ -650,11 +650,9 @@ Public Module winCode
             'always save as Bitmap when setting wallpaper
             Dim bmp2 As New Atalasoft.Imaging.Codec.BmpEncoder
             img.Save(wpFile, bmp2, Nothing)  'we only have 1 frame
-            ' CSIDL_FONTS holds 20 (&H14), the same value as SPI_SETDESKWALLPAPER, so this
-            ' call sets the desktop wallpaper. The flags 1 Or 2 = 3 store the
-            ' setting in the user profile and broadcast the change, and a nonzero return means
-            ' success.
-            If SystemParametersInfo(CSIDL_FONTS, System.Convert.ToUInt16(0), wpFile, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE) <> 0 Then
+            ' The flags 1 Or 2 = 3 store the setting in the user profile and broadcast the
+            ' change, and a nonzero return means success.
+            If SystemParametersInfo(SPI_SETDESKWALLPAPER, System.Convert.ToUInt16(0), wpFile, SPIF_UPDATEINIFILE Or SPIF_SENDWININICHANGE) <> 0 Then
                 SetWallpaper = True
             Else
                 DP.dpError("Failed to set Wallpaper")
