@@ -40,9 +40,8 @@ Namespace dpUtil
             Try
                 ' Tracing is on only when the first trace_loadcard value is exactly "True". It
                 ' adds a message box at each step.
-                Dim tmp() As String = System.Configuration.ConfigurationManager.AppSettings.GetValues("trace_loadcard")
-                Dim trc() As String = System.Configuration.ConfigurationManager.AppSettings.GetValues("trace_loadcard")
-                If Not tmp Is Nothing AndAlso tmp.Length > 0 AndAlso tmp(0) = "True" Then
+                Dim traceValues() As String = System.Configuration.ConfigurationManager.AppSettings.GetValues("trace_loadcard")
+                If Not traceValues Is Nothing AndAlso traceValues.Length > 0 AndAlso traceValues(0) = "True" Then
                     TraceLoadCard = True
                 Else
                     TraceLoadCard = False
