@@ -104,7 +104,7 @@ Namespace dpUtil
                                     ' argument's first character, so "E:" sends 69 twice. A
                                     ' missing or empty argument sends nothing.
                                     If aDriveLetter <> "" Then
-                                        winCode.SendMessage(pHandle, &H8064, Asc(aDriveLetter(0)), Asc(aDriveLetter(0)))
+                                        winCode.SendMessage(pHandle, winCode.WM_APP_LOADCARD, Asc(aDriveLetter(0)), Asc(aDriveLetter(0)))
                                     End If
 
                                 Else
