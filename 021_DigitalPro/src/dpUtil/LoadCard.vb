@@ -244,9 +244,7 @@ Namespace dpUtil
                                         Dim answer As Integer = XtraMessageBox.Show("A digital film or similar device has been added to your PC as drive: " & uName & ". Do you want " & DP.SPLicense.AppName & " to get images from it now?", "Load Card", MessageBoxButtons.YesNo)
 
                                         numUnits = 4
-                                        ' 6 is the value of DialogResult.Yes, which this Integer
-                                        ' comparison relies on.
-                                        If answer = 6 Then ' used to be vbYes
+                                        If answer = DialogResult.Yes Then ' used to be vbYes
                                             Try
                                                 Try
                                                     If fMain.fGetPhotos Is Nothing Then
