@@ -688,7 +688,6 @@ err_:
                     path = New String(" ", 260)
                     result = SHGetFolderPath(0, CSIDL_COMMON_APPDATA, 0, 0, path)
                 Case Is = "My Pictures"
-                    Dim folderResult As Int32 = 0
                     path = New String(" ", 260)
                     ' The fallback to the common documents folder runs only if the call
                     ' throws, for example when the entry point cannot be found. An error code
@@ -696,11 +695,10 @@ err_:
                     Try
                         ' A dwFlags value of 1 asks for the folder's default location rather
                         ' than its current location.
-                        folderResult = SHGetFolderPath(1, CSIDL_MYPICTURES, 0, 1, path)
+                        result = SHGetFolderPath(1, CSIDL_MYPICTURES, 0, 1, path)
                     Catch ex As Exception
-                        folderResult = SHGetFolderPath(1, CSIDL_COMMON_DOCUMENTS, 0, 0, path)
+                        result = SHGetFolderPath(1, CSIDL_COMMON_DOCUMENTS, 0, 0, path)
                     End Try
-                    result = folderResult
             End Select
             Marshal.ThrowExceptionForHR(result)
             Try
