@@ -13,7 +13,7 @@ Public Module Shoots
     ''' otherwise creates both the folder and a new item.
     ''' </summary>
     Public Function AddShoot(ByRef sDirName As String, ByVal AdditionalReader As Boolean) As DevExpress.XtraNavBar.NavBarItem
-        Dim foo As DevExpress.XtraNavBar.NavBarItem = Nothing
+        Dim shootItem As DevExpress.XtraNavBar.NavBarItem = Nothing
 
         Dim collection As DevExpress.XtraNavBar.NavGroupCollection = resCode.fMain.cProjects.Groups
         Dim group As DevExpress.XtraNavBar.NavBarGroup = collection(0)
@@ -28,11 +28,11 @@ Public Module Shoots
             If dr = DialogResult.Yes Then
                 Try
                     Dim inDir2 As New DirectoryInfo(Path.Combine(dpAppSettings.sShootDir, sDirName))
-                    foo = Nothing
+                    shootItem = Nothing
                     For Each link As DevExpress.XtraNavBar.NavBarItemLink In group.ItemLinks
                         ' Captions are matched ignoring case, as Windows folder names are.
                         If LCase(link.Item.Caption) = LCase(Path.GetFileNameWithoutExtension(inDir2.FullName)) Then
-                            foo = link.Item
+                            shootItem = link.Item
                             Exit For
                         End If
                     Next
@@ -41,17 +41,17 @@ Public Module Shoots
                     dpEx(ex, "Problem iterating existing shoots", False)
                 End Try
             Else
-                foo = Nothing
+                shootItem = Nothing
             End If
         Else
             Dim inDir As DirectoryInfo = Directory.CreateDirectory(Path.Combine(dpAppSettings.sShootDir, sDirName))
-            foo = ItemCreate( _
+            shootItem = ItemCreate( _
             resCode.fMain.cProjects, _
             group, _
             inDir, _
             resCode.fMain.dp_IMAGE_INDEX_SHOOTS)
         End If
-        Return foo
+        Return shootItem
 
     End Function
     ''' <summary>
