@@ -54,7 +54,7 @@ Friend Class clGPS
       Dim lastLine As String = Nothing
       Dim curLine As String = Nothing
       Dim lastFields() As String = Nothing
-      Dim firstFields() As String = Nothing
+      Dim curFields() As String = Nothing
 
       Dim sBoundDate As String
       Dim DuplicatesDetected As Boolean = False
@@ -85,7 +85,7 @@ Friend Class clGPS
 
                 curLine = Replace(sText, sTab, " ")
                 lastFields = Split(lastLine, " ")
-                firstFields = Split(curLine, " ")
+                curFields = Split(curLine, " ")
                 sBoundDate = lastFields(5) & " " & lastFields(6) & " " & lastFields(7)
                 Dim bParseException As Boolean = False
 
@@ -120,7 +120,7 @@ Friend Class clGPS
                     If lastFields(3).Substring(0, 1) = "E" Then tr.Longitude = longVal Else tr.Longitude = -1 * longVal
 
                     tr.FromTime = CDBoundDate
-                    sBoundDate = firstFields(5) & " " & firstFields(6) & " " & firstFields(7)
+                    sBoundDate = curFields(5) & " " & curFields(6) & " " & curFields(7)
                     ' This end-time parse is outside the inner Try, so a bad end time aborts the
                     ' whole import before this range is saved.
                     CDBoundDate = Date.Parse(sBoundDate)
