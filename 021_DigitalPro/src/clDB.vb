@@ -201,12 +201,12 @@ Class clDB
         Dim endValue As String = Nothing
         Dim nextChar As String = Chr(Asc(Right(FieldValue, 1)) + 1)
         endValue = Left(FieldValue, Len(FieldValue) - 1) & nextChar
-        Dim keywordFilter As New GroupOperator()
-        keywordFilter.Operands.Add(
+        Dim rangeFilter As New GroupOperator()
+        rangeFilter.Operands.Add(
             New BinaryOperator(FieldName, FieldValue, BinaryOperatorType.Greater))
-        keywordFilter.Operands.Add(
+        rangeFilter.Operands.Add(
             New BinaryOperator(FieldName, endValue, BinaryOperatorType.Less))
-        Return keywordFilter
+        Return rangeFilter
     End Function
 
     ''' <summary>
@@ -217,13 +217,13 @@ Class clDB
                                ByVal useSort As DevExpress.Xpo.SortProperty()) As DevExpress.Xpo.XPCollection
         Dim XPCollect As DevExpress.Xpo.XPCollection
         Try
-            Dim keywordFilter As GroupOperator = FastLikeOperator("FullPath", sFolder)
+            Dim folderFilter As GroupOperator = FastLikeOperator("FullPath", sFolder)
             DP.dpLog("Before Listing: ", sFolder, False)
             If useSort IsNot Nothing Then
-                XPCollect = New DevExpress.Xpo.XPCollection(useSession, GetType(imageDB.ImageMetaData), keywordFilter,
+                XPCollect = New DevExpress.Xpo.XPCollection(useSession, GetType(imageDB.ImageMetaData), folderFilter,
                                                             useSort)
             Else
-                XPCollect = New DevExpress.Xpo.XPCollection(useSession, GetType(imageDB.ImageMetaData), keywordFilter,
+                XPCollect = New DevExpress.Xpo.XPCollection(useSession, GetType(imageDB.ImageMetaData), folderFilter,
                                                             New DevExpress.Xpo.SortProperty() {})
             End If
             DP.dpLog("After Listing: ", sFolder, False)
@@ -240,14 +240,14 @@ Class clDB
     ''' delete is saved at once.
     ''' </summary>
     Friend Sub DeleteFolder(ByVal sFolder As String)
-        Dim keywordFilter As GroupOperator
+        Dim folderFilter As GroupOperator
         Dim XPCollect As DevExpress.Xpo.XPCollection
         Dim MetaData As imageDB.ImageMetaData
 
         Try
-            keywordFilter = FastLikeOperator("FullPath", sFolder)
+            folderFilter = FastLikeOperator("FullPath", sFolder)
             XPCollect = New DevExpress.Xpo.XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData),
-                                                        keywordFilter, New DevExpress.Xpo.SortProperty() {})
+                                                        folderFilter, New DevExpress.Xpo.SortProperty() {})
             Try
                 If XPCollect.Count > 0 Then
                     For i As Integer = XPCollect.Count - 1 To 0 Step -1
