@@ -110,7 +110,7 @@ Partial Friend Class frmSubmission
     ''' </summary>
     Private Sub frmSubmission_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         e.Cancel = True
-        FormState.SaveWindowPosition(CType(Me, Form))
+        FormState.SaveWindowPosition(Me)
         Me.Hide()
     End Sub
 
