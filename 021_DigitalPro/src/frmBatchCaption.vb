@@ -81,12 +81,12 @@ Friend Class frmBatchCaption
 
     ''' <summary>
     ''' Writes the editor's IPTC fields to every image in imgBatchCollection. bForce skips the
-    ''' confirmation; bCancel set to True means go ahead and write.
+    ''' confirmation.
     ''' </summary>
     Friend Sub ApplyEdits(ByRef bForce As Boolean)
         Dim iConfirm As Integer
-        Dim bCancel As Boolean
-        Dim kp As Cursor
+        Dim bProceed As Boolean
+        Dim currCursor As Cursor
         Dim metaData As imageDB.ImageMetaData
         Dim iNumImages As Integer
 
@@ -95,7 +95,7 @@ Friend Class frmBatchCaption
                 ' A non-zero auto_apply_iptc setting writes without asking; a missing setting
                 ' defaults to "0", so the user is asked.
                 If Val(DP.dpAppSettings.GetDynamicSetting(DP.SPLicense.RegName, "Settings", "auto_apply_iptc", "0")) <> 0 Then
-                    bCancel = True
+                    bProceed = True
                 Else
                     iConfirm = DevExpress.XtraEditors.XtraMessageBox.Show( _
                     "About to update the IPTC captioning information for " & _
@@ -103,17 +103,17 @@ Friend Class frmBatchCaption
                       "", MessageBoxButtons.YesNo)
 
                     If iConfirm = vbYes Then
-                        bCancel = True
+                        bProceed = True
                     Else
-                        bCancel = False
+                        bProceed = False
                     End If
                 End If
             Else
-                bCancel = True
+                bProceed = True
             End If
 
-            If bCancel = True Then
-                kp = Me.Cursor
+            If bProceed = True Then
+                currCursor = Me.Cursor
                 Me.Cursor = Cursors.WaitCursor
 
                 ' Read once before the loop so every image receives the same field values.
@@ -146,7 +146,7 @@ Friend Class frmBatchCaption
 
                 progStatus.Properties.ShowTitle = False
 
-                Me.Cursor = kp
+                Me.Cursor = currCursor
 
                 CtlIPTCEdit.LoadImageInfo(Nothing, False, True, False, True)
                 lblStatus.Text = "Catalog updated."
