@@ -38,8 +38,7 @@ Public Class ctlConvertLocations
 
         ' A saved value that cannot be applied is logged, and the rest of Init still runs.
         Try
-            Dim i As String = DP.GetDefault(cmbRawSubmit, "")
-            Me.cmbRawSubmit.SelectedItem = i
+            Me.cmbRawSubmit.SelectedItem = DP.GetDefault(cmbRawSubmit, "")
         Catch exc As Exception
             dpEx(exc, "Failed to set Raw combo box", False)
         End Try
