@@ -660,11 +660,11 @@ btnImageEditBatch5.ItemClick, btnImageEditBatch6.ItemClick, btnImageEditRawEdito
             Dim area As Long
             area = itCellsW * ltCellsH
 
-            Dim pumps As Long
-            pumps = lwidthCell * lheightCell * lCellCount
+            Dim areaRequired As Long
+            areaRequired = lwidthCell * lheightCell * lCellCount
             ' Both tests must hold: the cells must fit in the area, and the cell at the end
             ' being scrolled toward must already be visible.
-            If pumps < area AndAlso checkFirst = True Then
+            If areaRequired < area AndAlso checkFirst = True Then
                 Return True
             Else
                 Return False
