@@ -87,9 +87,7 @@ Partial Public Class ImageGallery
             CType(sender, DevExpress.XtraEditors.LookUpEdit).EditValue = Nothing
             e.Handled = True
         Catch ex As Exception
-            Dim ee As Exception = ex
-
-            dpEx(ee, "Failed to process new value", False)
+            dpEx(ex, "Failed to process new value", False)
         Finally
             InProcessNewValue = False
         End Try
