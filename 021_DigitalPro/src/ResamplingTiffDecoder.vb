@@ -105,7 +105,7 @@ Friend Class ResamplingTiffDecoder
                 Case 11 To 99
                     ratio = 0.1
                 Case Else
-                    ' DIG 1656 - reading with resampling is too slow for TIFFs > 100 megapixels 
+                    ' Reading with resampling is too slow for TIFFs > 100 megapixels 
                     ratio = 0.5
             End Select
         End If

@@ -401,7 +401,7 @@ Class dpMeta
 
     End Function
     Friend Function SafeSave(ByVal eMeta As imageDB.ImageMetaData, Optional ByVal bClose As Boolean = True) As Boolean
-        'NEED TO RETHINK THIS AT A LATER DATE, Hopefully Atalasoft will bring this in house as an option, as per ticket 41336
+        'NEED TO RETHINK THIS AT A LATER DATE, Hopefully Atalasoft will bring this in house as an option
         'Hence this shouldn't be a big deal.
         Dim sPafFile As String = Me.mvar_clImage.sFullPath
         'C'RITICAL issue here:
