@@ -20,16 +20,8 @@ Public Class ImageTests
         w.Write(CUShort(tag)) : w.Write(CUShort(type)) : w.Write(count) : w.Write(value)
     End Sub
 
-    ' Little-endian TIFF block: IFD0 at 8 (Exif IFD at 26, next IFD1 at 64), DateTimeOriginal at 44, thumbnail at 94.
-    Private Shared Function MakeJpeg() As String
-        Dim thumb As Byte() = JpegBytes(160, 120), main As Byte() = JpegBytes(640, 480)
-        Dim tiff As New MemoryStream, w As New BinaryWriter(tiff)
-        w.Write(New Byte() {&H49, &H49, 42, 0}) : w.Write(8)
-        w.Write(CShort(1)) : Entry(w, 34665, 4, 1, 26) : w.Write(64)
-        w.Write(CShort(1)) : Entry(w, 36867, 2, 20, 44) : w.Write(0)
-        w.Write(System.Text.Encoding.ASCII.GetBytes("2010:05:17 14:30:00" & vbNullChar))
-        w.Write(CShort(2)) : Entry(w, 513, 4, 1, 94) : Entry(w, 514, 4, 1, thumb.Length) : w.Write(0)
-        w.Write(thumb)
+    ' The JPEG main with the TIFF block as its APP1 Exif segment, written to a new temp file.
+    Private Shared Function WithExif(ByVal main As Byte(), ByVal tiff As MemoryStream) As String
         Dim n As Integer = CInt(tiff.Length) + 8
         Dim sPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
         Using f As New FileStream(sPath, FileMode.Create)
@@ -40,6 +32,19 @@ Public Class ImageTests
             f.Write(main, 2, main.Length - 2)
         End Using
         Return sPath
+    End Function
+
+    ' Little-endian TIFF block: IFD0 at 8 (Exif IFD at 26, next IFD1 at 64), DateTimeOriginal at 44, thumbnail at 94.
+    Private Shared Function MakeJpeg() As String
+        Dim thumb As Byte() = JpegBytes(160, 120), main As Byte() = JpegBytes(640, 480)
+        Dim tiff As New MemoryStream, w As New BinaryWriter(tiff)
+        w.Write(New Byte() {&H49, &H49, 42, 0}) : w.Write(8)
+        w.Write(CShort(1)) : Entry(w, 34665, 4, 1, 26) : w.Write(64)
+        w.Write(CShort(1)) : Entry(w, 36867, 2, 20, 44) : w.Write(0)
+        w.Write(System.Text.Encoding.ASCII.GetBytes("2010:05:17 14:30:00" & vbNullChar))
+        w.Write(CShort(2)) : Entry(w, 513, 4, 1, 94) : Entry(w, 514, 4, 1, thumb.Length) : w.Write(0)
+        w.Write(thumb)
+        Return WithExif(main, tiff)
     End Function
 
     <Fact>
@@ -133,15 +138,7 @@ Public Class ImageTests
         w.Write(CShort(1)) : Entry(w, 274, 3, 1, 6) : w.Write(26)
         w.Write(CShort(2)) : Entry(w, 513, 4, 1, 56) : Entry(w, 514, 4, 1, thumb.Length) : w.Write(0)
         w.Write(thumb)
-        Dim n As Integer = CInt(tiff.Length) + 8
-        Dim sPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".jpg")
-        Using f As New FileStream(sPath, FileMode.Create)
-            f.Write(main, 0, 2)
-            f.Write(New Byte() {&HFF, &HE1, CByte(n >> 8), CByte(n And 255)}, 0, 4)
-            f.Write(System.Text.Encoding.ASCII.GetBytes("Exif" & vbNullChar & vbNullChar), 0, 6)
-            tiff.WriteTo(f)
-            f.Write(main, 2, main.Length - 2)
-        End Using
+        Dim sPath As String = WithExif(main, tiff)
         Dim img As New clImage
         img.Init(sPath)
         Dim ws As New dpWorkspace
