@@ -407,15 +407,17 @@ Partial Public Module exifCode
 
     End Function
     Private Function exifGPSTime(ByRef ctlEXIF As DPEXIFCtrl, ByRef ifd As IFD_Type, ByRef lArray As GPSTime) As Integer
+        Dim byteOrder As Short
+        byteOrder = ctlEXIF.GetTagByteOrder
 
         ' Same layout as exifGPSNumber: hours, minutes and seconds as rationals, in the tag's byte
         ' order.
-        lArray.Hours.Numerator = ctlEXIF.GetTagDataLong(0, ctlEXIF.GetTagByteOrder)
-        lArray.Hours.Denominator = ctlEXIF.GetTagDataLong(1, ctlEXIF.GetTagByteOrder)
-        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, ctlEXIF.GetTagByteOrder)
-        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, ctlEXIF.GetTagByteOrder)
-        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, ctlEXIF.GetTagByteOrder)
-        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, ctlEXIF.GetTagByteOrder)
+        lArray.Hours.Numerator = ctlEXIF.GetTagDataLong(0, byteOrder)
+        lArray.Hours.Denominator = ctlEXIF.GetTagDataLong(1, byteOrder)
+        lArray.Minutes.Numerator = ctlEXIF.GetTagDataLong(2, byteOrder)
+        lArray.Minutes.Denominator = ctlEXIF.GetTagDataLong(3, byteOrder)
+        lArray.Seconds.Numerator = ctlEXIF.GetTagDataLong(4, byteOrder)
+        lArray.Seconds.Denominator = ctlEXIF.GetTagDataLong(5, byteOrder)
 
         Return 24
 
