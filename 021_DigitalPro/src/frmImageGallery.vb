@@ -198,14 +198,13 @@ Public Class frmImageGallery
         Dim bIgnorePIV As Boolean = False
         Dim pivImage As dpWorkspace = Nothing
         Dim bTooLateNotDrawn As Boolean = False
-        ''bring your own bitmap?
-        Dim NewImage As New dpWorkspace
         ' Once a bitmap has been assigned below, Drawn stays set and later paints skip all
         ' loading, so an item that failed to load keeps retrying on each paint.
         If CType(e.Item, dpGalleryItem).Drawn = True Then
-            NewImage.Dispose()
             Return
         End If
+        ''bring your own bitmap?
+        Dim NewImage As New dpWorkspace
 
         Dim ImgGal As clImage
         Try
