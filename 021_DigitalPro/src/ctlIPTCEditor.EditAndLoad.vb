@@ -77,11 +77,7 @@ Partial Public Class ctlIPTCEditor
                 For inx = 0 To Me.Controls.Count - 1
 
                     If Me.Controls.Item(inx).TabIndex = NewTab And Me.Controls.Item(inx).TabIndex < 20 Then
-                        If TypeOf Me.Controls.Item(inx) Is System.Windows.Forms.Label Or TypeOf Me.Controls.Item(inx) Is System.Windows.Forms.TextBox Then
-                            Me.Controls.Item(inx).Focus()
-                        Else
-                            Me.Controls.Item(inx).Focus()
-                        End If
+                        Me.Controls.Item(inx).Focus()
 
                         ' Stop at the first control found with the next tab index.
                         GoTo HandleIt
