@@ -83,11 +83,8 @@ Public Class cSmartTree
         End Set
     End Property
     Private Sub btnAddFolder_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnAddFolder.ItemClick
-        ' This saves before prompting. When the parent is a dialog frmTree, the save is skipped
-        ' so that form stays open.
-        If Not (TypeOf Me.ParentForm Is frmTree AndAlso CType(Me.ParentForm, frmTree).IsDialog) Then
-            SaveChanges()
-        End If
+        ' This saves before prompting. A dialog frmTree parent stays open.
+        SaveChanges(bCloseDialog:=False)
 
         Dim tTitle As String = "New Node"
 
@@ -127,9 +124,7 @@ Public Class cSmartTree
 
         ' This outer handler also catches failures raised by SaveChanges.
         Try
-            If Not (TypeOf Me.ParentForm Is frmTree AndAlso CType(Me.ParentForm, frmTree).IsDialog) Then
-                SaveChanges()
-            End If
+            SaveChanges(bCloseDialog:=False)
 
             Dim tCat As Object = Nothing
             Dim tCatID As String = Nothing
@@ -306,12 +301,13 @@ Public Class cSmartTree
         SaveChanges()
     End Sub
 
-    Public Sub SaveChanges()
+    Public Sub SaveChanges(Optional ByVal bCloseDialog As Boolean = True)
         ' The main form, frmMain or a floating dock window hands the save to fMain. A dialog
-        ' frmTree is closed instead, and any other parent does nothing.
+        ' frmTree is closed instead, unless bCloseDialog is False, and any other parent does
+        ' nothing.
         If Me.ParentForm Is resCode.fMain OrElse TypeOf Me.ParentForm Is frmMain OrElse TypeOf Me.ParentForm Is DevExpress.XtraBars.Docking.FloatForm Then
             resCode.fMain.SaveChanges()
-        ElseIf TypeOf Me.ParentForm Is frmTree Then
+        ElseIf bCloseDialog AndAlso TypeOf Me.ParentForm Is frmTree Then
             Dim tForm As frmTree = CType(Me.ParentForm, frmTree)
             If tForm.IsDialog Then
                 Me.ParentForm.Close()
