@@ -478,29 +478,14 @@ Friend Class Priority
         End Sub
 #Region " Search pre-built queries "
         ''' <summary>
-        ''' Each cut-off is worked out from Now whenever the query is read, so it moves with the
-        ''' clock. For example, a run at 10:00 makes "Today" mean CaptureDate from 10:00 the day
-        ''' before. The window is the last 24 hours, not the calendar day.
+        ''' The cut-off is worked out from Now whenever the query is read, so it moves with the
+        ''' clock. For example, a run at 10:00 makes "Today" (1 day) mean CaptureDate from 10:00 the
+        ''' day before: the last 24 hours, not the calendar day. "This Month" is a fixed 31 days,
+        ''' whatever the length of the current month.
         ''' </summary>
-        Private Shared ReadOnly Property DB_QUERY_TODAY() As String
-            Get
-                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(1, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
-            End Get
-        End Property
-        Private Shared ReadOnly Property DB_QUERY_THIS_WEEK() As String
-            Get
-                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(7, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
-            End Get
-        End Property
-        ''' <summary>
-        ''' "This Month" is a fixed 31 days back from the moment the query is read, whatever the
-        ''' length of the current month.
-        ''' </summary>
-        Private Shared ReadOnly Property DB_QUERY_THIS_MONTH() As String
-            Get
-                Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(31, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
-            End Get
-        End Property
+        Private Shared Function CaptureDateQuery(ByVal iDaysBack As Integer) As String
+            Return "[CaptureDate] >= #" & Now().Subtract(New TimeSpan(iDaysBack, 0, 0, 0)).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
+        End Function
 #End Region
         Friend Overloads Function Execute() As XPCollection
             Dim coll As XPCollection = Nothing
@@ -515,11 +500,11 @@ Friend Class Priority
                         ' The built-in text is kept in a local and not in the Query field, so
                         ' saving this Search stores no cut-off date, and later runs use the name
                         ' lookup again.
-                        sQuery = DB_QUERY_TODAY
+                        sQuery = CaptureDateQuery(1)
                     Case "This Week"
-                        sQuery = DB_QUERY_THIS_WEEK
+                        sQuery = CaptureDateQuery(7)
                     Case "This Month"
-                        sQuery = DB_QUERY_THIS_MONTH
+                        sQuery = CaptureDateQuery(31)
                     Case Else
                         ' Any other name with no Query gives Nothing, the same result as a parse
                         ' failure, so callers must test the result.
