@@ -86,16 +86,20 @@ namespace BrowserMaskeGoogleRadar.Tests
             bool inTray = false;
             BrowserMaske.BrowserMask mask = null;
             Thread closeAbs = new Thread(() => Main("CloseAbs", "CloseAbs.Program").Invoke(null, new object[] { new string[0] }));
+            // Mono lists no hidden window, and the mask may hide before a look finds it: it is taken when Mono adds it.
+            EventInfo formAdded = typeof(Application).GetEvent("FormAdded", BindingFlags.Static | BindingFlags.NonPublic);
+            EventHandler taken = (sender, e) => mask = mask ?? sender as BrowserMaske.BrowserMask;
+            formAdded.GetAddMethod(true).Invoke(null, new object[] { taken });
             RunMain("AntiBrowserSpyBrowserMaske", "BrowserMaske.Program", new string[0], forms =>
             {
-                // Shown first (Mono lists no hidden window), then hidden to the tray.
-                mask = mask ?? forms.OfType<BrowserMaske.BrowserMask>().SingleOrDefault();
+                // Shown first, then hidden to the tray.
                 if (mask == null || mask.Visible || mask.ShowInTaskbar)
                     return false;
                 inTray = Field<NotifyIcon>(mask, "notifyIcon1").Visible;
                 closeAbs.Start();
                 return true;
             });
+            formAdded.GetRemoveMethod(true).Invoke(null, new object[] { taken });
 
             Assert.True(inTray);
         }
