@@ -37,6 +37,9 @@ namespace MoneyManagerApp.Tests
             }
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(home, "data"));
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(home, "config"));
+            // The export and import dialogs open on the user's desktop; where that folder is missing and the last
+            // folder that Mono's file dialog remembers (~/.mono/mwf_config) is gone, the dialog never opens.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop));
             Profile profile = new Profile { Name = "Test", DataLocation = Path.Combine("Test", "Test.profile"), DefaultCurrencyCode = "USD" };
             DBManager.Instance.Profiles.Add(profile);
             DBManager.Instance.LoadProfile(profile, null);
