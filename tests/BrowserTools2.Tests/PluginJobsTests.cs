@@ -159,18 +159,31 @@ namespace BrowserTools2.Tests
             Assert.True(File.Exists(Path.Combine(Profile, "Extensions", "abc", "manifest.json")));
         }
 
-        // 023: the page's links start the mask program beside the host: with -enable, and with -disable and -exit while
-        // it runs.
+        // 023: the page's links start the mask program beside the host: with -enable, which masks the browsers' user
+        // agents, and with -disable, which unmasks them, and -exit while it runs. The short -enable and -disable runs
+        // are seen by what they leave in the registry, as a look at the processes can miss them.
         [Fact]
         public void MaskPageStartsTheMaskWithItsSwitches()
         {
-            Assert.Equal(new[] { "-enable" }, MaskStartsFrom("enable"));
-            Assert.Equal(new[] { "-disable", "-exit" }, MaskStartsFrom("disable"));
+            Assert.DoesNotContain("-exit", MaskStartsFrom("enable"));
+            Assert.Equal("True", ChromeUserAgentAnonymized());
+            Assert.Contains("-exit", MaskStartsFrom("disable"));
+            Assert.Equal("False", ChromeUserAgentAnonymized());
         }
 
         /// <summary>
-        /// The switches that the mask program (017) is started with while MaskPageDriver, playing the host, clicks
-        /// the page's link.
+        /// The mask's record of Chrome's user agent, as the mask program wrote it in the made home folder.
+        /// </summary>
+        private static string ChromeUserAgentAnonymized()
+        {
+            string values = Path.Combine(Home, ".mono", "registry", "CurrentUser", "software", "anti-browser-spy", "values.xml");
+            return System.Xml.Linq.XElement.Load(values).Elements("value")
+                         .Single(value => (string)value.Attribute("name") == "Chrome.UserAgentAnonymized").Value;
+        }
+
+        /// <summary>
+        /// The switches that the mask program (017) is seen to be started with by MaskPageDriver, which plays the host
+        /// and clicks the page's link.
         /// </summary>
         private static string[] MaskStartsFrom(string link)
         {
@@ -179,6 +192,7 @@ namespace BrowserTools2.Tests
             var seen = new HashSet<string>();
             var switches = new List<string>();
             var start = new ProcessStartInfo("mono", "\"" + Path.Combine(bin, "MaskPageDriver.exe") + "\" " + link) { UseShellExecute = false };
+            start.EnvironmentVariables["HOME"] = Home;
             using (Process driver = Process.Start(start))
             {
                 while (!driver.WaitForExit(10))
@@ -186,16 +200,18 @@ namespace BrowserTools2.Tests
                     foreach (string process in Directory.GetDirectories("/proc"))
                     {
                         string[] command;
+                        string status;
                         try
                         {
                             command = File.ReadAllText(Path.Combine(process, "cmdline")).Split('\0');
+                            status = File.ReadAllText(Path.Combine(process, "status"));
                         }
                         catch (Exception ex) when (ex is IOException || ex is UnauthorizedAccessException)
                         {
                             continue;
                         }
                         int at = Array.IndexOf(command, mask);
-                        if (at >= 0 && seen.Add(process))
+                        if (at >= 0 && status.Contains("\nPPid:\t" + driver.Id + "\n") && seen.Add(process))
                             switches.Add(command[at + 1]);
                     }
                 }
