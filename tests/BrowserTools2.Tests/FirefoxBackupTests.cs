@@ -38,5 +38,24 @@ namespace BrowserTools2.Tests
             using (var file = new ZipFile(zip))
                 Assert.Single(file.Cast<ZipEntry>(), entry => entry.Name == "places.sqlite");
         }
+
+        // An add-on file that is read-only, or that another program has open for reading, is packed with its data.
+        [Fact]
+        public void BackupPacksReadOnlyAddOnFileOpenInAReader()
+        {
+            string addon = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla", "Firefox", "Profiles", "q1w2e3.default", "extensions", "addon");
+            Directory.CreateDirectory(addon);
+            string install = Path.Combine(addon, "install.rdf");
+            File.WriteAllText(install, "add-on data");
+            File.SetAttributes(install, FileAttributes.ReadOnly);
+            string zip = Path.Combine(Home, "AddOns.zip");
+
+            using (new FileStream(install, FileMode.Open, FileAccess.Read, FileShare.Read))
+                new FireFox3().SaveBackup(zip, null);
+
+            using (var file = new ZipFile(zip))
+            using (var reader = new StreamReader(file.GetInputStream(file.GetEntry("extensions/addon/install.rdf"))))
+                Assert.Equal("add-on data", reader.ReadToEnd());
+        }
     }
 }

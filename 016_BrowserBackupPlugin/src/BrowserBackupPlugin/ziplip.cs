@@ -263,7 +263,7 @@ namespace BrowserBackupPlugin
 
                             try
                             {
-                                using (FileStream stream = new FileStream(file, FileMode.Open, FileAccess.ReadWrite, FileShare.Read))
+                                using (FileStream stream = new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.Read))
                                 {
                                     num5 = 0;
                                     do
