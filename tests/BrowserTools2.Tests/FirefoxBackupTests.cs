@@ -57,5 +57,24 @@ namespace BrowserTools2.Tests
             using (var reader = new StreamReader(file.GetInputStream(file.GetEntry("extensions/addon/install.rdf"))))
                 Assert.Equal("add-on data", reader.ReadToEnd());
         }
+
+        // A backup that is read-only, or that another program has open for reading, is unpacked for the restore.
+        [Fact]
+        public void RestoreUnpacksReadOnlyBackupOpenInAReader()
+        {
+            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
+            Directory.CreateDirectory(profile);
+            File.WriteAllText(Path.Combine(profile, "places.sqlite"), "bookmarks and history");
+            string zip = Path.Combine(Home, "ReadOnly.zip");
+            new FireFox3().SaveBackup(zip, null);
+            File.SetAttributes(zip, FileAttributes.ReadOnly);
+            basic.password = null;
+
+            string folder;
+            using (new FileStream(zip, FileMode.Open, FileAccess.Read, FileShare.Read))
+                folder = basic.dezipp(zip);
+
+            Assert.Equal("bookmarks and history", File.ReadAllText(Path.Combine(folder, "places.sqlite")));
+        }
     }
 }

@@ -302,7 +302,7 @@ namespace BrowserBackupPlugin
         {
 
 
-            FileStream fsm = new FileStream(FileName, FileMode.Open);
+            FileStream fsm = new FileStream(FileName, FileMode.Open, FileAccess.Read);
             ZipInputStream str = new ZipInputStream(fsm);
             ZipEntry entry = null;
             byte[] buffer = new byte[4096 + 1];
