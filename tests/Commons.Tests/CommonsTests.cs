@@ -1,10 +1,12 @@
 using System;
 using System.IO;
 using AbCommons.Enums;
+using Commons.AbsStates;
 using Commons.DataManager;
 using Commons.Encryption;
 using Commons.SettingsClasses;
 using Commons.StaticSettingsKeeper;
+using Microsoft.Win32;
 using Xunit;
 
 namespace Commons.Tests
@@ -58,6 +60,29 @@ namespace Commons.Tests
             File.WriteAllLines(file, new[] { "True", "False", "False" });
             GoogleRadarSettings.StartAtLogon = true;
             Assert.Equal(new[] { "True", "False", "True" }, File.ReadAllLines(file));
+        }
+
+        [Fact]
+        public void StateRulesMatchAWildcardKeyNameWholeAndInAnyCase()
+        {
+            using (RegistryKey rules = Registry.CurrentUser.CreateSubKey(@"Software\Commons.Tests.Rules"))
+            {
+                rules.CreateSubKey("Profile1").Close();
+                rules.CreateSubKey("MyProfileBackup").Close();
+            }
+            string key = @"<registrykey type='key'><hive>HKCU</hive><path>Software\Commons.Tests.Rules\{0}</path></registrykey>";
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".snf");
+            File.WriteAllText(file, Crypt.EncryptMessage("<statecontroller id='t'><state id='Dirty' concatination='OR'>" + string.Format(key, "Profile*")
+                + "</state><action id='Clean'>" + string.Format(key, "profile*") + "</action></statecontroller>", ""));
+
+            var controller = new StateController(file);
+            Assert.True(controller.StateExists("Dirty"));
+            controller.PerformAction("Clean");
+            Assert.False(controller.StateExists("Dirty"));
+            Assert.Single(Registry.CurrentUser.OpenSubKey(@"Software\Commons.Tests.Rules").GetSubKeyNames());
+            Assert.NotNull(Registry.CurrentUser.OpenSubKey(@"Software\Commons.Tests.Rules\MyProfileBackup"));
+            Registry.CurrentUser.DeleteSubKeyTree(@"Software\Commons.Tests.Rules");
+            File.Delete(file);
         }
     }
 }

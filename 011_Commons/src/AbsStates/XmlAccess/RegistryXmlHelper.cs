@@ -324,7 +324,7 @@ namespace Commons.AbsStates.XmlAccess
 
          foreach (string subkeyName in baseKey.GetSubKeyNames())
          {
-            bool keyMatches = Regex.IsMatch(subkeyName.ToLower(), matchingTokenRegex);
+            bool keyMatches = Regex.IsMatch(subkeyName.ToLower(), "^" + matchingTokenRegex.ToLower() + "$");
             if (keyMatches)
             {
                RegistryKey newBase;
