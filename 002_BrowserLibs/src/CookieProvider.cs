@@ -26,8 +26,8 @@ internal sealed class CookieProvider : ICookieProvider
     public List<CookieListItem> Cookies { get { return cookieList; } }
 
     /// <summary>
-    /// Rewrites the file keeping comments, blank lines and protected entries, so every unprotected
-    /// entry is dropped, not only those in cookies.
+    /// Rewrites the file keeping comments, blank lines, protected entries and entries not in
+    /// cookies; a null list drops every unprotected entry.
     /// </summary>
     public void DeleteCookiesList(List<CookieListItem> cookies)
     {
@@ -63,7 +63,7 @@ internal sealed class CookieProvider : ICookieProvider
             cuItem.CookiePath = browserName + '@' + cookieName;
 
             bool keep = BrowserLibs.Cleanup.CookieDataManager.IsCookieProtected(cuItem);
-            if (keep)
+            if (keep || (cookies != null && !cookies.Exists(item => item.CookiePath == cuItem.CookiePath)))
             {
                 buff += s2 + '\n';
             }

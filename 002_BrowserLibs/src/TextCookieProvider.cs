@@ -88,8 +88,8 @@ internal sealed class TextCookieProvider : ICookieProvider
             }
         }
 
-        // Only protected entries are written back. toBeDeletedList is not read, so every
-        // unprotected cookie is dropped.
+        // Protected entries and entries not in toBeDeletedList are written back; a null list
+        // drops every unprotected cookie.
         foreach (string curCookieStr in cookieStrings)
         {
             string[] cookieLines = curCookieStr.Split(new string[] { "\r\n" },
@@ -106,9 +106,9 @@ internal sealed class TextCookieProvider : ICookieProvider
 
             Boolean isprotected = CookieDataManager.IsCookieProtected(item);
 
-            if (isprotected)
+            if (isprotected || (toBeDeletedList != null && !toBeDeletedList.Exists(c => c.CookiePath == item.CookiePath)))
             {
-                // Protected entries are appended after all kept lines, so the file's original line
+                // Kept entries are appended after all copied lines, so the file's original line
                 // order is not kept.
                 toBeRewritenFileStr += curCookieStr + '\n';
             }
@@ -237,8 +237,8 @@ internal sealed class TextCookieProvider : ICookieProvider
     public void CleanGoogleCookies()
     {
         List<CookieListItem> tempCookie = new List<CookieListItem>();
-        // Refreshed first. The delete then rewrites the file from what is on disk, not from
-        // tempCookie.
+        // Refreshed first. The delete then rewrites the file from what is on disk, dropping the
+        // entries of tempCookie.
         this.RefreshCookiesList();
 
         foreach (CookieListItem clI in cookies)

@@ -74,9 +74,9 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
                 cookie.CookiePath = name + "@" + host;
                 bool result = CookieDataManager.IsCookieProtected(cookie);
 
-                // Every unprotected cookie is dropped whatever cookiesDeleteList holds, and only
-                // protected cookies are written back.
-                if (result)
+                // Protected cookies and cookies not in cookiesDeleteList are written back; a null
+                // list keeps only the protected ones.
+                if (result || (cookiesDeleteList != null && !cookiesDeleteList.Exists(item => item.CookiePath == cookie.CookiePath)))
                 {
                     newCookiesTxt += line + '\n';
                 }
