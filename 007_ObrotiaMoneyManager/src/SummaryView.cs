@@ -517,9 +517,9 @@ namespace Obrotia.MoneyManager {
                     foreach (object transactionType in types) {
                         fieldTransactionType.FilterValues.Add(transactionType);
                     }
-                    // Indices 0-7 remove Income, leaving expenses (and transfers). Indices 8-15
-                    // remove Expense, leaving income.
-                    fieldTransactionType.FilterValues.Remove(index <= 7 ? TransactionType.Deposit : TransactionType.Payment);
+                    // The filter values are the types left out. Indices 0-7 take Payment off the
+                    // list, leaving expenses. Indices 8-15 take Deposit off, leaving income.
+                    fieldTransactionType.FilterValues.Remove(index <= 7 ? TransactionType.Payment : TransactionType.Deposit);
                 }
                 finally {
                     grdTransactions.EndUpdate();

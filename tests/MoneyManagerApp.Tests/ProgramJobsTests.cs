@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -159,6 +160,33 @@ namespace MoneyManagerApp.Tests
                 Assert.Equal(PivotArea.RowArea, Field<PivotGridField>(view, "fieldAccount").Area);
                 Assert.True(Field<PivotGridField>(view, "fieldAccount").Visible);
                 Assert.False(Field<PivotGridField>(view, "fieldMonth").Visible);
+            }
+        }
+
+        [Fact]
+        public void ExpenseReportListsPaymentsAndIncomeReportDeposits()
+        {
+            Category household = DALManager.GetAllCategories().Find(c => c.Name == "Household");
+            Category income = DALManager.GetAllCategories().Find(c => c.ExpenseType == ExpenseType.Income);
+            DALManager.AddEditTransaction(new Transaction { TransactionType = TransactionType.Payment, AccountID = account.ID, Amount = -8, Date = DateTime.Today, CategoryID = household.ID, CurrencyCode = "USD" });
+            DALManager.AddEditTransaction(new Transaction { TransactionType = TransactionType.Deposit, AccountID = account.ID, Amount = 900, Date = DateTime.Today, CategoryID = income.ID, CurrencyCode = "USD" });
+            using (SummaryView view = new SummaryView())
+            {
+                view.RefreshData();
+                Control views = Field<Control>(view, "cboViews");
+                IListSource report = Field<PivotGridControl>(view, "grdTransactions");
+                // Monthly expenses by category, then monthly income by category.
+                views.Tag = "0";
+                Call(view, "cboViews_EditValueChanged");
+                List<string> expenses = report.GetList().Cast<PivotChartRow>().Select(r => r.Arguments).ToList();
+                views.Tag = "8";
+                Call(view, "cboViews_EditValueChanged");
+                List<string> incomes = report.GetList().Cast<PivotChartRow>().Select(r => r.Arguments).ToList();
+
+                Assert.Contains(household.Name, expenses);
+                Assert.DoesNotContain(income.Name, expenses);
+                Assert.Contains(income.Name, incomes);
+                Assert.DoesNotContain(household.Name, incomes);
             }
         }
 
