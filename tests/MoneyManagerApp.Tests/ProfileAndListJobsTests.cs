@@ -151,6 +151,38 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
+        public void SupportWebsiteThatCannotBeOpenedIsNamedInAMessage()
+        {
+            string path = Environment.GetEnvironmentVariable("PATH");
+            string told = null;
+            Obrotia.MoneyManager.Help.HelpControl help = new Obrotia.MoneyManager.Help.HelpControl();
+            try
+            {
+                using (Show(help))
+                {
+                    // No program here opens web addresses.
+                    Environment.SetEnvironmentVariable("PATH", "/nonexistent");
+                    Answer(form =>
+                    {
+                        if (form.GetType().Name != "MessageBoxForm")
+                        {
+                            return false;
+                        }
+                        told = (string)form.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(form);
+                        form.DialogResult = DialogResult.OK;
+                        return true;
+                    });
+                    Call(help, "commandLink_Support_Click");
+                }
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("PATH", path);
+            }
+            Assert.Contains(Config.SupportUrl, told);
+        }
+
+        [Fact]
         public void ProfileExportedToAFileAndImportedUnderANewNameHoldsItsAccountsAndBankContacts()
         {
             string zip = Path.Combine(Config.SettingFolderPath, "Profile-Test.zip");

@@ -74,9 +74,6 @@ namespace Obrotia.MoneyManager.Help
             {
                 MyLog.Logging.Log(ex.ToString() + ex.InnerException);
                 MessageBox.Show(string.Format(Config.Language.GetTranslation("Docmentation.WebsiteError", "Website couldn´t be opend! Please open your favorite browser and go to {0}."), Config.SupportUrl));
-                // After logging and showing the message, the exception still leaves the click
-                // handler.
-                throw;
             }
         }
 
