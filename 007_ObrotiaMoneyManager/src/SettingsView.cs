@@ -149,6 +149,10 @@ namespace Obrotia.MoneyManager
             // error handling
             if (chkChangePassword.Checked && txtPassword.Text != txtPasswordVerify.Text)
                 error.SetError(txtPasswordVerify, "Passwords dont match");
+            // The old password must open the profile's database, as when a profile with a password
+            // is opened.
+            if (chkChangePassword.Checked && DBManager.Instance.Profile.HasPassword && !DBManager.Instance.ValidateConnection(DBManager.Instance.Profile.DataLocationPath, txtOldPassword.Text))
+                error.SetError(txtOldPassword, Obrotia.Configuration.Config.Language.GetTranslation("Profile.WrongPassword", "Wrong password!"));
 
             if (error.HasErrors)
                 return;

@@ -151,6 +151,36 @@ namespace MoneyManagerApp.Tests
         }
 
         [Fact]
+        public void PasswordChangeAsksForTheProfilesOldPassword()
+        {
+            SettingsView settings = new SettingsView();
+            try
+            {
+                using (Show(settings))
+                {
+                    settings.RefreshData();
+                    Field<CheckEdit>(settings, "chkChangePassword").Checked = true;
+                    TextBox old = Field<TextBox>(settings, "txtOldPassword");
+                    DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider error = Field<DevExpress.XtraEditors.DXErrorProvider.DXErrorProvider>(settings, "error");
+                    // A guessed password is refused where the profile has one (none opens here, as SQLite has no encryption).
+                    DBManager.Instance.Profile.HasPassword = true;
+                    old.Text = "guessed";
+                    Call(settings, "btnApplyChanges_Click");
+                    Assert.Equal("Wrong password!", error.GetError(old));
+                    // A profile without one asks for none, as at its opening.
+                    DBManager.Instance.Profile.HasPassword = false;
+                    old.Text = "";
+                    Call(settings, "btnApplyChanges_Click");
+                    Assert.Equal("", error.GetError(old));
+                }
+            }
+            finally
+            {
+                DBManager.Instance.Profile.HasPassword = false;
+            }
+        }
+
+        [Fact]
         public void SupportWebsiteThatCannotBeOpenedIsNamedInAMessage()
         {
             string path = Environment.GetEnvironmentVariable("PATH");
