@@ -53,6 +53,8 @@ namespace DevExpress.XtraEditors
         {
             IsPopupOpen = false;
             if (accept) EditValue = PopupResult(content);
+            // The drop-down goes without its content, as a PopupContainerControl is shown again.
+            dropDown?.Items.Clear();
             dropDown?.Dispose();
             dropDown = null;
         }
