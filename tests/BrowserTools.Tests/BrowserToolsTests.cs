@@ -169,6 +169,69 @@ namespace BrowserTools.Tests
             Assert.Null(JObject.Parse(File.ReadAllText(localState)).SelectToken("user_experience_metrics.client_id2"));
         }
 
+        // 009's "Protect everything now" whose tasks outlast the 30 s watchdog: the watchdog ends the run on the UI thread.
+        [Fact]
+        public void SetAllRunOutlastingItsWatchdogIsEndedOnTheUiThread()
+        {
+            var release = new ManualResetEvent(false);
+            TaskStartedDelegate slowTask = action => release.WaitOne(60000);
+            Func<object, string, object> field = (o, name) => o.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(o);
+            Commons.DataManager.StaticDataManager.NormalProgramStart = true;
+            Commons.StaticSettingsKeeper.Settings.Sk.SetEntry("ShowQuickstartHint", false);
+            var form = new System.Windows.Forms.Form();
+            var menu = new AlteRex.Plugin().RighMenuControl;
+            try
+            {
+                form.Controls.Add(menu);
+                form.Show();
+                // The status checks stop and their tasks end, so the pool has threads for the run.
+                ((System.Windows.Forms.Timer)field(menu, "statusTimer")).Stop();
+                var watch = System.Diagnostics.Stopwatch.StartNew();
+                int free, io, max;
+                do
+                {
+                    System.Windows.Forms.Application.DoEvents();
+                    ThreadPool.GetAvailableThreads(out free, out io);
+                    ThreadPool.GetMaxThreads(out max, out io);
+                } while (free < max && watch.Elapsed.TotalSeconds < 10);
+                AgsTaskManager.TaskStarted += slowTask;
+                var button = (System.Windows.Forms.Control)field(menu, "commandLinkSetAll");
+                var worker = (System.ComponentModel.BackgroundWorker)field(menu, "backgroundWorker1");
+                int uiThread = Thread.CurrentThread.ManagedThreadId, enabledOn = 0;
+                var held = new ManualResetEvent(false);
+                button.EnabledChanged += (s, e) =>
+                {
+                    if (!button.Enabled) return;
+                    enabledOn = Thread.CurrentThread.ManagedThreadId;
+                    // A call off the UI thread is held here, before it hides the wait form, which hangs Mono's windows.
+                    if (enabledOn != uiThread) held.WaitOne();
+                };
+
+                menu.GetType().GetMethod("CommandLinkSetAllClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(menu, new object[] { button, EventArgs.Empty });
+                watch.Restart();
+                while (enabledOn == 0 && watch.Elapsed.TotalSeconds < 40)
+                    System.Windows.Forms.Application.DoEvents();
+                release.Set();
+                while (enabledOn == uiThread && worker.IsBusy && watch.Elapsed.TotalSeconds < 70)
+                    System.Windows.Forms.Application.DoEvents();
+
+                Assert.Equal(uiThread, enabledOn);
+                Assert.False(((System.Windows.Forms.Form)field(menu, "waitForm")).Visible);
+            }
+            finally
+            {
+                release.Set();
+                AgsTaskManager.TaskStarted -= slowTask;
+                AgsTaskManager.SettingChanged -= (SettingChangedDelegate)Delegate.CreateDelegate(typeof(SettingChangedDelegate), menu, "SettingStatusChanged");
+                AgsTaskManager.TaskStarted -= (TaskStartedDelegate)Delegate.CreateDelegate(typeof(TaskStartedDelegate), menu, "TaskStarted");
+                AgsTaskManager.TrackingCookiesFound -= (CookiesFoundDelegate)Delegate.CreateDelegate(typeof(CookiesFoundDelegate), menu, "TrackingCookieFound");
+                AgsTaskManager.YoutubeCookiesFound -= (CookiesFoundDelegate)Delegate.CreateDelegate(typeof(CookiesFoundDelegate), menu, "YoutubeCookieFound");
+                form.Dispose();
+                Commons.DataManager.StaticDataManager.NormalProgramStart = false;
+                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("ShowQuickstartHint");
+            }
+        }
+
         // 009's Google Analytics switch blocks the analytics servers in the hosts file (through 010).
         [Fact]
         public void GoogleAnalyticsIsBlockedInTheHostsFile()

@@ -921,15 +921,15 @@ namespace AlteRex.GUI.Menus
             //Make sure that, if an exception occurs in the try block that hides the load progress (=> waitform), it is hiding after a timeout
             bool taskFinished = false;
             // The watchdog waits 30 seconds. If the task has not set taskFinished by then and the
-            // wait form is still visible, the completion handler is called so that the form is
-            // hidden and the controls are enabled again. Both paths can call the handler, and it
-            // takes syncLock2.
+            // wait form is still visible, the completion handler is called on the UI thread so that
+            // the form is hidden and the controls are enabled again. Both paths can call the
+            // handler, and it takes syncLock2.
             System.Threading.ThreadPool.QueueUserWorkItem(state =>
             {
                 Thread.Sleep(1000 * 30);
 
                 if (!taskFinished && waitForm != null && waitForm.Visible)
-                    backgroundWorker1_RunWorkerCompleted(null, null);
+                    this.Invoke(new System.ComponentModel.RunWorkerCompletedEventHandler(backgroundWorker1_RunWorkerCompleted), new object[] { null, null });
 
             });
 
