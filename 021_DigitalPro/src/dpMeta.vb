@@ -493,6 +493,7 @@ Class dpMeta
                             'we have to do a reverse step to get back to the original
                             'implicitly saying no failure case on a reverse step
                             DP.dpEx(ex, "Failed to save TIFF data to: " & sPafFile & ", Backups in: " & SaveFileName & ", and: " & sbackup, True)
+                            If sbackup <> "" AndAlso File.Exists(sbackup) AndAlso Not File.Exists(sPafFile) Then File.Move(sbackup, sPafFile)
                             If DP.dpIsGALNORIA Then DP.dpLog("GC Memory Exception Safe Save: ", System.GC.GetTotalMemory(False).ToString, False)
 
                             Return False
