@@ -590,6 +590,7 @@ Module BackgroundCode
                                         sExtendedError = ""
 
                                         ' Move or Copy the File to Destination
+                                        sExtendedName = sDestFile
                                         Try
                                             dpLog("Before CopyTo/MoveTo of: " & FileInfo.FullName, "", True)
                                             lElapsedTicks = Now.Ticks

@@ -339,4 +339,25 @@ Public Class CatalogJobTests
         Dim shoot As DevExpress.XtraNavBar.NavBarItem = Shoots.AddShoot("2026.05.04 Cliffs", False)
         Assert.Same(shoot, Shoots.AddShoot("2026.05.04 Cliffs", False))
     End Sub
+    ' Card load with auto-tagging on: a TIFF that is not tagged is copied as it is, and its catalog record names the copy.
+    <Fact>
+    Public Sub UntaggedTiffIsCatalogedUnderItsNewName()
+        ShowMain()
+        Dim sCard As String = NewFolder()
+        Directory.CreateDirectory(Path.Combine(sCard, "DCIM", "100CANON"))
+        Using bmp As New Bitmap(64, 48)
+            bmp.Save(Path.Combine(sCard, "DCIM", "100CANON", "IMG_0002.TIF"), Imaging.ImageFormat.Tiff)
+        End Using
+        Dim files As New SortedList
+        fileCode.AddFiles(files, New DirectoryInfo(sCard), True)
+        Dim sShootDir As String = Directory.CreateDirectory(NewFolder()).FullName
+        Dim finished As New Threading.ManualResetEvent(False)
+        Dim loader As New BackgroundCode.BackgroundLoadCard With {.cfFileList = files, .TargetDirectory = sShootDir, .CopyImages = True, .AutoTag = True}
+        loader.LCCallback = Sub(sText, iPercent, stats) If iPercent = frmLoadCard.DP_LOADCARD_FINISHED Then finished.Set()
+        BackgroundCode.backgroundCreateLoadCardThread(loader)
+        Assert.True(finished.WaitOne(60000))
+        Dim sCopy As String = Path.Combine(sShootDir, "IMG_0002.TIF")
+        Assert.Equal(1, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.BinaryOperator("FullPath", sCopy)).Count)
+    End Sub
+
 End Class
