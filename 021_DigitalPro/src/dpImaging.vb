@@ -795,7 +795,9 @@ Partial Public Class dpImaging
 
         ' These are averages of the matched pixels, counted by lOx and lOy. Color.FromArgb with
         ' three arguments takes R, G, B in that order, which are sums 2, 1 and 0 of the BGR
-        ' arrays.
+        ' arrays. A tone that no pixel matched takes the neutral gray of its threshold.
+        If lOx = 0 Then lOx = 1 : lChannelDelta = New Integer() {lowClip, lowClip, lowClip}
+        If lOy = 0 Then lOy = 1 : lhChannelDelta = New Integer() {highClip, highClip, highClip}
         Dim lowColor As Color = Color.FromArgb( _
                     lChannelDelta(2) \ lOx, lChannelDelta(1) \ lOx, lChannelDelta(0) \ lOx)
         Dim highColor As Color = Color.FromArgb( _

@@ -161,4 +161,13 @@ Public Class ImageTests
         Assert.Equal("8/1", img.Meta.EXIF.ShutterSpeed.Numerator & "/" & img.Meta.EXIF.ShutterSpeed.Denominator)
     End Sub
 
+    ' Auto Color (Ctrl+right-click on the preview) on a plain red image: no pixel's weighted luminance meets the
+    ' brightness thresholds, and it still runs to its look-up tables.
+    <Fact>
+    Public Sub AutoColorRunsWhenNoPixelMeetsTheThresholds()
+        Dim img As New Atalasoft.Imaging.AtalaImage(32, 24, Atalasoft.Imaging.PixelFormat.Pixel24bppBgr, Color.Red)
+        LicenceAndImageTests.Answering(Sub() dpImaging.AutoColor(img, 0.001))
+        Assert.Equal(Color.Red.ToArgb, img.GetPixelColor(0, 0).ToArgb)
+    End Sub
+
 End Class
