@@ -510,6 +510,8 @@ Partial Public Module Submissions
                     rImage.Init(sInitialFiles(x), Nothing)
                     errs = rImage.MetaLoad(DPDB.dbSession, False)
                     If errs <> 0 Then dpLog("Unable to load shooting data during web page generation for: ", rImage.sFullPath)
+                    ' Without a record the item is listed with blank shooting data.
+                    If rImage.Meta Is Nothing Then rImage.Meta = New imageDB.ImageMetaData(DPDB.dbSession)
                     Dim f0 As String, f1 As String
                     ' The output is reloaded from the destination folder by file name, whatever
                     ' folder sFiles(x) names.

@@ -309,4 +309,15 @@ Public Class MainWindowJobTests
         dlg.Dispose()
     End Sub
 
+    ' A gallery image whose original has no catalog record still gets its page, with blank shooting data.
+    <Fact>
+    Public Sub WebGalleryKeepsAnImageWithoutARecord()
+        LicenceAndImageTests.CopyTemplates()
+        Dim sDir As String = NewFolder("Gallery")
+        NewJpeg(sDir, "IMG_0002.JPG", Color.Red)
+        Dim settings As New Submissions.DP_Submission_Settings With {.sDestinationFolder = sDir, .iThumbnailSize = 200, .sWebTemplate = "Classic"}
+        LicenceAndImageTests.Answering(Sub() Submissions.GenerateWebPages(settings, {"IMG_0002.JPG"}, {""}, New frmWebGallery.WebGalleryOptions, New AxDPWEBLib.AxDPWeb))
+        Assert.Contains("<img src=""IMG_0002.JPG""", File.ReadAllText(Path.Combine(sDir, "IMG_0002.htm")))
+    End Sub
+
 End Class
