@@ -528,7 +528,7 @@ Module PSUtil
         ''' Converts every image through Photoshop and returns the number converted. It returns
         ''' -1 when Photoshop is unavailable and 0 on cancel.
         ''' </summary>
-        Friend Shared Function ConvertImages(ByVal Images As dpImages, ByVal Conversion As Submissions.DP_Submission_Settings, ByVal ProgCallback As frmConvertRaw.ProgressCallback, ByVal sFiles As String(), ByVal sInitialFiles() As String) As Integer
+        Friend Shared Function ConvertImages(ByVal Images As dpImages, ByVal Conversion As Submissions.DP_Submission_Settings, ByVal ProgCallback As frmConvertRaw.ProgressCallback, ByRef sFiles As String(), ByRef sInitialFiles() As String) As Integer
             Dim tImage As clImage
             Dim bCanceled As Boolean = False
             Dim RawDLG As Object = Nothing
