@@ -335,6 +335,7 @@ Partial Friend Class clImgView
 
                     If LPath.GetFullPath(pMeta.FullPath) = LPath.GetFullPath(pImage.sFullPath) Then
                         pImage.Meta = pMeta
+                        pImage.Cataloged = "Yes"
                         index += 1
                         Exit For
                     ElseIf LPath.GetFullPath(pMeta.FullPath) < LPath.GetFullPath(pImage.sFullPath) Then

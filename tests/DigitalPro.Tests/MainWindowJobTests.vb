@@ -320,4 +320,21 @@ Public Class MainWindowJobTests
         Assert.Contains("<img src=""IMG_0002.JPG""", File.ReadAllText(Path.Combine(sDir, "IMG_0002.htm")))
     End Sub
 
+    ' A folder sorted by name, A to Z: an image found in the catalog is marked cataloged, as in the other orders.
+    <Fact>
+    Public Sub NameSortMarksACatalogedImage()
+        LicenceAndImageTests.StartMain()
+        Dim sFile As String = NewJpeg(NewFolder("Shoot"), "Red.jpg", Color.Red)
+        Dim img As New clImage
+        img.Init(sFile)
+        img.MetaLoad(DP.DPDB.dbSession)
+        Dim view As clImgView = resCode.fMain.pubImages
+        view.SortOrder = clImgView.SortOrderValue.SORT_NAME_ASCENDING
+        Dim found As New clImage
+        found.Init(sFile)
+        Dim records As New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New BinaryOperator("FullPath", sFile))
+        GetType(clImgView).GetMethod("FindMeta", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {records, 0, found, ""})
+        Assert.Equal("Yes", found.Cataloged)
+    End Sub
+
 End Class
