@@ -112,7 +112,6 @@ Partial Friend Class frmLoadCard
                                 Else
                                     sShootName = IO.Path.GetFileNameWithoutExtension(p)
                                 End If
-                                sShootName = IO.Path.GetFileNameWithoutExtension(p)
                                 ' The list stays locked while it is filled and loaded, so any
                                 ' other code taking the same lock never sees it half built.
                                 SyncLock cfFileList

@@ -360,4 +360,22 @@ Public Class CatalogJobTests
         Assert.Equal(1, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.BinaryOperator("FullPath", sCopy)).Count)
     End Sub
 
+    ' Load Card with the source folders' names for shoots: a folder named with a dot gives its whole name to its shoot.
+    <Fact>
+    Public Sub FolderNamedShootKeepsTheWholeFolderName()
+        LicenceAndImageTests.StartMain()
+        DP.dpAppSettings.sShootDir = NewFolder()
+        Dim sCard As String = NewFolder()
+        NewJpeg(Path.Combine(sCard, "Trip.2010"), "IMG_0001.JPG")
+        resCode.fMain.btnLoadCard.PerformClick()
+        Dim wizard As frmLoadCard = resCode.fMain.fGetPhotos
+        wizard.SystemDrives.SetPath(sCard)
+        wizard.btnSelectFolders.PerformClick()
+        wizard.DeviceFolders.Nodes(0).Nodes(0).Checked = True
+        wizard.optUseFolderNames.Checked = True
+        PassDestination(wizard)
+        TransferAndClose(wizard)
+        Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sShootDir, "Trip.2010", "IMG_0001.JPG")))
+    End Sub
+
 End Class
