@@ -74,7 +74,8 @@ namespace GoogleRadar
                 return found;
             foreach (AgsActions action in Enum.GetValues(typeof(AgsActions)))
             {
-                if (AgsEnumHelper.IsCleaner(action) && PreferencesManager.GetPreference(action) == AgsEnum.CleanerSetting.ON
+                short preset = PreferencesManager.GetPreference(action);
+                if (AgsEnumHelper.IsCleaner(action) && (preset == AgsEnum.CleanerSetting.ON || preset == AgsEnum.CleanerSetting.CLEANED)
                     && ApplicationFinder.IsApplicationInstalled(AgsEnumHelper.GetGoogleApplicationTypeForAction(action))
                     && AgsTaskManager.GetCurrentStatus(action) == AgsEnum.CleanerSetting.UNCLEANED)
                     found.Add(action);

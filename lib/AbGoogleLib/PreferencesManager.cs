@@ -5,9 +5,10 @@ using Commons.Enums;
 namespace AbGoogleLib
 {
     /// <summary>
-    /// What the user wants for each feature (AgsEnum.CleanerSetting ON, OFF or IGNORE), kept in the
-    /// settings store as "AGS.Preference.&lt;action&gt;". Without an entry a trace is to be cleaned
-    /// and a setting to be off.
+    /// What the user wants for each feature (AgsEnum.CleanerSetting ON, OFF or IGNORE, or CLEANED
+    /// for a cleaner, as the menu's cookie boxes save it, which asks for a clean as ON does), kept in
+    /// the settings store as "AGS.Preference.&lt;action&gt;". Without an entry a trace is to be
+    /// cleaned and a setting to be off.
     /// </summary>
     public static class PreferencesManager
     {

@@ -132,6 +132,26 @@ namespace BrowserTools.Tests
             }
         }
 
+        // 009's ticked "delete cookies" box saves CLEANED as the wish, which "Protect everything now" cleans as it does ON.
+        [Fact]
+        public void GoogleCookiesTickedInTheMenuAreDeleted()
+        {
+            Sql(ProfileFile("Cookies"), "CREATE TABLE cookies (creation_utc INTEGER, host_key TEXT, name TEXT, value TEXT, path TEXT)",
+                "INSERT INTO cookies VALUES (1, '.google.com', 'NID', 'v', '/')");
+            PreferencesManager.SavePreference(AgsActions.GOOGLE_TRACKING_COOKIES, AgsEnum.CleanerSetting.CLEANED);
+            try
+            {
+                FeatureStatusType status;
+                RunTask(AgsActions.GOOGLE_TRACKING_COOKIES,
+                        () => AgsTaskManager.SetAllSettingsToPreferences(new List<AgsActions> { AgsActions.GOOGLE_TRACKING_COOKIES }), out status);
+                Assert.Equal(0, (long)Sql(ProfileFile("Cookies"), "SELECT COUNT(*) FROM cookies"));
+            }
+            finally
+            {
+                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("AGS.Preference.GOOGLE_TRACKING_COOKIES");
+            }
+        }
+
         [Fact]
         public void ChromeSettingIsSwitchedAndIgnoredOnesAreLeftAlone()
         {
