@@ -248,7 +248,10 @@ namespace BrowserTools.Tests
                 AgsTaskManager.YoutubeCookiesFound -= (CookiesFoundDelegate)Delegate.CreateDelegate(typeof(CookiesFoundDelegate), menu, "YoutubeCookieFound");
                 form.Dispose();
                 Commons.DataManager.StaticDataManager.NormalProgramStart = false;
-                Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry("ShowQuickstartHint");
+                // The entries that the menu's boxes saved as it loaded go too, as the store is the user's own.
+                foreach (string entry in new[] { "ShowQuickstartHint", "checkEditDeleteCookies_status", "checkEditDeleteYoutubeCookies_status", "IndexDatCheckboxState",
+                                                 "AGS.Preference.GOOGLE_TRACKING_COOKIES", "AGS.Preference.GOOGLE_YOUTUBE_COOKIES" })
+                    Commons.StaticSettingsKeeper.Settings.Sk.RemoveEntry(entry);
             }
         }
 
