@@ -74,8 +74,7 @@ namespace GoogleRadar
                 return found;
             foreach (AgsActions action in Enum.GetValues(typeof(AgsActions)))
             {
-                short preset = PreferencesManager.GetPreference(action);
-                if (AgsEnumHelper.IsCleaner(action) && (preset == AgsEnum.CleanerSetting.ON || preset == AgsEnum.CleanerSetting.CLEANED)
+                if (AgsEnumHelper.IsCleaner(action) && PreferencesManager.AsksForClean(PreferencesManager.GetPreference(action))
                     && ApplicationFinder.IsApplicationInstalled(AgsEnumHelper.GetGoogleApplicationTypeForAction(action))
                     && AgsTaskManager.GetCurrentStatus(action) == AgsEnum.CleanerSetting.UNCLEANED)
                     found.Add(action);

@@ -74,7 +74,7 @@ namespace AbGoogleLib
                         short current = GetCurrentStatus(action);
                         if (AgsEnumHelper.IsCleaner(action))
                         {
-                            if ((preset == AgsEnum.CleanerSetting.ON || preset == AgsEnum.CleanerSetting.CLEANED) && current == AgsEnum.CleanerSetting.UNCLEANED)
+                            if (PreferencesManager.AsksForClean(preset) && current == AgsEnum.CleanerSetting.UNCLEANED)
                                 Clean(action);
                         }
                         else if (preset != AgsEnum.CleanerSetting.IGNORE && current != preset)
@@ -157,7 +157,7 @@ namespace AbGoogleLib
             else if (preset == AgsEnum.CleanerSetting.IGNORE)
                 status = FeatureStatusType.IGNORED;
             else if (AgsEnumHelper.IsCleaner(action))
-                status = (preset == AgsEnum.CleanerSetting.ON || preset == AgsEnum.CleanerSetting.CLEANED) && current == AgsEnum.CleanerSetting.UNCLEANED
+                status = PreferencesManager.AsksForClean(preset) && current == AgsEnum.CleanerSetting.UNCLEANED
                              ? FeatureStatusType.NOT_SET_TO_DEFINED : FeatureStatusType.SET_TO_DEFINED;
             else
                 status = current == preset ? FeatureStatusType.SET_TO_DEFINED : FeatureStatusType.NOT_SET_TO_DEFINED;

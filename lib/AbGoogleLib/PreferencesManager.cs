@@ -30,6 +30,12 @@ namespace AbGoogleLib
             return AgsEnumHelper.IsCleaner(action) ? AgsEnum.CleanerSetting.ON : AgsEnum.CleanerSetting.OFF;
         }
 
+        /// <summary>Whether a cleaner's preference asks for a clean: ON, or CLEANED as the menu saves it.</summary>
+        public static bool AsksForClean(short preset)
+        {
+            return preset == AgsEnum.CleanerSetting.ON || preset == AgsEnum.CleanerSetting.CLEANED;
+        }
+
         public static void SavePreference(AgsActions action, short value)
         {
             Sk.SetEntry(PREFIX + action, value.ToString());
