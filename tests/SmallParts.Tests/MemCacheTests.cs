@@ -24,6 +24,25 @@ namespace SmallParts.Tests
             Assert.Null(cache.GetData("key"));
         }
 
+        [Fact]
+        public void KeepsKeysApartWhoseHashCodesCollide()
+        {
+            var seen = new System.Collections.Generic.Dictionary<int, string>();
+            string first = null, second = null;
+            for (var i = 0; second is null; i++)
+            {
+                var key = "key" + i;
+                if (seen.TryGetValue(key.GetHashCode(), out first)) second = key;
+                else seen[key.GetHashCode()] = key;
+            }
+
+            using var cache = new MemCacheManager();
+            cache.SetData(first, "first");
+            Assert.Equal("fallback", cache.GetData(second, "fallback"));
+            Assert.False(cache.RemoveData(second));
+            Assert.Equal("first", cache.GetData(first));
+        }
+
         /// <summary>
         /// Reads the cache's status when told of a scavenge, a while after the scavenge began.
         /// </summary>

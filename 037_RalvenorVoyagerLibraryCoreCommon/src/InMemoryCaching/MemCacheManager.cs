@@ -8,7 +8,8 @@ namespace Ralvenor.VoyagerLibrary.Core.Common.InMemoryCaching
 {
     /// <summary>
     /// Counters and storage are guarded by _thisLock. Entries are stored under string.GetHashCode()
-    /// of the key. Old entries are removed by a timer started with StartScavenge.
+    /// of the key; a read or removal checks the stored key, and a key whose hash code collides
+    /// replaces the other's entry. Old entries are removed by a timer started with StartScavenge.
     /// </summary>
     public class MemCacheManager : IDisposable
     {
@@ -247,10 +248,10 @@ namespace Ralvenor.VoyagerLibrary.Core.Common.InMemoryCaching
             lock (_thisLock)
             {
                 var hashKey = key.GetHashCode();
-                if (_storage is not null && _storage.GetData(hashKey, out var holder))
+                if (_storage is not null && _storage.GetData(hashKey, out var holder) && holder?.Key == key)
                 {
-                    // A found entry counts as a hit even when its holder is null; in that case
-                    // null is returned, not the fallback.
+                    // Only an entry stored under this very key counts as a hit; another key with
+                    // the same hash code counts as a miss.
                     var result = holder?.Item;
 
                     _hitCount++;
@@ -292,7 +293,7 @@ namespace Ralvenor.VoyagerLibrary.Core.Common.InMemoryCaching
                 lock (_thisLock)
                 {
                     var hashKey = key.GetHashCode();
-                    if (_storage is not null)
+                    if (_storage is not null && _storage.GetData(hashKey, out var holder) && holder?.Key == key)
                         result = _storage.RemoveData(hashKey);
 
                     // Counted for every call with a valid key, whether or not anything was
