@@ -29,9 +29,9 @@ namespace IsSystemDriveEncrypted
             }
 
             bool installedBootLoader = false;
-            // These defaults mean a failed initialization or missing CryptBox drivers yields exit
-            // code 0. A query that throws leaves its own default in place.
-            var systemDriveStatus = SafeDriveHandler.TCEncryptionStatus.Encrypted;
+            // The status stays unknown where it is not read: a failed initialization, missing
+            // CryptBox drivers or a query that throws yield exit code 1.
+            SafeDriveHandler.TCEncryptionStatus? systemDriveStatus = null;
 
             if (safeDriveHandler != null && safeDriveHandler.AreDriversInstalled("CryptBox"))
             {
@@ -57,7 +57,7 @@ namespace IsSystemDriveEncrypted
             }
 
             // Exit code 1 means the drive still needs attention: a boot loader is installed, or
-            // the status is anything other than Encrypted. Otherwise the exit code is 0.
+            // the status is unknown or anything other than Encrypted. Otherwise the exit code is 0.
             return installedBootLoader || systemDriveStatus != SafeDriveHandler.TCEncryptionStatus.Encrypted ? 1 : 0;
         }
 

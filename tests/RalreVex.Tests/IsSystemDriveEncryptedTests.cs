@@ -6,10 +6,10 @@ namespace RalreVex.Tests
     public class IsSystemDriveEncryptedTests
     {
         [Fact]
-        public void WithoutCryptBoxDriversTheDriveNeedsNoAttention()
+        public void WithoutCryptBoxDriversTheDriveIsNotReportedEncrypted()
         {
             MethodInfo main = Assembly.Load("IsSystemDriveEncrypted").GetType("IsSystemDriveEncrypted.Program").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static);
-            Assert.Equal(0, main.Invoke(null, new object[] { new string[0] }));
+            Assert.Equal(1, main.Invoke(null, new object[] { new string[0] }));
         }
     }
 }
