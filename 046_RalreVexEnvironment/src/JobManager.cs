@@ -475,7 +475,7 @@ namespace RalreVex.Environment
             }
         }
 
-        public static void SaveJobsToZip(String fileName)
+        public static bool SaveJobsToZip(String fileName)
         {
             if (fileName == null && HasSavePath)
                 fileName = lastSavePath;
@@ -488,8 +488,7 @@ namespace RalreVex.Environment
                 }
                 catch
                 {
-                    // do nothing
-                    return;
+                    return false;
                 }
             }
             try
@@ -519,16 +518,21 @@ namespace RalreVex.Environment
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Logger.LogError(
+                    "RalreVex.Environment.JobManager.SaveJobsToZip()",
+                    ex.Message,
+                    ex.StackTrace);
+                return false;
             }
+            return true;
         }
         public static bool SaveJobsToZip()
         {
             if (!String.IsNullOrEmpty(lastSavePath))
             {
-                SaveJobsToZip(lastSavePath);
-                return true;
+                return SaveJobsToZip(lastSavePath);
             }
             return false;
         }

@@ -132,7 +132,7 @@ namespace RalreVex.Tests
             string[] saved = describe(JobManager.JobList);
             string archive = Path.Combine(dir, "jobs.clpr");
 
-            JobManager.SaveJobsToZip(archive);
+            Assert.True(JobManager.SaveJobsToZip(archive));
             // SendPrintJob runs in a process of its own, whose job list starts empty.
             JobManager.JobList = new List<JobInfo>();
             Assert.True((bool)Assembly.Load("SendPrintJob").GetType("SendPrintJob.Program").GetMethod("OpenJobsFromZip").Invoke(null, new object[] { archive }));
@@ -141,6 +141,17 @@ namespace RalreVex.Tests
 
             Assert.Equal(2, Directory.GetFiles(Constants.PrintJobFolder, "*.cps").Length);
             Assert.Equal(saved, describe(opened));
+        }
+
+        [Fact]
+        public void SavingWithAPageFileMissingFailsAndIsNotReportedAsSaved()
+        {
+            Job("Letter", 2);
+            JobManager.AddJobs(JobManager.ReadJobsFromFolder());
+            File.Delete(JobManager.JobList.Single().JobPages[1].FileName);
+
+            Assert.False(JobManager.SaveJobsToZip(Path.Combine(dir, "jobs.clpr")));
+            Assert.False(JobManager.SaveJobsToZip());
         }
     }
 }
