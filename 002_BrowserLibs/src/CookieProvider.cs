@@ -117,8 +117,10 @@ internal sealed class CookieProvider : ICookieProvider
             }
             BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, false, cookieList);
             BrowserLibs.Cleanup.EventManager.StaticActionsHub.RefreshCookieList(BrowserType.INTERNET_EXPLORER, true, cookieListProtected);
-            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(cookieList, cookieListProtected, BrowserType.INTERNET_EXPLORER);
         }
+        // Stale protections are dropped once every file is read.
+        if (readers.Count > 0)
+            BrowserLibs.Cleanup.CookieDataManager.DeleteNonExistantProtectedCookies(cookieList, cookieListProtected, BrowserType.INTERNET_EXPLORER);
     }
 
     public bool CleanNeeded()

@@ -130,14 +130,15 @@ namespace BrowserLibs.Cleanup.NetscapeNavigator
                     }
                 }
 
-                // The UI lists and stale-protection cleanup are updated after each profile file,
-                // with lists that add up over all profiles so far.
+                // The UI lists are updated after each profile file, with lists that add up over
+                // all profiles so far; stale protections are dropped once every profile is read.
                 StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NAVIGATOR, false, cookiesList);
                 StaticActionsHub.RefreshCookieList(BrowserTypeFinder.BrowserType.NAVIGATOR, true,
                                                    protectedCookiesList);
+            }
+            if (readerList.Count > 0)
                 CookieDataManager.DeleteNonExistantProtectedCookies(cookiesList, protectedCookiesList,
                                                                     BrowserTypeFinder.BrowserType.NAVIGATOR);
-            }
         }
 
         public bool CleanNeeded()
