@@ -92,12 +92,12 @@ internal sealed class TextCookieProvider : ICookieProvider
         // drops every unprotected cookie.
         foreach (string curCookieStr in cookieStrings)
         {
-            string[] cookieLines = curCookieStr.Split(new string[] { "\r\n" },
+            string[] cookieLines = curCookieStr.Split(new string[] { "\t" },
                 StringSplitOptions.None);
 
-            // Field 5 is the path and field 0 the name, so path "/a" with name "sid" gives the key
-            // "/a@sid". An entry with fewer than six fields throws here, outside any catch, and
-            // the file is not written.
+            // Field 5 is the cookie's name and field 0 its host, so the key is "name@host", e.g.
+            // "sid@.example.com". An entry with fewer than six tab-separated fields throws here,
+            // outside any catch, and the file is not written.
             string cpath = cookieLines[5];
             string cname = cookieLines[0];
 
@@ -173,7 +173,7 @@ internal sealed class TextCookieProvider : ICookieProvider
             // A malformed entry is logged and skipped, and the others are still listed.
             try
             {
-                string[] cookieLines = curCookieStr.Split(new string[] { "\r\n" },
+                string[] cookieLines = curCookieStr.Split(new string[] { "\t" },
                     StringSplitOptions.None);
 
                 string cpath = cookieLines[5];
