@@ -46,17 +46,14 @@ namespace BrowserLibs.Cleanup.MozillaFirefox3
 
             try
             {
-                if (StaticDataManager.EnableOnlyAntiGooleSpy)
+                // Skip deletion while the browser is ignored or running
+                if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3) ||
+                    BrowserFinder.IsBrowserRunning(BrowserType.FIREFOX_3))
                 {
-                    // Skip deletion while the browser is ignored or running
-                    if (BrowserFinder.IsBrowserIgnored(BrowserType.FIREFOX_3) ||
-                        BrowserFinder.IsBrowserRunning(BrowserType.FIREFOX_3))
-                    {
-                        // The list is still refreshed so callers see the current state, but
-                        // nothing is deleted and the cleaned flag is left unset.
-                        RefreshCookiesList();
-                        return;
-                    }
+                    // The list is still refreshed so callers see the current state, but
+                    // nothing is deleted and the cleaned flag is left unset.
+                    RefreshCookiesList();
+                    return;
                 }
                 RefreshCookiesList();
 
