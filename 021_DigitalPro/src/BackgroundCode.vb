@@ -577,9 +577,10 @@ Module BackgroundCode
 
                                     End If
 
-                                    ' Untagged files are moved or copied as they are. An existing
-                                    ' destination makes the Move or Copy throw; that is logged and
-                                    ' the file is marked skipped.
+                                    ' Untagged files are moved or copied as they are; a backup
+                                    ' is always copied, so it stays. An existing destination
+                                    ' makes the Move or Copy throw; that is logged and the file
+                                    ' is marked skipped.
                                     If bExifOkay = False Then
                                         fExifTool.Close()
 
@@ -594,7 +595,7 @@ Module BackgroundCode
                                         Try
                                             dpLog("Before CopyTo/MoveTo of: " & FileInfo.FullName, "", True)
                                             lElapsedTicks = Now.Ticks
-                                            If CopyImages = False Then
+                                            If CopyImages = False AndAlso Not BackupImages Then
                                                 System.IO.File.Move(tmpImage.sFullPath, sDestFile)
                                             Else
                                                 System.IO.File.Copy(tmpImage.sFullPath, sDestFile, False)

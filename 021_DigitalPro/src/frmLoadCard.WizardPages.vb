@@ -356,6 +356,7 @@ Partial Friend Class frmLoadCard
             Catch ex As Exception
                 XtraMessageBox.Show("Please enter a valid Shoot for your files.", DP.SPLicense.AppName & " Dialog", MessageBoxButtons.OK)
                 DP.dpEx(ex, "No Shoot specified.", False)
+                Return False
             End Try
             f = resCode.fMain.folderCache.Item(n.Tag)
             sShootPath = f.sPathName

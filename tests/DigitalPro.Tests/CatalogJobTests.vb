@@ -339,9 +339,8 @@ Public Class CatalogJobTests
         Dim shoot As DevExpress.XtraNavBar.NavBarItem = Shoots.AddShoot("2026.05.04 Cliffs", False)
         Assert.Same(shoot, Shoots.AddShoot("2026.05.04 Cliffs", False))
     End Sub
-    ' Card load with auto-tagging on: a TIFF that is not tagged is copied as it is, and its catalog record names the copy.
-    <Fact>
-    Public Sub UntaggedTiffIsCatalogedUnderItsNewName()
+    ' Loads a card holding one untagged TIFF, IMG_0002.TIF, with auto-tagging on; returns the shoot's folder.
+    Private Shared Function LoadUntaggedTiff(ByVal loader As BackgroundCode.BackgroundLoadCard) As String
         ShowMain()
         Dim sCard As String = NewFolder()
         Directory.CreateDirectory(Path.Combine(sCard, "DCIM", "100CANON"))
@@ -352,12 +351,45 @@ Public Class CatalogJobTests
         fileCode.AddFiles(files, New DirectoryInfo(sCard), True)
         Dim sShootDir As String = Directory.CreateDirectory(NewFolder()).FullName
         Dim finished As New Threading.ManualResetEvent(False)
-        Dim loader As New BackgroundCode.BackgroundLoadCard With {.cfFileList = files, .TargetDirectory = sShootDir, .CopyImages = True, .AutoTag = True}
+        loader.cfFileList = files : loader.TargetDirectory = sShootDir : loader.AutoTag = True
         loader.LCCallback = Sub(sText, iPercent, stats) If iPercent = frmLoadCard.DP_LOADCARD_FINISHED Then finished.Set()
         BackgroundCode.backgroundCreateLoadCardThread(loader)
         Assert.True(finished.WaitOne(60000))
-        Dim sCopy As String = Path.Combine(sShootDir, "IMG_0002.TIF")
+        Return sShootDir
+    End Function
+
+    ' Card load with auto-tagging on: a TIFF that is not tagged is copied as it is, and its catalog record names the copy.
+    <Fact>
+    Public Sub UntaggedTiffIsCatalogedUnderItsNewName()
+        Dim sCopy As String = Path.Combine(LoadUntaggedTiff(New BackgroundCode.BackgroundLoadCard With {.CopyImages = True}), "IMG_0002.TIF")
         Assert.Equal(1, New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.BinaryOperator("FullPath", sCopy)).Count)
+    End Sub
+
+    ' The same, moved with a backup: the untagged TIFF reaches the shoot and its backup stays.
+    <Fact>
+    Public Sub UntaggedTiffMovedWithABackupKeepsTheBackup()
+        Dim sBackup As String = Directory.CreateDirectory(NewFolder()).FullName
+        Dim sShootDir As String = LoadUntaggedTiff(New BackgroundCode.BackgroundLoadCard With {.CopyImages = False, .BackupImages = True, .BackupDirectory = sBackup})
+        Assert.True(File.Exists(Path.Combine(sShootDir, "IMG_0002.TIF")))
+        Assert.True(File.Exists(Path.Combine(sBackup, "IMG_0002.TIF")))
+    End Sub
+
+    ' Load Card into a shoot that the list shows but the Shoots group no longer holds: a message asks for a valid shoot
+    ' and the wizard stays on the destination page.
+    <Fact>
+    Public Sub ShootMissingFromTheGroupIsAskedForAgain()
+        LicenceAndImageTests.StartMain()
+        Dim sCard As String = NewFolder()
+        NewJpeg(Path.Combine(sCard, "DCIM", "100CANON"), "IMG_0001.JPG")
+        resCode.fMain.btnLoadCard.PerformClick()
+        Dim wizard As frmLoadCard = resCode.fMain.fGetPhotos
+        wizard.ctlShootCombo.Items.Add("Gone")
+        wizard.ctlShootCombo.SelectedItem = "Gone"
+        wizard.SystemDrives.SetPath(sCard)
+        wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
+        Assert.Single(LicenceAndImageTests.Answering(AddressOf NextButton(wizard).PerformClick))
+        Assert.Same(wizard.pgGetDestination, wizard.wizLoadCard.SelectedPage)
+        wizard.Dispose()
     End Sub
 
     ' Load Card with the source folders' names for shoots: a folder named with a dot gives its whole name to its shoot.
