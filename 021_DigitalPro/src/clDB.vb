@@ -93,18 +93,20 @@ Class clDB
     End Function
 
     ''' <summary>
-    ''' IsDirty is read on the object passed in, but Save goes to the session-bound version from
-    ''' ThreadSafe. Either way the caller's reference is replaced by that version. Returns True only
-    ''' when a save was made.
+    ''' A dirty object is saved through its own session, which holds the edits; the caller's
+    ''' reference is then replaced by the session-bound version from ThreadSafe, read back from the
+    ''' store. Returns True only when a save was made.
     ''' </summary>
     Friend Function SafeSave(ByRef anyObject As imageDB.DPBaseObject) As Boolean
         If anyObject Is Nothing Then Return False
-        Dim ts As imageDB.DPBaseObject = ThreadSafe(anyObject, False)
+        Dim ts As imageDB.DPBaseObject
         If anyObject.IsDirty Then
-            ts.Save()
+            anyObject.Save()
+            ts = ThreadSafe(anyObject, False)
             anyObject = ts
             Return True
         Else
+            ts = ThreadSafe(anyObject, False)
             anyObject = ts
             Return False
         End If

@@ -351,8 +351,11 @@ Partial Public Class clImage
 
     retint = iniCode.iniKeySet(sIniFile, sIniSection, "Date", Shot_Date)
 
+    ' Numbered keys, Keyword0, Keyword1 and so on, as the IPTC templates keep their keywords.
+    Dim iKW As Integer = 0
     For Each oKW As DigitalPro.imageDB.Keyword In Meta.Keywords
-      retint = iniCode.iniKeySet(sIniFile, sIniSection, "Keyword", oKW.KeywordName)
+      retint = iniCode.iniKeySet(sIniFile, sIniSection, "Keyword" & iKW.ToString, oKW.KeywordName)
+      iKW += 1
     Next
 
   End Function

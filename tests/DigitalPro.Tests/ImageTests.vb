@@ -170,4 +170,26 @@ Public Class ImageTests
         Assert.Equal(Color.Red.ToArgb, img.GetPixelColor(0, 0).ToArgb)
     End Sub
 
+    ' A copy of an image's EXIF values is an EXIF record with the same values.
+    <Fact>
+    Public Sub ExifValuesAreCopied()
+        Dim exif As New imageDB.EXIFData With {.Artist = "Pat"}
+        Dim copy As Object = exif.Copy()
+        Assert.Equal("Pat", copy.Artist)
+    End Sub
+
+    ' The side-car text file of an image with two keywords holds both.
+    <Fact>
+    Public Sub SideCarKeepsEveryKeyword()
+        Dim img As New clImage
+        img.Init(MakeJpeg())
+        img.MetaLoad(DP.DPDB.dbSession)
+        img.Meta.AddKeywordByName("Reef", "Reef", False, False)
+        img.Meta.AddKeywordByName("Dune", "Dune", False, False)
+        img.WriteLibertySideCar(img.sFullPath)
+        Dim sIni As String = Path.ChangeExtension(img.sFullPath, ".txt")
+        Dim found = {"Keyword0", "Keyword1"}.Select(Function(k) iniCode.iniKeyGet(sIni, "LIBERTY", k, "")).OrderBy(Function(k) k)
+        Assert.Equal({"Dune", "Reef"}, found)
+    End Sub
+
 End Class

@@ -104,8 +104,8 @@ Public Structure EXIFData
         End If
         Return True
     End Function
-    Public Function Copy() As IPTCData
-        Return DirectCast(MemberwiseClone(), IPTCData)
+    Public Function Copy() As EXIFData
+        Return DirectCast(MemberwiseClone(), EXIFData)
     End Function
 
     ''' <summary>
