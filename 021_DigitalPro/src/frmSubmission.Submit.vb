@@ -329,6 +329,8 @@ Partial Friend Class frmSubmission
 					PSUtil.PS.ConvertImages(mvarCollection, Submit, AddressOf SetProgress, CopyList, ConvertList)
 				End If
 				Me.ctlImagePreview.Image = New AtalaImage(300, 200, Atalasoft.Imaging.PixelFormat.Pixel32bppBgra)
+				' The ZIP that AddImageToZipFile wrote, named after the licensed user.
+				FinalFile = System.IO.Path.Combine(Submit.sDestinationFolder, SPLicense.UserName & ".zip")
 				If Submit.bZipFile AndAlso chkZIPEmail.CheckState = System.Windows.Forms.CheckState.Checked AndAlso System.IO.File.Exists(FinalFile) Then
 					Dim ImageList As New SortedList
 					ImageList.Add(FinalFile, FinalFile)

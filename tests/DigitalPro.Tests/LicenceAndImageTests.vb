@@ -138,7 +138,7 @@ Public Class LicenceAndImageTests
     End Sub
 
     ' File > Submit Images with the default template: the image is resized, keeps its metadata, carries a visible
-    ' watermark and is zipped.
+    ' watermark and is zipped, and the ZIP is mailed.
     <Fact>
     Public Sub SubmissionResizesWatermarksAndZips()
         CopyTemplates()
@@ -147,9 +147,25 @@ Public Class LicenceAndImageTests
         Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
         form.txtWatermark.Text = "(c) Pat"
         form.chkZIPFile.Checked = True
+        form.chkZIPEmail.Checked = True
         form.cConvertLocations.radioDestination.EditValue = "Sub-Folder"
         form.cConvertLocations.txtSubFolder.Text = "Submitted"
-        Answering(AddressOf form.OKButton.PerformClick)
+        ' The mail goes to the desktop's opener, here a script that keeps the mailto: address it is given.
+        Dim sBin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))).FullName
+        Dim sMailto As String = Path.Combine(sBin, "mailto.txt"), sPath As String = Environment.GetEnvironmentVariable("PATH")
+        File.WriteAllText(Path.Combine(sBin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" > '" & sMailto & "'" & vbLf)
+        Process.Start("chmod", "+x '" & Path.Combine(sBin, "xdg-open") & "'").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", sBin & ":" & sPath)
+        Try
+            Answering(AddressOf form.OKButton.PerformClick)
+            For i As Integer = 1 To 50
+                If File.Exists(sMailto) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
+        Assert.Contains(".zip", File.ReadAllText(sMailto))
 
         Dim sDir As String = Path.Combine(Path.GetDirectoryName(sFile), "Submitted")
         Dim sOut As String = Path.Combine(sDir, "beach.jpg")
