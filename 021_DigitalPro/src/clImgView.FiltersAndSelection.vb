@@ -316,7 +316,10 @@ Partial Friend Class clImgView
                         pImage.Cataloged = "Yes"
                         index += 1
                         Exit For
-                    ElseIf pMeta.FileCreated <= fiTmp.CreationTime Then
+                    ElseIf (SortOrder = SortOrderValue.SORT_DATE_DESCENDING AndAlso pMeta.FileModifiedUTC <= fiTmp.LastWriteTimeUtc) _
+                        OrElse (SortOrder = SortOrderValue.SORT_DATE_ASCENDING AndAlso pMeta.FileModifiedUTC >= fiTmp.LastWriteTimeUtc) Then
+                        ' The records are sorted by FileModifiedUTC, so a record past the image in
+                        ' that order is compared by its modification time.
                         pImage.Cataloged = "No"
                         Exit For
                     End If

@@ -337,4 +337,30 @@ Public Class MainWindowJobTests
         Assert.Equal("Yes", found.Cataloged)
     End Sub
 
+    ' A folder sorted by date, oldest first: an image not in the catalog is marked so, and the next one is still found.
+    <Fact>
+    Public Sub OldestFirstFindsTheImageAfterAnUncatalogedOne()
+        LicenceAndImageTests.StartMain()
+        Dim sDir As String = NewFolder("Dates")
+        Dim paths As String() = {"A.jpg", "B.jpg", "C.jpg"}.Select(Function(s) NewJpeg(sDir, s, Color.Red)).ToArray
+        For i As Integer = 0 To 2
+            File.SetLastWriteTime(paths(i), New Date(2020, 1, 1 + i))
+            Dim img As New clImage
+            img.Init(paths(i))
+            If i <> 1 Then img.MetaLoad(DP.DPDB.dbSession)
+        Next
+        Dim view As clImgView = resCode.fMain.pubImages
+        view.SortOrder = clImgView.SortOrderValue.SORT_DATE_ASCENDING
+        Dim records As New XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New GroupOperator(GroupOperatorType.Or, paths.Select(Function(p) New BinaryOperator("FullPath", p)).ToArray), New SortProperty("FileModifiedUTC", DevExpress.Xpo.DB.SortingDirection.Ascending))
+        Dim idx As Integer = 0
+        Dim found As New List(Of String)
+        For Each sFile As String In paths
+            Dim img As New clImage
+            img.Init(sFile)
+            idx = CInt(GetType(clImgView).GetMethod("FindMeta", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(view, {records, idx, img, ""}))
+            found.Add(img.Cataloged)
+        Next
+        Assert.Equal({"Yes", "No", "Yes"}, found)
+    End Sub
+
 End Class
