@@ -144,8 +144,10 @@ namespace BrowserTools2.Tests
                 Directory.Delete(Path.Combine(Profile, "Extensions"), true);
 
                 Field<TextEdit>(screen, "passwordEdit").Text = "wrong";
+                // About one wrong password in 256 passes the zip's one-byte check and fails later, in the data, with
+                // another message than "Invalid password"; either way it is refused and its message shown.
                 Assert.False((bool)Call(screen, "OpenBackup", zip));
-                Assert.Equal("Invalid password", Field<string>(screenType, "LastErrorMessage"));
+                Assert.NotEmpty(Field<string>(screenType, "LastErrorMessage"));
                 Field<TextEdit>(screen, "passwordEdit").Text = "secret";
                 Assert.True((bool)Call(screen, "OpenBackup", zip));
             }

@@ -387,8 +387,10 @@ namespace BrowserBackupPlugin
                 catch (Exception ex)
                 {
                     // A missing or wrong password (an encrypted entry that does not read) is rethrown
-                    // to the caller; other failures end the loop.
-                    if (ex.Message == BrowserBackupPlugin.Resources.passwordcancled || (ex is ZipException && entry != null && entry.IsCrypted))
+                    // to the caller; other failures end the loop. The one-byte password check lets
+                    // about one wrong password in 256 through, whose data then fails to inflate with
+                    // an exception of another type.
+                    if (ex.Message == BrowserBackupPlugin.Resources.passwordcancled || (entry != null && entry.IsCrypted))
                     {
                         str.Close();
                         fsm.Close();
