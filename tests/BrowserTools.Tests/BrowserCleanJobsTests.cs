@@ -39,6 +39,16 @@ namespace BrowserTools.Tests
                 Directory.Delete(home, true);
         }
 
+        /// <summary>
+        /// Makes a Firefox profile of the given folder name and returns its folder: Firefox is found by its folder,
+        /// and the profile finder looks for its profiles in the application data folder.
+        /// </summary>
+        protected string FirefoxProfile(string name)
+        {
+            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
+            return Directory.CreateDirectory(Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", name)).FullName;
+        }
+
         /// <summary>Runs the statements on an SQLite file; the last one's first value is returned.</summary>
         protected static object Sql(string file, params string[] statements)
         {
@@ -103,11 +113,7 @@ namespace BrowserTools.Tests
         [Fact]
         public void GoogleCookiesOfAFirefoxProfileAreDeletedByTheCookieTile()
         {
-            // Firefox is found by its folder; the profile finder looks for its profiles in the
-            // application data folder.
-            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
-            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "x1y2z3.default");
-            Directory.CreateDirectory(profile);
+            string profile = FirefoxProfile("x1y2z3.default");
             string cookies = Path.Combine(profile, "cookies.sqlite");
             Sql(cookies, "CREATE TABLE moz_cookies (id INTEGER PRIMARY KEY, name TEXT, host TEXT, path TEXT)",
                 "INSERT INTO moz_cookies (name, host, path) VALUES ('NID', '.google.com', '/'), ('sid', 'example.org', '/'), ('SID', '.google.com', '/')");

@@ -21,9 +21,7 @@ namespace BrowserTools.Tests
         [Fact]
         public void HistoryAndCookiesOfAFirefoxProfileAreCleaned()
         {
-            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
-            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
-            Directory.CreateDirectory(profile);
+            string profile = FirefoxProfile("q1w2e3.default");
             string places = Path.Combine(profile, "places.sqlite");
             string cookies = Path.Combine(profile, "cookies.sqlite");
             Sql(places, "CREATE TABLE moz_places (id INTEGER PRIMARY KEY, url TEXT, favicon_id INTEGER)",
@@ -59,9 +57,7 @@ namespace BrowserTools.Tests
         [Fact]
         public void CookiesStayToCleanAfterADeleteWhileFirefoxRuns()
         {
-            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
-            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
-            Directory.CreateDirectory(profile);
+            string profile = FirefoxProfile("q1w2e3.default");
             string cookies = Path.Combine(profile, "cookies.sqlite");
             Sql(cookies, "CREATE TABLE moz_cookies (id INTEGER PRIMARY KEY, name TEXT, host TEXT, path TEXT)",
                 "INSERT INTO moz_cookies (name, host, path) VALUES ('sid', 'example.org', '/')");
@@ -115,9 +111,7 @@ namespace BrowserTools.Tests
         [Fact]
         public void ProtectedCookiesStayWhenTheCookieFileCannotBeRead()
         {
-            Directory.CreateDirectory(Path.Combine(home, ".mozilla", "firefox"));
-            string profile = Path.Combine(home, ".config", "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
-            Directory.CreateDirectory(profile);
+            string profile = FirefoxProfile("q1w2e3.default");
             File.WriteAllText(Path.Combine(profile, "cookies.sqlite"), "This is not an SQLite database file.");
             string chrome = BrowserFinder.GetChromeUserProfilePath("");
             Directory.CreateDirectory(chrome);
