@@ -84,5 +84,21 @@ namespace Commons.Tests
             Registry.CurrentUser.DeleteSubKeyTree(@"Software\Commons.Tests.Rules");
             File.Delete(file);
         }
+
+        [Fact]
+        public void StateRulesTakeAFilePathAndAKeyNameWithBracketsAsPlainText()
+        {
+            using (RegistryKey rules = Registry.CurrentUser.CreateSubKey(@"Software\Commons.Tests.Paths\App (x86) 1.0"))
+                rules.SetValue("Path", @"C:\Program Files\App\app.exe");
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".snf");
+            File.WriteAllText(file, Crypt.EncryptMessage("<statecontroller id='t'><state id='Dirty' concatination='AND'>"
+                + @"<registrykey type='value'><hive>HKCU</hive><path>Software\Commons.Tests.Paths\App (x86)*</path>"
+                + @"<value><name>Path</name><type>REG_SZ</type><contains casesensitive='no'>program files\app\*.exe</contains></value></registrykey>"
+                + "</state></statecontroller>", ""));
+
+            Assert.True(new StateController(file).StateExists("Dirty"));
+            Registry.CurrentUser.DeleteSubKeyTree(@"Software\Commons.Tests.Paths");
+            File.Delete(file);
+        }
     }
 }

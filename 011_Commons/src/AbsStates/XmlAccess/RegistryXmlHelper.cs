@@ -158,7 +158,7 @@ namespace Commons.AbsStates.XmlAccess
          var results = new List<string>();
 
          string contains = containsNode.InnerText;
-         string regexcon = ".*" + contains.Replace("*", ".*") + ".*";
+         string regexcon = ".*" + Regex.Escape(contains).Replace("\\*", ".*") + ".*";
          string sensitiveValue = StateController.IsolateAttributeValue(containsNode, "casesensitive");
          bool ignorecaseBool;
          switch (sensitiveValue)
@@ -324,7 +324,7 @@ namespace Commons.AbsStates.XmlAccess
 
          foreach (string subkeyName in baseKey.GetSubKeyNames())
          {
-            bool keyMatches = Regex.IsMatch(subkeyName.ToLower(), "^" + matchingTokenRegex.ToLower() + "$");
+            bool keyMatches = Regex.IsMatch(subkeyName.ToLower(), "^" + Regex.Escape(tokens[0].ToLower()).Replace("\\*", ".*") + "$");
             if (keyMatches)
             {
                RegistryKey newBase;
