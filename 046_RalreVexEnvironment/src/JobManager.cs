@@ -334,19 +334,22 @@ namespace RalreVex.Environment
         }
         public static void MoveJob(int newIndex, int oldIndex)
         {
-            if (jobList.Count <= oldIndex || jobList.Count <= newIndex)
+            using (MutexLock mutex = new MutexLock(Constants.monitorMutex))
             {
-                return;
+                if (jobList.Count <= oldIndex || jobList.Count <= newIndex)
+                {
+                    return;
+                }
+                if (newIndex < 0)
+                {
+                    return;
+                }
+                jobList[oldIndex].index = newIndex;
+                jobList[newIndex].index = oldIndex;
+                jobList.Sort(new JobInfoComparer());
+                SaveJobs();
+                actualizedEventHandler(null, EventArgs.Empty);
             }
-            if (newIndex < 0)
-            {
-                return;
-            }
-            jobList[oldIndex].index = newIndex;
-            jobList[newIndex].index = oldIndex;
-            jobList.Sort(new JobInfoComparer());
-            SaveJobs();
-            actualizedEventHandler(null, EventArgs.Empty);
         }
 
         public static bool OpenJobsFromZip(string fileName)
@@ -558,8 +561,11 @@ namespace RalreVex.Environment
         }
         public static void AddJobs(List<JobInfo> jobInfoList)
         {
-            JobManager.jobList.AddRange(jobInfoList);
-            JobManager.jobList.Sort(new JobInfoComparer());
+            using (MutexLock mutex = new MutexLock(Constants.monitorMutex))
+            {
+                JobManager.jobList.AddRange(jobInfoList);
+                JobManager.jobList.Sort(new JobInfoComparer());
+            }
         }
 
         public static void DeleteAllJobs()

@@ -111,6 +111,29 @@ namespace RalreVex.Tests
         }
 
         [Fact]
+        public void MovingAJobWaitsWhileTheMonitorHoldsTheJobList()
+        {
+            PrintDocument("One", "", Emf("a.emf"));
+            PrintDocument("Two", "", Emf("b.emf"));
+            JobManager.AddJobs(JobManager.ReadJobsFromFolder());
+            string[] order = JobManager.JobList.Select(j => j.documentTitle).ToArray();
+
+            var held = new System.Threading.ManualResetEvent(false);
+            var release = new System.Threading.ManualResetEvent(false);
+            var monitor = new System.Threading.Thread(() => { using (new MutexLock(Constants.monitorMutex)) { held.Set(); release.WaitOne(); } });
+            monitor.Start();
+            held.WaitOne();
+            var move = new System.Threading.Thread(() => JobManager.MoveJob(1, 0));
+            move.Start();
+            System.Threading.Thread.Sleep(300);
+            Assert.Equal(order, JobManager.JobList.Select(j => j.documentTitle));
+            release.Set();
+            monitor.Join();
+            move.Join();
+            Assert.Equal(new[] { order[1], order[0] }, JobManager.JobList.Select(j => j.documentTitle));
+        }
+
+        [Fact]
         public void DeletedAndMovedPagesAreSavedWithTheJob()
         {
             PrintDocument("Pages", "", Emf("a.emf"), Emf("b.emf"), Emf("c.emf"));
