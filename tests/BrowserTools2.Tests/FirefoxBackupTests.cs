@@ -76,5 +76,23 @@ namespace BrowserTools2.Tests
 
             Assert.Equal("bookmarks and history", File.ReadAllText(Path.Combine(folder, "places.sqlite")));
         }
+
+        // A backup whose data is damaged is refused, not unpacked with a damaged file as if the restore went well.
+        [Fact]
+        public void RestoreRefusesDamagedBackup()
+        {
+            string profile = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Mozilla", "Firefox", "Profiles", "q1w2e3.default");
+            Directory.CreateDirectory(profile);
+            File.WriteAllText(Path.Combine(profile, "places.sqlite"), string.Join(" ", Enumerable.Range(0, 30000)));
+            string zip = Path.Combine(Home, "Damaged.zip");
+            new FireFox3().SaveBackup(zip, null);
+            byte[] data = File.ReadAllBytes(zip);
+            for (int i = data.Length / 2; i < data.Length / 2 + 8; i++)
+                data[i] ^= 0x5A;
+            File.WriteAllBytes(zip, data);
+            basic.password = null;
+
+            Assert.ThrowsAny<Exception>(() => basic.dezipp(zip));
+        }
     }
 }

@@ -380,6 +380,7 @@ namespace BrowserBackupPlugin
                     catch (Exception ex)
                     {
                         Logger.LogException(ex);
+                        throw;
                     }
 
 
@@ -387,9 +388,9 @@ namespace BrowserBackupPlugin
                 catch (Exception ex)
                 {
                     // A missing or wrong password (an encrypted entry that does not read) is rethrown
-                    // to the caller; other failures end the loop. The one-byte password check lets
-                    // about one wrong password in 256 through, whose data then fails to inflate with
-                    // an exception of another type.
+                    // to the caller, as is any other failure but the bad local header below, such as
+                    // damaged data. The one-byte password check lets about one wrong password in 256
+                    // through, whose data then fails to inflate with an exception of another type.
                     if (ex.Message == BrowserBackupPlugin.Resources.passwordcancled || (entry != null && entry.IsCrypted))
                     {
                         str.Close();
@@ -423,7 +424,7 @@ namespace BrowserBackupPlugin
                     str.Close();
                     fsm.Close();
                     Logger.LogException(ex);
-                    break;
+                    throw new Exception(ex.Message);
                 }
 
             }
