@@ -812,8 +812,8 @@ namespace Galvira.FinTS
 
 			Int32	keyStatus = aContact.GetInteger( "ZKA_KeyStatus", 1 );
 			// Only bit 0 of the status is used: when it is set the key is New, otherwise it is
-			// Disabled.
-			aKey.KeyState = ( keyStatus & 0x01 ) != 0 ? FinSecureKeyState.New : FinSecureKeyState.Disabled;
+			// Active, as OnUpdateKeyState stores 0 for any state but New.
+			aKey.KeyState = ( keyStatus & 0x01 ) != 0 ? FinSecureKeyState.New : FinSecureKeyState.Active;
 
 			aKey.CountryCode = aContact.CountryCode;
 			aKey.BankCode    = aContact.BankCode;
