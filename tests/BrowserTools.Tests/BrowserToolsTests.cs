@@ -255,6 +255,26 @@ namespace BrowserTools.Tests
             }
         }
 
+        // 009's gauge takes 10 off for each kind of cookie that the latest report found, and none once they are deleted.
+        [Fact]
+        public void GaugeFollowsTheLatestCookieReports()
+        {
+            var found = new List<AbCookiesLib.BrowserCookiePair> { new AbCookiesLib.BrowserCookiePair(BrowserType.FIREFOX_3, new AbCookiesLib.Cookie(new CookieListItem("NID@.google.com", BrowserType.FIREFOX_3))) };
+            using (var menu = new AlteRex.GUI.Menus.Menu())
+            {
+                var gauge = (AbGauge.AbGaugeControl)menu.GetType().GetField("abGaugeControl1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(menu);
+                Action<string, List<AbCookiesLib.BrowserCookiePair>> report = (handler, pairs) =>
+                    menu.GetType().GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(menu, new object[] { pairs });
+
+                report("TrackingCookieFound", found);
+                report("YoutubeCookieFound", found);
+                Assert.Equal(80, gauge.Percent);
+                report("TrackingCookieFound", new List<AbCookiesLib.BrowserCookiePair>());
+                report("YoutubeCookieFound", new List<AbCookiesLib.BrowserCookiePair>());
+                Assert.Equal(100, gauge.Percent);
+            }
+        }
+
         // 009's Google Analytics switch blocks the analytics servers in the hosts file (through 010).
         [Fact]
         public void GoogleAnalyticsIsBlockedInTheHostsFile()

@@ -483,8 +483,10 @@ namespace AlteRex.GUI.Menus
             }
 
             #region update the control status
-            // This reports the tracking-cookie action to SettingStatusChanged so that the gauge
-            // and summary are computed again with the current cookie count.
+            // The count is taken over before the status is reported, so that the gauge and
+            // summary are computed again with the current cookie count.
+            int previousBrowserCookiePairsCount = oldBrowserCookiePairsCount;
+            oldBrowserCookiePairsCount = pairsList.Count;
             SettingStatusChanged(FeatureStatusType.NOT_SET_TO_DEFINED, AgsActions.GOOGLE_TRACKING_COOKIES, AgsEnum.CleanerSetting.ON, AgsEnum.CleanerSetting.OFF);
 
             //no cookies found => stop waiting cycle
@@ -505,11 +507,8 @@ namespace AlteRex.GUI.Menus
             
 
             //only refresh the grid if its neccessary
-            if ( oldBrowserCookiePairsCount == pairsList.Count)
+            if ( previousBrowserCookiePairsCount == pairsList.Count)
                 return;
-
-            //set it again
-            oldBrowserCookiePairsCount = pairsList.Count;
 
             //give it to the binding source
             trackingCookiesStatusBindingSource.DataSource = TrackingCookiesStatus.GetTrackingCookies(pairsList);

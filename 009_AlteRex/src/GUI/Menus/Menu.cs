@@ -351,7 +351,9 @@ namespace AlteRex.GUI.Menus
             }
 
             // Any scan result marks the YouTube cookie feature as active before the list is
-            // compared.
+            // compared; the count is taken over first, so the gauge and summary use the current one.
+            int previousYoutubeBrowserCookiePairsCount = oldYoutubeBrowserCookiePairsCount;
+            oldYoutubeBrowserCookiePairsCount = pairsList.Count;
             SettingStatusChanged(FeatureStatusType.SET_TO_DEFINED, AgsActions.GOOGLE_YOUTUBE_COOKIES, 1, 0);
 
             // An empty result means deletion has finished or nothing is left, so the progress icon
@@ -367,10 +369,9 @@ namespace AlteRex.GUI.Menus
             // The grid is rebuilt only when the number of pairs changes; a different set with the
             // same count leaves the old rows shown. The starting value of -1 makes the first
             // result, even an empty one, always fill the grid.
-            if (oldYoutubeBrowserCookiePairsCount == pairsList.Count)
+            if (previousYoutubeBrowserCookiePairsCount == pairsList.Count)
                 return;
 
-            oldYoutubeBrowserCookiePairsCount = pairsList.Count;
             youtubeCookiesStatusBindingSource.DataSource = YoutubeCookiesStatus.GetYoutubeCookies(pairsList);
             gridControlYoutubeCookies.RefreshDataSource();
         }
