@@ -697,13 +697,11 @@ Partial Public Module Submissions
             Case "chkRemoveWhenZipped"
                 Call ReadCheckEdit(ourControl, tmpSubmission.zipRemoveConvertedFiles)
             Case "txtSharpenAmount"
-                ' Text goes to a number by implicit conversion, so empty or non-numeric text
-                ' throws, and GetSubmission has no handler.
-                tmpSubmission.lSharpenAmount = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.lSharpenAmount = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtSharpenRadius"
-                tmpSubmission.fSharpenRadius = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.fSharpenRadius = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtSharpenThreshhold"
-                tmpSubmission.lSharpenThreshhold = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.lSharpenThreshhold = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "chkPhotoInfo"
                 If CType(ourControl, DevExpress.XtraEditors.CheckEdit).Checked Then
                     tmpSubmission.iEXIF = 1
@@ -715,11 +713,11 @@ Partial Public Module Submissions
             ' Both spellings are handled. Only txtThumbnailSize clamps values outside 0..2000 to
             ' 200.
             Case "txtThumnailSize"
-                tmpSubmission.iThumbnailSize = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.iThumbnailSize = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtRows"
-                tmpSubmission.iRows = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.iRows = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtColumns"
-                tmpSubmission.iCols = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.iCols = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "chkPreview"
                 Call ReadCheckEdit(ourControl, tmpSubmission.bPreview)
             Case "chkSharpenAdaptive"
@@ -727,11 +725,11 @@ Partial Public Module Submissions
             Case "chkInterpolateLanczos"
                 Call ReadCheckEdit(ourControl, tmpSubmission.bInterpolateLanczos)
             Case "txtHeight"
-                tmpSubmission.MaxHeight = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.MaxHeight = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtWidth"
-                tmpSubmission.MaxWidth = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.MaxWidth = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtMaxSize"
-                tmpSubmission.lResize = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text
+                tmpSubmission.lResize = Val(CType(ourControl, DevExpress.XtraEditors.TextEdit).Text)
             Case "txtDPI"
                 If CType(ourControl, DevExpress.XtraEditors.TextEdit).Text <> "" Then
                     tmpSubmission.lDPI = CType(ourControl, DevExpress.XtraEditors.TextEdit).Text

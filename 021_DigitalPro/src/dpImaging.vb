@@ -1427,7 +1427,7 @@ Partial Public Class dpImaging
         '
         resCode.fMain.pubImages.GetSelected(tmpImages, False)
         If tmpImages.Count > 0 Then
-            Dim tmpImage As clImage = CType(tmpImages(1), clImage)
+            Dim tmpImage As clImage = CType(tmpImages.GetByIndex(0), clImage)
             gImageFileName = tmpImage.sFullPath
         Else
             XtraMessageBox.Show("Please select an image to view its properties.")

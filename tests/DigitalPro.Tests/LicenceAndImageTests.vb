@@ -180,6 +180,29 @@ Public Class LicenceAndImageTests
         End Using
     End Sub
 
+    ' The properties of the selected image name that image's file.
+    <Fact>
+    Public Sub PropertiesNameTheSelectedImage()
+        Dim sFile As String = ShowCameraJpeg()
+        dpImaging.Properties("")
+        Assert.Equal(sFile, dpImaging.gImageFileName)
+    End Sub
+
+    ' File > Submit Images with the sharpen amount box cleared: the settings are read, the empty box as 0.
+    <Fact>
+    Public Sub SubmissionReadsAClearedNumberBoxAsZero()
+        CopyTemplates()
+        ShowCameraJpeg()
+        Answering(AddressOf resCode.fMain.btnSubmitImages.PerformClick)
+        Dim form As frmSubmission = Application.OpenForms.OfType(Of frmSubmission).Single
+        form.txtSharpenAmount.Text = ""
+        Try
+            Assert.Equal(0, Submissions.GetSubmission(form).lSharpenAmount)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     ' File > Convert wizard: its formats are listed, and a run to TIFF fills its default sub-folder with compressed TIFFs
     ' that keep the metadata.
     <Fact>
