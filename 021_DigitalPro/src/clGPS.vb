@@ -195,8 +195,9 @@ Friend Class clGPS
 
           photo.GPS.GPSLatitude = track.Latitude
           photo.GPS.GPSLongitude = track.Longitude
-          ' Ranges created by ImportTrackLog never set Altitude.
-          photo.GPS.GPSAltitude = track.Altitude
+          ' Ranges created by ImportTrackLog never set Altitude, so a range without one keeps the
+          ' photo's own.
+          If track.Altitude <> 0 Then photo.GPS.GPSAltitude = track.Altitude
 
           photo.Save()
 

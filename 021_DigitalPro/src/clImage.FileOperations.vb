@@ -246,13 +246,15 @@ Partial Public Class clImage
         DeleteBibble(bRecycle)
         DeleteRSE(bRecycle)
         DeleteLightZone(bRecycle)
-        DeleteSidecarFile(HasDXO())
-        DeleteSidecarFile(HasDOP())
+        DeleteSidecarFile(HasDXO(), bRecycle)
+        DeleteSidecarFile(HasDOP(), bRecycle)
     End Function
 
-    Private Sub DeleteSidecarFile(ByVal sFileName As String)
+    Private Sub DeleteSidecarFile(ByVal sFileName As String, ByVal bRecycle As Boolean)
         Try
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
         End Try
@@ -285,7 +287,9 @@ Partial Public Class clImage
 
             sFileName = GetTHMPath()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -299,7 +303,9 @@ Partial Public Class clImage
         Try
             sFileName = HasLightZone()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -314,7 +320,9 @@ Partial Public Class clImage
 
             sFileName = HasAudio()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -329,7 +337,9 @@ Partial Public Class clImage
 
             sFileName = HasBibble()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -344,7 +354,9 @@ Partial Public Class clImage
 
             sFileName = HasRSE()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then IO.File.Delete(sFileName)
+            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
+                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
+            End If
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -358,7 +370,9 @@ Partial Public Class clImage
         Try
             sXMPFile = HasXMP(False)
 
-            If sXMPFile <> "" AndAlso IO.File.Exists(sXMPFile) Then IO.File.Delete(sXMPFile)
+            If sXMPFile <> "" AndAlso IO.File.Exists(sXMPFile) Then
+                If bRecycle Then fileCode.fileRecycle(sXMPFile, False) Else IO.File.Delete(sXMPFile)
+            End If
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sXMPFile)
         End Try

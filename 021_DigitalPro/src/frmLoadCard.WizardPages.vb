@@ -445,10 +445,9 @@ Partial Friend Class frmLoadCard
     Private Sub pgGetDestination_NextButtonClick(ByVal sender As Object, ByVal e As ActiproSoftware.Wizard.WizardPageCancelEventArgs) Handles pgGetDestination.NextButtonClick
         If Not VerifyFolders() Then
             e.Cancel = True
-        End If
         ' In express mode Next goes straight to the transfer page. Setting Cancel stops the
         ' default step to the next page.
-        If DP.dpAppSettings.bLoadCardExpress Then
+        ElseIf DP.dpAppSettings.bLoadCardExpress Then
             e.Cancel = True
             e.Page.Wizard.SelectedPage = pgTransfer
         End If

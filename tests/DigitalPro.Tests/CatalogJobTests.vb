@@ -196,6 +196,24 @@ Public Class CatalogJobTests
         Assert.True(File.Exists(Path.Combine(DP.dpAppSettings.sShootDir, "Harbour", "IMG_0001.JPG")))
     End Sub
 
+    ' File > Load Card in express mode from a card that is not there: Next says so and stays on the destination page.
+    <Fact>
+    Public Sub ExpressLoadStaysOnTheDestinationWhenTheCardIsMissing()
+        LicenceAndImageTests.StartMain()
+        resCode.fMain.btnLoadCard.PerformClick()
+        Dim wizard As frmLoadCard = resCode.fMain.fGetPhotos
+        wizard.SystemDrives.SetPath(NewFolder())
+        DP.dpAppSettings.bLoadCardExpress = True
+        Try
+            wizard.wizLoadCard.SelectedPage = wizard.pgGetDestination
+            LicenceAndImageTests.Answering(AddressOf NextButton(wizard).PerformClick)
+            Assert.Same(wizard.pgGetDestination, wizard.wizLoadCard.SelectedPage)
+        Finally
+            DP.dpAppSettings.bLoadCardExpress = False
+            wizard.Close()
+        End Try
+    End Sub
+
     ' File > Load Card from a whole card: a card without a drive letter (one mounted at a folder) is kept by its path,
     ' so its own images load into the new shoot, and nothing from the root of the file system.
     <Fact>
@@ -213,6 +231,23 @@ Public Class CatalogJobTests
         Assert.Equal(sCard, wizard.DriveLetterFirst())
         TransferAndClose(wizard)
         Assert.Equal({"IMG_0001.JPG"}, Directory.GetFiles(Path.Combine(DP.dpAppSettings.sShootDir, "Card")).Select(AddressOf Path.GetFileName))
+    End Sub
+
+    ' Tools > Options > Tag Files with a track range, which the import makes without an altitude: the photo in the
+    ' range takes its position and keeps its own altitude.
+    <Fact>
+    Public Sub TrackRangeKeepsThePhotosAltitude()
+        Dim track As New imageDB.TrackRange(DP.DPDB.dbSession) With {.Latitude = 40.5, .Longitude = -75.2, .FromTime = New Date(2011, 3, 1, 10, 0, 0), .ToTime = New Date(2011, 3, 1, 10, 5, 0)}
+        track.Save()
+        Dim meta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+        meta.FullPath = Path.Combine(NewFolder(), "IMG_0001.JPG")
+        meta.CaptureDate = New Date(2011, 3, 1, 10, 2, 0)
+        meta.GPS.GPSAltitude = 120
+        meta.Save()
+        clGPS.TagFiles()
+        Dim found As imageDB.ImageMetaData = New XPCollection(New Session(XpoDefault.DataLayer), GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.BinaryOperator("FullPath", meta.FullPath)).Cast(Of imageDB.ImageMetaData).Single
+        Assert.Equal(40.5, found.GPS.GPSLatitude)
+        Assert.Equal(120.0, found.GPS.GPSAltitude)
     End Sub
 
     ' Tools > Prepare Delivery Memo ends in dpOffice.officeWordDoc: a memo with the customer's block and a line per image.

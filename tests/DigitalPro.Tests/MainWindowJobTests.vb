@@ -104,6 +104,19 @@ Public Class MainWindowJobTests
         Assert.Equal(0, Catalogued(sFile))
     End Sub
 
+    ' Delete on an image with a LightZone sidecar, confirmed: the sidecar goes to the trash with it.
+    <Fact>
+    Public Sub DeleteMovesTheSidecarToTheTrash()
+        Dim sSidecar As String = Path.Combine(ShowShoot(), "Blue.lzn")
+        File.WriteAllText(sSidecar, "edits")
+        resCode.fMain.pubImages.ImgList.SelectCell(0, 1)
+        CatalogJobTests.Answer("Yes")
+        resCode.fMain.btnDeleteLarge.PerformClick()
+        Dim sTrash As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Trash")
+        Assert.False(File.Exists(sSidecar))
+        Assert.Contains(Directory.GetFiles(Path.Combine(sTrash, "info")), Function(f) File.ReadAllText(f).Contains("Path=" & Uri.EscapeUriString(sSidecar) & vbLf))
+    End Sub
+
     ' Edit > Editor 1 on the selected image starts the editor set for it on the image's file.
     <Fact>
     Public Sub EditorIsStartedOnTheSelectedImage()
