@@ -1994,6 +1994,11 @@ LeaveLoop:
 
                                                     Catch ex As Exception
                                                         dpEx(ex, "Cell failure. Continuing.", False)
+                                                    Finally
+                                                        ' The control keeps its own copy of the bitmap, so the
+                                                        ' handle is freed once the cell is set.
+                                                        If hBmp <> 0 Then winCode.DeleteObject(hBmp)
+                                                        hBmp = 0
                                                     End Try
                                                 End If
 
