@@ -958,7 +958,9 @@ Module PSUtil
                     Try
                         If Not Conversion.fontWatermark Is Nothing Then
                             textLayer.Font = Conversion.fontWatermark.Name
-                            textLayer.Size = (Conversion.fontWatermark.Size / 72 * 8) / objDoc2.Height
+                            ' A chosen font scales relative to 8 points on the size used without
+                            ' one: a 12-point font on a height of 3000 gives 12 / 8 * 100 = 150.
+                            textLayer.Size = Conversion.fontWatermark.Size / 8 * CDbl(CLng(objDoc2.Height) \ 30)
 
                         Else
                             ' Without a chosen font, the size is the document height

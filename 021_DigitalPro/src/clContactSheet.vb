@@ -92,6 +92,7 @@ Friend Class clContactSheet
         ' GraphicsUnit.Document is 1/300 inch, so 300 is used throughout as units per inch.
         Dim iHRes As Short = 300
         Dim CaptionHeight As Integer
+        Dim CaptionLine As Single
         Dim Y1 As Single
         Dim i As Integer
 
@@ -165,8 +166,10 @@ Friend Class clContactSheet
             c = (TemplateWidth - (tPrintTemplate.ImagesAcross * tPrintTemplate.SpaceHorizontal * iHRes)) / tPrintTemplate.ImagesAcross 'Width
             gr = ps.Graph
             ' Row height is the page height per row, minus the vertical spacing, minus one
-            ' measured caption line, so each image leaves room for its caption below it.
-            r = (TemplateHeight / tPrintTemplate.ImagesDown) - (tPrintTemplate.SpaceVertical * iHRes) - DevExpress.XtraPrinting.BrickGraphics.MeasureString("CAPTION", caption_font, r, New StringFormat(), GraphicsUnit.Pixel).Height
+            ' caption line measured in the page's document units, so each image leaves room for
+            ' its caption below it; each row steps over image, caption and spacing.
+            CaptionLine = DevExpress.XtraPrinting.BrickGraphics.MeasureString("CAPTION", caption_font, r, New StringFormat(), GraphicsUnit.Document).Height
+            r = (TemplateHeight / tPrintTemplate.ImagesDown) - (tPrintTemplate.SpaceVertical * iHRes) - CaptionLine
 
             ' This is a ceiling division. For example, 10 images on a 3x2 page give 9\6+1 = 2
             ' pages. Because \ truncates toward zero, an empty selection still counts as 1.
@@ -236,7 +239,7 @@ Friend Class clContactSheet
                             ' = 135.
                             If bm.Width / bm.Height > c / r Then
                                 TemplateHeight = CInt(c * (bm.Height / bm.Width))
-                                Y1 = 1 + (y - 1) * (r + tPrintTemplate.SpaceVertical * iHRes)
+                                Y1 = 1 + (y - 1) * (r + CaptionLine + tPrintTemplate.SpaceVertical * iHRes)
                                 Dim y_Adj As Single = CInt(Y1 + (r - TemplateHeight) / 2)
                                 rect = New RectangleF(1 + (x - 1) * (c + tPrintTemplate.SpaceHorizontal * iHRes), Y1, c, r)
                                 Dim rect_image As RectangleF = New RectangleF(1 + (x - 1) * (c + tPrintTemplate.SpaceHorizontal * iHRes), y_Adj, c, TemplateHeight)
@@ -255,7 +258,7 @@ Friend Class clContactSheet
                                 ' horizontally. For example, r=600 and a 2000x3000 image give a
                                 ' width of 400, offset by (495-400)/2.
                                 TemplateWidth = CInt(r * (bm.Width / bm.Height))
-                                Y1 = 1 + (y - 1) * (r + tPrintTemplate.SpaceVertical * iHRes)
+                                Y1 = 1 + (y - 1) * (r + CaptionLine + tPrintTemplate.SpaceVertical * iHRes)
                                 Dim y_Adj As Single = Y1
                                 Dim x_Adj As Double = 1 + (x - 1) * (c + tPrintTemplate.SpaceHorizontal * iHRes)
                                 Dim x_Adj2 As Double = x_Adj + (c - TemplateWidth) / 2
