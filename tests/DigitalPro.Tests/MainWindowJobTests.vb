@@ -322,6 +322,37 @@ Public Class MainWindowJobTests
         dlg.Dispose()
     End Sub
 
+    ' A proof sheet of upright images, one across and two down without spacing: each name printed under its image stays
+    ' clear of the image in the row below.
+    <Fact>
+    Public Sub ProofSheetCaptionsStayClearOfTheNextRow()
+        LicenceAndImageTests.StartMain()
+        Dim images As New DP.dpImages
+        For Each sName As String In {"Up1.jpg", "Up2.jpg"}
+            Dim sFile As String = Path.Combine(NewFolder("Upright"), sName)
+            Using bmp As New Bitmap(480, 640)
+                bmp.Save(sFile, Imaging.ImageFormat.Jpeg)
+            End Using
+            Dim img As New clImage
+            img.Init(sFile)
+            images.Add(img)
+        Next
+        Dim template As New clContactSheet.PrintTemplate With {.ImagesAcross = 1, .ImagesDown = 2, .PortraitMode = True, .FontName = "Arial", .FontSize = 12, .TitleFontSize = 14, .bImageNames = True}
+        Using dlg As New frmPrintDialog
+            Call New clContactSheet(dlg.ps, images, dlg.ctlProgress).PrintContactSheet(template, dlg.cPreview, New dpImaging.DisplayInfo)
+            Dim doc As Object = dlg.ps.GetType.GetField("Doc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.FlattenHierarchy).GetValue(dlg.ps)
+            Dim items As New List(Of Object)
+            For Each page As Object In CType(doc.GetType.GetField("Pages").GetValue(doc), IEnumerable)
+                items.AddRange(CType(page.GetType.GetField("Items").GetValue(page), IEnumerable).Cast(Of Object))
+            Next
+            Dim rects = Function(bText As Boolean) items.Where(Function(i) (i.GetType.GetField("Text").GetValue(i) IsNot Nothing) = bText).Select(Function(i) CType(i.GetType.GetField("Rect").GetValue(i), RectangleF)).ToList
+            Dim captions As List(Of RectangleF) = rects(True), pictures As List(Of RectangleF) = rects(False)
+            Assert.Equal(2, captions.Count)
+            Assert.Equal(2, pictures.Count)
+            Assert.True(captions(0).Bottom <= pictures(1).Top, captions(0).ToString & " " & pictures(1).ToString)
+        End Using
+    End Sub
+
     ' A gallery image whose original has no catalog record still gets its page, with blank shooting data.
     <Fact>
     Public Sub WebGalleryKeepsAnImageWithoutARecord()
