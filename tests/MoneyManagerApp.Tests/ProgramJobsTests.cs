@@ -209,5 +209,18 @@ namespace MoneyManagerApp.Tests
             Assert.Equal(TransactionType.Payment, line.Transaction.TransactionType);
             Assert.Equal(household.ID, line.Transaction.CategoryID);
         }
+
+        [Fact]
+        public void TemplateWhosePayeeIsGoneIsAppliedWithoutAPayee()
+        {
+            Category household = DALManager.GetAllCategories().Find(c => c.Name == "Household");
+            BankTransaction line = new BankTransaction { Value = -30, BookingDate = DateTime.Today, Currency = "USD", Purposes = new List<string> { "Rent" } };
+            using (AssignOnlineTransaction dialog = new AssignOnlineTransaction(line, account))
+            {
+                Call(dialog, "setTemplate", new OnlineBankingTemplate { Income = false, CategoryId = household.ID, UserId = Guid.NewGuid().ToString(), Memo = "rent" });
+                Assert.Equal(household.ID, ((Category)Field<ComboBoxEdit>(dialog, "comboBoxEdit_Category").SelectedItem).ID);
+                Assert.Equal(-1, Field<ComboBoxEdit>(dialog, "comboBoxEdit_User").SelectedIndex);
+            }
+        }
     }
 }
