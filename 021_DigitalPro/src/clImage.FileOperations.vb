@@ -287,9 +287,7 @@ Partial Public Class clImage
 
             sFileName = GetTHMPath()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
-                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
-            End If
+            DeleteSidecarFile(sFileName, bRecycle)
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -303,9 +301,7 @@ Partial Public Class clImage
         Try
             sFileName = HasLightZone()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
-                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
-            End If
+            DeleteSidecarFile(sFileName, bRecycle)
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -320,9 +316,7 @@ Partial Public Class clImage
 
             sFileName = HasAudio()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
-                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
-            End If
+            DeleteSidecarFile(sFileName, bRecycle)
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -337,9 +331,7 @@ Partial Public Class clImage
 
             sFileName = HasBibble()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
-                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
-            End If
+            DeleteSidecarFile(sFileName, bRecycle)
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -354,9 +346,7 @@ Partial Public Class clImage
 
             sFileName = HasRSE()
 
-            If sFileName <> "" AndAlso IO.File.Exists(sFileName) Then
-                If bRecycle Then fileCode.fileRecycle(sFileName, False) Else IO.File.Delete(sFileName)
-            End If
+            DeleteSidecarFile(sFileName, bRecycle)
 
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sFileName)
@@ -370,9 +360,7 @@ Partial Public Class clImage
         Try
             sXMPFile = HasXMP(False)
 
-            If sXMPFile <> "" AndAlso IO.File.Exists(sXMPFile) Then
-                If bRecycle Then fileCode.fileRecycle(sXMPFile, False) Else IO.File.Delete(sXMPFile)
-            End If
+            DeleteSidecarFile(sXMPFile, bRecycle)
         Catch ex As Exception
             dpEx(ex, "Error deleting sidecar file: " + sXMPFile)
         End Try
